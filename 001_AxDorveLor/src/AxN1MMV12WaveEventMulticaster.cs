@@ -1,0 +1,34 @@
+namespace AxDorveLor
+{
+
+
+    /// <summary>
+    /// No class interface is generated, so COM sees only the _DN1MMV12WaveEvents sink interface.
+    /// </summary>
+    [System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None)]
+    public class AxN1MMV12WaveEventMulticaster
+        : DorveLor._DN1MMV12WaveEvents
+    {
+
+        private AxN1MMV12Wave parent;
+
+        public AxN1MMV12WaveEventMulticaster(AxN1MMV12Wave parent)
+        {
+            this.parent = parent;
+        }
+
+        public virtual void PlayDone()
+        {
+            System.EventArgs e = new System.EventArgs();
+            // The host control is passed as sender, so handlers see the control rather than this
+            // sink.
+            this.parent.RaiseOnPlayDone(this.parent, e);
+        }
+
+        public virtual void FileSaveError()
+        {
+            System.EventArgs e = new System.EventArgs();
+            this.parent.RaiseOnFileSaveError(this.parent, e);
+        }
+    }
+}

@@ -1,0 +1,6 @@
+''' <summary>
+''' An implementer hands out its byte buffer through GetBuffer.
+''' </summary>
+Public Interface IAsyncResultStateObject
+    Function GetBuffer() As Byte()
+End Interface

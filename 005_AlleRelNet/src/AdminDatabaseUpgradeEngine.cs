@@ -1,0 +1,34 @@
+using System;
+using System.Collections.Generic;
+using AlleRel.Database;
+
+namespace AlleRel.Net
+{
+	/// <summary>
+	/// Upgrade steps for the admin database, keyed by schema version; each list holds the step
+	/// types for that version.
+	/// </summary>
+	public sealed class AdminDatabaseUpgradeEngine : DatabaseUpgradeEngine
+	{
+		readonly AnyDatabase db;
+
+		public AdminDatabaseUpgradeEngine(AnyDatabase db)
+			: base(db)
+		{
+			this.db = null;
+
+			// Collection initializer calls Add, so a repeated version key throws when the engine
+			// is constructed.
+			versionChangesDict = new Dictionary<int, List<Type>>
+										{ 
+											{1, new List<Type> { typeof(AddDBVersionTable) }},
+											{4589, new List<Type>
+																	 {
+																		 typeof(AddDBInfoTable)
+																	 }}
+										};
+		}
+
+
+	}
+}

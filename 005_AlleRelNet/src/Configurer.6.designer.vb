@@ -1,0 +1,75 @@
+Namespace AlleRel.Net
+Partial Class Configurer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Public WithEvents _SSTab1_TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents AntennaDataGridView As System.Windows.Forms.DataGridView
+    Public WithEvents StartRotorProgram As System.Windows.Forms.CheckBox
+    Public WithEvents DisplayMyRotors As System.Windows.Forms.CheckBox
+    Public WithEvents DisplayNetworkRotors As System.Windows.Forms.CheckBox
+    Public WithEvents _SSTab1_TabPage6 As System.Windows.Forms.TabPage
+    Public WithEvents Frame14 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Public WithEvents LogModeCombo As System.Windows.Forms.ComboBox
+    Public WithEvents Frame4 As System.Windows.Forms.GroupBox
+    Public WithEvents RadioModeCombo4 As System.Windows.Forms.ComboBox
+    Public WithEvents RadioModeCombo3 As System.Windows.Forms.ComboBox
+    Public WithEvents RadioModeCombo1 As System.Windows.Forms.ComboBox
+    Public WithEvents RadioModeCombo2 As System.Windows.Forms.ComboBox
+    Public WithEvents _Label1_11 As System.Windows.Forms.Label
+    Public WithEvents Label13 As System.Windows.Forms.Label
+    Public WithEvents Label12 As System.Windows.Forms.Label
+    Public WithEvents _SSTab1_TabPage5 As System.Windows.Forms.TabPage
+    Public WithEvents Frame32 As System.Windows.Forms.GroupBox
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents Frame8 As System.Windows.Forms.GroupBox
+    Public WithEvents WinkeySidetone As System.Windows.Forms.CheckBox
+    Public WithEvents WinkeyUse2ndOutput As System.Windows.Forms.CheckBox
+    Public WithEvents WinkeyPaddleOnlySidetone As System.Windows.Forms.CheckBox
+    Public WithEvents Frame2 As System.Windows.Forms.GroupBox
+    Public WithEvents WinkeyPin5Function As System.Windows.Forms.ComboBox
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents WinkeyKeyComp As System.Windows.Forms.TextBox
+    Public WithEvents WinkeyCharExtensionText As System.Windows.Forms.TextBox
+    Public WithEvents WinkeyTailTimeText As System.Windows.Forms.TextBox
+    Public WithEvents WinkeyLeadTimeText As System.Windows.Forms.TextBox
+    Public WithEvents ReversePaddles As System.Windows.Forms.CheckBox
+    Public WithEvents HangTime As System.Windows.Forms.ComboBox
+    Public WithEvents WinkeyToneFrequency As System.Windows.Forms.ComboBox
+    Public WithEvents WinkeyAutospace As System.Windows.Forms.CheckBox
+    Public WithEvents Winkey2PinPot As System.Windows.Forms.CheckBox
+    Public WithEvents WinkeyKeyingMode As System.Windows.Forms.ComboBox
+    Public WithEvents Label16 As System.Windows.Forms.Label
+    Public WithEvents Label42 As System.Windows.Forms.Label
+    Public WithEvents Label41 As System.Windows.Forms.Label
+    Public WithEvents Label40 As System.Windows.Forms.Label
+    Public WithEvents Label32 As System.Windows.Forms.Label
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents _SSTab1_TabPage4 As System.Windows.Forms.TabPage
+    Public WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Public WithEvents LettersFilePathText As System.Windows.Forms.TextBox
+    Public WithEvents RevCWModeRadio2 As System.Windows.Forms.CheckBox
+    Public WithEvents ClearPopulatedExch As System.Windows.Forms.CheckBox
+    Public WithEvents Frame27 As System.Windows.Forms.GroupBox
+    Public WithEvents CwSpeedKeyIncrement2 As System.Windows.Forms.TextBox
+    Public WithEvents Frame25 As System.Windows.Forms.GroupBox
+    Public WithEvents CwSpeedKeyIncrement As System.Windows.Forms.TextBox
+    Public WithEvents MuteMic As System.Windows.Forms.CheckBox
+    Public WithEvents RevCWModeRadio1 As System.Windows.Forms.CheckBox
+    Public WithEvents Frame22 As System.Windows.Forms.GroupBox
+    Public WithEvents CWUpDownIncrementText As System.Windows.Forms.TextBox
+    Public WithEvents Frame21 As System.Windows.Forms.GroupBox
+    Public WithEvents PgUpPgDnIncrementText As System.Windows.Forms.TextBox
+    Public WithEvents Frame18 As System.Windows.Forms.GroupBox
+    Public WithEvents SSBUpDownIncrementText As System.Windows.Forms.TextBox
+    Public WithEvents AutoCompletionMode As System.Windows.Forms.CheckBox
+    Public WithEvents Frame13 As System.Windows.Forms.GroupBox
+    Public WithEvents CWWeightText As System.Windows.Forms.TextBox
+    Public WithEvents Frame12 As System.Windows.Forms.GroupBox
+    Public WithEvents DefaultNrSpotsText As System.Windows.Forms.TextBox
+    Public WithEvents Frame11 As System.Windows.Forms.GroupBox
+    Public WithEvents RTTYTuningToleranceText As System.Windows.Forms.TextBox
+End Class
+End Namespace

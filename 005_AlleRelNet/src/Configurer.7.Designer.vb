@@ -1,0 +1,69 @@
+Namespace AlleRel.Net
+Friend Partial Class Configurer
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Frame10 As System.Windows.Forms.GroupBox
+    Public WithEvents CWTuningToleranceText As System.Windows.Forms.TextBox
+    Public WithEvents Frame9 As System.Windows.Forms.GroupBox
+    Public WithEvents SSBTuningToleranceText As System.Windows.Forms.TextBox
+    Public WithEvents _SSTab1_TabPage3 As System.Windows.Forms.TabPage
+    Public WithEvents lblNoteAny As System.Windows.Forms.Label
+    Public WithEvents Frame16 As System.Windows.Forms.GroupBox
+    Public WithEvents Rtty2FlowCtrl As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty2TuType As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty2BaudRate As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty2Parity As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty2StopBits As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty2DataBits As System.Windows.Forms.ComboBox
+    Public WithEvents Label39 As System.Windows.Forms.Label
+    Public WithEvents Label31 As System.Windows.Forms.Label
+    Public WithEvents Label33 As System.Windows.Forms.Label
+    Public WithEvents Label34 As System.Windows.Forms.Label
+    Public WithEvents Label35 As System.Windows.Forms.Label
+    Public WithEvents Label36 As System.Windows.Forms.Label
+    Public WithEvents Frame15 As System.Windows.Forms.GroupBox
+    Public WithEvents Rtty1FlowCtrl As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty1DataBits As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty1StopBits As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty1Parity As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty1BaudRate As System.Windows.Forms.ComboBox
+    Public WithEvents Rtty1TuType As System.Windows.Forms.ComboBox
+    Public WithEvents Label38 As System.Windows.Forms.Label
+    Public WithEvents Label25 As System.Windows.Forms.Label
+    Public WithEvents Label26 As System.Windows.Forms.Label
+    Public WithEvents Label27 As System.Windows.Forms.Label
+    Public WithEvents Label28 As System.Windows.Forms.Label
+    Public WithEvents Label30 As System.Windows.Forms.Label
+    Public WithEvents Mmtty1PathFrame0 As System.Windows.Forms.GroupBox
+    Public WithEvents txtMmtty1Path0 As System.Windows.Forms.TextBox
+    Public WithEvents cbMMTTY1Path0 As System.Windows.Forms.Button
+    Public WithEvents MMTTY1Mode0 As System.Windows.Forms.RadioButton
+    Public WithEvents MMTTY1Mode1 As System.Windows.Forms.RadioButton
+    Public WithEvents lblMMTTYPath0 As System.Windows.Forms.Label
+    Public WithEvents lblMMTTYMode0 As System.Windows.Forms.Label
+    Public WithEvents Mmtty1PathFrame1 As System.Windows.Forms.GroupBox
+    Public WithEvents cbMMTTY1Path1 As System.Windows.Forms.Button
+    Public WithEvents txtMmtty1Path1 As System.Windows.Forms.TextBox
+    Public WithEvents MMTTY2Mode0 As System.Windows.Forms.RadioButton
+    Public WithEvents MMTTY2Mode1 As System.Windows.Forms.RadioButton
+    Public WithEvents lblMMTTYPath1 As System.Windows.Forms.Label
+    Public WithEvents lblMMTTYMode1 As System.Windows.Forms.Label
+    Public WithEvents FraFldigiSetup0 As System.Windows.Forms.GroupBox
+    Public WithEvents txtFldigiPath0 As System.Windows.Forms.TextBox
+    Public WithEvents cbFldigiPath1 As System.Windows.Forms.Button
+    Public WithEvents lblFldigiPath0 As System.Windows.Forms.Label
+    Public WithEvents FraFldigiSetup1 As System.Windows.Forms.GroupBox
+    Public WithEvents cbFldigiPath2 As System.Windows.Forms.Button
+    Public WithEvents txtFldigiPath1 As System.Windows.Forms.TextBox
+    Public WithEvents lblFldigiPath1 As System.Windows.Forms.Label
+    Public WithEvents MMVARI1SetupFrame As System.Windows.Forms.GroupBox
+    Public WithEvents cmbMMVARI1FSKPortType As System.Windows.Forms.ComboBox
+    Public WithEvents MMVARI1Mode1 As System.Windows.Forms.RadioButton
+    Public WithEvents MMVARI1Mode0 As System.Windows.Forms.RadioButton
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents lblMMVARIMode As System.Windows.Forms.Label
+    Public WithEvents Frame26 As System.Windows.Forms.GroupBox
+    Public WithEvents cmbMMVARI2FSKPortType As System.Windows.Forms.ComboBox
+    Public WithEvents MMVARI2Mode0 As System.Windows.Forms.RadioButton
+End Class
+End Namespace

@@ -1,0 +1,73 @@
+Namespace AlleRel.Net
+Partial Class Configurer
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents MMVARI2Mode1 As System.Windows.Forms.RadioButton
+    Public WithEvents Label14 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents _SSTab1_TabPage2 As System.Windows.Forms.TabPage
+    Public WithEvents Label37 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents SendCorrectedCallCheckBox As System.Windows.Forms.CheckBox
+    Public WithEvents Frame96 As System.Windows.Forms.GroupBox
+    Public WithEvents ExchangeKeyBox As System.Windows.Forms.ComboBox
+    Public WithEvents Frame98 As System.Windows.Forms.GroupBox
+    Public WithEvents HisCallKeyBox As System.Windows.Forms.ComboBox
+    Public WithEvents Frame17 As System.Windows.Forms.GroupBox
+    Public WithEvents CQKeyBox As System.Windows.Forms.ComboBox
+    Public WithEvents frame99 As System.Windows.Forms.GroupBox
+    Public WithEvents MyCallKeyBox As System.Windows.Forms.ComboBox
+    Public WithEvents Frame19 As System.Windows.Forms.GroupBox
+    Public WithEvents QSOB4KeyBox As System.Windows.Forms.ComboBox
+    Public WithEvents Frame20 As System.Windows.Forms.GroupBox
+    Public WithEvents AgainKeyBox As System.Windows.Forms.ComboBox
+    Public WithEvents Frame97 As System.Windows.Forms.GroupBox
+    Public WithEvents EndofQSOKeyBox As System.Windows.Forms.ComboBox
+    Public WithEvents SendLeadingZeros As System.Windows.Forms.CheckBox
+    Public WithEvents StopSendingCQ As System.Windows.Forms.CheckBox
+    Public WithEvents FillExchange As System.Windows.Forms.CheckBox
+    Public WithEvents WorkDupes As System.Windows.Forms.CheckBox
+    Public WithEvents ContestSpacing As System.Windows.Forms.CheckBox
+    Public WithEvents CallExchSeparatorText As System.Windows.Forms.TextBox
+    Public WithEvents InsKeycodeText As System.Windows.Forms.TextBox
+    Public WithEvents TULogKeycodeText As System.Windows.Forms.TextBox
+    Public WithEvents SendPartialCalls As System.Windows.Forms.CheckBox
+    Public WithEvents Frame24 As System.Windows.Forms.GroupBox
+    Public WithEvents CutNumberStyle As System.Windows.Forms.ComboBox
+    Public WithEvents CutNumbers As System.Windows.Forms.CheckBox
+    Public WithEvents Frame31 As System.Windows.Forms.GroupBox
+    Public WithEvents NextCallKeyBox As System.Windows.Forms.ComboBox
+    Public WithEvents _SSTab1_TabPage0 As System.Windows.Forms.TabPage
+    Public WithEvents _so2r_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _so2r_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _so2r_0 As System.Windows.Forms.RadioButton
+    Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents _Label1_10 As System.Windows.Forms.Label
+    Public WithEvents _Label1_9 As System.Windows.Forms.Label
+    Public WithEvents _Label1_8 As System.Windows.Forms.Label
+    Public WithEvents WarningMessage As System.Windows.Forms.Label
+    Public WithEvents SSTab1 As System.Windows.Forms.TabControl
+    Friend WithEvents CheckForUpdates As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Public WithEvents ScoreSumTotalsOnly As System.Windows.Forms.CheckBox
+    Public WithEvents IsStartReportingApp As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents ScoreInterval As System.Windows.Forms.NumericUpDown
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents ScorePassword As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents ScoreUsername As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents ScoreReportingServer As System.Windows.Forms.ComboBox
+    Friend WithEvents IsGivePreferenceToPacketSpotModeCheckbox As System.Windows.Forms.CheckBox
+    Friend WithEvents DetailsLabel As System.Windows.Forms.Label
+    Friend WithEvents CWOtherLabel As System.Windows.Forms.Label
+    Friend WithEvents DigitalLabel As System.Windows.Forms.Label
+    Friend WithEvents RadioLabel As System.Windows.Forms.Label
+    Friend WithEvents PortLabel As System.Windows.Forms.Label
+End Class
+End Namespace

@@ -1,0 +1,69 @@
+Namespace AlleRel.Net
+Partial Class Configurer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents IndependentPot As System.Windows.Forms.RadioButton
+    Friend WithEvents UseSpeedPot As System.Windows.Forms.RadioButton
+    Friend WithEvents IgnoreSpeedPot As System.Windows.Forms.RadioButton
+    Public WithEvents PerOperatorFKeyMessages As System.Windows.Forms.CheckBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Ahk_file As System.Windows.Forms.TextBox
+    Friend WithEvents BroadcastDataTab As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents BroadcastContactTextbox As System.Windows.Forms.TextBox
+    Friend WithEvents BroadcastAllQSOsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents BroadcastRadioCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents BroadcastContactCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents BroadcastAppInfoCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents BroadcastRadioTextbox As System.Windows.Forms.TextBox
+    Friend WithEvents ApplicationInfoTextbox As System.Windows.Forms.TextBox
+    Friend WithEvents chkEmailCabrilloFile As System.Windows.Forms.CheckBox
+    Friend WithEvents DestinationError As System.Windows.Forms.Label
+    Friend WithEvents ContactError As System.Windows.Forms.Label
+    Friend WithEvents RadioError As System.Windows.Forms.Label
+    Friend WithEvents BroadcastRotorTextbox As System.Windows.Forms.TextBox
+    Friend WithEvents BroadcastSpotsTextbox As System.Windows.Forms.TextBox
+    Friend WithEvents BroadcastSpotsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents RotorError As System.Windows.Forms.Label
+    Friend WithEvents SpotsError As System.Windows.Forms.Label
+    Friend WithEvents RotorLabel As System.Windows.Forms.Label
+    Friend WithEvents MorseRunnerMode As CheckBox
+    Friend WithEvents ScoreError As Label
+    Friend WithEvents BroadcastScoreTextbox As TextBox
+    Friend WithEvents BroadcastScoreCheckBox As CheckBox
+    Public WithEvents PaintFakeCaretMode As CheckBox
+    Friend WithEvents ExternalLookupError As Label
+    Friend WithEvents BroadcastExternalLookupTextBox As TextBox
+    Friend WithEvents BroadcastExternalLookupCheckBox As CheckBox
+    Friend WithEvents GBWinkeyRTTY As GroupBox
+    Friend WithEvents Winkeylbl2 As Label
+    Friend WithEvents WinkeyRttyKeyPort2 As ComboBox
+    Friend WithEvents Winkeylbl1 As Label
+    Friend WithEvents WinkeyRttyKeyPort1 As ComboBox
+    Friend WithEvents EnableWinkeyRTTY1 As CheckBox
+    Friend WithEvents EnableWinkeyRTTY2 As CheckBox
+    Friend WithEvents OverwriteSN As CheckBox
+    Public WithEvents GroupBox10 As GroupBox
+    Public WithEvents cbo_Languages As ComboBox
+    Friend WithEvents Label45 As Label
+    Friend WithEvents WSJTJTDXSetup As TabPage
+    Friend WithEvents GroupBox12 As GroupBox
+    Friend WithEvents Label49 As Label
+    Friend WithEvents Label48 As Label
+    Friend WithEvents GroupBox11 As GroupBox
+    Friend WithEvents EnableWSJTJTDXUDP2 As CheckBox
+    Friend WithEvents WSJTJTDXUDPPort2 As TextBox
+    Friend WithEvents WSJTJTDXUDPIP2 As TextBox
+    Friend WithEvents JTAlertUDPSetup As GroupBox
+    Friend WithEvents EnableWSJTJTDXUDP1 As CheckBox
+    Friend WithEvents WSJTJTDXUDPPort1 As TextBox
+    Friend WithEvents WSJTJTDXUDPIP1 As TextBox
+    Friend WithEvents Label46 As Label
+    Friend WithEvents Label29 As Label
+    Friend WithEvents GroupBox13 As GroupBox
+    Friend WithEvents Label51 As Label
+End Class
+End Namespace

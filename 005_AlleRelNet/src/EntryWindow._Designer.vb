@@ -1,0 +1,6 @@
+Namespace AlleRel.Net
+Partial Class EntryWindow
+    Inherits CYRETECBaseForm
+
+End Class
+End Namespace

@@ -1,0 +1,456 @@
+Imports System.Data.SQLite
+Imports System.IO.Ports
+Imports System.Security.Cryptography
+
+Imports System.Threading.Thread
+
+Namespace AlleRel.Net
+Partial Public Class RadioInterface
+
+    Friend Sub SetIcomVFOA(ByRef RadioNr As Short)
+        ' Both sides are set to VFO A, matching GetIcomVFOAFreq, which also serves one radio
+        ' shared by both sides.
+        AlleRelCommon.Station.leftRadio.IsVFOA = True
+        AlleRelCommon.Station.rightRadio.IsVFOA = True
+        If Not IsNothing(CmdManager) Then
+            CmdManager.Add(3, RadioCodes.sVFOARx(RadioNr), "")
+        End If
+    End Sub
+
+    Public Sub GetIcomVFOBFreq()
+        'This routine is used when we have just one radio, and in SO2V mode
+        ' It switches the VFO to B, reads the frequency and mode, then sets it back to A
+
+        If IsNothing(CmdManager) Then Exit Sub
+        If AlleRelCommon.IsNotObject(Port) Then Exit Sub
+        If RadioCodes.IsIcomPollingRadio(RadioNr) Then Exit Sub
+
+        ' For radio type 390, split is turned on before switching to VFO B. GetIcomVFOAFreq turns
+        ' it off again only after VFO A has been read.
+        If Port.RadioType = 390 Then
+            CmdManager.Add(5, RadioCodes.sSplitOn(RadioNr), "")
+        End If
+        IcomCnt = 0
+        ' Polls are ignored for 100 TimeGetTime units, so a poll reply taken during the VFO switch
+        ' is not read as the new VFO's data.
+        IgnorePollsUntil = AlleRelCommon.TimeGetTime() + 100
+        CmdManager.Add(3, RadioCodes.sVFOBRx(RadioNr), "")
+        ' Both radio objects are flagged because this path serves a single radio shared by both
+        ' sides.
+        AlleRelCommon.Station.leftRadio.IsVFOA = False
+        AlleRelCommon.Station.rightRadio.IsVFOA = False
+        CmdManager.Add(36, RadioCodes.sGetInfo(RadioNr), "")
+    End Sub
+
+    Public Sub GetIcomVFOAFreq()
+        'This routine is used when we have just one radio, and in SO2V mode
+        ' It switches the VFO to A and reads the frequency and mode
+
+        If IsNothing(CmdManager) Then Exit Sub
+        If AlleRelCommon.IsNotObject(Port) Then Exit Sub
+        If RadioCodes.IsIcomPollingRadio(RadioNr) Then Exit Sub
+        IgnorePollsUntil = AlleRelCommon.TimeGetTime() + 100
+        CmdManager.Add(3, RadioCodes.sVFOARx(RadioNr), "")
+        AlleRelCommon.Station.leftRadio.IsVFOA = True
+        AlleRelCommon.Station.rightRadio.IsVFOA = True
+        CmdManager.Add(36, RadioCodes.sGetInfo(RadioNr), "")
+        ' Split is turned off after the info request, mirroring the order in GetIcomVFOBFreq.
+        If Port.RadioType = 390 Then
+            CmdManager.Add(5, RadioCodes.sSplitOff(RadioNr), "")
+        End If
+    End Sub
+
+    Public Sub RaiseModeChange()
+        If AlleRelCommon.IsSO1V Then
+            ' No ModeChange is raised for interface type 3 in SO1V.
+            If RadioInterfaceType = 3 Then ' Don't do anything if P3 or K3 in SO1V mode
+                Exit Sub
+            End If
+        End If
+        RaiseEvent ModeChange()
+    End Sub
+
+#Region "Rx Processing"
+
+    Public Sub OnComm()
+        Dim test As Short
+        Try
+            If IsNoRadio() Then Exit Sub
+
+            'Did we get something ?
+            test = Port.CYRETECCommPort.CommEvent()
+            If test = 2 Then
+                Select Case Port.RadioType
+                    ' Select Case takes the first match, so 181 to 183 must stay ahead of the 100
+                    ' To 199 range or those radios would get the Kenwood parser.
+                    Case 181, 183, 182
+                        RxK3Comm()
+                    Case 100 To 199
+                        RxKenwoodComm()
+                    Case 204
+                        RxFt80cComm()
+                    Case 205
+                        RxFt757GXIIComm()
+
+                    Case 200, 210, 220, 225, 233, 215, 230, 235, 237, 242
+                        RxFT8X7Comm(False)
+
+                    Case 245
+                        RXFT990_1p2Comm(False)
+
+
+                    Case 255, 256
+                        RxFT1000Comm()
+                    Case 290, 285, 283, 272, 270, 240, 243, 244, 231, 202, 206, 250, 201, 203
+                        RxYaesu1Comm()
+
+                    Case 300 To 499
+                        RxIcomComm()
+                    Case 500, 510
+                        RxOrion()
+                    Case 090
+                        RxDx77()
+                    Case 520, 540, 525
+                        RxJupiter()
+                    Case 550, 551, 552
+                        RxFlexComm()
+                    Case 50
+                        RxRsComm()
+                    Case 55
+                        RxHamlibComm()
+
+                End Select
+                ' The warning is shown once per stay on VFO B in SO1V without split. VFOBWarning
+                ' stops it from repeating on every reply.
+                If AlleRelCommon.IsSO1V Then
+                    If IsVFOA = False Then
+                        If IsSplit = False Then
+                            If VFOBWarning = False Then
+                                AlleRelCommon.Station.EntryWindowFor(1).NIMBAppendTextInvoke("You should not use VFO B when configured for SO1V", AlleRelCommon.ForeColorFor(AlleRelCommon.AppStyles.GridAlternateColor), True)
+                                VFOBWarning = True
+                            End If
+                        End If
+                    End If
+                End If
+                If VFOBWarning = True Then
+                    If IsVFOA = True OrElse IsSplit = True Then
+                        ' Appending empty text clears the warning once VFO A or split is back in
+                        ' use, and re-arms it.
+                        AlleRelCommon.Station.EntryWindowFor(1).NIMBAppendTextInvoke("", AlleRelCommon.ForeColorFor(AlleRelCommon.AppStyles.GridAlternateColor), True)
+                        VFOBWarning = False
+                    End If
+                End If
+            End If
+        Catch ex As Exception
+            SharedCode.HandleError(ex, "", "", "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' commbuffer arrives as a Byte array from RxK3Comm and as a String from the text parsers, so
+    ''' each interpreter must accept either.
+    ''' </summary>
+    Public Sub InterpretResponse(ByRef commbuffer As Object)
+        Try
+            ' These Static locals keep the last reported frequencies between calls, so the
+            ' frequency manager and band button tooltips are only touched when a value actually
+            ' changes.
+            Static lastVFOAFrequency As Double
+            Static lastVFOBFrequency As Double
+            Dim currentMode As String
+            Select Case Port.RadioType
+                Case 181, 183, 182
+                    InterpretK3Response(commbuffer)
+
+                Case 100 To 199
+                    InterpretKenwoodResponse(commbuffer)
+                Case 200
+                    InterpretFT100Response(commbuffer)
+                Case 202
+                    InterpretFT450Response(commbuffer)
+                Case 204
+                    InterpretFT80cResponse(commbuffer)
+                Case 205
+                    InterpretFT757GXIIResponse(commbuffer)
+                Case 220
+                    InterpretFT847Response(commbuffer)
+                Case 210, 225, 233
+                    InterpretFT8X7Response(commbuffer)
+
+                Case 215, 230, 235
+                    InterpretFT8X0_900Response(commbuffer)
+
+                Case 237
+                    InterpretFT920Response(commbuffer)
+                Case 242
+                    InterpretFT990Response(commbuffer)
+                Case 245
+                    InterpretFT990_1p2Response(commbuffer)
+                Case 243, 244
+                    InterpretFT991Response(commbuffer)
+
+                Case 250, 201, 203
+                    InterpretYaesu3Response(commbuffer)
+                Case 206
+                    InterpretYaesu4Response(commbuffer)
+                Case 255
+                    InterpretFT1000Response(commbuffer)
+                Case 256
+                    InterpretFT1000MPResponse(commbuffer)
+                Case 231
+                    InterpretFT891Response(commbuffer)
+                Case 290, 283, 270, 240
+                    InterpretYaesu1Response(commbuffer)
+                Case 285, 272
+                    InterpretYaesu2Response(commbuffer)
+                Case 300 To 499
+                    InterpretIcomResponse(commbuffer)
+                Case 510
+                    InterpretEagleResponse(commbuffer)
+                Case 500
+                    InterpretOrionResponse(commbuffer)
+                Case 520, 525
+                    InterpretJupiterResponse(commbuffer)
+                Case 540
+                    InterpretArgonautResponse(commbuffer)
+                Case 090
+                    InterpretDx77(commbuffer)
+                Case 550, 551, 552
+                    InterpretFlexResponse(commbuffer)
+                Case 50
+                    InterpretRSResponse(commbuffer)
+                Case 55
+                    InterpretHamlibResponse(commbuffer)
+
+            End Select
+            currentMode = AlleRelCommon.ModeClass.ContactMode(RadioNr, -1)
+            Select Case RadioInterfaceType
+                Case 1
+                    ' For interface type 1, only VFO A readings are recorded. Changes while on VFO
+                    ' B are ignored here.
+                    If IsVFOA Then
+                        If lastVFOAFrequency <> VFOAFrequency Then
+                            FreqMgr.AddReplace(currentMode, VFOAFrequency, "")
+                            AlleRelCommon.Station.EntryWindowFor(RadioNr).SetBandButtonToolTips(False, VFOAFrequency, currentMode)
+                            lastVFOAFrequency = VFOAFrequency
+                        End If
+                    End If
+                Case 2
+                    If lastVFOAFrequency <> VFOAFrequency Then
+                        FreqMgr.AddReplace(currentMode, VFOAFrequency, "")
+                        AlleRelCommon.Station.EntryWindowFor(1).SetBandButtonToolTips(False, VFOAFrequency, currentMode)
+                        lastVFOAFrequency = VFOAFrequency
+                    End If
+                Case 3
+                    If lastVFOBFrequency <> VFOBFrequency Then
+                        FreqMgr.AddReplace(currentMode, VFOBFrequency, "")
+                        AlleRelCommon.Station.EntryWindowFor(2).SetBandButtonToolTips(False, VFOBFrequency, currentMode)
+                        lastVFOBFrequency = VFOBFrequency
+                    End If
+            End Select
+
+            'This code updates the right Radio in the station class
+            'But it is only done in this manner for K3 radios
+            'Other radios are different yet...
+            If RadioInterfaceType = 2 Then
+                ' For interface type 2 the same reply is also parsed by the right radio, which
+                ' updates its own state from it.
+                AlleRelCommon.Station.rightRadio.InterpretResponse(commbuffer)
+            End If
+
+            ' Icom replies do not trigger InitiateInterrupt; every other family does after each
+            ' parsed reply.
+            If IsIcom() = False Then
+                InitiateInterrupt()
+            End If
+        Catch ex As Exception
+            SharedCode.HandleError(ex, "", "", "")
+        End Try
+    End Sub
+
+    Private Sub RxK3Comm()
+        Static commbuff(0) As Byte
+        Dim data() As Byte = {0}
+        Dim x As Integer
+
+        Try
+            If Port.CYRETECCommPort.InBufferCount > 0 Then
+                data = Port.CYRETECCommPort.InpByte
+                ' A single zero byte marks the empty starting state, so the first data replaces it
+                ' instead of being appended. A lone real zero byte left in the buffer would be
+                ' overwritten the same way.
+                If UBound(commbuff) = 0 Then
+                    If commbuff(0) = 0 Then
+                        commbuff = data
+                    Else
+                        commbuff = SharedCode.ConcatByte(commbuff, data)
+                    End If
+                Else
+                    commbuff = SharedCode.ConcatByte(commbuff, data)
+                End If
+            End If
+
+            ' Fewer than two bytes cannot be acted on yet, so wait for more data.
+            If UBound(commbuff) < 1 Then
+                Exit Sub
+            End If
+
+            For x = 0 To UBound(commbuff)
+                ' 59 is the ';' terminator. One complete reply, terminator included, goes to
+                ' InterpretResponse.
+                If commbuff(x) = 59 Then
+                    data = SharedCode.LeftByte(commbuff, x + 1)
+                    InterpretResponse(data)
+                    Exit For
+                End If
+            Next
+
+
+            ' When the loop runs to the end without finding ';', x ends at UBound + 1, so the
+            ' partial reply stays buffered for the next receive event.
+            If x > UBound(commbuff) Then
+                Exit Sub
+            Else
+                If commbuff(x) <> 59 Then
+                    Exit Sub
+                End If
+            End If
+
+            ' UBound(commbuff) - x is the count of bytes after the terminator. With 10 bytes and
+            ' ';' at index 3, that leaves 6 bytes, indices 4 to 9.
+            commbuff = SharedCode.RightByte(commbuff, UBound(commbuff) - x)
+            ' Recursion handles further complete replies that arrived in the same read. A trailing
+            ' fragment waits in the static buffer.
+            For x = 0 To UBound(commbuff)
+                If commbuff(x) = 59 Then
+                    RxK3Comm()
+                    Exit For
+                End If
+            Next
+
+        Catch ex As Exception
+            SharedCode.HandleError(ex, "", "", "")
+        End Try
+    End Sub
+
+
+    Private Sub RxKenwoodComm()
+        Dim pos As Integer
+        commstring = commstring & Port.CYRETECCommPort.InpString
+        ' pos includes the ';', and the expected lengths below count it. For example, 14 for FA/FB
+        ' is the 2-letter tag, 11 characters and ';'.
+        pos = InStr(commstring, ";")
+        If pos > 0 Then
+            Dim jj As String = Left(commstring, pos)
+            Dim tgn As String = Left(commstring, 2)
+
+            Select Case tgn
+                Case "IF"
+                    If Len(jj) = 38 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "FA"
+                    If Len(jj) = 14 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "FB"
+                    If Len(jj) = 14 Then
+                        InterpretResponse(jj)
+                    End If
+
+                Case "AG"
+                    Select Case Port.RadioType
+                        Case 125
+                            If Len(jj) = 6 Then
+                                InterpretResponse(jj)
+                            End If
+                        Case Else
+                            If Len(jj) = 7 Then
+                                InterpretResponse(jj)
+                            End If
+                    End Select
+                Case "DA"
+                    If Len(jj) = 4 Then
+                        If Port.RadioType = 120 Then
+                            InterpretResponse(jj)
+                        End If
+                    End If
+                Case "FR", "TB", "SB", "TR", "RT"
+                    If Len(jj) = 4 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "OM"
+                    If Len(jj) = 5 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "RF"
+                    If Len(jj) = 8 Then
+                        InterpretResponse(jj)
+                    End If
+            End Select
+            ' Every terminated frame is consumed here, even one with an unknown tag or the wrong
+            ' length. A bad frame is dropped and cannot block the replies after it.
+            commstring = Mid(commstring, pos + 1)
+            If InStr(commstring, ";") > 0 Then
+                RxKenwoodComm()
+            End If
+        End If
+    End Sub
+
+    Private Sub RxFlexComm()
+        Dim p As Short
+
+        commstring = commstring & Port.CYRETECCommPort.InpString
+        p = InStr(commstring, ";")
+        If p > 0 Then
+            Dim jj As String = Left(commstring, p)
+            ' A bare "?;" error reply is discarded and parsing continues with whatever follows.
+            If p = 2 And jj = "?;" Then
+                commstring = Mid(commstring, p + 1)
+                If InStr(commstring, ";") > 0 Then
+                    RxFlexComm()
+                End If
+                Exit Sub
+            End If
+            Select Case Left(commstring, 4)
+                Case "ZZIF"
+                    If Len(jj) = 41 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "ZZFA", "ZZFB"
+                    If Len(jj) = 16 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "ZZRG"
+                    If Len(jj) = 11 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "ZZAG", "ZZMG"
+                    If Len(jj) = 8 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "ZZMD", "ZZME"
+                    If Len(jj) = 7 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "ZZDE", "ZZMU", "ZZSY", "ZZRS", "ZZSW", "ZZMB", "ZZXS", "ZZRT", "ZZDX"
+                    If Len(jj) = 6 Then
+                        InterpretResponse(jj)
+                    End If
+                Case "?;?;"
+                    commstring = Mid(commstring, p + 1)
+                    Exit Sub
+            End Select
+            ' As in the Kenwood parser, unrecognised or wrong-length frames are discarded so the
+            ' buffer keeps moving.
+            commstring = Mid(commstring, p + 1)
+            If InStr(commstring, ";") > 0 Then
+                RxFlexComm()
+            End If
+        End If
+    End Sub
+
+#End Region
+
+End Class
+End Namespace
