@@ -20,11 +20,12 @@ Public Class LabelCollection
         Return (c)
     End Function
     ''' <summary>
-    ''' Index must be valid for both this list and the host form's Controls.
+    ''' Index is zero-based; the label is removed from both the list and the form.
     ''' </summary>
     Public Sub RemoveBox(ByVal Index As Integer)
+        Dim old_box As Label = CType(List(Index), Label)
         List.RemoveAt(Index)
-        HostForm.Controls.RemoveAt(Index)
+        HostForm.Controls.Remove(old_box)
         num_boxes = num_boxes - 1
     End Sub
     Public Sub New(ByVal host As Form)

@@ -6,9 +6,6 @@ Partial Module AlleRelCommon
 
     ' Arrays to hold band summary information
 
-    Public Const VK_RETURN As Integer = 13
-    Public Const LOCALE_SDECIMAL As Integer = 14
-
     Public Function GetZoneFromState(State As String) As Integer
         Dim ARetVal As Integer = 0
 

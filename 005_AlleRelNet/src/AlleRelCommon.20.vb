@@ -433,9 +433,6 @@ Partial Module AlleRelCommon
     End Function
 
 #Region "Tracing"
-    Public Enum TraceOption
-        Subs
-    End Enum
     Public Sub Trace(ByVal aStr As String, ByVal Traceflag As TraceOption)
         Exit Sub
     End Sub

@@ -1,8 +1,6 @@
 Namespace AlleRel.Net
     Partial Module AlleRelCommon
 
-        Private Delegate Sub BringToFrontInvokerDelegate(ByVal aForm As Form)
-
         ''' <summary>
         ''' Field widths apply only when the record goes through VB file I/O (FilePut/FileGet).
         ''' Ordinary assignment neither pads nor cuts the string. The widths here add up to 95
@@ -63,8 +61,6 @@ Namespace AlleRel.Net
             <VBFixedString(7)> Public RcvdExch As String
             <VBFixedString(1)> Public stationnr As String
         End Structure
-
-        Private Delegate Sub GenericInvokerDelegate(ByVal aForm As Form, ByVal aMethod As String)
 
         Public Enum MultPer As Integer
             NoMults = 0

@@ -19,11 +19,6 @@ Partial Public Class AvailableMultsAndQs
 
     Private Delegate Sub StnSpotted(ps As PacketSpot)
 
-    Private Delegate Sub ShowCount(BandForUpdateFreq As Single,
-                                   Mults As Integer,
-                                   Qs As Integer,
-                                   BandQs As Integer)
-
     Private Delegate Sub ShutdownDelegate()
 
 #End Region

@@ -1,10 +1,8 @@
 Namespace AlleRel.Net
 Partial Public Class AvailableMultsAndQs
-    Inherits NorveNix.CYRETECBaseForm
+    Inherits CYRETECBaseForm
 
     Public WithEvents SelectedSpotTimer As System.Windows.Forms.Timer
-
-    Const Band_6 = &H80
 
     Private Sub MultList_MouseDown(ByVal sender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles MultList.MouseDown
 

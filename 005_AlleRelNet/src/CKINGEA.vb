@@ -10,7 +10,7 @@ Friend Class CKINGEA
             MultWindowType = "CNCW"
         End Get
     End Property
-    Friend Overrides Sub Initialize(ByRef interface_Renamed As NorveNix.ContestPlugInAPI)
+    Friend Overrides Sub Initialize(ByRef interface_Renamed As ContestPlugInAPI)
 
         api = interface_Renamed
         ' The CW and SSB contests share this class and differ only in the mode passed here.

@@ -138,7 +138,7 @@ SkipNotDupe:
         RcvdExch = c.Sect
     End Function
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        SentExch = ContestSentExch()
+        SentExch = api.ContestSentExch()
     End Function
     Friend Overrides Function SectionADIFName() As String
         SectionADIFName = "SECTION"

@@ -2,7 +2,7 @@ Imports NorveNix.contest
 
 Namespace AlleRel.Net
 Partial Class CUserChoice
-    Inherits NorveNix.contest.IContest
+    Inherits IContest
 
 
     ''' <summary>

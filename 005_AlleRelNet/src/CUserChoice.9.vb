@@ -84,34 +84,34 @@ Partial Friend Class CUserChoice
                             ' Padding is counted from at most 6 characters, but the whole text is
                             ' printed. A longer exchange therefore widens the line and shifts
                             ' later columns right.
-                            If CShort(tmpArray(x + 1)) - Len(Left$(Trim$(ContestSentExch), 6)) > 0 Then
-                                temp = temp & " " & Trim$(ContestSentExch) & Space(CShort(tmpArray(x + 1)) - Len(Left$(Trim$(ContestSentExch), 6)))
+                            If CShort(tmpArray(x + 1)) - Len(Left$(Trim$(api.ContestSentExch), 6)) > 0 Then
+                                temp = temp & " " & Trim$(api.ContestSentExch) & Space(CShort(tmpArray(x + 1)) - Len(Left$(Trim$(api.ContestSentExch), 6)))
                             Else
-                                temp = temp & " " & Trim$(ContestSentExch) & Space(1)
+                                temp = temp & " " & Trim$(api.ContestSentExch) & Space(1)
                             End If
 
                         Case "SentExchPart1"
 
-                            If CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(ContestSentExch, 0)), 6)) > 0 Then
-                                temp = temp & " " & Trim$(TokenNumber(ContestSentExch, 0)) & Space(CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(ContestSentExch, 0)), 6)))
+                            If CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(api.ContestSentExch, 0)), 6)) > 0 Then
+                                temp = temp & " " & Trim$(TokenNumber(api.ContestSentExch, 0)) & Space(CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(api.ContestSentExch, 0)), 6)))
                             Else
-                                temp = temp & " " & Trim$(TokenNumber(ContestSentExch, 0)) & Space(1)
+                                temp = temp & " " & Trim$(TokenNumber(api.ContestSentExch, 0)) & Space(1)
                             End If
 
                         Case "SentExchPart2"
 
-                            If CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(ContestSentExch, 1)), 6)) > 0 Then
-                                temp = temp & " " & Trim$(TokenNumber(ContestSentExch, 1)) & Space(CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(ContestSentExch, 1)), 6)))
+                            If CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(api.ContestSentExch, 1)), 6)) > 0 Then
+                                temp = temp & " " & Trim$(TokenNumber(api.ContestSentExch, 1)) & Space(CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(api.ContestSentExch, 1)), 6)))
                             Else
-                                temp = temp & " " & Trim$(TokenNumber(ContestSentExch, 1)) & Space(1)
+                                temp = temp & " " & Trim$(TokenNumber(api.ContestSentExch, 1)) & Space(1)
                             End If
 
                         Case "SentExchPart3"
 
-                            If CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(ContestSentExch, 2)), 6)) > 0 Then
-                                temp = temp & " " & Trim$(TokenNumber(ContestSentExch, 2)) & Space(CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(ContestSentExch, 2)), 6)))
+                            If CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(api.ContestSentExch, 2)), 6)) > 0 Then
+                                temp = temp & " " & Trim$(TokenNumber(api.ContestSentExch, 2)) & Space(CShort(tmpArray(x + 1)) - Len(Left$(Trim$(TokenNumber(api.ContestSentExch, 2)), 6)))
                             Else
-                                temp = temp & " " & Trim$(TokenNumber(ContestSentExch, 2)) & Space(1)
+                                temp = temp & " " & Trim$(TokenNumber(api.ContestSentExch, 2)) & Space(1)
                             End If
 
                         Case "GridSquare"

@@ -10,8 +10,6 @@ Namespace AlleRel.Net
 Partial Friend Class Configurer
     Inherits System.Windows.Forms.Form
 
-    Private Property AppStyler As ApplicationStyles
-
     Public Sub mnu_SO2RLeftAuto1RightAuto2_Click(eventSender As Object, eventArgs As EventArgs) Handles mnu_SO2RLeftAuto1RightAuto2.Click
         ' Auto1/Auto2 ties radio port 1 to radio 1 and port 2 to radio 2. The swapped handler
         ' reverses this.

@@ -9,8 +9,6 @@ Imports NorveNix
 Namespace AlleRel.Net
 Partial Module DBSupport
 
-    Private Const RescoreMaxRunMs As Long = 60 * 1000
-
 #Region "Load Info Tables"
 
     Public Sub LoadPrefixes(ByVal TextLine As String, ByVal CurrentPrefix As String)

@@ -231,7 +231,7 @@ Partial Public Class DigitalInterface
                                         ' "1234Z", passes the numeric check and ends as "1234".
                                         ' Replace removes every Z, not just the last one.
                                         If InStr(output, ":") > 0 Then output = Replace(output, ":", "")
-                                        If (AlleRelCommon.UsesDigitalTimeRoutine) AndAlso IsNumeric(Left(output, 4)) AndAlso InStr(Right(output, 1), "Z") > 0 Then
+                                        If (AlleRelCommon.UsesDigitalTimeRoutine) AndAlso IsNumeric(Strings.Left(output, 4)) AndAlso InStr(Strings.Right(output, 1), "Z") > 0 Then
                                             output = Replace(output, "Z", "")
                                         End If
 
@@ -257,7 +257,7 @@ Partial Public Class DigitalInterface
                                         If Not (output = AlleRelCommon.MainEntryWindow.CallSign.Text Or AlleRelCommon.IsValidCall(output)) Then
                                             If InStr(output, "599") > 0 AndAlso Len(output) > 3 Then output = Replace(output, "599", "")
                                             If InStr(output, ":") > 0 Then output = Replace(output, ":", "")
-                                            If (AlleRelCommon.UsesDigitalTimeRoutine) AndAlso IsNumeric(Left(output, 4)) AndAlso InStr(Right(output, 1), "Z") > 0 Then
+                                            If (AlleRelCommon.UsesDigitalTimeRoutine) AndAlso IsNumeric(Strings.Left(output, 4)) AndAlso InStr(Strings.Right(output, 1), "Z") > 0 Then
                                                 output = Replace(output, "Z", "")
 
                                             End If
@@ -376,7 +376,7 @@ Partial Public Class DigitalInterface
                                     If Not (output = AlleRelCommon.SO2RWindow.CallSign.Text Or AlleRelCommon.IsValidCall(output)) Then
                                         If InStr(output, "599") > 0 AndAlso Len(output) > 3 Then output = Replace(output, "599", "")
                                         If InStr(output, ":") > 0 Then output = Replace(output, ":", "")
-                                        If (AlleRelCommon.UsesDigitalTimeRoutine) AndAlso IsNumeric(Left(output, 4)) AndAlso InStr(Right(output, 1), "Z") > 0 Then
+                                        If (AlleRelCommon.UsesDigitalTimeRoutine) AndAlso IsNumeric(Strings.Left(output, 4)) AndAlso InStr(Strings.Right(output, 1), "Z") > 0 Then
                                             output = Replace(output, "Z", "")
                                         End If
 
@@ -397,7 +397,7 @@ Partial Public Class DigitalInterface
                                         If Not (output = AlleRelCommon.SO2RWindow.CallSign.Text Or AlleRelCommon.IsValidCall(output)) Then
                                             If InStr(output, "599") > 0 AndAlso Len(output) > 3 Then output = Replace(output, "599", "")
                                             If InStr(output, ":") > 0 Then output = Replace(output, ":", "")
-                                            If (AlleRelCommon.UsesDigitalTimeRoutine) AndAlso IsNumeric(Left(output, 4)) AndAlso InStr(Right(output, 1), "Z") > 0 Then
+                                            If (AlleRelCommon.UsesDigitalTimeRoutine) AndAlso IsNumeric(Strings.Left(output, 4)) AndAlso InStr(Strings.Right(output, 1), "Z") > 0 Then
                                                 output = Replace(output, "Z", "")
 
                                             End If

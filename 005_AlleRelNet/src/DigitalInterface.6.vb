@@ -5,6 +5,7 @@ Imports AlleRel.Net.DigitalMMTYIo
 Imports AlleRel.Net.AlleRelCommon
 Imports System.Runtime.CompilerServices
 Imports System.Windows.Forms.DataVisualization.Charting
+Imports CompareMethod = Microsoft.VisualBasic.CompareMethod
 Imports AlleRel.Net.SharedCode
 Imports AxXMMTLib
 Imports TGG_LIB

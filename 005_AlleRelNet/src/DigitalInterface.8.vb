@@ -130,8 +130,8 @@ Partial Public Class DigitalInterface
             ' A leading B becomes +, and a leading A becomes -. For example, "B150" becomes "+150"
             ' and "A75" becomes "-75". Replace changes every B or A in the string, not only the
             ' first one.
-            If Left(SFCFrequency, 1) = "B" Then SFCFrequency = Replace(SFCFrequency, "B", "+")
-            If Left(SFCFrequency, 1) = "A" Then SFCFrequency = Replace(SFCFrequency, "A", "-")
+            If Strings.Left(SFCFrequency, 1) = "B" Then SFCFrequency = Replace(SFCFrequency, "B", "+")
+            If Strings.Left(SFCFrequency, 1) = "A" Then SFCFrequency = Replace(SFCFrequency, "A", "-")
 
             '***************************************************************************************
             '*********** Set up the arrays of Rich text boxes and buttons for the Multi-RX Windows*******

@@ -4,8 +4,6 @@ Namespace AlleRel.Net
 Partial Public Class DigitalMultiRXWindow
     Inherits System.Windows.Forms.Form
 
-    Private Declare Function GetWindowRect Lib "user32" (ByVal hwnd As Integer, ByVal lpRect As RECT) As Integer
-
     Public Sub LoadCWEngine()
         Dim psi As New ProcessStartInfo
         ReaderMode = True

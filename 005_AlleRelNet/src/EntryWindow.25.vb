@@ -4,6 +4,7 @@ Imports AlleRel.Net.FTDI
 Imports AlleRel.Net.IQDev
 Imports NAudio
 Imports System.Windows.Forms.DataVisualization.Charting
+Imports CompareMethod = Microsoft.VisualBasic.CompareMethod
 Imports System.Runtime.CompilerServices
 
 Namespace AlleRel.Net

@@ -74,13 +74,13 @@ Partial Public Class EntryWindow
                     If Len(arrSessionParameters(0)) = 3 Then
 
                         ResetDupesTime = DateAdd(DateInterval.Minute,
-                                                 ((CShort(Left(arrSessionParameters(0), 1)) * 60) + CShort(Right(arrSessionParameters(0), 2))), ResetDupesTime)
+                                                 ((CShort(Strings.Left(arrSessionParameters(0), 1)) * 60) + CShort(Strings.Right(arrSessionParameters(0), 2))), ResetDupesTime)
                     End If
 
                     If Len(arrSessionParameters(0)) = 4 Then
 
                         ResetDupesTime = DateAdd(DateInterval.Minute,
-                                                 ((CShort(Left(arrSessionParameters(0), 2)) * 60) + CShort(Right(arrSessionParameters(0), 2))), ResetDupesTime)
+                                                 ((CShort(Strings.Left(arrSessionParameters(0), 2)) * 60) + CShort(Strings.Right(arrSessionParameters(0), 2))), ResetDupesTime)
                     End If
                 Else
                     ShowStatus(Me("WRONGPARAMCONTESTSTART") & arrSessionParameters(0), True, False, 1, False)
@@ -107,11 +107,11 @@ Partial Public Class EntryWindow
                     End If
 
                     If Len(arrSessionParameters(1)) = 3 Then
-                        TourDurationMin = (CInt(Left(arrSessionParameters(1), 1)) * 60) + CInt(Right(arrSessionParameters(1), 2))
+                        TourDurationMin = (CInt(Strings.Left(arrSessionParameters(1), 1)) * 60) + CInt(Strings.Right(arrSessionParameters(1), 2))
                     End If
 
                     If Len(arrSessionParameters(1)) = 4 Then
-                        TourDurationMin = (CInt(Left(arrSessionParameters(1), 2)) * 60) + CInt(Right(arrSessionParameters(1), 2))
+                        TourDurationMin = (CInt(Strings.Left(arrSessionParameters(1), 2)) * 60) + CInt(Strings.Right(arrSessionParameters(1), 2))
                     End If
 
                     If DateDiff(DateInterval.Minute, ResetDupesTime, GMTNow()) >= TourDurationMin Then
@@ -408,30 +408,30 @@ Partial Public Class EntryWindow
         ' Empty input leaves the box as it is. Longer input is cut to 20 characters, or 6 for
         ' grid, or 8 for section.
         If Len(aStr) = 0 Then Exit Sub
-        Exchange1Text.Text = Left(aStr, 20)
+        Exchange1Text.Text = Strings.Left(aStr, 20)
     End Sub
 
     Public Sub PopulateGridSqBox(ByRef aStr As String)
         If Len(aStr) = 0 Then Exit Sub
-        GridSquareText.Text = Left(aStr, 6)
+        GridSquareText.Text = Strings.Left(aStr, 6)
     End Sub
 
     Public Sub PopulateSectBox(ByRef aStr As String)
         If Len(aStr) = 0 Then Exit Sub
-        SectionText.Text = Left(aStr, 8)
+        SectionText.Text = Strings.Left(aStr, 8)
     End Sub
 
     Public Sub PopulateMiscBox(ByRef aStr As String)
 
         If Len(aStr) = 0 Then Exit Sub
 
-        MiscText.Text = Left(aStr, 20)
+        MiscText.Text = Strings.Left(aStr, 20)
 
     End Sub
 
     Public Sub PopulateNameBox(ByRef aStr As String)
         If Len(aStr) = 0 Then Exit Sub
-        NameText.Text = Left(aStr, 20)
+        NameText.Text = Strings.Left(aStr, 20)
     End Sub
 
     Public Function TryCreateNewDxLogDb(ByVal forced As Boolean) As Boolean
@@ -615,7 +615,7 @@ Partial Public Class EntryWindow
             Case 1
                 ' The reader opens only when the mode starts with "CW". At most one reader per
                 ' radio is created.
-                If Left(ModeClass.ContactMode(CShort(1), -1), 2) <> "CW" Then
+                If Strings.Left(ModeClass.ContactMode(CShort(1), -1), 2) <> "CW" Then
                     MsgBox(Me("CWREADERONLYCWMODE"), MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly)
                 Else
                     If CWReader1 Is Nothing Then
@@ -628,7 +628,7 @@ Partial Public Class EntryWindow
                     End If
                 End If
             Case 2
-                If Left(ModeClass.ContactMode(CShort(2), -1), 2) <> "CW" Then
+                If Strings.Left(ModeClass.ContactMode(CShort(2), -1), 2) <> "CW" Then
                     MsgBox(Me("CWREADERONLYCWMODE"), MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly)
                 Else
                     If CWReader2 Is Nothing Then

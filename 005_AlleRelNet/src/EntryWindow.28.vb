@@ -8,7 +8,7 @@ Imports NorveNix.SharedCode
 
 Namespace AlleRel.Net
 Partial Public Class EntryWindow
-    Inherits NorveNix.CYRETECBaseForm
+    Inherits CYRETECBaseForm
 
 #Region "Form Stuff"
 

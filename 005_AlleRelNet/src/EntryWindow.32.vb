@@ -28,17 +28,17 @@ Partial Public Class EntryWindow
                         ret =
                             AlleRelCommon.ModeClass.ContactMode(RadioNr, -1) = ctl.Text
                     Case "CW"
-                        ret = Left(MyRadio.Mode, 2) = ctl.Text
+                        ret = Strings.Left(MyRadio.Mode, 2) = ctl.Text
                     Case PhoneStringConst, "SSB"
                         ret =
-                            Right(MyRadio.Mode, 2) = "SB" And Right(AlleRelCommon.ModeClass.ContactMode(RadioNr, -1), 2) _
+                            Strings.Right(MyRadio.Mode, 2) = "SB" And Strings.Right(AlleRelCommon.ModeClass.ContactMode(RadioNr, -1), 2) _
                             = "SB" Or MyRadio.Mode = "FM"
                     Case "PSK"
-                        ret = Left(AlleRelCommon.ModeClass.ContactMode(RadioNr, -1), 3) = ctl.Text
+                        ret = Strings.Left(AlleRelCommon.ModeClass.ContactMode(RadioNr, -1), 3) = ctl.Text
                     Case "DIG"
                         ret =
                             AlleRelCommon.ModeClass.ContactMode(RadioNr, -1) = "RTTY" OrElse
-                            Left(AlleRelCommon.ModeClass.ContactMode(RadioNr, -1), 3) = "PSK"
+                            Strings.Left(AlleRelCommon.ModeClass.ContactMode(RadioNr, -1), 3) = "PSK"
                     Case Else
                         If ret Then
                             BandNumberArray = Split(ctl.Tag, "_")

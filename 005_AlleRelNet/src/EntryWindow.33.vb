@@ -106,9 +106,9 @@ Partial Public Class EntryWindow
 
                 If ResponseGood = e.Result.Contains("CFM") OrElse ResponseGood = e.Result.Contains("OK") Then
                     Score.ClearQSOData()
-                    ShowInfoStatus("Score Report Succeeded, Result = " & Left(e.Result, 200))
+                    ShowInfoStatus("Score Report Succeeded, Result = " & Strings.Left(e.Result, 200))
                 Else
-                    ShowInfoStatus("Score Report Failed. Result = " & Left(e.Result, 200))
+                    ShowInfoStatus("Score Report Failed. Result = " & Strings.Left(e.Result, 200))
                 End If
 
             End If

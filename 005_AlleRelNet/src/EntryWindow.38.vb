@@ -10,14 +10,10 @@ Partial Public Class EntryWindow
     ''' Callback signatures used within this form. A ByRef parameter lets the target change the
     ''' argument, and the caller sees the new value.
     ''' </summary>
-    Private Delegate Sub SpotStation(ByRef ps As PacketSpot)
-    Private Delegate Sub CloseEntryWindow()
     Private Delegate Sub btnstopclickDelegate(ByVal aobj As Object, ByVal aevents As EventArgs)
     Private Delegate Sub SetMode(ByVal aMode As String)
     Private Delegate Sub AltT()
     Private Delegate Sub MessageArrived(ByVal aStr As String, ByVal aColor As Color)
-    Private Delegate Sub SkedsRefreshedDelegate()
-    Private Delegate Sub ShowStat(ByVal aStr As String, ByVal IsWarning As Boolean, ByVal ShowInUserText As Boolean)
     Private Delegate Sub StringSubstitute(ByVal aString As String)
     Private Delegate Sub DisplayBPColors()
     Private Delegate Sub RadioCommand(ByRef aStr As String)
@@ -26,28 +22,19 @@ Partial Public Class EntryWindow
     ''' may change them. AFreq, radionr and UseFocusInvoker are passed by value.
     ''' </summary>
     Private Delegate Sub SetFreq(ByVal AFreq As Double, ByVal radionr As Integer, ByRef MakeActive As Boolean, ByRef IsLeaveSplit As Boolean, ByRef SwitchVFOB4SettingFreq As Boolean, ByRef RemoveIcomCmds As Boolean, ByVal UseFocusInvoker As Boolean)
-    Private Delegate Sub FocusInvokerDelegate()
     Private Delegate Sub QsyReceiverDelegate(ps As PacketSpot, SO2VMakeActive As Boolean)
     Private Delegate Sub SpacePressedDelegate()
     Private Delegate Sub DataArrival(ByVal stn As MultiStation, ByVal dataType As String, ByVal dataStr As String)
     Private Delegate Sub PacketSpotDeleteDelegate(ByVal callsign As String, ByVal freq As Double)
     Private Delegate Sub StopPlayDelegate()
-    Private Delegate Sub ContestScoreInvoker()
-    Private Delegate Sub SpotsRefreshedDelegate()
-    Private Delegate Sub KillTheRadio()
     Private Delegate Sub StationSpottedArrived(spots As IEnumerable(Of PacketSpot))
-    Private Delegate Sub WWVArrived(ByVal aStr As String)
     Private Delegate Sub NIMBAppendText(str As String, aColor As Color, Clear As Boolean)
     Private Delegate Sub SetDotColorsDelegate()
-    Private Delegate Sub HandleSerial(ByVal arr As Byte())
-    Private Delegate Sub WSJTData(ByVal arr As Byte())
     Private Delegate Sub HandleCommFunc(ByVal PortNum As Integer)
     Private Delegate Sub Ocomm()
     Private Delegate Sub MultiLogDelegate(ByVal aFunc As String, ByVal aStr As String)
     Private Delegate Sub StopSendingDelegate(ByRef KeepRepeat As Boolean, ByVal EscPressed As Boolean)
-    Private Delegate Sub CreateStationSub(ByVal anIpaddress As String, ByVal aNetBiosName As String)
     Private Delegate Sub UpdateBdPanel()
-    Private Delegate Sub ImportExternalADIFStringDelegate(ByVal Astr As String)
 
     ''' <summary>
     ''' This is the only public delegate here, so code outside the form can declare handlers of this

@@ -2,6 +2,7 @@ Imports System.Runtime.InteropServices
 Imports System.Data.SQLite
 Imports System.Windows.Forms.DataVisualization
 Imports System.Windows.Forms.DataVisualization.Charting
+Imports CompareMethod = Microsoft.VisualBasic.CompareMethod
 Imports AlleRel.MorseLib
 Imports AlleRel.FtdiInstance
 Imports AlleRel.WindowsForms

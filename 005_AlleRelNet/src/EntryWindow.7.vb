@@ -98,7 +98,7 @@ Partial Public Class EntryWindow
                         MessageBase = MessageBase & "," & SendBtn(MessageNr).Tag
                     End If
 
-                    If Left(MessageBase, 1) = "," Then
+                    If Strings.Left(MessageBase, 1) = "," Then
                         MessageBase = Mid(MessageBase, 2)
                     End If
                 ElseIf ModeClass.IsCW(RadioNr, -1) Then

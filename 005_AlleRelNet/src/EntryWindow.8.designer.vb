@@ -8,7 +8,7 @@ Namespace AlleRel.Net
         Friend WithEvents LayoutOptionButtonPanel As System.Windows.Forms.ToolStripMenuItem
         Friend WithEvents LayoutOptionBearingInfo As System.Windows.Forms.ToolStripMenuItem
         Friend WithEvents LayoutOptionUserInfo As System.Windows.Forms.ToolStripMenuItem
-        Friend WithEvents CalFrame As CYRETEC_Classes.GroupBoxEx
+        Friend WithEvents CalFrame As GroupBoxEx
         Friend WithEvents LayoutOptionBandPanel As System.Windows.Forms.ToolStripMenuItem
         Friend WithEvents ChangeBandPanelBands As System.Windows.Forms.ToolStripMenuItem
         Friend WithEvents mnu_NetworkStatus As System.Windows.Forms.ToolStripMenuItem

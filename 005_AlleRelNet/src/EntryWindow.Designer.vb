@@ -3715,14 +3715,14 @@ Partial Class EntryWindow
     Private WithEvents Radio2Timer As Timer
     Private WithEvents StatsTimer As Timer
     Private WithEvents DeleteSpotTimer As Timer
-    Private WithEvents QTCinfo As Label
+    Friend WithEvents QTCinfo As Label
     Private WithEvents RunLabel As Label
     Private WithEvents lbl_Dupe As Label
     Private WithEvents lbl_QTC As Label
     Private WithEvents lbl_Split As Label
     Private WithEvents mnu_HelpDash1 As ToolStripSeparator
     Private WithEvents Radio1Timer As Timer
-    Private WithEvents BearingInfo As Label
+    Friend WithEvents BearingInfo As Label
     Private WithEvents Prompt As Label
 
 #Region "Global Menus"
@@ -3868,7 +3868,7 @@ Partial Class EntryWindow
 #Region "Private_Windows"
         Private WithEvents mnuLoadWSJT_JTDX As ToolStripMenuItem
         Private WithEvents DummyHalfHeight As ToolStripMenuItem
-        Private WithEvents CallSign As System.Windows.Forms.TextBox
+        Friend WithEvents CallSign As System.Windows.Forms.TextBox
 
     Private WithEvents FunctionKeyLayoutPanel As TableLayoutPanel
     Private WithEvents _sendBtn_7 As Button
@@ -3904,14 +3904,14 @@ Partial Class EntryWindow
     Private WithEvents btnRun As RadioButton
     Private WithEvents btnSP As RadioButton
     Private WithEvents RepeatIcon1 As Label
-    Private WithEvents Reddot As Label
+    Friend WithEvents Reddot As Label
     Private WithEvents Greendot As Label
     Private WithEvents CWSpeed As CYRETECNumericUpDown
     Private WithEvents lbl_SplitDupeQtc As Label
-    Private WithEvents RepeatMode As Label
+    Friend WithEvents RepeatMode As Label
     Private WithEvents OKCall As Label
     Private WithEvents OKExch As Label
-    Private WithEvents RunBox As CheckBox
+    Friend WithEvents RunBox As CheckBox
 
 #End Region
 

@@ -153,7 +153,7 @@ Partial Public Class EntryWindow
                             Next j
                             ' This step relies on the dropped mode clause being the one that held
                             ' the closing parenthesis.
-                            If Left(Trim(MaskingString), 1) = "(" Then
+                            If Strings.Left(Trim(MaskingString), 1) = "(" Then
                                 MultSqlString &= ")"
                             End If
                         End If
@@ -171,7 +171,7 @@ Partial Public Class EntryWindow
                             m = AlleRelCommon.NullsOk(reader("mode"))
                             ' PSK variants fold to "PSK" so that they match the mode part of a
                             ' label tag.
-                            If Left(m, 3) = "PSK" Or Left(m, 4) = "QPSK" Then
+                            If Strings.Left(m, 3) = "PSK" Or Strings.Left(m, 4) = "QPSK" Then
                                 m = "PSK"
                             End If
                             bn = reader("band")
@@ -348,7 +348,7 @@ Partial Public Class EntryWindow
                     LoggedCall = reader("call")
                     m = AlleRelCommon.NullsOk(reader("mode"))
 
-                    If Left(m, 3) = "PSK" Or Left(m, 4) = "QPSK" Then
+                    If Strings.Left(m, 3) = "PSK" Or Strings.Left(m, 4) = "QPSK" Then
                         m = "PSK"
 
                     End If

@@ -320,7 +320,7 @@ Partial Public Class GraphicalBandmap
                         ShowCall(ps, baseFreq, CallIndex, spotTime, e)
                         CallIndex = CallIndex + 1
                     Else
-                        If ps.IsWorkable AndAlso Left(Station.CurrentContest.Name, 3) = "WAE" Then
+                        If ps.IsWorkable AndAlso Strings.Left(Station.CurrentContest.Name, 3) = "WAE" Then
                             ShowCall(ps, baseFreq, CallIndex, spotTime, e)
                             CallIndex = CallIndex + 1
                         End If
@@ -480,7 +480,7 @@ Partial Public Class GraphicalBandmap
                                 ' Below 29000 only the last three whole digits are shown: 14195.3
                                 ' becomes "195". At 29000 and above the full value is appended.
                                 If ps.QSXFreq < 29000 Then
-                                    returnValue.Append(Right(Format$(ps.QSXFreq, "0"), 3))
+                                    returnValue.Append(Strings.Right(Format$(ps.QSXFreq, "0"), 3))
                                 Else
                                     returnValue.Append(ps.QSXFreq)
                                 End If
@@ -515,7 +515,7 @@ Partial Public Class GraphicalBandmap
                             ' it.
                             Dim minutes = Math.Abs(DateDiff(DateInterval.Minute, GMTTime, ps.Timestamp))
                             If minutes >= 0 AndAlso minutes <= 2 Then
-                                If Left$(returnValue.ToString, 3) <> "CQ-" And ps.QualityTag().Length = 0 Then returnValue.Append(" New")
+                                If Strings.Left(returnValue.ToString, 3) <> "CQ-" And ps.QualityTag().Length = 0 Then returnValue.Append(" New")
                             End If
 
                             ' An empty quality tag shows "#". A non-empty tag is shown only when
@@ -663,7 +663,7 @@ Partial Public Class GraphicalBandmap
                         ShowCallReverse(ps, baseFreq, CallIndex, spotTime, e)
                         CallIndex = CallIndex + 1
                     Else
-                        If ps.IsWorkable AndAlso Left(Station.CurrentContest.Name, 3) = "WAE" Then
+                        If ps.IsWorkable AndAlso Strings.Left(Station.CurrentContest.Name, 3) = "WAE" Then
                             ShowCallReverse(ps, baseFreq, CallIndex, spotTime, e)
                             CallIndex = CallIndex + 1
                         End If

@@ -454,7 +454,7 @@ Partial Public Class GraphicalBandmap
                         If ps.IsDupe Then
                             .ForeColor = AppStyles.DupeColor
                             ' This matches any contest whose name starts with WAE.
-                            If Left(Station.CurrentContest.Name, 3) = "WAE" Then
+                            If Strings.Left(Station.CurrentContest.Name, 3) = "WAE" Then
                                 ' SetIsQTCSR has to run before IsQTCSR is read.
                                 ps.SetIsQTCSR()
                                 If ps.IsQTCSR = False Then
@@ -497,7 +497,7 @@ Partial Public Class GraphicalBandmap
                                             End If
                                             'In WAE, mults do not count for Qs.  If the spot is a Q, check to see if it is also a QTC source.  If it is,
                                             'change its color to Mult/Q
-                                            If Left(Station.CurrentContest.Name, 3) = "WAE" Then
+                                            If Strings.Left(Station.CurrentContest.Name, 3) = "WAE" Then
                                                 ps.SetIsQTCSR()
                                                 If ps.IsQTCSR = False Then
                                                     .ForeColor = AppStyles.MultiMultColor

@@ -3,6 +3,7 @@ Imports AlleRel.Net.AlleRelCommon
 Imports AlleRel.Net.SharedCode
 Imports AlleRel.Net.DBSupport
 Imports System.Windows.Forms.DataVisualization.Charting
+Imports CompareMethod = Microsoft.VisualBasic.CompareMethod
 
 Namespace AlleRel.Net
 Partial Class InfoWindow

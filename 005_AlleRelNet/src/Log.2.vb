@@ -7,8 +7,6 @@ Partial Public Class Log
     Inherits SingletonWinform
 
 
-    Private Property LogManager As LogContactManager
-
     Friend Sub mnu_ToolsChangeOperator_Click(eventSender As Object, eventArgs As EventArgs) Handles mnu_ToolsChangeOperator.Click
         Try
             Dim aContact As Contact
@@ -74,10 +72,10 @@ Partial Public Class Log
             ' Notes are limited to 60 characters. The operator is shown the shortened text before
             ' it is stored. Left returns shorter input unchanged.
             If aStr.Length > 60 Then
-                MsgBox("Note truncated to " & Left(aStr, 60) & " (" & 60 & " characters)", MsgBoxStyle.Exclamation, "Note truncated!")
+                MsgBox("Note truncated to " & Strings.Left(aStr, 60) & " (" & 60 & " characters)", MsgBoxStyle.Exclamation, "Note truncated!")
             End If
 
-            aStr = Left(aStr, 60)
+            aStr = Strings.Left(aStr, 60)
 
             ChangeData(Typ, aStr, bStr)
             aContact = Nothing

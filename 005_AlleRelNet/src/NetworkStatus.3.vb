@@ -19,7 +19,7 @@ Partial Public Class NetworkStatus
 
                 ' Only the first two characters are compared, so any status starting with "2" or
                 ' "M" gets the multi-mult colours.
-                Select Case Left(CType(CType(e, FormatRowEventArgs).Item.RowObject, MultiStation).IsRun1Run2Status, 2)
+                Select Case Strings.Left(CType(CType(e, FormatRowEventArgs).Item.RowObject, MultiStation).IsRun1Run2Status, 2)
 
                     Case "2", "M"
 
@@ -97,7 +97,7 @@ Partial Public Class NetworkStatus
                 'f7 Sked or CQ Message
                 'f9 Play Wav  no color change
 
-                Select Case Left(CType(CType(e, FormatRowEventArgs).Item.RowObject, MultiStation).Message, 2)
+                Select Case Strings.Left(CType(CType(e, FormatRowEventArgs).Item.RowObject, MultiStation).Message, 2)
 
                     Case "F2", "F5", "F6", "F7", "F8", "F9", "F10"
 

@@ -3,9 +3,6 @@ Imports System.Net.Sockets
 
 Namespace AlleRel.Net
 Partial Public Class RadioInterface
-    Friend WithEvents Port As CYRETECPort
-    Friend WithEvents RadioControlPort As PrinterPort
-    Friend WithEvents CmdManager As RadioCommandManager
     Public Sub KillRadio()
         ' Skipped during shutdown, so no fallback or RadioDied event happens while closing.
         If CWIFMain.IsShuttingDown Then Exit Sub

@@ -1,5 +1,4 @@
 Imports CYRETECExchange
-Imports Enums = AlleRel.CommonModule.PublicEnumsAndConstants
 Imports System.Math
 
 Namespace AlleRel.Net
@@ -78,7 +77,7 @@ Partial Public Class RadioInterface
                 Case Is = "AG"
                     ' The TS-590 reply carries the gain digits one position earlier than the other
                     ' radios.
-                    If Port.RadioType = Enums.RadioCatType.KENWOOD_TS_590 Then
+                    If Port.RadioType = RadioType.Kenwood_TS590SG Then
                         AFGain = Mid(DataString, 3, 3)
                     Else
                         AFGain = Mid(DataString, 4, 3)
@@ -156,10 +155,10 @@ Partial Public Class RadioInterface
                     End Select
 
                     ' The third character picks the receiver. "0" is applied unless the interface
-                    ' is an SDR console, and "1" is applied only for an SDR console, so each setup
+                    ' is type 3 (the second receiver), and "1" is applied only for type 3, so each setup
                     ' follows one receiver.
                     If Mid(DataString, 3, 1) = "0" Then
-                        If RadioInterfaceType <> Enums.RadioInterfaceType.SDR_CONSOLE Then
+                        If RadioInterfaceType <> 3 Then
                             If Me.Mode <> Mode Then
                                 ModeChanged = True
                             End If
@@ -167,7 +166,7 @@ Partial Public Class RadioInterface
                         End If
                     Else
                         If Mid(DataString, 3, 1) = "1" Then
-                            If RadioInterfaceType = Enums.RadioInterfaceType.SDR_CONSOLE Then
+                            If RadioInterfaceType = 3 Then
                                 If Me.Mode <> Mode Then
                                     ModeChanged = True
                                 End If
@@ -327,9 +326,9 @@ Partial Public Class RadioInterface
                             End If
                         End If
                     End If
-                    ' On an SDR console the mode and SDR offset are not taken from IF. They come
+                    ' With interface type 3 the mode and SDR offset are not taken from IF. They come
                     ' only from MD$ replies, which are handled below.
-                    If RadioInterfaceType = Enums.RadioInterfaceType.SDR_CONSOLE Then Exit Select
+                    If RadioInterfaceType = 3 Then Exit Select
 
                     Select Case DataString(29)
                         Case Is = 49 '"1"
@@ -390,8 +389,8 @@ Partial Public Class RadioInterface
 
                 Case Is = "MD"
                     If UBound(DataString) < 4 Then Exit Sub
-                    If RadioInterfaceType <> Enums.RadioInterfaceType.SDR_CONSOLE Then Exit Select
-                    ' Only the "$" form of MD is used, and only for an SDR console. Every other MD
+                    If RadioInterfaceType <> 3 Then Exit Select
+                    ' Only the "$" form of MD is used, and only for interface type 3. Every other MD
                     ' reply is ignored.
                     If DataString(2) <> 36 Then Exit Select ' "$"
                     Select Case DataString(3)

@@ -219,7 +219,7 @@ Friend Class SectionMults
                 Dim TxtWd As Integer = AllMultsMaxwidth()
                 ' This reserves the width of TxtWd wide characters, capped at the 17 in the sample
                 ' string.
-                DescWidth = TextRenderer.MeasureText(Left("WWWWWWWWWWWWWWWWW", TxtWd), .Font).Width
+                DescWidth = TextRenderer.MeasureText(Strings.Left("WWWWWWWWWWWWWWWWW", TxtWd), .Font).Width
                 CellWidth = RowHeight
                 ' Column 0 holds the description and the rest hold band cells. For example,
                 ' DescWidth 80, CellWidth 13, border 0 and 13 columns give 80 + 13*12 + 0 + 2 =

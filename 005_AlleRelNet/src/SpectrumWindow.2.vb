@@ -8,7 +8,6 @@ Namespace AlleRel.Net
 
         Public WithEvents SpectrumData As AbstractSpectrumProcessing
 
-        Private Property WasBar As Boolean
         Private WithEvents aNIMB As NonIntrusiveMsgBox
 
         Private Property SpectrumPanel As SplitterPanel

@@ -1,6 +1,0 @@
-Namespace AlleRel.Net
-Partial Class EntryWindow
-    Inherits CYRETECBaseForm
-
-End Class
-End Namespace
