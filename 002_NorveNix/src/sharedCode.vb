@@ -1,11 +1,11 @@
-Module sharedCode
+Public Module SharedCode
     Function ElapsedNanoSeconds(ByVal watch As Stopwatch) As Long
         ' Converting to Double before multiplying keeps ticks times 1e9 from overflowing Long. At
         ' 10,000,000 ticks per second, 25 ticks give 2,500 ns.
         Return CDbl(watch.ElapsedTicks) * 1000000000 / Stopwatch.Frequency
     End Function
 
-    Function ElapsedMicroSeconds(ByVal watch As Stopwatch) As Long
+    Public Function ElapsedMicroSeconds(ByVal watch As Stopwatch) As Long
         ' At 10,000,000 ticks per second, 25 ticks give 2.5, which becomes 2 when rounded to Long.
         Return watch.ElapsedTicks * 1000000L / Stopwatch.Frequency
     End Function
@@ -25,7 +25,7 @@ Module sharedCode
     ' * </returns>
     ' * 
     ' * ===============================================================
-    Function ReplaceWithStringComparison(ByVal originalString As String, ByVal oldValue As String, ByVal newValue As String, ByVal comparisonType As StringComparison) As String
+    Public Function ReplaceWithStringComparison(ByVal originalString As String, ByVal oldValue As String, ByVal newValue As String, ByVal comparisonType As StringComparison) As String
             Dim startingPos As Integer = 0
             Do
                 startingPos = originalString.IndexOf(oldValue, startingPos, comparisonType)
@@ -41,5 +41,37 @@ Module sharedCode
             Return originalString
         End Function
 
+    ''' <summary>
+    ''' The seconds as a time of day on 1 January of year 1, for display as HH:mm:ss.
+    ''' </summary>
+    Public Function SecondsToTime(ByVal seconds As Long) As Date
+        Return Date.MinValue.AddSeconds(seconds)
+    End Function
+
+    Public Sub InvokeIfRequired(ByVal control As Control, ByVal action As Action)
+        If control.InvokeRequired Then
+            control.Invoke(action)
+        Else
+            action()
+        End If
+    End Sub
+
+    Public Sub ForEach(Of T)(ByVal items As IEnumerable(Of T), ByVal action As Action(Of T))
+        For Each item As T In items
+            action(item)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Writes the error with program, system and call stack to LogError.txt in the current folder
+    ''' (the program works in its user folder) and tells the user where it is.
+    ''' </summary>
+    Public Sub HandleError(ByVal e As Exception)
+        Dim text As String = String.Format("{0}{1}{2}, 64 bit:{3}{1}Error occurred at: {4}{1}{5}{1}{1}Call Stack before the runtime error:{6}",
+                                           SharedLib.AppInfo(), vbCrLf, Environment.OSVersion, Environment.Is64BitOperatingSystem, Now, SharedLib.FlattenExceptionForLogging(e), SharedLib.CallStackString())
+        Dim fileName As String = IO.Path.Combine(Environment.CurrentDirectory, "LogError.txt")
+        SharedLib.LogError(fileName, text)
+        MsgBox($"An error has occurred. {vbCrLf}{vbCrLf}See {fileName}")
+    End Sub
 
 End Module

@@ -562,7 +562,6 @@ namespace XMMTLib
         
         public void Dispose()
         {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
     }

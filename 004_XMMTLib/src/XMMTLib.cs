@@ -218,9 +218,6 @@ namespace XMMTLib
 
 		public void Dispose()
 		{
-			// Calls Finalize directly, then SuppressFinalize so the garbage collector does not
-			// call it a second time.
-			this.Finalize();
 			global::System.GC.SuppressFinalize(this);
 		}
 	}
@@ -547,7 +544,6 @@ namespace XMMTLib
 
 		public void Dispose()
 		{
-			this.Finalize();
 			global::System.GC.SuppressFinalize(this);
 		}
 	}

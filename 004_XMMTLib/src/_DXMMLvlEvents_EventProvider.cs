@@ -392,8 +392,6 @@ namespace XMMTLib
     /// </summary>
     public void Dispose()
     {
-      this.Finalize();
-      // Keeps the finalizer from running a second time after Dispose has called it.
       GC.SuppressFinalize(this);
     }
   }

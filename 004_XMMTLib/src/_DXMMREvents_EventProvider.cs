@@ -1403,9 +1403,6 @@ namespace XMMTLib {
         /// </summary>
         public void Dispose()
         {
-            // Calls Finalize directly; SuppressFinalize then keeps the garbage collector from
-            // calling it a second time for this object.
-            Finalize();
             GC.SuppressFinalize(this);
         }
 

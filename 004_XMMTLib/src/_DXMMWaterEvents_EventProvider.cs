@@ -395,8 +395,6 @@ namespace XMMTLib
     /// </summary>
     public void Dispose()
     {
-      this.Finalize();
-      // Keeps the runtime from running the finalizer again after Dispose has already called it.
       GC.SuppressFinalize(this);
     }
   }

@@ -1,0 +1,16 @@
+#!/usr/bin/env bash
+# Builds AlleRel.sln and runs each test project of the solution (tests/*.Tests) under Mono with
+# the xunit console runner; with no display, under xvfb-run. Fails when the build or a test fails.
+set -euo pipefail
+cd "$(dirname "$0")"
+dotnet build AlleRel.sln -nologo -v q
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: *//')
+runner="$packages/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe"
+run=(mono)
+if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then run=(xvfb-run -a mono); fi
+status=0
+for project in $(dotnet sln AlleRel.sln list | tr '\\' / | grep '^tests/.*\.Tests\.[a-z]*proj$'); do
+  name=$(basename "${project%.*}")
+  "${run[@]}" "$runner" "$(dirname "$project")/bin/Debug/net48/$name.dll" -nologo || status=1
+done
+exit $status
