@@ -4,6 +4,9 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build AlleRel.sln -nologo -v q
+# the stand-in devices in stubs/ (C, built with cc)
+cc -O2 -o stubs/rotor/rotorsim stubs/rotor/rotorsim.c
+cc -shared -fPIC -o stubs/rotor/libptyshim.so stubs/rotor/ptyshim.c -ldl
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: *//')
 runner="$packages/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe"
 run=(mono)

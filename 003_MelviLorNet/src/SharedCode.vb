@@ -45,7 +45,7 @@ Module SharedCode
             If iniFileAccessors.ContainsKey(cleanFilePath) Then
                 outputIniFileAccessor = iniFileAccessors(cleanFilePath)
             Else
-                Dim newIniFileAccessor As New IniFileAccessor(cleanFilePath, True)
+                Dim newIniFileAccessor As New IniFileAccessor(fileName, True)
                 If Not iniFileAccessors.TryAdd(cleanFilePath, newIniFileAccessor) Then
                     LogError("GetIniFileAccessor TryAdd failed = " & cleanFilePath)
                     HandleError(New SystemException())    ' Since this can never happen, go the the expensive way to find out why.
