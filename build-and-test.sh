@@ -3,10 +3,11 @@
 # the xunit console runner; with no display, under xvfb-run. Fails when the build or a test fails.
 set -euo pipefail
 cd "$(dirname "$0")"
-dotnet build AlleRel.sln -nologo -v q
-# the stand-in devices in stubs/ (C, built with cc)
+# the stand-in devices in stubs/ (C, built with cc) first: 006's build copies stubs/sdr/bin beside PridaVo.exe
 cc -O2 -o stubs/rotor/rotorsim stubs/rotor/rotorsim.c
 cc -shared -fPIC -o stubs/rotor/libptyshim.so stubs/rotor/ptyshim.c -ldl
+sh stubs/sdr/build.sh
+dotnet build AlleRel.sln -nologo -v q
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: *//')
 runner="$packages/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe"
 run=(mono)

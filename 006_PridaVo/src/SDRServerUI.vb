@@ -27,9 +27,10 @@ Public Class SDRServerUI
             ' listener to the manager's listener.
             UDPListener = SDRMgr.UDPListener
             Timer1.Start()
-            ' With no SDRs, the window closes right after loading.
+            ' With no SDRs, the window closes right after loading (queued: Mono refuses Close
+            ' inside Load).
             If SDRMgr.SDRs.Count = 0 Then
-                Me.Close()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
             End If
 
 
