@@ -50,10 +50,10 @@ Class WaterfallBandmapSpectrumProcessing
                         ' and change with the zoom level
                     End If
 
-                    ' This uses the raw LowscopeFreq / 1000, whatever the conversion above did,
-                    ' clamped into 0..datacount-1. It is indexed only after the count check, so it
-                    ' always falls inside stringdata.
-                    Dim actValueOffset As Integer = CInt(Min(datacount - 1, Max(0, CInt(((Radio.Frequency - (CDbl(LowscopeFreq) / 1000)) / khzPerPixel)))))
+                    ' This uses the low edge in kHz, as converted above, clamped into
+                    ' 0..datacount-1. It is indexed only after the count check, so it always falls
+                    ' inside stringdata.
+                    Dim actValueOffset As Integer = CInt(Min(datacount - 1, Max(0, CInt(((Radio.Frequency - LowScopeFrequency) / khzPerPixel)))))
                     If HighScopeFrequency - LowScopeFrequency < 1 Then ' too large receive filter selected and radio reports back invalid scope range?
                         ShowStatus("Err: Hi " & CStr(HighScopeFrequency) & " Lo " & CStr(LowScopeFrequency), False, False, 1, False)
                     Return
