@@ -82,7 +82,7 @@ Public MustInherit Class DBInterface
     ''' <param name="sqlString">String to run</param>
     ''' <param name="parameters">Parameters to bind in the string</param>
     ''' <returns></returns>
-    Public Function GetDataTable(SQLString As String, parameters As Generic.List(Of SQLiteParameter)) As DataTable
+    Public Function GetDataTable(SQLString As String, parameters As List(Of SQLiteParameter)) As DataTable
         Dim dt = New DataTable
         Dim cmd As SQLiteCommand = Nothing
         Dim rdr As SQLiteDataReader = Nothing
@@ -346,7 +346,7 @@ Public MustInherit Class DBInterface
     ''' <param name="SQLString">String to execute</param>
     ''' <param name="parameters">parameter bind list</param>
     ''' <returns>return code from SQLite subsystem</returns>
-    Public Function ExecuteNonQueryWithoutCatchingErrors(SQLString As String, parameters As Generic.List(Of SQLiteParameter)) As Integer
+    Public Function ExecuteNonQueryWithoutCatchingErrors(SQLString As String, parameters As List(Of SQLiteParameter)) As Integer
         Dim cmd As SQLiteCommand = Nothing
         Try
             Dim elapsedMicroSeconds As Long = 0
@@ -513,7 +513,7 @@ Public MustInherit Class DBInterface
     ''' <param name="SQLString">String to run</param>
     ''' <param name="parameters">List of parameter bindings</param>
     ''' <returns>Resultant reader status</returns>
-    Public Function ExecuteQuery(SQLString As String, parameters As Generic.List(Of SQLiteParameter)) As SQLiteDataReader
+    Public Function ExecuteQuery(SQLString As String, parameters As List(Of SQLiteParameter)) As SQLiteDataReader
         Dim cmd As SQLiteCommand = Nothing
         Dim retval As SQLiteDataReader = Nothing
         Try

@@ -70,6 +70,35 @@ Namespace AlleRel.Net.SDRSharp.FrontEnds.SpyServer
         SETTING_FFT_DISPLAY_PIXELS = 205
     End Enum
 
+    ''' <summary>
+    ''' The low 16 bits of a header's MessageType: 0-3 control messages, then IQ (100+), AF (200+) and
+    ''' FFT (300+) data.
+    ''' </summary>
+    Public Enum MessageType As UInteger
+        MSG_TYPE_DEVICE_INFO = 0
+        MSG_TYPE_CLIENT_SYNC = 1
+        MSG_TYPE_PONG = 2
+        MSG_TYPE_READ_SETTING = 3
+        MSG_TYPE_UINT8_IQ = 100
+        MSG_TYPE_INT16_IQ = 101
+        MSG_TYPE_INT24_IQ = 102
+        MSG_TYPE_FLOAT_IQ = 103
+        MSG_TYPE_UINT8_AF = 200
+        MSG_TYPE_INT16_AF = 201
+        MSG_TYPE_INT24_AF = 202
+        MSG_TYPE_FLOAT_AF = 203
+        MSG_TYPE_DINT4_FFT = 300
+        MSG_TYPE_UINT8_FFT = 301
+    End Enum
+
+    ''' <summary>
+    ''' The first two fields of the device-info message body, which the server sends after the hello.
+    ''' </summary>
+    Public Structure DeviceInfo
+        Public DeviceType As DeviceType
+        Public DeviceSerial As UInteger
+    End Structure
+
     Public Structure MessageHeader
         Public ProtocolID As UInteger
         Public MessageType As MessageType
