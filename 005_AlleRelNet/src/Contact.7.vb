@@ -95,7 +95,7 @@ Partial Public Class Contact
                 ' The name is cut to its first 20 characters; shorter names are stored whole.
                 AddSqlParam(sqlParams, "@Name", DbType.String, Left(Name, 20))
                 AddSqlParam(sqlParams, "@Comment", DbType.String, Comment)
-                AddSqlParam(sqlParams, "@NR", DbType.Int32, NR)
+                AddSqlParam(sqlParams, "@Nr", DbType.Int32, NR)
                 AddSqlParam(sqlParams, "@Sect", DbType.String, Sect)
                 AddSqlParam(sqlParams, "@Prec", DbType.String, Prec)
                 AddSqlParam(sqlParams, "@CK", DbType.Byte, CK)
@@ -136,15 +136,15 @@ Partial Public Class Contact
                         End If
                 End Select
                 AddSqlParam(sqlParams, "@IsMultiplier1", DbType.Byte, IsMultiplier1)
-                AddSqlParam(sqlParams, "@IsMultiplier2", DbType.Int32, IsMultiplier2)
-                AddSqlParam(sqlParams, "@IsMultiplier3", DbType.Int32, IsMultiplier3)
+                AddSqlParam(sqlParams, "@Ismultiplier2", DbType.Int32, IsMultiplier2)
+                AddSqlParam(sqlParams, "@Ismultiplier3", DbType.Int32, IsMultiplier3)
                 AddSqlParam(sqlParams, "@Power", DbType.String, Power)
                 AddSqlParam(sqlParams, "@Band", DbType.Decimal, Band)
                 AddSqlParam(sqlParams, "@WPXPrefix", DbType.String, WPXPrefix)
                 AddSqlParam(sqlParams, "@Exchange1", DbType.String, Exchange1)
                 AddSqlParam(sqlParams, "@RadioNr", DbType.Byte, RadioNr)
                 AddSqlParam(sqlParams, "@NetworkedCompNr", DbType.Int32, ContactNetworkedCompNr)
-                AddSqlParam(sqlParams, "@ContestNR", DbType.Int32, ContestNR)
+                AddSqlParam(sqlParams, "@ContestNr", DbType.Int32, ContestNR)
                 ' For the optional text fields, an empty value on an edit keeps what the replaced
                 ' row held. A new contact stores a single space instead.
                 If Len(Op) > 0 Then

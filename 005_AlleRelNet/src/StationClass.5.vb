@@ -202,8 +202,8 @@ Partial Friend Class StationClass
             AddSqlParam(p, "@STXEq", DbType.String, STXEq)
             AddSqlParam(p, "@SPowe", DbType.String, SPowe)
             AddSqlParam(p, "@SAnte", DbType.String, SAnte)
-            AddSqlParam(p, "@SantH1", DbType.String, SantH1)
-            AddSqlParam(p, "@SantH2", DbType.String, SantH2)
+            AddSqlParam(p, "@SAntH1", DbType.String, SantH1)
+            AddSqlParam(p, "@SAntH2", DbType.String, SantH2)
             DXLogDb.ExecuteNonQuery(strSQLCommand, p)
             DXLogDb.CommitTransaction()
         Catch ex As Exception
