@@ -36,7 +36,7 @@ Partial Module AlleRelCommon
 
     Public AvailableMultsAndQsForm As AvailableMultsAndQs
 
-    Public CWSound As N1MMCWSoundGenerator
+    Public CWSound As CWSoundGenerator
 
 #End Region
 

@@ -435,7 +435,7 @@ Partial Class Audio
                     SetMixerDevices(AnnouncementsOutputDevice.SelectedItem.ToString, True, 1)
                 End If
                 SaveCYRETECSetting("Announcement Sound Card String", AnnouncementsOutputDevice.SelectedItem.ToString)
-                CWSound = New N1MMCWSoundGenerator()
+                CWSound = New CWSoundGenerator()
                 SetFocusMain(True)
             End If
         End If

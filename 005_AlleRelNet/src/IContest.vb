@@ -217,6 +217,7 @@ Friend MustInherit Class IContest
         Oncepermode = 2
         OncePerBandAndMode = 3
         OncePerContest = 4
+        Always = 5
     End Enum
 
 
