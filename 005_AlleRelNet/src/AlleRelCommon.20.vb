@@ -313,7 +313,7 @@ Partial Module AlleRelCommon
         pc.MaxLength = 1000
         keyCol.Add(pc)
         ' Rows come in AutoNr order, which is also the order written to the file.
-        KeyMapTable = GetDataTable(KeyMapTable, AdminDb.LookupTable.SelectByType(KeyMapsName, "AutoNr", ""), keyCol)
+        KeyMapTable = DBInterface.GetDataTable(KeyMapTable, AdminDb.LookupTable.SelectByType(KeyMapsName, "AutoNr", ""), keyCol)
         Dim CallMapName As String = FilePathMgr.FolderPathUserSkinsAndLayouts & "\" & oper & ".Map"
 
         ' FileMode.Create truncates an existing map file.

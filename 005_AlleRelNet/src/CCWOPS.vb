@@ -248,7 +248,7 @@ Class CCWOPS
             ' fall after dte: Saturday 10:00 gives Saturday 12:00.
             Select Case dte.Hour
                 Case 0 To 2
-                    If dte.DayOfWeek = DayOfWeek.Saturday Then
+                    If dte.DayOfWeek = System.DayOfWeek.Saturday Then
                         ' At hours 0 to 2 on a Saturday, the result is the Saturday one week
                         ' earlier.
                         Return DateAdd(DateInterval.Day, -Weekday(dte, vbSaturday) + 1 - 7, CDate(Format(dte, "yyyy-MM-dd")))
@@ -260,13 +260,13 @@ Class CCWOPS
                 Case 21 To 23
                     Return DateAdd(DateInterval.Day, -Weekday(dte, vbSaturday) + 1, CDate(Format(dte, "yyyy-MM-dd")))
                 Case 9 To 12
-                    If dte.DayOfWeek = DayOfWeek.Saturday Then
+                    If dte.DayOfWeek = System.DayOfWeek.Saturday Then
                         Return DateAdd(DateInterval.Day, -Weekday(dte, vbSaturday) + 1, CDate(Format(dte, "yyyy-MM-dd"))).AddHours(12)
                     Else
                         Return DateAdd(DateInterval.Day, -Weekday(dte, vbSaturday) + 1, CDate(Format(dte, "yyyy-MM-dd")))
                     End If
                 Case 17 To 20
-                    If dte.DayOfWeek = DayOfWeek.Saturday Then
+                    If dte.DayOfWeek = System.DayOfWeek.Saturday Then
                         Return DateAdd(DateInterval.Day, -Weekday(dte, vbSaturday) + 1, CDate(Format(dte, "yyyy-MM-dd"))).AddHours(20)
                     Else
                         Return DateAdd(DateInterval.Day, -Weekday(dte, vbSaturday) + 1, CDate(Format(dte, "yyyy-MM-dd")))
@@ -277,7 +277,7 @@ Class CCWOPS
         ' Mini-CWT sessions are anchored to Wednesday and last one hour (see EndOfContest). The
         ' starts are Wednesday 13:00 and 19:00 and Thursday 03:00 and 07:00.
         Select Case dte.DayOfWeek
-            Case DayOfWeek.Wednesday
+            Case System.DayOfWeek.Wednesday
                 Select Case dte.Hour
                     Case Is < 14
                         Return DateAdd(DateInterval.Day, -Weekday(dte, vbWednesday) + 1, CDate(Format(dte, "yyyy-MM-dd"))).AddHours(13)
@@ -288,7 +288,7 @@ Class CCWOPS
                         ' this gives Thursday 03:00.
                         Return DateAdd(DateInterval.Day, -Weekday(dte, vbWednesday) + 2, CDate(Format(dte, "yyyy-MM-dd"))).AddHours(3)
                 End Select
-            Case DayOfWeek.Thursday
+            Case System.DayOfWeek.Thursday
                 Select Case dte.Hour
                     Case 0 To 3
                         ' Weekday(dte, vbThursday) is 1 on Thursday, so this stays on the same

@@ -312,12 +312,18 @@ Partial Public Class RadioInterface
         End If
     End Sub
 
-    Public Function RadioType() As Short
-        If IsNotObject(Me.Port) Then
-            Return 0
-        End If
-        Return Port.RadioType
-    End Function
+    ''' <summary>
+    ''' The radio model of the port, RadioType.None without a port. A property typed like its name,
+    ''' so RadioType.X inside this class names the enum's members.
+    ''' </summary>
+    Public ReadOnly Property RadioType() As RadioType
+        Get
+            If IsNotObject(Me.Port) Then
+                Return RadioType.None
+            End If
+            Return CType(Port.RadioType, RadioType)
+        End Get
+    End Property
 
     Private Function HexOf(ByVal AscNum As Short) As String
         If AscNum > 255 Then
