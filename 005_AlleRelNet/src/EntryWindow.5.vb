@@ -169,10 +169,7 @@ Partial Public Class EntryWindow
                     mnu_EditWipe_Click(mnu_EditWipe, New System.EventArgs)
 
                     aNIMB =
-                        New NonIntrusiveMsgBox(Me,
-                                           Location:=0,
-                                           duration:=10000,
-                                           autoclear:=False)
+                        New NonIntrusiveMsgBox(Me, 0, 10000, False)
 
                     ' Overridden by the restored placement in the Finally block.
                     Me.Height = 306

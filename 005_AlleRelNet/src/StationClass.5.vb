@@ -615,7 +615,7 @@ Partial Friend Class StationClass
     Public Sub RaiseRadioChanged()
         Try
             RaiseEvent ActiveRadioChanged(ActiveRadio)
-            If IsSO2R() Then
+            If IsSO2R Then
                 If Not IsNotObject(ActiveRadio) Then
                     ActiveRadio.BroadcastInfoIfEnabled()
                 End If

@@ -1,0 +1,28 @@
+Namespace My
+
+    ''' <summary>
+    ''' The logger's start: the user folder named on the command line ("/UserDir=folder", the folder
+    ''' that holds the user files folder), then the main entry window. The program ends when that
+    ''' window closes; the second instance check is the CW interface's own (CWIFMain.CWIFStart).
+    ''' </summary>
+    Partial Friend Class MyApplication
+
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.IsSingleInstance = False
+            Me.EnableVisualStyles = True
+            Me.SaveMySettingsOnExit = True
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        Protected Overrides Sub OnCreateMainForm()
+            ' The root must be set before the first FilePathManager.GetInstance, which the entry
+            ' window's constructor makes.
+            Dim userDir As String = Nothing
+            If Global.AlleRel.Net.CommandLineArguments.TryGetCommandLineArgumentValue("UserDir", userDir) AndAlso userDir.Trim.Length > 0 Then
+                Global.NorveNix.FilePathManagerBase.PathRoot = userDir.Trim
+            End If
+            Me.MainForm = New Global.AlleRel.Net.EntryWindow
+        End Sub
+    End Class
+End Namespace
