@@ -328,7 +328,7 @@ Partial Public Class DigitalInterface
         End Try
     End Sub
 
-    Private Sub mnuWinkeyUOS_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuWinkeyUOS_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuWinkeyUOSOn.Click, mnuWinkeyUOSOff.Click
         Dim index As Integer
 
         Try
@@ -363,7 +363,7 @@ Partial Public Class DigitalInterface
         End Try
     End Sub
 
-    Private Sub mnuWinkeyAutoCRLF_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuWinkeyAutoCRLF_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuWinkeyAutoCRLFOn.Click, mnuWinkeyAutoCRLFOff.Click
         Dim index As Integer
 
         Try
@@ -532,25 +532,25 @@ Partial Public Class DigitalInterface
                     Select Case index
                         Case 0 '45.45
                             ' The Winkey takes a whole number, so 45.45 baud is sent as 45.
-                            Me.CW.CWPort.SetBaudRate = 45
+                            CW.CWPort.SetBaudRate = 45
                             BaudRate0.Checked = True
                             BaudRate1.Checked = False
                             BaudRate2.Checked = False
                             BaudRate3.Checked = False
                         Case 1 '50
-                            Me.CW.CWPort.SetBaudRate = 50
+                            CW.CWPort.SetBaudRate = 50
                             BaudRate0.Checked = False
                             BaudRate1.Checked = True
                             BaudRate2.Checked = False
                             BaudRate3.Checked = False
                         Case 2 '75
-                            Me.CW.CWPort.SetBaudRate = 75
+                            CW.CWPort.SetBaudRate = 75
                             BaudRate0.Checked = False
                             BaudRate1.Checked = False
                             BaudRate2.Checked = True
                             BaudRate3.Checked = False
                         Case 3 '100
-                            Me.CW.CWPort.SetBaudRate = 100
+                            CW.CWPort.SetBaudRate = 100
                             BaudRate0.Checked = False
                             BaudRate1.Checked = False
                             BaudRate2.Checked = False

@@ -151,7 +151,7 @@ Partial Public Class DigitalInterface
         TXhasFocus = False
     End Sub
 
-    Private Sub mnuSendCommandToInterface_Click(sender As Object, e As EventArgs)
+    Private Sub mnuSendCommandToInterface_Click(sender As Object, e As EventArgs) Handles mnuSendCommandToInterface.Click
         Dim sCommand As String = ""
         Dim ndx As String = ""
         Dim ii As Integer

@@ -77,7 +77,7 @@ Partial Public Class DigitalInterface
                             Next
                         End If
                         ' This lays the form out again after the window states change.
-                        Call DigitalInterface_Resize(Me, New EventArgs)
+                        Call FrmDigital_Resize(Me, New EventArgs)
                     End With
 
                 Case 2
@@ -122,7 +122,7 @@ Partial Public Class DigitalInterface
                                 End If
                             Next
                         End If
-                        Call DigitalInterface_Resize(Me, New EventArgs)
+                        Call FrmDigital_Resize(Me, New EventArgs)
                     End With
 
                 Case Else

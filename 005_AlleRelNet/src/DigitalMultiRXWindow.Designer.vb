@@ -164,7 +164,7 @@ Partial Class DigitalMultiRXWindow
         '
         'ChannelpauseStrip
         '
-        ChannelpauseStrip.BackColor = Color.Lime
+        ChannelpauseStrip.BackColor = System.Drawing.Color.Lime
         ChannelpauseStrip.Location = New Point(12, 44)
         ChannelpauseStrip.Margin = New Padding(4, 0, 4, 0)
         ChannelpauseStrip.Name = "ChannelpauseStrip"
@@ -392,7 +392,7 @@ Partial Class DigitalMultiRXWindow
         '
         'Tuningind
         '
-        Tuningind.BackColor = Color.Black
+        Tuningind.BackColor = System.Drawing.Color.Black
         Tuningind.Location = New Point(-1, 680)
         Tuningind.Margin = New Padding(4)
         Tuningind.Name = "Tuningind"
@@ -1428,7 +1428,7 @@ Partial Class DigitalMultiRXWindow
         'FldigiRevCtrl
         '
         FldigiRevCtrl.Anchor = AnchorStyles.Top Or AnchorStyles.Right
-        FldigiRevCtrl.BackColor = Color.Transparent
+        FldigiRevCtrl.BackColor = System.Drawing.Color.Transparent
         FldigiRevCtrl.Font = New Font("Microsoft Sans Serif", 8.25F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
         FldigiRevCtrl.Location = New Point(1220, 2)
         FldigiRevCtrl.Name = "FldigiRevCtrl"
@@ -1448,7 +1448,7 @@ Partial Class DigitalMultiRXWindow
         'FldigiAFCCtrl
         '
         FldigiAFCCtrl.Anchor = AnchorStyles.Top Or AnchorStyles.Right
-        FldigiAFCCtrl.BackColor = Color.Transparent
+        FldigiAFCCtrl.BackColor = System.Drawing.Color.Transparent
         FldigiAFCCtrl.Font = New Font("Microsoft Sans Serif", 8.25F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
         FldigiAFCCtrl.Location = New Point(1167, 2)
         FldigiAFCCtrl.Name = "FldigiAFCCtrl"

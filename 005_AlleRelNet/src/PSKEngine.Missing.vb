@@ -34,7 +34,7 @@ Partial Public Class PSKEngine
     End Sub
 
     ''' <summary>The align button's click, for callers that pass sender and arguments.</summary>
-    Public Sub Alignbtn_OnLButtonClickBase(ByVal sender As Object, ByVal e As EventArgs)
+    Public Sub Alignbtn_OnLButtonClickBase(ByVal sender As Object, ByVal e As EventArgs) Handles Alignbtn.OnLButtonClick
         Alignbtn_OnLButtonClick()
     End Sub
 
