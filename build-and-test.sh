@@ -15,6 +15,6 @@ if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then run=(xvfb-run -
 status=0
 for project in $(dotnet sln AlleRel.sln list | tr '\\' / | grep '^tests/.*\.Tests\.[a-z]*proj$'); do
   name=$(basename "${project%.*}")
-  "${run[@]}" "$runner" "$(dirname "$project")/bin/Debug/net48/$name.dll" -nologo || status=1
+  "${run[@]}" "$runner" "$(dirname "$project")/bin/Debug/net48/$name.dll" -nologo -noshadow || status=1
 done
 exit $status

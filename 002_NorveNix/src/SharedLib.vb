@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.IO
 Imports System.Net.Sockets
 Imports System.Reflection
@@ -80,7 +81,48 @@ Public NotInheritable Class SharedLib
     End Sub
 
     Public Shared Function CallStackString() As String
-        Return ShortenFilePathsForErrorLog(Environment.StackTrace)
+        Try
+            Return ShortenFilePathsForErrorLog(Environment.StackTrace)
+        Catch ex As Exception
+            Return "CallStackString failed with  " & ex.Message
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The text of an error report: program, system and the caller's culture names, the port and
+    ''' info when given, time and thread, the exception chain and the call stack. The thread is
+    ''' switched to en-US while it is built, so every report reads the same.
+    ''' </summary>
+    Public Shared Function ErrorReport(ByVal e As Exception, Optional ByVal portName As String = "", Optional ByVal info As String = "") As String
+        Dim current As Thread = Thread.CurrentThread
+        Dim origCulture As CultureInfo = current.CurrentCulture
+        Dim origUICulture As CultureInfo = current.CurrentUICulture
+        current.CurrentCulture = CultureInfo.CreateSpecificCulture("en-US")
+        current.CurrentUICulture = CultureInfo.CreateSpecificCulture("en-US")
+        Try
+            ' Is64BitOperatingSystem is written as 0 or 1, for example "64:1".
+            Dim trace As String = String.Format("{0}{1}{2},64:{3},{4},{5}", AppInfo(), Environment.NewLine, Environment.OSVersion, Convert.ToInt16(Environment.Is64BitOperatingSystem), origCulture.Name, origUICulture.Name)
+            If Len(portName) > 0 Then trace &= vbTab & portName
+            If Len(info) > 0 Then trace &= vbCrLf & info
+            trace &= vbCrLf & "Error occurred at: " & Now() & " in Thread: " & DetailsForLogging(current) & vbCrLf & FlattenExceptionForLogging(e)
+            Return trace & vbCrLf & vbCrLf & "Call Stack before the runtime error:" & CallStackString()
+        Finally
+            current.CurrentCulture = origCulture
+            current.CurrentUICulture = origUICulture
+        End Try
+    End Function
+
+    Public Shared Function DetailsForLogging(ByVal t As Thread) As String
+        Return String.Format("Name: '{0}', Id: '{1}', Prio: '{2}'", t.Name, t.ManagedThreadId, t.Priority)
+    End Function
+
+    ''' <summary>
+    ''' Milliseconds since the first call (which gives 0), from one stopwatch for the whole
+    ''' program; only differences between calls mean anything.
+    ''' </summary>
+    Public Shared Function TimeGetTime() As Long
+        Static watch As Stopwatch = Stopwatch.StartNew()
+        Return watch.ElapsedMilliseconds
     End Function
 
     ''' <summary>

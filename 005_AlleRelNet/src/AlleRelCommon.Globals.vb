@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports System.Runtime.CompilerServices
 Imports System.Xml
 
 Namespace AlleRel.Net
@@ -216,51 +215,11 @@ Partial Module AlleRelCommon
 #Region "XML"
 
     ''' <summary>
-    ''' Writes &lt;name&gt;value&lt;/name&gt;. Numbers and times are written culture-invariant, an
-    ''' empty text as &lt;name&gt;&lt;/name&gt; and Nothing as &lt;name /&gt;.
+    ''' NorveNix.SharedCode's WriteXMLElement, which the writer also offers as its own member.
     ''' </summary>
-    <Extension()>
     Public Sub WriteXMLElement(ByVal xmlwriter As XmlWriter, ByVal aType As String, ByVal aValue As Object)
-        If aValue Is Nothing OrElse TypeOf aValue Is DBNull Then
-            xmlwriter.WriteElementString(aType, "")
-            Return
-        End If
-        Dim text As String
-        If TypeOf aValue Is Date Then
-            text = uTS(CDate(aValue))
-        ElseIf TypeOf aValue Is IFormattable Then
-            text = CType(aValue, IFormattable).ToString(Nothing, CultureInfo.InvariantCulture)
-        Else
-            text = aValue.ToString()
-        End If
-        If text.Length > 0 Then
-            xmlwriter.WriteElementString(aType, CleanInvalidXmlChars(text))
-        Else
-            xmlwriter.WriteStartElement(aType)
-            xmlwriter.WriteFullEndElement()
-        End If
+        NorveNix.SharedCode.WriteXMLElement(xmlwriter, aType, aValue)
     End Sub
-
-    ''' <summary>
-    ''' Drops the characters XML 1.0 does not allow (control characters other than tab, CR and LF,
-    ''' lone surrogates, U+FFFE and U+FFFF).
-    ''' </summary>
-    Public Function CleanInvalidXmlChars(ByVal valueOrAttribute As String) As String
-        If String.IsNullOrEmpty(valueOrAttribute) Then Return If(valueOrAttribute, "")
-        Dim sb As New Text.StringBuilder(valueOrAttribute.Length)
-        Dim i As Integer = 0
-        While i < valueOrAttribute.Length
-            Dim c As Char = valueOrAttribute(i)
-            If Char.IsHighSurrogate(c) AndAlso i + 1 < valueOrAttribute.Length AndAlso XmlConvert.IsXmlSurrogatePair(valueOrAttribute(i + 1), c) Then
-                sb.Append(c).Append(valueOrAttribute(i + 1))
-                i += 2
-                Continue While
-            End If
-            If XmlConvert.IsXmlChar(c) Then sb.Append(c)
-            i += 1
-        End While
-        Return sb.ToString()
-    End Function
 
 #End Region
 

@@ -1,4 +1,3 @@
-Imports System.Collections.Concurrent
 Imports System.Data.SQLite
 Imports System.IO
 Imports System.Text
@@ -13,8 +12,9 @@ Namespace AlleRel.Net
 Partial Module SharedCode
 
     Private ReadOnly logErrorLock As New Object()
-    Private ReadOnly iniFileAccessors As New ConcurrentDictionary(Of String, IniFileAccessor)()
-    Private ReadOnly iniFileLockObject As New Object()
+    ' The INI functions and the form placement are NorveNix.PrivateProfile's, on the logger's INI
+    ' file; a file it cannot read is reported here.
+    Private ReadOnly profile As New PrivateProfile(Function() CommonWithPost.INIFileName, Sub(ex) HandleError(ex))
 
     ''' <summary>
     ''' True while CW, a voice message or a digital transmission is being sent.
@@ -38,21 +38,12 @@ Partial Module SharedCode
 #Region "Errors and tracing"
 
     ''' <summary>
-    ''' Writes the error with program, system, thread and call stack to LogError.txt and shows it in
-    ''' the message window. The culture is switched to en-US while the text is built, so the log
-    ''' reads the same everywhere; the caller's culture names are still written.
+    ''' Writes the error report (SharedLib.ErrorReport) to LogError.txt and shows it in the message
+    ''' window.
     ''' </summary>
     Public Sub HandleError(ByVal e As Exception, Optional ByVal PortName As String = "", Optional ByVal Info As String = "", Optional ByVal additionalInfoForLogFile As String = "")
-        Dim origCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Dim origUICulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
-        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.CreateSpecificCulture("en-US")
-        Threading.Thread.CurrentThread.CurrentUICulture = Globalization.CultureInfo.CreateSpecificCulture("en-US")
         Try
-            Dim trace As String = String.Format("{0}{1}{2},64:{3},{4},{5}", SharedLib.AppInfo(), Environment.NewLine, Environment.OSVersion, Convert.ToInt16(Environment.Is64BitOperatingSystem), origCulture.Name, origUICulture.Name)
-            If Len(PortName) > 0 Then trace &= vbTab & PortName
-            If Len(Info) > 0 Then trace &= vbCrLf & Info
-            trace &= vbCrLf & "Error occurred at: " & Now() & " in Thread: " & DetailsForLogging(Threading.Thread.CurrentThread) & vbCrLf & SharedLib.FlattenExceptionForLogging(e)
-            trace &= vbCrLf & vbCrLf & "Call Stack before the runtime error:" & SharedLib.CallStackString()
+            Dim trace As String = SharedLib.ErrorReport(e, PortName, Info)
             ' The log is written before the window opens, so the record exists even if the window
             ' never closes.
             LogError(trace)
@@ -63,9 +54,6 @@ Partial Module SharedCode
         Catch ex As Exception
             ' A failure while reporting an error must not start another report.
             Debug.WriteLine("HandleError failed: " & ex.ToString())
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = origCulture
-            Threading.Thread.CurrentThread.CurrentUICulture = origUICulture
         End Try
     End Sub
 
@@ -125,7 +113,7 @@ Partial Module SharedCode
     End Sub
 
     Public Function DetailsForLogging(ByVal t As Threading.Thread) As String
-        Return String.Format("Name: '{0}', Id: '{1}', Prio: '{2}'", t.Name, t.ManagedThreadId, t.Priority)
+        Return SharedLib.DetailsForLogging(t)
     End Function
 
     ''' <summary>
@@ -147,24 +135,12 @@ Partial Module SharedCode
 
 #Region "INI files"
 
-    ''' <summary>
-    ''' The value of key in section of the INI file, or defaultValue. A file still locked after
-    ''' three tries is reported and gives defaultValue.
-    ''' </summary>
     Public Function GetPrivateProfileString(ByVal sectionName As String, ByVal keyName As String, ByVal defaultValue As String, ByVal fileName As String) As String
-        Dim actualValue As String = String.Empty
-        If Not SharedLib.InvokeFunctionWithRetryForFileInUseException(Function() GetIniFileAccessor(fileName).GetValue(keyName, sectionName, defaultValue), actualValue, 3UI, 10) Then
-            HandleError(New IOException($"Was not able to read from ini file {fileName} in 3 tries."))
-            Return defaultValue
-        End If
-        Return actualValue
+        Return profile.GetPrivateProfileString(sectionName, keyName, defaultValue, fileName)
     End Function
 
-    ''' <summary>
-    ''' Writes key=value into section of the INI file; False when the file stayed locked.
-    ''' </summary>
     Public Function WritePrivateProfileString(ByVal sectionName As String, ByVal keyName As String, ByVal value As String, ByVal fileName As String) As Boolean
-        Return SharedLib.InvokeActionWithRetryForFileInUseException(Sub() GetIniFileAccessor(fileName).SetValue(keyName, sectionName, If(value, "")), 3UI, 10)
+        Return profile.WritePrivateProfileString(sectionName, keyName, value, fileName)
     End Function
 
     Public Sub WriteIni(ByVal fileName As String, ByVal sectionName As String, ByVal keyName As String, ByVal value As String)
@@ -175,82 +151,35 @@ Partial Module SharedCode
     ''' A setting of the logger's INI file, or of AlternateINI when one is named.
     ''' </summary>
     Public Function GetPrivateSetting(ByVal Section As String, ByVal item As String, ByVal Def As String, Optional ByVal AlternateINI As String = "") As String
-        Return GetPrivateProfileString(Section, item, Def, If(Len(AlternateINI) = 0, CommonWithPost.INIFileName, AlternateINI))
-    End Function
-
-    ''' <summary>
-    ''' One accessor per file, however callers spell its name (in any case where file names ignore
-    ''' case); the lock makes look-up and add one step.
-    ''' </summary>
-    Private Function GetIniFileAccessor(ByVal fileName As String) As IniFileAccessor
-        SyncLock iniFileLockObject
-            Dim key As String = Path.GetFullPath(fileName)
-            If Environment.OSVersion.Platform = PlatformID.Win32NT Then key = key.ToLowerInvariant()
-            Dim accessor As IniFileAccessor = Nothing
-            If Not iniFileAccessors.TryGetValue(key, accessor) Then
-                accessor = New IniFileAccessor(fileName, True)
-                iniFileAccessors(key) = accessor
-            End If
-            Return accessor
-        End SyncLock
+        Return profile.GetPrivateSetting(Section, item, Def, AlternateINI)
     End Function
 
 #End Region
 
 #Region "Form placement"
 
-    ''' <summary>
-    ''' Places the form where it was saved under its name plus suffix; a form that would be off
-    ''' every screen goes to 0,0.
-    ''' </summary>
     Public Sub RestoreFormPosition(ByVal aForm As Form, Optional ByVal suffix As String = "", Optional ByVal AlternateINI As String = "")
-        aForm.Top = CInt(Val(GetPrivateSetting(aForm.Name & suffix, "Top", CStr(aForm.Top), AlternateINI)))
-        aForm.Left = CInt(Val(GetPrivateSetting(aForm.Name & suffix, "Left", CStr(aForm.Left), AlternateINI)))
-        If Not IsOnScreen(aForm) Then
-            aForm.Top = 0
-            aForm.Left = 0
-        End If
+        profile.RestoreFormPosition(aForm, suffix, AlternateINI)
     End Sub
 
-    ''' <summary>
-    ''' Without a saved Height the form keeps its designer size.
-    ''' </summary>
     Public Sub RestoreFormSize(ByVal aForm As Form, Optional ByVal suffix As String = "", Optional ByVal AlternateINI As String = "")
-        If GetPrivateSetting(aForm.Name & suffix, "Height", "", AlternateINI).Length > 0 Then
-            aForm.Height = CInt(Val(GetPrivateSetting(aForm.Name & suffix, "Height", CStr(aForm.Height), AlternateINI)))
-            aForm.Width = CInt(Val(GetPrivateSetting(aForm.Name & suffix, "Width", CStr(aForm.Width), AlternateINI)))
-        End If
+        profile.RestoreFormSize(aForm, suffix, AlternateINI)
     End Sub
 
-    ''' <summary>
-    ''' A saved minimized state is restored as Normal, so a window never starts hidden.
-    ''' </summary>
     Public Sub RestoreFormWindowState(ByVal aForm As Form, Optional ByVal suffix As String = "", Optional ByVal AlternateINI As String = "")
-        Dim state As FormWindowState = CType(CInt(Val(GetPrivateSetting(aForm.Name & suffix, "WindowState", CStr(CInt(FormWindowState.Normal)), AlternateINI))), FormWindowState)
-        If state = FormWindowState.Minimized Then state = FormWindowState.Normal
-        aForm.WindowState = state
+        profile.RestoreFormWindowState(aForm, suffix, AlternateINI)
     End Sub
 
-    ''' <summary>
-    ''' Only a Normal window is saved, so the last normal place is kept while it is minimized or
-    ''' maximized.
-    ''' </summary>
     Public Sub SaveFormPosition(ByVal aForm As Form, Optional ByVal suffix As String = "", Optional ByVal AlternateINI As String = "")
-        If aForm.WindowState <> FormWindowState.Normal Then Exit Sub
-        Dim file As String = If(Len(AlternateINI) = 0, CommonWithPost.INIFileName, AlternateINI)
-        WritePrivateProfileString(aForm.Name & suffix, "Top", CStr(aForm.Top), file)
-        WritePrivateProfileString(aForm.Name & suffix, "Left", CStr(aForm.Left), file)
+        profile.SaveFormPosition(aForm, suffix, AlternateINI)
     End Sub
 
     Public Sub SaveFormSize(ByVal aForm As Form, Optional ByVal suffix As String = "", Optional ByVal AlternateINI As String = "")
-        If aForm.WindowState <> FormWindowState.Normal Then Exit Sub
-        Dim file As String = If(Len(AlternateINI) = 0, CommonWithPost.INIFileName, AlternateINI)
-        WritePrivateProfileString(aForm.Name & suffix, "Height", CStr(aForm.Height), file)
-        WritePrivateProfileString(aForm.Name & suffix, "Width", CStr(aForm.Width), file)
+        profile.SaveFormSize(aForm, suffix, AlternateINI)
     End Sub
 
     Public Sub SaveFormWindowState(ByVal aForm As Form, Optional ByVal suffix As String = "", Optional ByVal AlternateINI As String = "")
-        WritePrivateProfileString(aForm.Name & suffix, "WindowState", CStr(CInt(aForm.WindowState)), If(Len(AlternateINI) = 0, CommonWithPost.INIFileName, AlternateINI))
+        profile.SaveFormWindowState(aForm, suffix, AlternateINI)
     End Sub
 
     ''' <summary>
@@ -279,14 +208,6 @@ Partial Module SharedCode
     ''' </summary>
     Public Function IsWindowOpen(Of T As Form)() As Boolean
         Return Application.OpenForms.OfType(Of T)().Any()
-    End Function
-
-    ''' <summary>
-    ''' A 30x30 square 10 px inside the top-left corner must lie on some screen's working area.
-    ''' </summary>
-    Public Function IsOnScreen(ByVal form As Form) As Boolean
-        Dim formRectangle As New Rectangle(form.Left + 10, form.Top + 10, 30, 30)
-        Return Screen.AllScreens.Any(Function(s) s.WorkingArea.Contains(formRectangle))
     End Function
 
     ''' <summary>
@@ -668,50 +589,12 @@ Partial Module SharedCode
 
 #Region "XML and addresses"
 
-    ''' <summary>
-    ''' An indenting UTF-8 writer without byte-order mark, each attribute on its own line.
-    ''' </summary>
     Public Function NewWriter(ByVal ms As MemoryStream) As XmlWriter
-        Dim settings As New XmlWriterSettings With {.NewLineOnAttributes = True, .NewLineChars = vbCrLf, .Indent = True, .IndentChars = vbTab, .Encoding = New UTF8Encoding(False)}
-        Return XmlWriter.Create(ms, settings)
+        Return NorveNix.SharedCode.NewWriter(ms)
     End Function
 
-    ''' <summary>
-    ''' An IP address is returned as given (with any ":port"); a host name is resolved to its first
-    ''' IPv4 address, "" when that fails.
-    ''' </summary>
     Public Function ForceToIP(ByVal anIPAddrOrComputerName As String) As String
-        Dim ipAddress As String = Nothing
-        Dim port As UInteger
-        If TryParseAsIpAddress(anIPAddrOrComputerName, ipAddress, port) Then Return anIPAddrOrComputerName
-        Return GetIPFromHostName(anIPAddrOrComputerName)
-    End Function
-
-    ''' <summary>
-    ''' "a.b.c.d" or "a.b.c.d:port"; the address part and the port come back.
-    ''' </summary>
-    Public Function TryParseAsIpAddress(ByVal strIPAddress As String, ByRef ipPortion As String, ByRef portPortion As UInteger) As Boolean
-        ipPortion = Nothing
-        portPortion = 0UI
-        If String.IsNullOrEmpty(strIPAddress) Then Return False
-        Dim parts() As String = strIPAddress.Split(":"c)
-        Dim address As System.Net.IPAddress = Nothing
-        If Not System.Net.IPAddress.TryParse(parts(0), address) Then Return False
-        ipPortion = address.ToString()
-        If parts.Length = 2 Then Return UInteger.TryParse(parts(1), portPortion)
-        Return parts.Length = 1
-    End Function
-
-    ''' <summary>
-    ''' A blocking DNS look-up; "" when the name has no IPv4 address or cannot be resolved.
-    ''' </summary>
-    Public Function GetIPFromHostName(ByVal sHostName As String) As String
-        Try
-            Dim address As System.Net.IPAddress = System.Net.Dns.GetHostAddresses(sHostName.Trim()).FirstOrDefault(Function(ip) ip.AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork)
-            Return If(address Is Nothing, "", address.ToString())
-        Catch ex As Exception
-            Return ""
-        End Try
+        Return NorveNix.SharedCode.ForceToIP(anIPAddrOrComputerName)
     End Function
 
 #End Region

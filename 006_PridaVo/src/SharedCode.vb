@@ -3,7 +3,6 @@ Imports System.Collections.Generic
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
-Imports System.Runtime.InteropServices.Marshal
 Imports System.Text
 Imports System.Threading
 
@@ -135,10 +134,7 @@ Module SharedCode
     End Sub
 
     Public Function AppInfo() As String
-        Dim bthdat, bthtym As String
-        bthdat = File.GetLastWriteTime(Application.ExecutablePath).ToShortDateString
-        bthtym = File.GetLastWriteTime(Application.ExecutablePath).ToLongTimeString
-        Return String.Format("{0} - Version {1}{2}Built: {3} {4}", My.Application.Info.AssemblyName, AppVersion, " ", bthdat, bthtym)
+        Return NorveNix.SharedLib.AppInfo()
     End Function
 
     ''' <summary>
@@ -146,33 +142,7 @@ Module SharedCode
     ''' differences between calls are meaningful.
     ''' </summary>
     Public Function TimeGetTime() As Long  ' Return precise time so we can track latency
-        Static start As Stopwatch = Nothing
-        If start Is Nothing Then
-            start = New Stopwatch()
-            start.Start()
-        End If
-        Return start.ElapsedMilliseconds
-    End Function
-
-    Public Function GMT() As DateTime
-        Return DateTime.UtcNow
-    End Function
-
-    Public Sub AppendTextLineToFile(fileName As String, textToWrite As String)
-        Using stream As New FileStream(fileName, FileMode.Append, FileAccess.Write, FileShare.ReadWrite)
-            Using sw As New StreamWriter(stream)
-                sw.WriteLine(textToWrite)
-            End Using
-        End Using
-    End Sub
-
-    Public Sub sSleep(lngMilliSec As Long)
-        ' CInt throws OverflowException for values above Integer.MaxValue.
-        System.Threading.Thread.Sleep(CInt(lngMilliSec))
-    End Sub
-
-    Public Function AppVersion() As String
-        Return My.Application.Info.Version.ToString
+        Return NorveNix.SharedLib.TimeGetTime()
     End Function
 
     Public Sub ShowMessage(aStr As Object)
@@ -184,15 +154,8 @@ Module SharedCode
         MessageBox.Show(MainWindow, CType(aStr, String), "Error", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, 0 Or MB_Topmost)
     End Sub
 
-    Public Function StrToByteArray(ByVal str As String) As Byte()
-        Dim encoding As New System.Text.UTF8Encoding
-        Return encoding.GetBytes(str)
-    End Function
-
     Friend Function NewWriter(ms As MemoryStream) As XmlWriter
-        ' UTF8Encoding(False) suppresses the byte-order mark. Each attribute goes on its own line.
-        Dim settings As New XmlWriterSettings With {.NewLineOnAttributes = True, .NewLineChars = vbCrLf, .Indent = True, .IndentChars = vbTab, .Encoding = New UTF8Encoding(False)} 'don't output utf-8 preamble
-        Return XmlWriter.Create(ms, settings)
+        Return NorveNix.SharedCode.NewWriter(ms)
     End Function
     Public Sub ShowErrorMessageWindow(txt As String)
         Dim msgw As New MessageWindow
@@ -205,23 +168,9 @@ Module SharedCode
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Switches the thread to en-US so that exception text and dates in the log share one format.
-    ''' The caller's culture names are still reported, and the Finally block restores them.
-    ''' </summary>
     Public Sub HandleError(ByVal e As Exception, Optional ByVal PortName As String = "", Optional ByVal Info As String = "", Optional ByVal additionalInfoForLogFile As String = "")
-        Dim InvariantCulture As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
-        Dim InvariantCultureUI As CultureInfo = System.Threading.Thread.CurrentThread.CurrentUICulture
-        System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("en-US")
-        System.Threading.Thread.CurrentThread.CurrentUICulture = System.Globalization.CultureInfo.CreateSpecificCulture("en-US")
         Try
-            ' Is64BitOperatingSystem is written as 0 or 1, for example "64:1".
-            Dim defaultTrace As String = String.Format("{0}{1}{2},64:{3},{4},{5}", AppInfo(), Environment.NewLine, Environment.OSVersion.ToString(), Convert.ToInt16(Environment.Is64BitOperatingSystem), InvariantCulture.Name, InvariantCultureUI.Name)
-            If PortName.Length > 0 Then defaultTrace &= vbTab & PortName
-            If Info.Length > 0 Then defaultTrace &= vbCrLf & Info
-            defaultTrace &= vbCrLf & "Error occurred at: " & Now() & " in Thread: " & DetailsForLogging(Threading.Thread.CurrentThread) & vbCrLf & FlattenExceptionForLogging(e)
-            defaultTrace &= vbCrLf & vbCrLf & "Call Stack before the runtime error:"
-            defaultTrace &= CallStackString()
+            Dim defaultTrace As String = NorveNix.SharedLib.ErrorReport(e, PortName, Info)
 
             ' The log is written before the modal window, so the record exists even if the window
             ' never closes. The additional info is only logged after the window is dismissed.
@@ -235,34 +184,13 @@ Module SharedCode
             ' A failure while handling an error ends the process.
             MsgBox(ex.ToString, MsgBoxStyle.Critical, "A runtime error occurred during error processing")
             End
-        Finally
-            System.Threading.Thread.CurrentThread.CurrentCulture = InvariantCulture
-            System.Threading.Thread.CurrentThread.CurrentUICulture = InvariantCultureUI
         End Try
     End Sub
 
-    ''' <summary>
-    ''' LastError and InLogError are Static, so text from a call that arrives while a write is in
-    ''' progress stays in LastError. It is written together with the next call's text.
-    ''' </summary>
     Public Sub LogError(ByVal fileName As String, ByVal aStr As String, Optional ByVal Portname As String = "", Optional ByVal ContinueMessage As Boolean = False)
-        Static LastError As String = ""
-        Static InLogError As Boolean
         Try
-            If ContinueMessage = False Then
-                If Len(Portname) > 0 Then LastError &= "Port: " & Portname & " "
-                LastError &= "Thread # " & System.Threading.Thread.CurrentThread.ManagedThreadId & " @ " & GMT.ToString("yyyy-MM-dd HH:mm:ss.fff tt") & vbCrLf
-                LastError &= "  " & aStr
-            Else
-                ' A continuation line gets only a timestamp and no thread or port header.
-                LastError &= GMT.ToString("yyyy-MM-dd HH:mm:ss.fff tt") & " " & aStr
-            End If
-            If InLogError Then Exit Sub 'if already in Logerror()
-            InLogError = True
             ' Relative to the current directory, not the executable's folder.
-            AppendTextLineToFile("." & "\" & fileName, LastError)
-            LastError = ""
-            InLogError = False
+            NorveNix.SharedLib.LogError("." & "\" & fileName, aStr, Portname, ContinueMessage)
         Catch ex2 As System.UnauthorizedAccessException
             MsgBox("Can't write to " & fileName & vbCrLf & vbCrLf & _
                 "This is often caused by a antivirus software false positive. Make sure your antivirus software is not the cause of this error.", MsgBoxStyle.Critical, "Fatal Error!")
@@ -270,52 +198,6 @@ Module SharedCode
             MsgBox(ex2.ToString)
         End Try
     End Sub
-
-    Public Function CallStackString() As String
-        Try
-            Dim buffer As New StringBuilder()
-            Dim s As String = Environment.StackTrace
-            buffer.Append(s)
-
-            Return ShortenFilePathsForErrorLog(buffer.ToString())
-
-        Catch ex As Exception
-            Return "CallStackString failed with  " & ex.Message.ToString
-        End Try
-    End Function
-
-    ''' <summary>
-    ''' Walks the InnerException chain from the outermost exception inward. The HRESULT is added in
-    ''' hex, for IOException only.
-    ''' </summary>
-    Public Function FlattenExceptionForLogging(ByVal exception As Exception) As String
-        Dim result As New StringBuilder()
-        If exception IsNot Nothing Then
-            result.AppendLine("---------------------------------------------------------------------------------------")
-            Do
-                'Exception is an elaborate object. 
-                'We need to see what exactly our error object contains
-                result.AppendLine(exception.ToString())
-                If TypeOf exception Is IO.IOException Then
-                    result.AppendFormat("HRESULT = '{0}'" & Environment.NewLine, Hex(GetHRForException(exception)))
-                End If
-                result.AppendLine("---------------------------------------------------------------------------------------")
-                exception = exception.InnerException
-            Loop While exception IsNot Nothing
-        End If
-        Return (ShortenFilePathsForErrorLog(result.ToString()))
-    End Function
-
-    ''' <summary>
-    ''' Order matters. The longer pattern, which ends in the product folder prefix, is removed
-    ''' first. If the bare prefix were replaced with "..." first, the longer pattern could never
-    ''' match.
-    ''' </summary>
-    Private Function ShortenFilePathsForErrorLog(ByVal s As String) As String
-        s = ReplaceWithStringComparison(s, String.Format("{0}\CYRETEC ", "C:\Users\DevUser\Documents\Visual Studio 2010\Projects\TeamFoundationServer\CYRETEC Logger on .NET"), "", System.StringComparison.InvariantCultureIgnoreCase)
-        s = ReplaceWithStringComparison(s, "C:\Users\DevUser\Documents\Visual Studio 2010\Projects\TeamFoundationServer\CYRETEC Logger on .NET", "...", System.StringComparison.InvariantCultureIgnoreCase)
-        Return s
-    End Function
 
     ''' <summary>
     ''' A registry error is reported through HandleError and then still falls back to CurDir. A
@@ -396,167 +278,8 @@ Module SharedCode
     End Function
 
 
-    ''' <summary>
-    ''' Nothing writes the short form &lt;a /&gt;, while "" forces the long form
-    ''' &lt;a&gt;&lt;/a&gt;. Readers may treat the two differently.
-    ''' </summary>
     Friend Sub WriteXMLElement(xmlwriter As System.Xml.XmlWriter, aType As String, aStr As String)
-        With xmlwriter
-            If aStr Is Nothing Then
-                .WriteElementString(aType, "")
-            Else
-                If aStr.Length > 0 Then
-                    .WriteElementString(aType, aStr)
-                Else
-                    .WriteStartElement(aType)
-                    .WriteFullEndElement()
-                End If
-            End If
-        End With
+        NorveNix.SharedCode.WriteXMLElement(xmlwriter, aType, aStr)
     End Sub
-
-    ''' <summary>
-    ''' if anIPAddrOrComputerName is already a valid IP-address, it will be returned.
-    ''' Otherwise, if anIPAddrOrComputerName is a hostname, it resolves it to an IP 
-    ''' address and returns it. Empty String if it can't be resolved.
-    ''' 
-    ''' </summary>
-    ''' <param name="anIPAddrOrComputerName"></param>
-    ''' <returns></returns>
-    Public Function ForceToIP(ByVal anIPAddrOrComputerName As String) As String
-        Dim uiPort As UInt32 = 0UI
-        Dim ipAddress As String = Nothing
-        ' On success the input is returned as given, including any ":port", not the normalised
-        ' address.
-        If TryParseAsIpAddress(anIPAddrOrComputerName, ipAddress, uiPort) Then
-            ' Return original if it's an IP Address
-            Return anIPAddrOrComputerName
-        Else
-            ' Else try to get the IP address from the name
-            Return GetIPFromHostName(anIPAddrOrComputerName)
-        End If
-    End Function
-
-    Public Function TryParseAsIpAddress(strIPAddress As String, ByRef ipPortion As String, ByRef portPortion As UInt32) As Boolean
-        ipPortion = Nothing
-        portPortion = 0UI
-        Dim result As Boolean = False
-        If String.IsNullOrEmpty(strIPAddress) = False Then
-            Dim portion() As String = strIPAddress.Split(":"c)
-            Dim ipAddress As System.Net.IPAddress = Nothing
-            If System.Net.IPAddress.TryParse(portion(0), ipAddress) Then
-
-                ipPortion = ipAddress.ToString()
-
-                If portion.Length = 2 Then
-
-                    If UInt32.TryParse(portion(1), portPortion) Then
-                        result = True
-                    End If
-                Else
-                    result = True
-                End If
-            End If
-        End If
-        Return result
-    End Function
-    
-    ''' <summary>
-    ''' This is a blocking DNS lookup. It returns "" when there is no IPv4 entry, when the name is
-    ''' Nothing, or on any resolution error.
-    ''' </summary>
-    Public Function GetIPFromHostName(sHostName As String) As String
-
-        ' resolves IP address given the hostname, find the first ipv4 entry
-        Dim lngTxStart As Long
-        Dim addressList As System.Net.IPAddress()
-        Dim ipaddress As String
-        Dim address As System.Net.IPAddress = Nothing
-        lngTxStart = Sharedcode.TimeGetTime
-        Try
-            addressList = System.Net.Dns.GetHostAddresses(sHostName.Trim())
-            ipaddress = ""
-
-            If TryGetIPV4AddressFromAddressList(addressList, address) Then
-                ' We found the first IPV4 Address
-                ipaddress = address.ToString()
-
-            End If
-
-            Return ipaddress
-        Catch ex As Exception
-
-            Return ""
-        End Try
-
-    End Function
-
-    ''' <summary>
-    ''' addressList must not be Nothing. The first IPv4 entry in list order wins, and IPv6 entries
-    ''' are skipped.
-    ''' </summary>
-    Public Function TryGetIPV4AddressFromAddressList(addressList As System.Net.IPAddress(), ByRef address As System.Net.IPAddress) As Boolean
-        address = Nothing
-        Dim result As Boolean = False
-        For Each ip As System.Net.IPAddress In addressList
-
-            If ip.AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork Then
-                Dim ipstr As String = ip.ToString()
-                If ipstr.Length > 0 Then
-                    address = ip
-                    result = True
-                    Exit For
-                End If
-            End If
-        Next ip
-        Return result
-    End Function
-
-    ''' <summary>
-    ''' Valid only while ElapsedTicks * 1,000,000,000 fits in a Long. At a 10 MHz tick rate that is
-    ''' about 922 seconds; past that the multiply overflows. The "/" divides as Double, and CLng
-    ''' then rounds.
-    ''' </summary>
-    Public Function ElapsedNanoSeconds(watch As System.Diagnostics.Stopwatch) As Long
-        Return CLng((watch.ElapsedTicks * 1000000000L) / System.Diagnostics.Stopwatch.Frequency)
-    End Function
-
-    ''' <summary>
-    ''' Same limit, a thousand times later: about 922,000 seconds at a 10 MHz tick rate.
-    ''' </summary>
-    Public Function ElapsedMicroSeconds(watch As System.Diagnostics.Stopwatch) As Long
-        Return CLng((watch.ElapsedTicks * 1000000L) / System.Diagnostics.Stopwatch.Frequency)
-    End Function
-
-    ''' <summary>
-    ''' oldValue must be non-empty, or the search never moves forward. The search resumes after the
-    ''' inserted newValue, so replacement text is never scanned again.
-    ''' </summary>
-    Public Function ReplaceWithStringComparison(ByVal originalString As String,
-    ByVal oldValue As String, ByVal newValue As String,
-    ByVal comparisonType As System.StringComparison) As String
-
-        Dim startIndex As Integer = 0
-
-        While True
-            startIndex = originalString.IndexOf(oldValue, startIndex, comparisonType)
-            If startIndex = -1 Then
-                Exit While
-            End If
-
-            originalString = originalString.Substring(0, startIndex) &
-                newValue & originalString.Substring(startIndex + oldValue.Length)
-
-            startIndex += newValue.Length
-        End While
-
-        Return originalString
-
-    End Function
-
-    Public Function DetailsForLogging(t As System.Threading.Thread) As String
-
-        Return String.Format("Name: '{0}', Id: '{1}', Prio: '{2}'", t.Name, t.ManagedThreadId, t.Priority)
-    End Function
 
 End Module

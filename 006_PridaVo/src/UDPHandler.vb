@@ -132,8 +132,7 @@ Public Class UDPHandler
         End Try
     End Sub
     Public Function CleanInvalidXmlChars(ByVal valueOrAttribute As String) As String
-        Static regex As New System.Text.RegularExpressions.Regex("[^\x09\x0A\x0D\x20-\xD7FF\xE000-\xFFFD\x10000-x10FFFF]")
-        Return regex.Replace(valueOrAttribute, "")
+        Return NorveNix.SharedCode.CleanInvalidXmlChars(valueOrAttribute)
     End Function
 
 End Class
