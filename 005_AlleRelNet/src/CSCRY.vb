@@ -79,7 +79,7 @@ Class CSCRY
         ' Band is compared as text, so 7 formats as "7.0" and 14 as "14.0", which falls to Case
         ' Else.
         Dim band As String = Format$(c.Band, "0.0")
-        Dim myCountry As String = Station.MyCountry
+        Dim myCountry As String = Station.MyCountry.CountryPrefix
 
         If api.IsSameCountry(c) = True Then
             Select Case band

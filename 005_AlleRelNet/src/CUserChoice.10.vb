@@ -305,9 +305,9 @@ Partial Friend Class CUserChoice
                         ' These two branches convert to Short, so a fractional value is rounded
                         ' (1.5 becomes 2), unlike the continent-code branch. The first matching
                         ' pair wins.
-                        If IsSameContinent(c) Then CalcPointsMultByContinent = CType(theArray(i + 1), Short) : Exit For
+                        If api.IsSameContinent(c) Then CalcPointsMultByContinent = CType(theArray(i + 1), Short) : Exit For
                     ElseIf True = (UCase(Trim(theArray(i))) = "OTHERCONTINENT") Then
-                        If Not IsSameContinent(c) Then CalcPointsMultByContinent = CType(theArray(i + 1), Short) : Exit For
+                        If Not api.IsSameContinent(c) Then CalcPointsMultByContinent = CType(theArray(i + 1), Short) : Exit For
                     Else
                         If True = (UCase(Trim(theArray(i))) = c.Country.Continent) Then CalcPointsMultByContinent = CType(theArray(i + 1), Single) : Exit For
                     End If

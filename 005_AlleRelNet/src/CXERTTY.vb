@@ -43,7 +43,7 @@ Namespace AlleRel.Net
         Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
             Computepoints = 0
 
-            Dim CountryPrefix As String = AlleRelCommon.Station.MyCountry
+            Dim CountryPrefix As String = AlleRelCommon.Station.MyCountry.CountryPrefix
             If True = api.IsSameCountry(c) Then
                 ComputePoints = 2
             ElseIf True = Not api.IsSameCountry(c) Then

@@ -254,7 +254,7 @@ Partial Public Class Contact
             End If
             ' The rover county tag is added only when the QSO party lookup returns a non-empty
             ' match.
-            If Len(SupportClasses.DBSupport.ValidateInLookup("QSOPARTY", Trim(RoverLocation), Station.CurrentContestInstance.SubType, False)) <> 0 Then
+            If Len(DBSupport.ValidateInLookup("QSOPARTY", Trim(RoverLocation), Station.CurrentContestInstance.SubType, False)) <> 0 Then
                 s &= ADIFParm("APP_CYRETEC_ROVERCNTY", Trim(RoverLocation))
             End If
         End If

@@ -366,7 +366,7 @@ VARYING:
                 If .CallSign = ctx.CallSign Then
 
                     '  _currentlog cannot handle alternate contest mult rules. Only check for rule on this.
-                    Select Case Station.CurrentContest.IsMultPer
+                    Select Case Station.CurrentContest.IsMultPer(1)
                         Case IContest.MultPer.Onceperband
                             If (.Band <> band) Then
                                 Continue For

@@ -847,7 +847,7 @@ Public MustInherit Class DBInterface
     End Sub
 
     Protected Sub OptimizeDatabaseNowAsNeeded()
-        Dim stopwatch = Stopwatch.StartNew
+        Dim stopwatch As Stopwatch = Stopwatch.StartNew
         Try
             Using trace = PerformanceTraceHelper.LogStart("OptimizeDatabaseNowAsNeeded() for {0}", _fileName)
                 CYRETECTracer.Warning("A PRAGMA optimize of db {0} is requested. Running it now.", _fileName)

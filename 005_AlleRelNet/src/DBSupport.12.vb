@@ -80,7 +80,7 @@ Partial Module DBSupport
                 cont.FromRow(sqlr, True)
                 ' This write runs inside the open transaction, so an exception here or later rolls
                 ' it back.
-                cont.ToRow()
+                cont.ToRow(sqlr, False, True, False, Nothing, True, False)
                 MsgBox("QSO found with an invalid unique ID. It was fixed." & vbCrLf & "Call=" & cont.CallSign & " @ " & cont.Timestamp)
                 DoCommit = True
             End Using

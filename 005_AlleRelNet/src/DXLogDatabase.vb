@@ -8,7 +8,7 @@ Namespace AlleRel.Net
     ''' The contest log database. The constructor is private, so instances come only from
     ''' GetSingletonInstance, and at most one exists until Close clears it.
     ''' </summary>
-    Public Class DXLogDatabase
+    Partial Public Class DXLogDatabase
         Inherits DBInterface
 
         Private _timer As Timer = Nothing

@@ -26,15 +26,15 @@ Public Class Dxp38TNC
         Dim b28ASC As String = "808A"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
         ' Str$ adds a leading space to positive numbers, so this builds " 128, 138". The "&H" text
-        ' is turned into its decimal value by Chr$ and then Asc.
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        ' is turned into its decimal value by Chr and then Asc.
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
     Sub HardwareReset()
         Dim b28ASC As String = "8009"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
         ' Waits 5 s in total before touching the receive window again.
         CW.sSleep(3000)
@@ -101,21 +101,21 @@ Public Class Dxp38TNC
     Sub Letters()
         Dim b28ASC As String = "8089"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
     Sub PTTOff()
         Dim b28ASC As String = "800E"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
     Sub PTTOn()
         Dim b28ASC As String = "800D"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -157,7 +157,7 @@ Public Class Dxp38TNC
         B8Asc = "&H" + Right$(B25ASC, 2)
         B16Asc = "&HE4"
         ' Two-byte command: setting 3 sends " 128, 228, 128, 3".
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(B8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(B8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -171,7 +171,7 @@ Public Class Dxp38TNC
                 B25ASC = "80" + "C1"
         End Select
         B8Asc = "&H" + Right$(B25ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(B8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(B8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -194,14 +194,14 @@ Public Class Dxp38TNC
     Sub SetEchoOff()
         Dim b28ASC As String = "8049"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
     Sub SetEchoOn()
         Dim b28ASC As String = "8059"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -234,7 +234,7 @@ Public Class Dxp38TNC
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
         Dim b16Asc As String = "&HEB"
         ' Sends " 128, 235, 128, 1"; narrow and wide differ only in the last byte, 0 or 2.
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
 
     End Sub
@@ -243,7 +243,7 @@ Public Class Dxp38TNC
         Dim b28ASC As String = "8000"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
         Dim b16Asc As String = "&HEB"
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -252,14 +252,14 @@ Public Class Dxp38TNC
         Dim b28ASC As String = "8002"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
         Dim b16Asc As String = "&HEB"
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
     Sub SetFSKMode()
         Dim b28ASC As String = "8084"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -274,7 +274,7 @@ Public Class Dxp38TNC
                 B25ASC = "80" + "CB"
         End Select
         B8Asc = "&H" + Right$(B25ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(B8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(B8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -291,7 +291,7 @@ Public Class Dxp38TNC
         ' THIS IS TO SET TRANSMIT DELAY
         B16Asc = "&HE3"
         ' With the default of 1 this sends " 128, 227, 128, 1".
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(B8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(B8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -305,7 +305,7 @@ Public Class Dxp38TNC
         B8Asc = "&H" + Right$(B25ASC, 2)
         ' THIS IS TO SET transmit to receive DELAY
         B16Asc = "&HED"
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(B8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(B8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -339,7 +339,7 @@ Public Class Dxp38TNC
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
         ' THIS IS HIGH SET RF GAIN, Computer Control only 
         Dim b16Asc As String = "&H6C"
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -347,7 +347,7 @@ Public Class Dxp38TNC
         Dim b28ASC As String = "8002"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
         Dim b16Asc As String = "&H6C"
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -356,7 +356,7 @@ Public Class Dxp38TNC
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
         ' THIS IS LOW SET RF GAIN, Computer Control only  
         Dim b16Asc As String = "&H6C"
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -364,7 +364,7 @@ Public Class Dxp38TNC
         Dim B28ASC As String = "8085"
         Dim b8Asc As String = "&H" + Right$(B28ASC, 2)
         ' RTTY MODE , Computer Control only  
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -385,7 +385,7 @@ Public Class Dxp38TNC
 
         B16Asc = "&HE8"
 
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(B14Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(B14Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -421,7 +421,7 @@ Public Class Dxp38TNC
 
         ' Defaults send " 128, 236, 128, 8, 128, 77, 128, 8, 128, 247": the command byte, then
         ' mark high, mark low, space high, space low.
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(B7ASC))) + "," + Str$(128) + "," + Str$(Asc(Chr$(B8Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(B15Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr$(B17Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(B7ASC))) + "," + Str$(128) + "," + Str$(Asc(Chr(B8Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(B15Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(B16Asc))) + "," + Str$(128) + "," + Str$(Asc(Chr(B17Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -443,14 +443,14 @@ Public Class Dxp38TNC
     Sub SetToneSenseNormal()
         Dim B25ASC As String = "805B"
         Dim b8Asc As String = "&H" + Right$(B25ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
     Sub SetToneSenseReverse()
         Dim B25ASC As String = "804B"
         Dim b8Asc As String = "&H" + Right$(B25ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -477,14 +477,14 @@ Public Class Dxp38TNC
     Sub SetTuningindOff()
         Dim b28ASC As String = "804D"
         Dim b8Asc As String = "&H" + Right$(b28ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
     Sub SetTuningindOn()
         Dim b25Asc As String = ""
         b25Asc = "805D"
         Dim b8Asc As String = "&H" + Right$(b25Asc, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(b8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(b8Asc)))
         SendCommand1((TmpStr))
     End Sub
 
@@ -499,7 +499,7 @@ Public Class Dxp38TNC
                 B25ASC = "80" + "C3"
         End Select
         B8Asc = "&H" + Right$(B25ASC, 2)
-        TmpStr = Str$(128) + "," + Str$(Asc(Chr$(B8Asc)))
+        TmpStr = Str$(128) + "," + Str$(Asc(Chr(B8Asc)))
         SendCommand1((TmpStr))
     End Sub
 

@@ -6,7 +6,6 @@ Imports System.Diagnostics
 Imports Microsoft.VisualBasic.ApplicationServices
 Imports System.IO.Ports
 Imports System.Data.Common
-Imports Interop
 Imports System.Net.Sockets
 
 Namespace AlleRel.Net

@@ -423,7 +423,7 @@ Partial Public Class EntryWindow
                 ' pumps below. Code that checks it then sees the shutdown already under way.
                 CWIFMain.IsShuttingDown = True
 
-                StopRotorProgram()
+                N1MMIF.StopRotorProgram(RadioNr)
 
                 KillAutoHotKey()
 

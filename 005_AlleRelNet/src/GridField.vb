@@ -109,7 +109,7 @@ Namespace AlleRel.Net
 
         Friend Overrides Sub stn_StationSpotted(spots As IEnumerable(Of PacketSpot))
             SharedCode.DoWhileSuspendLayout(Me, Sub()
-                                                    spots.ForEach(Sub(ps)
+                                                    NorveNix.SharedCode.ForEach(spots, Sub(ps)
                                                                       If ps.IsDupe Then Exit Sub
                                                                       If Strings.Right(ps.CallSign, 2) = "/B" Then Exit Sub
                                                                       If ps.IsBustedSpot() Then Exit Sub

@@ -297,7 +297,7 @@ Friend Class GridSquareMap
                         If Mults.Keys.Contains(CType(reader.Item("Abbreviation"), String)) Then
                             ' An empty Key means the square counts on every band. Otherwise the
                             ' band is matched as text inside Key, so 144 must appear there.
-                            If NullsOk(reader.Item("Key")).ToString.Trim.Length = 0 OrElse InStr(CType(reader.Item("Key"), String), band, vbBinaryCompare) > 0 Then
+                            If NullsOk(reader.Item("Key")).ToString.Trim.Length = 0 OrElse InStr(CType(reader.Item("Key"), String), CStr(band), vbBinaryCompare) > 0 Then
                                 Mults.Item(CType(reader.Item("Abbreviation"), String))(0) = -10 'Possible' but not worked yet
                             End If
 

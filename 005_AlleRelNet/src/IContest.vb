@@ -218,6 +218,19 @@ Friend MustInherit Class IContest
         OncePerBandAndMode = 3
         OncePerContest = 4
         Always = 5
+        ' The grid windows spell these as another version did: VHF1 or Band counts a square once
+        ' per band, VHF2 or BandMode once per band and mode, QSO on every contact. Summit and the
+        ' kinds of multiplier below have values of their own.
+        Band = Onceperband
+        VHF1 = Onceperband
+        BandMode = OncePerBandAndMode
+        VHF2 = OncePerBandAndMode
+        Qso = Always
+        Summit = 6
+        Continent = 7
+        State = 8
+        DXCC = 9
+        Count_in_list = 10
     End Enum
 
 

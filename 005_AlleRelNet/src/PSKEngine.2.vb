@@ -22,9 +22,9 @@ Partial Public Class PSKEngine
             ' AutoTXOffset2 and SO2RWindow. Any other number leaves CurrentMode at 0.
             Select Case MyInterfaceNr
                 Case 1
-                    CurrentMode = DigitalMMTYIo.DigitalMode()
+                    CurrentMode = DigitalMMTYIo.DigitalMode
                 Case 2
-                    CurrentMode = DigitalMMTYIo.DigitalMode2()
+                    CurrentMode = DigitalMMTYIo.DigitalMode2
             End Select
 
             Dim Shiftfreq As Double
@@ -368,9 +368,9 @@ Partial Public Class PSKEngine
 
             Select Case MyInterfaceNr
                 Case 1
-                    CurrentDigitalMode = DigitalMMTYIo.DigitalMode()
+                    CurrentDigitalMode = DigitalMMTYIo.DigitalMode
                 Case 2
-                    CurrentDigitalMode = DigitalMMTYIo.DigitalMode2()
+                    CurrentDigitalMode = DigitalMMTYIo.DigitalMode2
             End Select
 
             IsSpotAllCallsLocally = False

@@ -3,7 +3,6 @@ Imports System.Math
 
 Imports System.IO.Ports
 Imports MMTTY_FSKHWlib
-Imports Interop.MMVARI
 Imports Microsoft.VisualBasic.PowerPacks
 Imports RawInput_dll
 Imports System.Runtime.InteropServices

@@ -24,10 +24,10 @@ Partial Public Class RadioInterface
                     IsDualReceive = False
                     ' The fourth argument carries the state: 1 turns dual receive on and 0 turns
                     ' it off.
-                    Output(0, 0, 0, 0, &H83)
+                    Output({0, 0, 0, 0, &H83})
                 Else
                     IsDualReceive = True
-                    Output(0, 0, 0, 1, &H83)
+                    Output({0, 0, 0, 1, &H83})
                 End If
 
             Case 250, 272, 285, 290

@@ -92,9 +92,9 @@ Class ScoreClass
         If Station.CurrentContest.IsWAE = True Then
             ' The total row uses band 900000000 in its key. WAE contests use "900000000 Both All",
             ' others "900000000 Both".
-            TotalRow = Scores.item(900000000 & " Both All")
+            TotalRow = Me.Item(900000000 & " Both All")
         Else
-            TotalRow = Scores.item(900000000 & " Both")
+            TotalRow = Me.Item(900000000 & " Both")
         End If
 
     End Function
@@ -378,7 +378,7 @@ Class ScoreClass
 
         GetRow = Nothing
         Try
-            GetRow = Scores.item(RowName(c))
+            GetRow = Me.Item(RowName(c))
         Catch ex As Exception
             'Nothing
         End Try
@@ -451,7 +451,7 @@ Class ScoreClass
 
         MultsWorked = 0
 
-        r = Scores.item(Replace(Format(Band, "0.0"), ".0", "") & " " & Mode)
+        r = Me.Item(Replace(Format(Band, "0.0"), ".0", "") & " " & Mode)
 
         If Not IsNotObject(r) Then
 

@@ -34,7 +34,7 @@ Partial Friend Class StationClass
                 Callinfo = New Contact
                 ' The claimed score is stored on the contest instance before any lines are
                 ' written.
-                AlleRelCommon.Station.CurrentContestInstance.ClaimedScore = Score()
+                AlleRelCommon.Station.CurrentContestInstance.ClaimedScore = Score.Score
                 FileNum = CShort(FreeFile())
                 FileOpen(FileNum, sFile, OpenMode.Output, OpenAccess.Default, OpenShare.Shared)
 

@@ -75,7 +75,7 @@ namespace AxMMVARILib
         public void SetTX(int state) { bTX = state != 0; }
         public void SendChar(short c) { }
         public void SendText(string text) { }
-        public void SendCWID() { }
+        public void SendCWID(string cwid) { }
         public void CreateCustomFilterByKW(short type, short taps, double f1, double f2, double att) { }
         public void DeleteCustomFilter() { }
         public void AddNotchFreq(short frequency) { wNumNotches++; }
