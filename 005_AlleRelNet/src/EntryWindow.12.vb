@@ -498,7 +498,7 @@ Partial Public Class EntryWindow
 
             ' The resync always covers two days from the chosen start. Example: a start at 12:00
             ' ends at 12:00 two days later.
-            MultiOpMgr.CheckSums(dt, DateAdd(DateInterval.Day, 2, dt), MultiOpMgr.ResyncPeriod)
+            MultiOpMgr.CheckSums(dt, DateAdd(DateInterval.Day, 2, dt), MultiOpMgr.ResyncPeriod, False, False)
 
             ShowStatus("")
         Catch ex As Exception
@@ -528,7 +528,7 @@ Partial Public Class EntryWindow
             ShowStatus(Me("RESYNCPERIOD") & uTS(dt) & "  to  " & uTS(GMTNow))
 
             Station.RaiseNetworkMessageArrived("Resync period: " & uTS(dt) & "  to  " & uTS(GMTNow()), Color.Black)
-            MultiOpMgr.CheckSums(dt, GMTNow(), MultiOpMgr.ResyncPeriod)
+            MultiOpMgr.CheckSums(dt, GMTNow(), MultiOpMgr.ResyncPeriod, False, False)
 
             ShowStatus("")
 

@@ -518,7 +518,7 @@ Partial Public Class EntryWindow
             overlayCategory = Station.CurrentContestInstance.OverlayCategory
             operators = Station.CurrentContestInstance.Operators
 
-            CloseOldAndOpenOrCreateNewDb(fileDetails.FilePath)
+            DXLogDatabase.CloseOldAndOpenOrCreateNewDb(fileDetails.FilePath)
 
             ShowStatus(fileDetails.FileName & " created.")
             mnuSetLogType.Text = ResString("NEWLOGINDB") & fileDetails.FilePath
@@ -549,7 +549,7 @@ Partial Public Class EntryWindow
             Else
                 ' Otherwise the old database is reopened and its contest made current again with
                 ' the saved details.
-                CloseOldAndOpenOrCreateNewDb(oldDbFileName)
+                DXLogDatabase.CloseOldAndOpenOrCreateNewDb(oldDbFileName)
                 NewContest.ContestName = contestName
                 NewContest.ContestNR = CType(contestNr, Short)
                 NewContest.StartDate = StartDate

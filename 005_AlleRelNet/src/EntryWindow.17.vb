@@ -52,7 +52,7 @@ Partial Public Class EntryWindow
                 ToBeMapped = pair(0)
                 Mappings = pair(1).Split("|"c)
 
-                For Each Item In Mappings
+                For Each Item As String In Mappings
 
                     FromArray = ToBeMapped.Split("+"c)
                     ToArray = Item.Split("+"c)

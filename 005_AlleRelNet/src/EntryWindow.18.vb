@@ -1231,7 +1231,7 @@ Partial Public Class EntryWindow
                                 Else
                                     ShowTelnetFocusPacketEntryDelayedExecutor _
                                         = New DelayedFormExecutor(Of TelnetClient) _
-                                            (Function(frm As TelnetClient) frm IsNot Nothing,
+                                            (Function() IsWindowOpen(Of TelnetClient)(),
                                              Sub(frm As TelnetClient) frm.FocusPacketEntry())
                                 End If
                             End If

@@ -291,7 +291,7 @@ Partial Public Class EntryWindow : Inherits CYRETECBaseForm
             End If
 
             If Not IsNotObject(MultiOpMgr) Then
-                For Each ms In MultiOpMgr.StationsAsArray()
+                For Each ms As MultiStation In MultiOpMgr.StationsAsArray()
                     If ms.ComputerName <> Environment.MachineName AndAlso ms.Band = BandFor(dr("Frequency")) Then flagOtherBand = True
                 Next
             End If
@@ -302,7 +302,7 @@ Partial Public Class EntryWindow : Inherits CYRETECBaseForm
                 ' repeated checks show at most one window per sked.
                 For Each frm In My.Application.OpenForms
                     If frm.GetType().ToString = "AlleRel.Net.SkedNotify" Then
-                        If frm.rowid = dr("rowid") Then flagAlreadyPosted = True
+                        If CType(frm, SkedNotify).Rowid = dr("rowid") Then flagAlreadyPosted = True
                     End If
                 Next
 

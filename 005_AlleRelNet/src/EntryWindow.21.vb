@@ -496,7 +496,7 @@ files that you want to preserve to the new location.
 
                                  If CallingCQ Then
                                      SetRunBox()
-                                     LoadButtons(False)
+                                     LoadButtons(False, False)
                                  End If
 
                                  If RadioNr = 1 Then ShowLastSpot()
@@ -514,7 +514,7 @@ files that you want to preserve to the new location.
                                      End If
                                  End If
 
-                                 LoadButtons()
+                                 LoadButtons(False, False)
                                  Station.Beam = p1.Beam
                                  TakeSpots(RadioNr)
                                  DisplayBearing()
@@ -668,7 +668,7 @@ files that you want to preserve to the new location.
         ' Runs on a worker thread. Each step is marshalled to the UI thread with Invoke, which
         ' blocks, so the steps happen in order and the dot colors are reset last.
         Task.Run(Sub()
-                     Dim normfoot As New SetDotColorsDelegate((Sub() SetDotColors(False)))
+                     Dim normfoot As New SetDotColorsDelegate(Sub() SetDotColors(False))
 
                      FootSwitch_OnOff = FootSwitchState
                      ' Releasing the switch stops any sending before AltT_False. Pressing it runs
@@ -693,7 +693,7 @@ files that you want to preserve to the new location.
     ''' </summary>
     Private Sub NormFootSwitch(obj As Object)
 
-        Dim normfoot As New SetDotColorsDelegate((Sub() SetDotColors(False)))
+        Dim normfoot As New SetDotColorsDelegate(Sub() SetDotColors(False))
 
         FootSwitch_OnOff = CBool(obj)
         If FootSwitch_OnOff = False Then

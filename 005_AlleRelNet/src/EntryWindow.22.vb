@@ -75,7 +75,7 @@ Partial Public Class EntryWindow
                     ' Unlike the other functions this follows the switch level and never updates
                     ' FSPrev. Pressing also clears the other-station-sending notice.
                     If FSNow(portnum) = "ON" Then
-                        If ToolStripStatusLabel1.Text = MyRm.GetString("ANOTHERSTASEND") Then
+                        If ToolStripStatusLabel1.Text = Me("ANOTHERSTASEND") Then
                             ToolStripStatusLabel1.Image = Nothing
                             ToolStripStatusLabel1.Text = ""
                         End If

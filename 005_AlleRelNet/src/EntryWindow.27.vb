@@ -230,7 +230,7 @@ Partial Public Class EntryWindow
                 ' Returns early when already matching, so focus is not pulled back to window 1.
                 If OtherEntryWindow.Visible = Not MyRadio().IsDiversity Then Exit Sub
                 OtherEntryWindow.Visible = Not MyRadio().IsDiversity
-                MyRadio.Station.EntryWindowFor(1).Focus()
+                Station.EntryWindowFor(1).Focus()
         End Select
 
 

@@ -154,43 +154,43 @@ Partial Public Class EntryWindow
         ShowPage("https://community.example/topic/new_version")
     End Sub
     Private Sub mnu_SpecificVersion1_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion1.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(0))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(0))
     End Sub
 
     Private Sub mnu_SpecificVersion2_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion2.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(1))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(1))
     End Sub
 
     Private Sub mnu_SpecificVersion3_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion3.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(2))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(2))
     End Sub
 
     Private Sub mnu_SpecificVersion4_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion4.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(3))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(3))
     End Sub
 
     Private Sub mnu_SpecificVersion5_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion5.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(4))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(4))
     End Sub
 
     Private Sub mnu_SpecificVersion6_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion6.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(5))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(5))
     End Sub
 
     Private Sub mnu_SpecificVersion7_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion7.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(6))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(6))
     End Sub
 
     Private Sub mnu_SpecificVersion8_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion8.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(7))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(7))
     End Sub
 
     Private Sub mnu_SpecificVersion9_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion9.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(8))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(8))
     End Sub
 
     Private Sub mnu_SpecificVersion10_Click(sender As Object, e As EventArgs) Handles mnu_SpecificVersion10.Click
-        Prompt_Download_Version(Utility.CYRETECVers.Vers.Item(9))
+        Prompt_Download_Version(Utility.CYRETECVers.Vers(9))
     End Sub
 
     Private Sub Download_newexe_completed(sender As Object, e As AsyncCompletedEventArgs)

@@ -270,16 +270,16 @@ Partial Public Class EntryWindow
     Private Sub TestForMAPIClientToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TestForMAPIClientToolStripMenuItem.Click
         Dim EWMailer As New NorveNix.Mapi(FilePathMgr.LogErrorTxt.FilePath)
         EWMailer.AddAttachment(FilePathMgr.Logger_Ini.FilePath)
-        If GetEmailCabrilloToSuperCheckPartialSetting() Then
+        If Configurer.GetEmailCabrilloToSuperCheckPartialSetting() Then
             EWMailer.AddRecipientCC("support@mail.example (THIS IS NOT THE CONTEST SPONSOR!!!!!)")
         End If
         ' A SendMailPopup result above 1 records MAPI mail as not working. A result of 1 or less
         ' records it as working.
         Select Case EWMailer.SendMailPopup(Station.MyCallAsFileName)
             Case Is > 1
-                SaveEmailViaMapiWorkedSetting(False)
+                Configurer.SaveEmailViaMapiWorkedSetting(False)
             Case Else
-                SaveEmailViaMapiWorkedSetting(True)
+                Configurer.SaveEmailViaMapiWorkedSetting(True)
         End Select
         EWMailer = Nothing
     End Sub
@@ -395,7 +395,7 @@ Partial Public Class EntryWindow
 
     Private Sub ImportExternalADIFString(ByVal aStr As String)
         Try
-            ImportADIFStringtoContact(aStr)
+            ImportADIFString(aStr)
         Catch ex As Exception
             HandleError(ex)
         End Try

@@ -147,8 +147,8 @@ Partial Public Class EntryWindow
                             sqlstatement = DXLogDb.CommaDelimitedColumnNames("ContestInstance")
                             columnNames = sqlstatement
                             'Replace specific values with new ones for the target database
-                            sqlstatement = Regex.Replace(sqlstatement, "ContestNR", newContestNumber)
-                            sqlstatement = Regex.Replace(sqlstatement, "ContestID", newContestInstanceID)
+                            sqlstatement = Regex.Replace(sqlstatement, "ContestNR", CStr(newContestNumber))
+                            sqlstatement = Regex.Replace(sqlstatement, "ContestID", CStr(newContestInstanceID))
                             sqlstatement = Regex.Replace(sqlstatement, "ContestName", "'" & sqlText(kvp.Value) & "'")
                             sqlstatement = Regex.Replace(sqlstatement, "StartDate", "'" & uTS(reader("StartDate")) & "'")
 

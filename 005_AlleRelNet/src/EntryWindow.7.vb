@@ -178,7 +178,7 @@ Partial Public Class EntryWindow
 
 
             If MessageNoPoints = CQButton Or LocalDoingCQ Then
-                AddCQLiteralRowAndSpot(ActiveRadio.Frequency, "Local spot " & ModeClass.ContactMode(RadioNr, -1), ActiveRadio.SplitFrequency, Station.MyCall, True, True)
+                Packet.AddCQLiteralRowAndSpot(ActiveRadio.Frequency, "Local spot " & ModeClass.ContactMode(RadioNr, -1), ActiveRadio.SplitFrequency, Station.MyCall, True, True)
                 ' Despite its name, this is True when CQ repeat is on. It is only set on the CQ
                 ' path, so non-CQ messages always take the "-1" branch below.
                 LocalDontRepeatCQ = IsCQRepeat

@@ -21,7 +21,7 @@ Partial Public Class EntryWindow
         Else
             Select Case DigitalLoggerIf.intInterface
                 Case 1
-                    If Index = MyCallButton AndAlso CalFrame.ForeColor <> DupeColor AndAlso CalFrame.Text <> Station.Stack.DisplayCall And DigitalMMTYIo.DI1RtClicked = False Then
+                    If Index = MyCallButton AndAlso CalFrame.ForeColor <> AppStyler.DupeColor AndAlso CalFrame.Text <> Station.Stack.DisplayCall And DigitalMMTYIo.DI1RtClicked = False Then
                         CallSign.Text = CallOrSpot()
                         Me.Activate()
                     End If
@@ -30,7 +30,7 @@ Partial Public Class EntryWindow
                         DigitalMMTYIo.DI1RtClicked = False
                     End If
                 Case 2
-                    If Index = MyCallButton AndAlso CalFrame.ForeColor <> DupeColor AndAlso CalFrame.Text <> Station.Stack.DisplayCall And DigitalMMTYIo.DI2RtClicked = False Then
+                    If Index = MyCallButton AndAlso CalFrame.ForeColor <> AppStyler.DupeColor AndAlso CalFrame.Text <> Station.Stack.DisplayCall And DigitalMMTYIo.DI2RtClicked = False Then
                         CallSign.Text = CallOrSpot()
                         Me.Activate()
                     End If
