@@ -253,7 +253,7 @@ Partial Class Audio
 
     End Sub
 
-    Private Sub PiperComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PiperComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles PiperComboBox.SelectedIndexChanged
         If IsFormLoaded Then
             If PiperComboBox.SelectedIndex >= 0 Then
                 PiperModelName = PiperComboBox.SelectedItem.ToString
@@ -314,7 +314,7 @@ Partial Class Audio
 
 #Region "Custom CWText"
 
-    Private Sub Form_LostFocus(sender As Object, e As EventArgs)
+    Private Sub Form_LostFocus(sender As Object, e As EventArgs) Handles Me.Deactivate
 
         SaveCYRETECSetting("Dupe String", DupeCWText.Text.Trim)
         AlleRelCommon.DupeCWString = GetDupeString()
@@ -333,12 +333,12 @@ Partial Class Audio
 
     End Sub
 
-    Private Sub PlayDupeCW_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayDupeCW_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayDupeCW.Click
         CWSound.Announcement = AlleRelCommon.DupeCWString
         SetFocusMain(True)
     End Sub
 
-    Private Sub PlayDupeEnabled_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayDupeEnabled_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayDupeEnabled.Click
         If PlayDupeEnabled.Text = "Disabled" Then
             AlleRelCommon.IsPlayDupeEnabled = True
         Else
@@ -350,12 +350,12 @@ Partial Class Audio
         SetFocusMain(True)
     End Sub
 
-    Private Sub PlayQSOError_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayQSOError_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayQSOErrorCW.Click
         CWSound.Announcement = AlleRelCommon.QSOErrorCWString
         SetFocusMain(True)
     End Sub
 
-    Private Sub PlayQSOErrorEnabled_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayQSOErrorEnabled_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayQSOErrorEnabled.Click
         If PlayQSOErrorEnabled.Text = "Disabled" Then
             AlleRelCommon.IsPlayQSOErrorEnabled = True
         Else
@@ -367,12 +367,12 @@ Partial Class Audio
         SetFocusMain(True)
     End Sub
 
-    Private Sub PlayMult_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayMult_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayMultCW.Click
         CWSound.Announcement = AlleRelCommon.MultCWString
         SetFocusMain(True)
     End Sub
 
-    Private Sub PlayMultEnabled_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayMultEnabled_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayMultEnabled.Click
         If PlayMultEnabled.Text = "Disabled" Then
             AlleRelCommon.IsPlayMultEnabled = True
         Else
@@ -384,12 +384,12 @@ Partial Class Audio
         SetFocusMain(True)
     End Sub
 
-    Private Sub PlayMultiMult_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayMultiMult_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayMultiMultCW.Click
         CWSound.Announcement = AlleRelCommon.MultiMultCWString
         SetFocusMain(True)
     End Sub
 
-    Private Sub PlayMultiMultEnabled_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayMultiMultEnabled_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayMultiMultEnabled.Click
         If PlayMultiMultEnabled.Text = "Disabled" Then
             AlleRelCommon.IsPlayMultiMultEnabled = True
         Else
@@ -401,12 +401,12 @@ Partial Class Audio
         SetFocusMain(True)
     End Sub
 
-    Private Sub PlayIsSplit_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayIsSplit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayIsSplitCW.Click
         CWSound.Announcement = AlleRelCommon.IsSplitCWString
         SetFocusMain(True)
     End Sub
 
-    Private Sub PlayIsSplitEnabled_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PlayIsSplitEnabled_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PlayIsSplitEnabled.Click
         If PlayIsSplitEnabled.Text = "Disabled" Then
             AlleRelCommon.IsPlayIsSplitEnabled = True
         Else
@@ -422,7 +422,7 @@ Partial Class Audio
 
 #Region "Audio Codecs"
 
-    Private Sub AnnouncementsOutputDevice_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub AnnouncementsOutputDevice_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles AnnouncementsOutputDevice.SelectedIndexChanged
 
         If IsFormLoaded Then
             If AnnouncementsOutputDevice.SelectedIndex >= 0 Then

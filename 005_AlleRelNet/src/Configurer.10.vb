@@ -107,7 +107,7 @@ Partial Friend Class Configurer
                     End If
             End Select
 
-            ' When IsSO1V is True, the second check uses RTTYRadioMode() and the left radio again
+            ' When IsSO1V is True, the second check uses RTTYRadioMode(1) and the left radio again
             ' instead of the right radio.
             If Not IsSO1V Then
                 Select Case ModeClass.RTTYRadioMode(2)
@@ -137,7 +137,7 @@ Partial Friend Class Configurer
                         End If
                 End Select
             Else
-                Select Case ModeClass.RTTYRadioMode()
+                Select Case ModeClass.RTTYRadioMode(1)
                     Case "RTTY"
                         If Not (Station.leftRadio.IsRadioCode(RadioCodes.sRTTYMode(1)) Or Station.leftRadio.IsNoRadio) Then
                             retval = True
@@ -348,7 +348,7 @@ Partial Friend Class Configurer
 
         SQLstring.Append("Select * from Antennas_New order by code")
         ' Rows are ordered by code.
-        retval = DirectCast(AdminDb, DBInterface).GetDataTable(SQLstring.ToString, Nothing)
+        retval = DirectCast(AdminDb, DBInterface).GetDataTable(SQLstring.ToString)
         SQLstring = Nothing
         Return retval
     End Function

@@ -449,6 +449,7 @@ Partial Public Class GraphicalBandmap
             .SendToBack()
             .Left = 1
             .ContextMenuStrip = FrequencyContextMenu
+            .Tag = CStr(indx + 1)
             .BackColor = Appstyler.FormBackColor
             AddHandler .MouseDown, AddressOf FreqClicked
             ToolTip1.SetToolTip(B1stBufLabel, "Left-Click to QSY" & vbCrLf & "Right-click to set sub band")
@@ -592,7 +593,7 @@ Partial Public Class GraphicalBandmap
 
             If Not shiftOn AndAlso SharedCode.IsSending Then
                 ' The sending block applies only to the active radio or an FTdx101 interface.
-                If BandmapRadio.IsActive() Or (BandmapRadio.RadioInterfaceType = RadioInterface.InterfaceType.FTdx101) Then
+                If BandmapRadio.IsActive() Or (BandmapRadio.RadioInterfaceType = InterfaceType.FTdx101) Then
                     ShowStatus("Can't QSY while sending", True, True, BandmapRadio.RadioNr)
                     Exit Try
                 End If

@@ -466,7 +466,7 @@ Partial Friend Class InfoWindow
         Call SaveCYRETECSetting("ViewNetworkedRate", mnu_ViewNetworkedRate.Checked)
         UpdateRates(True)
     End Sub
-    Public Sub mnu_ViewBandRate_Click(eventSender As System.Object, eventArgs As System.EventArgs)
+    Public Sub mnu_ViewBandRate_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles mnu_ViewBandRate.Click
         Call SaveCYRETECSetting("ViewBandRate", mnu_ViewBandRate.Checked)
         UpdateRates(True)
     End Sub
@@ -479,7 +479,7 @@ Partial Friend Class InfoWindow
         HideShowControls()
         UpdateRates(True)
     End Sub
-    Private Sub mnu_ViewQSOTimers_Click(sender As Object, e As EventArgs)
+    Private Sub mnu_ViewQSOTimers_Click(sender As Object, e As EventArgs) Handles mnu_ViewQSOTimers.Click
         Call SaveCYRETECSetting("QSOTimersVisible", mnu_ViewQSOTimers.Checked)
         HideShowControls()
     End Sub
@@ -504,7 +504,7 @@ Partial Friend Class InfoWindow
     Private Sub OffTimeCountUp_Click(sender As Object, e As EventArgs) Handles OffTimeCountUp.Click
         SetTimerCheckMark(1)
     End Sub
-    Private Sub OffTimeCumulative_Click(sender As Object, e As EventArgs)
+    Private Sub OffTimeCumulative_Click(sender As Object, e As EventArgs) Handles OffTimeCumulative.Click
         SetTimerCheckMark(2)
     End Sub
 
@@ -522,7 +522,7 @@ Partial Friend Class InfoWindow
     Private Sub QsoTimerRightRadio_Click(sender As Object, e As EventArgs) Handles QsoTimerRightRadio.Click
         SetTimerCheckMark(6)
     End Sub
-    Private Sub mnu_contacts_Click(sender As Object, e As System.EventArgs)
+    Private Sub mnu_contacts_Click(sender As Object, e As System.EventArgs) Handles mnu_contacts.Click
         ' The two menu items exclude each other. Unchecking one checks the other and runs its
         ' handler, which takes the checked branch, so the recursion stops after one call and one
         ' option always stays checked.
@@ -538,7 +538,7 @@ Partial Friend Class InfoWindow
             mnu_points_Click(mnu_points, New System.EventArgs)
         End If
     End Sub
-    Private Sub mnu_points_Click(sender As Object, e As System.EventArgs)
+    Private Sub mnu_points_Click(sender As Object, e As System.EventArgs) Handles mnu_points.Click
         If mnu_points.Checked Then
             mnu_contacts.Checked = False
             SaveCYRETECSetting("ShowQSOPoints", False)
@@ -592,12 +592,12 @@ Partial Friend Class InfoWindow
         HandleButton(Button)
     End Sub
 
-    Private Sub BandChanges_MouseDown(eventSender As System.Object, eventArgs As System.Windows.Forms.MouseEventArgs)
+    Private Sub BandChanges_MouseDown(eventSender As System.Object, eventArgs As System.Windows.Forms.MouseEventArgs) Handles BandChanges.MouseDown
         Dim Button As Short = eventArgs.Button \ &H100000
         HandleButton(Button)
     End Sub
 
-    Private Sub InfoWindow_MouseDown(eventSender As System.Object, eventArgs As System.Windows.Forms.MouseEventArgs)
+    Private Sub InfoWindow_MouseDown(eventSender As System.Object, eventArgs As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         Dim Button As Short = eventArgs.Button \ &H100000
         HandleButton(Button)
     End Sub
@@ -631,7 +631,7 @@ Partial Friend Class InfoWindow
             eventArgs.Handled = True
         End If
     End Sub
-    Private Sub InfoWindow_KeyDown(eventSender As System.Object, eventArgs As System.Windows.Forms.KeyEventArgs)
+    Private Sub InfoWindow_KeyDown(eventSender As System.Object, eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         FormSetFocusOnKeyDown(eventSender, eventArgs)
     End Sub
 #End Region

@@ -84,7 +84,7 @@ Partial Public Class Log
         End Try
     End Sub
 
-    Private Sub mnu_ToolsChangeIsClaimed_Click(eventSender As Object, eventArgs As EventArgs)
+    Private Sub mnu_ToolsChangeIsClaimed_Click(eventSender As Object, eventArgs As EventArgs) Handles mnu_ToolsChangeIsClaimed.Click
         Dim aStr As String = "1"
         Dim Typ As Short = 6
         Dim bStr As String = ""
@@ -476,7 +476,7 @@ Partial Public Class Log
     Private Function GetDupeDataTable(ByVal aString As String) As System.Data.DataTable
         Dim aTable As System.Data.DataTable = Nothing
         Try
-            aTable = DXLogDb.GetDataTable(aString, Nothing)
+            aTable = DXLogDb.GetDataTable(aString)
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try
@@ -492,6 +492,7 @@ Partial Public Class Log
             mnu_EditComment.Enabled = False
             ' Play stays disabled after a refresh until another handler turns it on again.
             mnu_ToolsPlayContact.Enabled = False
+            LoadLogRows()
             grd_log.Refresh()
 
             If grd_log.Items.Count > 0 Then

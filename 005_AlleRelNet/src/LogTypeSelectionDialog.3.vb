@@ -93,7 +93,7 @@ Partial Friend Class LogTypeSelectionDialog
     ''' Checks run in order and stop at the first failure, focusing the control that needs
     ''' correcting; nothing is saved until every check passes.
     ''' </summary>
-    Private Sub OKButton_Click(eventSender As Object, eventArgs As EventArgs)
+    Private Sub OKButton_Click(eventSender As Object, eventArgs As EventArgs) Handles OKButton.Click
         Try
 
             If NewContestFlag Then

@@ -249,7 +249,7 @@ Partial Friend Class LogTypeSelectionDialog
         ci.SubType = CStr(SectionCombo.Items(SectionCombo.SelectedIndex))
     End Sub
 
-    Private Sub SectionCombo_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs)
+    Private Sub SectionCombo_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles SectionCombo.SelectedIndexChanged
         Dim strTrim As String
 
         ' Ignores index changes raised while the form is loading.

@@ -17,7 +17,7 @@ Partial Friend Class LogTypeSelectionDialog
     End Sub
 
 
-    Private Sub Help_Assoc_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Help_Assoc_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Help_Assoc.Click
         ShowHelp(20)
     End Sub
 
@@ -73,7 +73,7 @@ Partial Friend Class LogTypeSelectionDialog
 
     End Sub
 
-    Private Sub PopulateContestDialog_Click(sender As Object, e As EventArgs)
+    Private Sub PopulateContestDialog_Click(sender As Object, e As EventArgs) Handles PopulateContestDialog.Click
         ' Capture the assisted category before the stored contest overwrites it, so the change can
         ' be detected afterwards.
         Dim CurrentAssistedCategory As String = AssistedCategory.Text

@@ -12,7 +12,7 @@ Partial Public Class NetworkStatus
 
     Private WithEvents AppStyler As ApplicationStyles
 
-    Private Sub NetworkStatus_Resize(sender As Object, e As EventArgs)
+    Private Sub NetworkStatus_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         Try
             IsResetRadios = True
             If NetworkTabs.SelectedTab Is ResynchronizeTab Then

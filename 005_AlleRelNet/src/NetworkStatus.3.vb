@@ -201,7 +201,7 @@ Partial Public Class NetworkStatus
 
         If LastStation Is Nothing Then Exit Sub
 
-        Dim theMessage As String = InputBox("Enter message for " & stn.Name, "Send Message")
+        Dim theMessage As String = InputBox("Enter message for " & LastStation.ComputerName, "Send Message")
         If Len(theMessage) Then
             MultiOpMgr.SendMessage(LastStation.ComputerName & " " & theMessage, False)
             SetFocusMain(True)
@@ -318,7 +318,7 @@ Partial Public Class NetworkStatus
 
     End Sub
 
-    Private Sub NetworkStatus_ResizeEnd(sender As Object, e As EventArgs)
+    Private Sub NetworkStatus_ResizeEnd(sender As Object, e As EventArgs) Handles Me.ResizeEnd
         SizeLabel()
     End Sub
 

@@ -323,7 +323,7 @@ Partial Public Class NetworkStatus
         UpDateMultiStationProperties()
     End Sub
 
-    Private Sub StopTXCqOnlyCheckBox_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub StopTXCqOnlyCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles StopTXCqOnlyCheckBox.CheckedChanged
         If StopTXCqOnlyCheckBox.Checked Then
             Me.StopTXCheckBox.Checked = False
             SaveCYRETECSetting("Force Stop Transmitting", StopTXCheckBox.Checked)

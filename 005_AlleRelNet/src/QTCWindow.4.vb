@@ -4,7 +4,7 @@ Partial Public Class QTCWindow
 
     Public WithEvents BtnSaveQTC As System.Windows.Forms.Button
 
-    Private Sub BtnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCancel.Click
         Try
             ' Clearing the flag first means AgainButton is restored only once.
             If AgnwasDisabled Then
@@ -20,7 +20,7 @@ Partial Public Class QTCWindow
             HandleError(ex, "", "", "")
         End Try
     End Sub
-    Private Sub BtnClear_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BtnClear_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnClear.GotFocus
         Try
             ' Records the last focused control for later focus handling.
             CurrentControl = BtnClear
@@ -29,7 +29,7 @@ Partial Public Class QTCWindow
         End Try
     End Sub
 
-    Private Sub BtnClear_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BtnClear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnClear.Click
         Try
             Dim I As Short
             ' Every batch has ten rows, indexed 0 to 9 in all the line and button arrays.
@@ -150,18 +150,18 @@ Partial Public Class QTCWindow
         End Try
     End Sub
 
-    Private Sub BtnSaveQTC_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BtnSaveQTC_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnSaveQTC.GotFocus
         Try
             CurrentControl = BtnSaveQTC
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try
     End Sub
-    Private Sub BtnSaveQTC_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub BtnSaveQTC_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BtnSaveQTC.MouseDown
         ' MouseDown fires before Click, so the click handler sees that the user started the save.
         BtnSavedHandled = True
     End Sub
-    Private Sub BtnSaveQTC_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs)
+    Private Sub BtnSaveQTC_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles BtnSaveQTC.PreviewKeyDown
         Try
             ' Tab and Up would otherwise be taken by the form for focus navigation and never reach
             ' KeyDown.
@@ -172,7 +172,7 @@ Partial Public Class QTCWindow
             HandleError(ex, "", "", "")
         End Try
     End Sub
-    Private Sub BtnSaveQTC_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub BtnSaveQTC_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles BtnSaveQTC.KeyDown
         Try
             If e.KeyCode = Keys.Space Or e.KeyCode = Keys.Enter Then
                 ' Set before the click handler runs so the CW send-mode branch sends the
@@ -206,7 +206,7 @@ Partial Public Class QTCWindow
             HandleError(ex, "", "", "")
         End Try
     End Sub
-    Public Sub BtnSaveQTC_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Sub BtnSaveQTC_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnSaveQTC.Click
         Dim focusWindow As Integer
         Dim TuMsg As String
         Dim I As Integer

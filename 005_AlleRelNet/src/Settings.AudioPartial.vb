@@ -57,7 +57,7 @@ Partial Friend Class Audio
         RecordLabel.Visible = True
     End Sub
 
-    Private Sub AppStyler_ColorsChanged()
+    Private Sub AppStyler_ColorsChanged() Handles AppStyler.ColorsChanged
         With AppStyler
             Me.BackColor = .FormBackColor
             Me.ForeColor = ForeColorFor(Me.BackColor)
@@ -66,7 +66,7 @@ Partial Friend Class Audio
         End With
     End Sub
 
-    Private Sub AppStyler_FontsChanged()
+    Private Sub AppStyler_FontsChanged() Handles AppStyler.FontsChanged
         ' A font change reruns the resize layout, since the combo widths and heights depend on the
         ' font.
         Audio_Resize(Me, New System.EventArgs)
@@ -86,7 +86,7 @@ Partial Friend Class Audio
         Me.RecordLevelBar.Height = ctlheight
     End Sub
 
-    Private Sub Audio_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Audio_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Layout is skipped until loading finishes, because fonts and control sizes are not yet in
         ' place.
         If IsFormLoaded Then
@@ -323,7 +323,7 @@ Partial Friend Class Audio
         Call SetFocusMain(True)
     End Sub
 
-    Private Sub AuditWavFiles_Click(sender As Object, e As EventArgs)
+    Private Sub AuditWavFiles_Click(sender As Object, e As EventArgs) Handles AuditWavFiles.Click
         ' The button stays disabled while the audit runs, so a second click cannot start another
         ' one.
         AuditWavFiles.Enabled = False
@@ -388,12 +388,12 @@ Partial Friend Class Audio
         AlleRelCommon.CWSound.Frequency = CSng(Val(CWFreqTextBox.Text))
     End Sub
 
-    Private Sub EchoCWCB_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub EchoCWCB_CheckedChanged(sender As Object, e As EventArgs) Handles EchoCWCB.CheckedChanged
         AlleRelCommon.CWSound.IsEchoCW = EchoCWCB.Checked
         SaveCYRETECSetting("Echo CW", EchoCWCB.Checked.ToString)
     End Sub
 
-    Private Sub CWFreqTextBox_LostFocus(sender As Object, e As EventArgs)
+    Private Sub CWFreqTextBox_LostFocus(sender As Object, e As EventArgs) Handles CWFreqTextBox.LostFocus
         ' Values are clamped to 100..2000 Hz. Rewriting the text raises TextChanged, so the
         ' clamped value also reaches CWSound before it is saved.
         If Val(CWFreqTextBox.Text) < 100 Then CWFreqTextBox.Text = "100"
@@ -401,7 +401,7 @@ Partial Friend Class Audio
         SaveCYRETECSetting("CW Sound Freq", CStr(Val(CWFreqTextBox.Text)))
     End Sub
 
-    Private Sub EditPhonetics_Click(sender As Object, e As EventArgs)
+    Private Sub EditPhonetics_Click(sender As Object, e As EventArgs) Handles EditPhonetics.Click
         Dim query As String = "Select abbreviation from lookup where type='ALTPHONET'"
         Try
             Using conn = AdminDb.ExecuteQuery(query)
@@ -417,7 +417,7 @@ Partial Friend Class Audio
         End Try
     End Sub
 
-    Private Sub EditAltPhonetics_Click(sender As Object, e As EventArgs)
+    Private Sub EditAltPhonetics_Click(sender As Object, e As EventArgs) Handles EditAltPhonetics.Click
         Dim query As String = "Select abbreviation from lookup where type='ALTPHONET'"
         Try
             Using conn = AdminDb.ExecuteQuery(query)
@@ -431,7 +431,7 @@ Partial Friend Class Audio
         End Try
     End Sub
 
-    Private Sub EditLetters_Click(sender As Object, e As EventArgs)
+    Private Sub EditLetters_Click(sender As Object, e As EventArgs) Handles EditLetters.Click
         Dim query As String = "Select abbreviation from lookup where type='ALTLETTER'"
         Try
             Using conn = AdminDb.ExecuteQuery(query)

@@ -256,7 +256,7 @@ Partial Module SharedCode
     ''' when it has an inst field, the number. Called off the UI thread, the window is shown on the
     ''' main window's thread and Nothing is returned.
     ''' </summary>
-    Public Function ShowAWindow(Of T As {Form, New})(Optional ByVal key As String = Nothing, Optional ByVal activate As Boolean = True) As T
+    Public Function ShowAWindow(Of T As Form)(Optional ByVal key As String = Nothing, Optional ByVal activate As Boolean = True) As T
         Dim main As EntryWindow = AlleRelCommon.MainEntryWindow
         If main IsNot Nothing AndAlso main.IsHandleCreated AndAlso main.InvokeRequired Then
             main.BeginInvoke(Sub() ShowAWindow(Of T)(key, activate))
@@ -265,7 +265,9 @@ Partial Module SharedCode
         Dim wantedName As String = If(key Is Nothing, Nothing, GetType(T).Name & " " & key)
         Dim w As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) wantedName Is Nothing OrElse String.Equals(f.Name, wantedName, StringComparison.OrdinalIgnoreCase))
         If w Is Nothing OrElse w.IsDisposed Then
-            w = New T()
+            ' Singleton windows have a private constructor and a Shared GetInstance.
+            Dim getInstance As Reflection.MethodInfo = GetType(T).GetMethod("GetInstance", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static, Nothing, Type.EmptyTypes, Nothing)
+            w = If(getInstance IsNot Nothing, CType(getInstance.Invoke(Nothing, Nothing), T), CType(Activator.CreateInstance(GetType(T), True), T))
             If wantedName IsNot Nothing Then
                 w.Name = wantedName
                 Dim instField As Reflection.FieldInfo = GetType(T).GetField("inst")

@@ -353,7 +353,7 @@ Partial Public Class SpectrumWindow
         CurrFreq = AddSeries("Current Frequency", "Rx Freq", CurrentFreqColor)
         ' The second-radio series is added only when IsSO1V is False, and no field keeps a
         ' reference to it.
-        If Not IsSO1V() Then
+        If Not IsSO1V Then
             AddSeries("2nd Radio", "VFO B", SecondRadioColor)
         End If
 

@@ -376,10 +376,10 @@ Partial Public Class SpectrumWindow
     Private Sub SnapToSignal_CheckedChanged(sender As Object, e As EventArgs)
         SetFocusMainInvoker()
     End Sub
-    Private Sub SpectrumControlsTLP_Scroll(sender As Object, e As ScrollEventArgs)
+    Private Sub SpectrumControlsTLP_Scroll(sender As Object, e As ScrollEventArgs) Handles SpectrumControlsTLP.Scroll
         SetFocusMainInvoker()
     End Sub
-    Private Sub ToggleBackgroundColorMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ToggleBackgroundColorMenuItem_Click(sender As Object, e As EventArgs) Handles ToggleBackgroundColorMenuItem.Click
         Try
             ' The value cycles 0, 1, 2 and back to 0.
             HighContrastBackground += 1
@@ -418,17 +418,17 @@ Partial Public Class SpectrumWindow
         Radio_InitializationComplete()
         SetFocusMainInvoker()
     End Sub
-    Private Sub SpectumSourceMenuItem_DropDownOpening(sender As Object, e As EventArgs)
+    Private Sub SpectumSourceMenuItem_DropDownOpening(sender As Object, e As EventArgs) Handles SpectumSourceMenuItem.DropDownOpening
         SourceRadio1MenuItem.Enabled = RadioCodes.IsIcomSpectrumScopeRadio(1)
         ' The radio 2 source is offered only under IsSO2R.
         SourceRadio2MenuItem.Enabled = RadioCodes.IsIcomSpectrumScopeRadio(2) AndAlso IsSO2R
     End Sub
-    Private Sub AntiSmearMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AntiSmearMenuItem_Click(sender As Object, e As EventArgs) Handles AntiSmearMenuItem.Click
         AntiSmearMenuItem.Checked = Not AntiSmearMenuItem.Checked
         SpectrumData.IsAntiSmear = AntiSmearMenuItem.Checked
         SetFocusMainInvoker()
     End Sub
-    Private Sub ShowNonDupeSignals_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub ShowNonDupeSignals_CheckedChanged(sender As Object, e As EventArgs) Handles ShowOnlyUnknownSignals.CheckedChanged
         ' With only-unknown off, non-dupe signals are forced back on, so that box cannot be
         ' cleared by hand.
         If ShowOnlyUnknownSignals.Checked Then
@@ -439,12 +439,12 @@ Partial Public Class SpectrumWindow
         End If
         SetFocusMainInvoker()
     End Sub
-    Private Sub ShowDupeSignals_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub ShowDupeSignals_CheckedChanged(sender As Object, e As EventArgs) Handles ShowDupeSignals.CheckedChanged
         If ShowDupeSignals.Checked Then ShowOnlyUnknownSignals.Checked = False
         SetFocusMainInvoker()
     End Sub
 
-    Private Sub ShowNonDupeSignals_CheckedChanged_1(sender As Object, e As EventArgs)
+    Private Sub ShowNonDupeSignals_CheckedChanged_1(sender As Object, e As EventArgs) Handles ShowNonDupeSignals.CheckedChanged
         If ShowNonDupeSignals.Checked Then
             ShowOnlyUnknownSignals.Checked = False
         Else
@@ -452,7 +452,7 @@ Partial Public Class SpectrumWindow
         End If
         SetFocusMainInvoker()
     End Sub
-    Private Sub ShowSpotsCheckBox_CheckedChanged_1(sender As Object, e As EventArgs)
+    Private Sub ShowSpotsCheckBox_CheckedChanged_1(sender As Object, e As EventArgs) Handles ShowSpotsCheckBox.CheckedChanged
         ' Hiding spots clears the options that depend on them. Turning a dependent option on turns
         ' spots back on.
         If Not ShowSpotsCheckBox.Checked Then
@@ -461,14 +461,14 @@ Partial Public Class SpectrumWindow
         End If
         SetFocusMainInvoker()
     End Sub
-    Private Sub ShowDupes_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub ShowDupes_CheckedChanged(sender As Object, e As EventArgs) Handles ShowDupes.CheckedChanged
         If ShowDupes.Checked Then ShowSpotsCheckBox.Checked = True
         SetFocusMainInvoker()
     End Sub
     Private Sub HelpMenuItem_Click(sender As Object, e As EventArgs) Handles HelpMenuItem.Click
         ShowHelp(25)
     End Sub
-    Private Sub SelfSpotSignals_Click(sender As Object, e As EventArgs)
+    Private Sub SelfSpotSignals_Click(sender As Object, e As EventArgs) Handles SelfSpotSignals.Click
         WriteSetting("SelfSpotSignals", CStr(SelfSpotSignals.Checked))
         SetFocusMainInvoker()
     End Sub
@@ -477,14 +477,14 @@ Partial Public Class SpectrumWindow
         IsSnapToSignal = SnapToSignalMenuItem.Checked
         SetFocusMainInvoker()
     End Sub
-    Private Sub ShowOnlyHeard_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub ShowOnlyHeard_CheckedChanged(sender As Object, e As EventArgs) Handles ShowOnlyHeard.CheckedChanged
         If ShowOnlyHeard.Checked AndAlso Not ShowSpotsCheckBox.Checked Then ShowSpotsCheckBox.Checked = True
         SetFocusMainInvoker()
     End Sub
-    Private Sub ShowSignalsCheckBox_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub ShowSignalsCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles ShowSignalsCheckBox.CheckedChanged
         SetFocusMainInvoker()
     End Sub
-    Private Sub RelayPortMenuItemTextBox_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub RelayPortMenuItemTextBox_MouseEnter(sender As Object, e As EventArgs) Handles RelayPortMenuItemTextBox.MouseEnter
         ' Text containing "e.g." or "Enter" is treated as the placeholder and cleared on hover.
         If RelayPortMenuItemTextBox.Text.Contains("e.g.") OrElse RelayPortMenuItemTextBox.Text.Contains("Enter") Then
             RelayPortMenuItemTextBox.Text = ""
@@ -495,7 +495,7 @@ Partial Public Class SpectrumWindow
         SetFocusMainInvoker()
     End Sub
 
-    Private Sub SpectrumContextStrip_Opening(sender As Object, e As CancelEventArgs)
+    Private Sub SpectrumContextStrip_Opening(sender As Object, e As CancelEventArgs) Handles SpectrumContextStrip.Opening
         ' Removal is enabled only after a spot has been clicked.
         RemoveThisSpotMenuItem.Enabled = (LastSpotClicked <> "")
         ToolStripMenuSetFocus.Text = "Force focus to Entry Window " & SpectrumData.AssociatedRadioNr & " when changing frequency"
