@@ -53,6 +53,23 @@ Public Class IniFileAccessor
         SetValue(key, section, value)
     End Sub
 
+    ''' <summary>Removes every [section] block of that name with its lines, up to the next section.</summary>
+    Public Sub RemoveSection(ByVal section As String)
+        SyncLock Me
+            Dim lines As List(Of String) = ReadLines()
+            Dim kept As New List(Of String)
+            Dim inSection As Boolean = False
+            For Each l As String In lines
+                Dim line As String = l.Trim()
+                If line.StartsWith("[") AndAlso line.EndsWith("]") Then
+                    inSection = String.Equals(line.Substring(1, line.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase)
+                End If
+                If Not inSection Then kept.Add(l)
+            Next
+            If kept.Count <> lines.Count Then File.WriteAllLines(_filePath, kept)
+        End SyncLock
+    End Sub
+
     Private Function ReadLines() As List(Of String)
         If Not File.Exists(_filePath) Then Return New List(Of String)
         Return File.ReadAllLines(_filePath).ToList()

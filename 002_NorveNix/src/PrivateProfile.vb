@@ -34,6 +34,11 @@ Public Class PrivateProfile
         Return SharedLib.InvokeActionWithRetryForFileInUseException(Sub() AccessorFor(fileName).SetValue(keyName, sectionName, If(value, "")), 3UI, 10)
     End Function
 
+    ''' <summary>Removes the section and its keys from the file; False when every try fails.</summary>
+    Public Function RemovePrivateProfileSection(ByVal sectionName As String, ByVal fileName As String) As Boolean
+        Return SharedLib.InvokeActionWithRetryForFileInUseException(Sub() AccessorFor(fileName).RemoveSection(sectionName), 3UI, 10)
+    End Function
+
     ''' <summary>
     ''' One accessor per file, however callers spell its name (in any case where file names ignore
     ''' case); the lock makes look-up and add one step, so two threads never make two accessors.

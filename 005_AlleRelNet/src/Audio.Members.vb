@@ -88,6 +88,54 @@ Partial Friend Class Audio
         End Get
     End Property
 
+    Private ReadOnly Property IsNaudioRecording As Boolean
+        Get
+            Return NAudioPlayer.IsNaudioRecording
+        End Get
+    End Property
+
+    Private Property CurrentLeftVolumeScaler As Single
+        Get
+            Return NAudioPlayer.CurrentLeftVolumeScaler
+        End Get
+        Set(value As Single)
+            NAudioPlayer.CurrentLeftVolumeScaler = value
+        End Set
+    End Property
+
+    Private Property CurrentRightVolumeScaler As Single
+        Get
+            Return NAudioPlayer.CurrentRightVolumeScaler
+        End Get
+        Set(value As Single)
+            NAudioPlayer.CurrentRightVolumeScaler = value
+        End Set
+    End Property
+
+    Private ReadOnly Property OutputLeftMeter As Single
+        Get
+            Return NAudioPlayer.OutputLeftMeter
+        End Get
+    End Property
+
+    Private ReadOnly Property OutputRightMeter As Single
+        Get
+            Return NAudioPlayer.OutputRightMeter
+        End Get
+    End Property
+
+    Private ReadOnly Property Mic1Meter As Single
+        Get
+            Return NAudioPlayer.Mic1Meter
+        End Get
+    End Property
+
+    Private ReadOnly Property Mic2Meter As Single
+        Get
+            Return NAudioPlayer.Mic2Meter
+        End Get
+    End Property
+
     Private Shared Sub SetVolume()
         NAudioPlayer.SetVolume()
     End Sub

@@ -139,7 +139,10 @@ Partial Public Class EntryWindow
         End Select
     End Sub
     Private Sub mnu_LanguagePack_Click(sender As Object, e As EventArgs) Handles mnu_LanguagePack.Click
-        My.Forms.LanguagePack.Show()
+        ' A language pack is a translation file for distribution: the translation editor installs it.
+        ControlLabels.Show()
+        ControlLabels.TabControl1.SelectedTab = ControlLabels.tpImport
+        ControlLabels.rbImportDistribution.Checked = True
     End Sub
     Public Sub MorseRunnerStartTimer_Timer(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MorseRunnerStartTimer.Tick
 

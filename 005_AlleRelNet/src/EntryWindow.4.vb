@@ -401,7 +401,7 @@ Partial Public Class EntryWindow
                 If Not IsNothing(CW.CWPort) Then
                     If CW.CWPort.IsWinKey() Then
                         With CW.CWPort.WinkeyObj()
-                            If .CommPort().IsPortOpen Then
+                            If .CommPort().IsOpen Then
                                 .HostClose()
                             End If
                         End With

@@ -3666,7 +3666,7 @@ Partial Class EntryWindow
     Private WithEvents mnu_ConfigRepeatTime As ToolStripMenuItem
     Private WithEvents mnu_ConfigMaxCQ As ToolStripMenuItem
     Private WithEvents mnu_ConfigAutoSendThreshold As ToolStripMenuItem
-    Private WithEvents mnu_ConfigCallHistoryLookup As ToolStripMenuItem
+    Friend WithEvents mnu_ConfigCallHistoryLookup As ToolStripMenuItem
     Private WithEvents mnu_ToolsDash2 As ToolStripSeparator
     Private WithEvents mnu_ToolsButtons As ToolStripMenuItem
     Private WithEvents _mnu_EditSendButtons_0 As ToolStripMenuItem
@@ -3896,12 +3896,12 @@ Partial Class EntryWindow
 
 
     Private WithEvents StatusStrip1 As StatusStrip
-    Private WithEvents ToolStripStatusLabel1 As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel1 As ToolStripStatusLabel
     Private WithEvents ToolStripStatusLabel2 As ToolStripStatusLabel
     Private WithEvents ToolStripStatusLabel3 As ToolStripStatusLabel
 
     Private WithEvents Dot_Running_CW_LayoutPanel As TableLayoutPanel
-    Private WithEvents btnRun As RadioButton
+    Friend WithEvents btnRun As RadioButton
     Private WithEvents btnSP As RadioButton
     Private WithEvents RepeatIcon1 As Label
     Friend WithEvents Reddot As Label

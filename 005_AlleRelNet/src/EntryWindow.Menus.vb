@@ -454,6 +454,23 @@ Partial Public Class EntryWindow
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Turns networked-computer mode ("MultiOp Mode") on or off: the network starts or stops and
+    ''' the networking items of the menus follow. The Network Status window calls it when clicked
+    ''' while the station is not networked.
+    ''' </summary>
+    Public Sub mnu_MultiOpMode_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
+        IsMultiUser = Not IsMultiUser
+        SaveCYRETECSetting("MultiOp Mode", IsMultiUser)
+        StartStopMultiUserMode()
+        mnu_MultiOpMode.Checked = IsMultiUser
+        mnu_ToolsLogQsAtAllStations.Visible = IsMultiUser
+        mnu_ToolsTimeSync.Visible = IsMultiUser
+        mnu_ToolsTalk.Visible = IsMultiUser
+        mnu_ToolsSetPassFrequency.Enabled = IsMultiUser
+        Station.RaiseNetworkStationsChanged()
+    End Sub
+
     Private Sub mnu_ToolsLogQsAtAllStations_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnu_ToolsLogQsAtAllStations.Click
         IsLogQsAtAllStations = Not IsLogQsAtAllStations
         mnu_ToolsLogQsAtAllStations.Checked = IsLogQsAtAllStations

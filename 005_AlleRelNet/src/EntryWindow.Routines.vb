@@ -330,7 +330,7 @@ Partial Public Class EntryWindow
     ''' The call box in the colour of its value: multi-mult, mult, a plain contact, or (when not
     ''' workable) the dupe colour. UseCached takes the count the contact last worked out.
     ''' </summary>
-    Private Sub SetMultColor(ByVal UseCached As Boolean)
+    Friend Sub SetMultColor(ByVal UseCached As Boolean)
         If ct Is Nothing OrElse Len(ct.CallSign) = 0 Then Exit Sub
         Dim count As Integer = ct.MultCount()
         Dim aColor As Color
@@ -416,7 +416,7 @@ Partial Public Class EntryWindow
     ''' Typing in the call box: space takes the call (SpacePressed); letters are upper-cased and
     ''' characters that cannot be in a call are dropped; a digital interface sees the key.
     ''' </summary>
-    Private Sub CallSign_KeyPress(ByVal eventSender As Object, ByVal eventArgs As KeyPressEventArgs) Handles CallSign.KeyPress
+    Friend Sub CallSign_KeyPress(ByVal eventSender As Object, ByVal eventArgs As KeyPressEventArgs) Handles CallSign.KeyPress
         Dim KeyAscii As Integer = AscW(eventArgs.KeyChar)
         If KeyAscii = 32 Then
             eventArgs.Handled = True
@@ -970,7 +970,7 @@ Partial Public Class EntryWindow
 
 #Region "Station and radio events"
 
-    Private Sub stn_ContestChanged(ByRef c As Contest, ByVal IsClearSerialNumbers As Boolean) Handles stn.ContestChanged
+    Friend Sub stn_ContestChanged(ByRef c As Contest, ByVal IsClearSerialNumbers As Boolean) Handles stn.ContestChanged
         InvokeIfRequired(Me, Sub() ContestChangedInEntryWindow(IsClearSerialNumbers))
     End Sub
 
@@ -1096,7 +1096,7 @@ Partial Public Class EntryWindow
     End Sub
 
     ''' <summary>The next element decoded by the digital interface is shown with the sent characters.</summary>
-    Private Sub stn_NextDigitalElementReceived(ByVal aStr As String) Handles stn.NextDigitalElementReceived
+    Friend Sub stn_NextDigitalElementReceived(ByVal aStr As String) Handles stn.NextDigitalElementReceived
         If Station.FocusWindowNr <> RadioNr Then Exit Sub
         InvokeIfRequired(Me, Sub() If DisplaySentCWInEntryWindow Then ShowStatus(aStr, False, False, RadioNr, False))
     End Sub
@@ -1970,6 +1970,94 @@ Partial Public Class EntryWindow
     Private Function Band() As Single
         Return MyRadio().Band()
     End Function
+
+#End Region
+
+#Region "Radios, bandmaps and focus for the other windows"
+
+    ''' <summary>
+    ''' Sets both radios up again from the port settings (after a lost connection, or "Reset
+    ''' Radios" on a bandmap) and ties the open bandmaps to them. Shared, so a call through the
+    ''' class name makes no window.
+    ''' </summary>
+    Public Shared Sub SetUpRadiosAndBandmaps()
+        Try
+            Station.leftRadio.Initialize(1)
+            Station.rightRadio.Initialize(2)
+            If LeftBandMap IsNot Nothing AndAlso Not LeftBandMap.IsDisposed Then InvokeIfRequired(LeftBandMap, Sub() LeftBandMap.InitRadio(Station.leftRadio))
+            If RightBandmap IsNot Nothing AndAlso Not RightBandmap.IsDisposed Then InvokeIfRequired(RightBandmap, Sub() RightBandmap.InitRadio(Station.rightRadio))
+        Catch ex As Exception
+            HandleError(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The band labels tell the frequency a click tunes to: all of them with All, else those of
+    ''' the band of aFreq, where the radio has just stored aFreq for aMode.
+    ''' </summary>
+    Friend Sub SetBandButtonToolTips(ByVal All As Boolean, ByVal aFreq As Double, ByVal aMode As String)
+        If TlpBandLabels Is Nothing OrElse Station.FocusRadio.FreqMgr Is Nothing Then Exit Sub
+        If InvokeRequired Then
+            If IsReadyToProcessInvokeCalls Then BeginInvoke(Sub() SetBandButtonToolTips(All, aFreq, aMode))
+            Exit Sub
+        End If
+        Dim bandIndex As Integer = BandButtonSelectionDialog.BandIndexOf(BandFor(aFreq))
+        For Each lbl As Control In TlpBandLabels.Controls
+            If CStr(lbl.Tag) = "" Then Continue For
+            Dim parts() As String = Split(CStr(lbl.Tag), "_")
+            Dim bandFreq As Single = CSng(Val(parts(0)))
+            If Not All AndAlso BandButtonSelectionDialog.BandIndexOf(bandFreq) <> bandIndex Then Continue For
+            Dim modeStr As String = parts(1)
+            ToolTip1.SetToolTip(lbl, modeStr & " " & Format(GetButtonClickFreq(bandFreq, modeStr), "0.0"))
+        Next
+    End Sub
+
+    ''' <summary>Ctrl+Home (the {CTRLHOME} macro): the whole call is selected in the call box.</summary>
+    Friend Sub SelectCallsignBox()
+        InvokeIfRequired(Me, Sub()
+                                 SelectEntireCallsign = True
+                                 NextTab(CallSign, False)
+                                 CallSign.Focus()
+                                 LastControl = CallSign
+                             End Sub)
+    End Sub
+
+    ''' <summary>The radios swap from another window (Available window, spot clicked).</summary>
+    Friend Sub HandleSwapRadios()
+        Station.SwapRadios()
+    End Sub
+
+    ''' <summary>The radios swap without retuning (SO2V, spot on the other receiver).</summary>
+    Friend Sub HandleSwapRadiosWithoutSettingFrequency()
+        Station.SwapRadiosWithoutSettingFrequency()
+    End Sub
+
+    ''' <summary>The entry window of radio RadioNum gets the focus, its call box the cursor.</summary>
+    Friend Sub HandleSetFocusWindowNr(ByVal RadioNum As Integer)
+        Station.FocusWindowNr = RadioNum
+        Station.EntryWindowFor(RadioNum).CallSign.Focus()
+    End Sub
+
+    ''' <summary>Radio radionum jumps to the spot, whose call shows in that radio's call frame.</summary>
+    Friend Sub HandleJump(ByVal spot As PacketSpot, ByVal radionum As Short)
+        If spot Is Nothing Then Exit Sub
+        Station.RadioFor(radionum).QsyMainReceiver(spot, True)
+        Station.RaiseSpotAtFrequency(spot, radionum)
+    End Sub
+
+    ''' <summary>
+    ''' A key pressed in another window ("name KeyDown =B") is handled as if pressed here, through
+    ''' the key mappings: B comes with Ctrl (CQ repeat), C with Alt (ESM).
+    ''' </summary>
+    Friend Sub SendMeToRadio(ByVal aText As String)
+        Dim key As Keys
+        If Not [Enum].TryParse(Mid(aText, InStrRev(aText, "=") + 1), key) Then Exit Sub
+        Dim keyCode As Short = CShort(key)
+        Dim shift As Boolean = False
+        Dim ctl As Boolean = (key = Keys.B)
+        Dim alt As Boolean = (key = Keys.C)
+        RemapKeyCode(keyCode, shift, ctl, alt, False)
+    End Sub
 
 #End Region
 

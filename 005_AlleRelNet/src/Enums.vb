@@ -119,6 +119,16 @@ Public Enum CABRILLO_FORMAT As Short
     None = 0
 End Enum
 
+''' <summary>
+''' The function key message files of a contest (DBSupport.FunctionKeyFileFor's index): SSB, CW
+''' and digital messages.
+''' </summary>
+Public Enum FunctionKeyMode As Integer
+    Ssb = 0
+    Cw = 1
+    Digi = 2
+End Enum
+
 End Namespace
 
 Namespace My.Enums

@@ -28,6 +28,15 @@ Public NotInheritable Class NAudioPlayer
     Public Shared Property NumRecordingChan1 As Integer = 1
     Public Shared Property NumRecordingChan2 As Integer = 1
     Public Shared Property WaveOutputDeviceNumber As Integer
+    ''' <summary>The levels in effect on the sound playing; SetVolume takes them from the set levels.</summary>
+    Public Shared Property CurrentLeftVolumeScaler As Single = 0.5!
+    Public Shared Property CurrentRightVolumeScaler As Single = 0.5!
+    ''' <summary>Peak level (0 to 1) of the left and right channel of the sound playing, before the levels.</summary>
+    Public Shared Property OutputLeftMeter As Single
+    Public Shared Property OutputRightMeter As Single
+    ''' <summary>Peak level (0 to 1) recorded from radio 1's and radio 2's microphone, after the recording level.</summary>
+    Public Shared Property Mic1Meter As Single
+    Public Shared Property Mic2Meter As Single
 
     Private Shared ReadOnly outputDeviceForRadio(2) As Integer
     Private Shared announceDevice As Integer
@@ -146,8 +155,10 @@ Public NotInheritable Class NAudioPlayer
         pan = 0
     End Sub
 
-    ''' <summary>The levels are read as the sound plays, so a change takes effect at once.</summary>
+    ''' <summary>The set levels take effect on the sound playing at once.</summary>
     Public Shared Sub SetVolume()
+        CurrentLeftVolumeScaler = LeftVolumeScaler
+        CurrentRightVolumeScaler = RightVolumeScaler
     End Sub
 
     ''' <summary>
@@ -162,6 +173,7 @@ Public NotInheritable Class NAudioPlayer
         Next
         If paths.Count = 0 Then Return
         If Not IsConcatenateWavFiles Then paths.RemoveRange(1, paths.Count - 1)
+        SetVolume()
         Try
             Dim readers As New List(Of WaveFileReader)
             Dim sources As New List(Of ISampleProvider)
@@ -207,6 +219,8 @@ Public NotInheritable Class NAudioPlayer
             p.Stop()
             p.Dispose()
         End If
+        OutputLeftMeter = 0
+        OutputRightMeter = 0
     End Sub
 
     ''' <summary>Plays an announcement (e.g. CW sound) on the announcement card.</summary>
@@ -246,10 +260,15 @@ Public NotInheritable Class NAudioPlayer
         Public Function Read(ByVal buffer() As Single, ByVal offset As Integer, ByVal count As Integer) As Integer Implements ISampleProvider.Read
             Dim n As Integer = source.Read(buffer, offset, count)
             Dim channels As Integer = source.WaveFormat.Channels
+            Dim peak(1) As Single
             For i As Integer = 0 To n - 1
-                Dim level As Single = If(channels = 2 AndAlso i Mod 2 = 1, RightVolumeScaler, LeftVolumeScaler) * 2
+                Dim right As Boolean = channels = 2 AndAlso i Mod 2 = 1
+                Dim level As Single = If(right, CurrentRightVolumeScaler, CurrentLeftVolumeScaler) * 2
+                peak(If(right, 1, 0)) = Math.Max(peak(If(right, 1, 0)), Math.Abs(buffer(offset + i)))
                 buffer(offset + i) = Math.Max(-1.0!, Math.Min(1.0!, buffer(offset + i) * level))
             Next
+            OutputLeftMeter = Math.Min(1.0!, peak(0))
+            OutputRightMeter = Math.Min(1.0!, If(channels = 2, peak(1), peak(0)))
             Return n
         End Function
     End Class
@@ -257,6 +276,14 @@ Public NotInheritable Class NAudioPlayer
 
 #Region "Recording"
     ''' <summary>Records the active radio's microphone into a wav file until Stop_RecordingWaveMessage.</summary>
+    Public Shared ReadOnly Property IsNaudioRecording As Boolean
+        Get
+            SyncLock audioLock
+                Return recorder IsNot Nothing
+            End SyncLock
+        End Get
+    End Property
+
     Public Shared Sub RecordWaveMessage(ByVal fileName As String)
         Stop_RecordingWaveMessage()
         Dim radioNr As Integer = If(Station IsNot Nothing AndAlso Station.ActiveRadio IsNot Nothing, CInt(Station.ActiveRadio.RadioNr), 1)
@@ -266,10 +293,14 @@ Public NotInheritable Class NAudioPlayer
         Dim writer As New WaveFileWriter(fileName, r.WaveFormat)
         AddHandler r.DataAvailable, Sub(sender, e)
                                         Dim samples(e.BytesRecorded - 1) As Byte
+                                        Dim peak As Integer = 0
                                         For i As Integer = 0 To e.BytesRecorded - 2 Step 2
                                             Dim v As Integer = CInt(BitConverter.ToInt16(e.Buffer, i) * recordingScaler)
-                                            BitConverter.GetBytes(CShort(Math.Max(Short.MinValue, Math.Min(Short.MaxValue, v)))).CopyTo(samples, i)
+                                            v = Math.Max(Short.MinValue, Math.Min(Short.MaxValue, v))
+                                            peak = Math.Max(peak, Math.Abs(v))
+                                            BitConverter.GetBytes(CShort(v)).CopyTo(samples, i)
                                         Next
+                                        If radioNr = 2 Then Mic2Meter = peak / 32768.0! Else Mic1Meter = peak / 32768.0!
                                         SyncLock audioLock
                                             If recordingFile IsNot Nothing Then recordingFile.Write(samples, 0, samples.Length)
                                         End SyncLock
@@ -298,6 +329,8 @@ Public NotInheritable Class NAudioPlayer
             recordingFile = Nothing
         End SyncLock
         If w IsNot Nothing Then w.Dispose()
+        Mic1Meter = 0
+        Mic2Meter = 0
     End Sub
 #End Region
 

@@ -301,6 +301,81 @@ Public Class PacketSpot
     End Property
 #End Region
 
+#Region "Sort keys of the Available Mults and Qs window (ThreadedSortPacketSpots)"
+    Public ReadOnly Property [Call] As String
+        Get
+            Return CallSign
+        End Get
+    End Property
+
+    ''' <summary>The Dir column's heading, as a number.</summary>
+    Public ReadOnly Property Azimuth As Double
+        Get
+            Return Bearing
+        End Get
+    End Property
+
+    ''' <summary>The Mlt column's text.</summary>
+    Public ReadOnly Property MultString As String
+        Get
+            Return OLVMult
+        End Get
+    End Property
+
+    ''' <summary>The ★ column: spotted by one of the preferred (favourite) spotters.</summary>
+    Public ReadOnly Property bFavorite As Boolean
+        Get
+            Return SpottedByPreferredSpotter
+        End Get
+    End Property
+
+    ''' <summary>The ♥ column: the call is in my list of special calls.</summary>
+    Public ReadOnly Property bMyCall As Boolean
+        Get
+            Return SpecialCallAnnotation.Length > 0
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The 🔊 column as a number that grows the more recently the spectrum display heard the
+    ''' spot: 600 just heard, down to 0 at ten minutes or when not heard.
+    ''' </summary>
+    Public ReadOnly Property VolumeIndicator As Integer
+        Get
+            If LastHeard < 0 Then Return 0
+            Return CInt(Math.Max(0, 600 - (TimeGetTime() - LastHeard) \ 1000))
+        End Get
+    End Property
+#End Region
+
+    ''' <summary>
+    ''' The quality tag a skimmer ends its comment with: "?" (call not verified), "V" (verified),
+    ''' "Q" or "B" (busted, after ") "); "" when there is none.
+    ''' </summary>
+    Public Function QualityTag() As String
+        Dim c As String = RTrim(Comment & "")
+        If c.Length < 2 OrElse c(c.Length - 2) <> " "c Then Return ""
+        Select Case c.Substring(c.Length - 1)
+            Case "?", "V", "Q"
+                Return c.Substring(c.Length - 1)
+            Case "B"
+                Return If(c.EndsWith(") B"), "B", "")
+        End Select
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' The bandmap's tooltip text after the call: frequency, mode, spotter, age at now (minutes)
+    ''' and, with IsWithComment, the comment.
+    ''' </summary>
+    Public Function SpotDescription(ByVal now As Date, ByVal IsWithComment As Boolean) As String
+        Dim age As Long = Math.Max(0, CLng(Math.Floor((now - Timestamp).TotalMinutes)))
+        Dim s As String = String.Format("{0:0.0} {1} by {2} {3} min ago", Freq, CachedMode, Spotter, age)
+        If QSXFreq > 0 Then s &= String.Format(", QSX {0:0.0}", QSXFreq)
+        If IsWithComment AndAlso Len(Trim(Comment & "")) > 0 Then s &= ": " & Trim(Comment)
+        Return s
+    End Function
+
     Public Function FullDescription() As String
         Return String.Format("{0} {1:0.0} {2} by {3} at {4}: {5}", CallSign, Freq, CachedMode, Spotter, Format(Timestamp, "yyyy-MM-dd HH:mm"), Comment)
     End Function

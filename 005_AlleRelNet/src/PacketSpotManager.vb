@@ -167,6 +167,18 @@ Public Class PacketSpotManager
         Dim band As Single = BandFor(aFreq)
         Remove(Col.FindAll(Function(ps) ps.Band = band AndAlso ps.CallSign.StartsWith(SpectrumScopeSpotCallString)))
     End Sub
+
+    ''' <summary>
+    ''' The call is calling CQ: on each band where one of its spots says so (comment starting
+    ''' with CQ), its other spots (where it was heard searching and pouncing) are removed, so it is
+    ''' found on its run frequency.
+    ''' </summary>
+    Public Sub PreferCqSpotOverSp(ByVal aCall As String)
+        Dim isCqSpot As Func(Of PacketSpot, Boolean) = Function(ps) UCase(Trim(ps.SpotComment & "")).StartsWith("CQ")
+        Dim cqBands As List(Of Single) = Col.FindAll(Function(ps) ps.CallSign = aCall AndAlso isCqSpot(ps)).Select(Function(ps) ps.Band).ToList()
+        If cqBands.Count = 0 Then Return
+        Remove(Col.FindAll(Function(ps) ps.CallSign = aCall AndAlso Not isCqSpot(ps) AndAlso cqBands.Contains(ps.Band)))
+    End Sub
 #End Region
 
 #Region "States"

@@ -143,6 +143,10 @@ Partial Module SharedCode
         Return profile.WritePrivateProfileString(sectionName, keyName, value, fileName)
     End Function
 
+    Public Function RemovePrivateProfileSection(ByVal sectionName As String, ByVal fileName As String) As Boolean
+        Return profile.RemovePrivateProfileSection(sectionName, fileName)
+    End Function
+
     Public Sub WriteIni(ByVal fileName As String, ByVal sectionName As String, ByVal keyName As String, ByVal value As String)
         WritePrivateProfileString(sectionName, keyName, value, fileName)
     End Sub

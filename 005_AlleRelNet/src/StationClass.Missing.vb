@@ -86,5 +86,35 @@ Partial Friend Class StationClass
     End Function
 #End Region
 
+#Region "The operator at the keyboard"
+    Private _currentOp As OperatorPreferences
+
+    ''' <summary>The preferences of the operator logged in (CurrentOperator), read again when the operator changes.</summary>
+    Public ReadOnly Property CurrentOp As OperatorPreferences
+        Get
+            If _currentOp Is Nothing OrElse _currentOp.Name <> (CurrentOperator & "") Then _currentOp = New OperatorPreferences(CurrentOperator & "")
+            Return _currentOp
+        End Get
+    End Property
+
+    Friend Class OperatorPreferences
+        Public ReadOnly Name As String
+        ''' <summary>
+        ''' The operator types the exchange after the call in the call box ("W1AW 59 05"); key
+        ''' "Log Exchange In CallSign" of the operator's settings file (SaveOperatorSettings).
+        ''' </summary>
+        Public ReadOnly LogExchangeInCallSign As Boolean
+
+        Public Sub New(ByVal aName As String)
+            Name = aName
+            If aName.Length = 0 OrElse Not aName.All(Function(ch As Char) Char.IsLetterOrDigit(ch)) Then Return
+            Dim settingsFile As String = FilePathMgr.FolderPathUserSkinsAndLayouts & "\" & aName & ".settings"
+            If IO.File.Exists(settingsFile) Then
+                LogExchangeInCallSign = UCase(Trim(GetPrivateProfileString("Settings", "Log Exchange In CallSign", "False", settingsFile))) = "TRUE"
+            End If
+        End Sub
+    End Class
+#End Region
+
 End Class
 End Namespace
