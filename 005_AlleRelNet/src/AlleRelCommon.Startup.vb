@@ -34,7 +34,6 @@ Partial Module AlleRelCommon
 
             Utility = New UtilityClass
             Utility.StartTasks()
-            AppStyles = New ApplicationStyles
             ModeClass = New Mode
             SpottingFilter = New SpotFilter
             SpottingFilter.init()

@@ -73,7 +73,7 @@ Partial Module AlleRelCommon
     Public CWBands(,) As Double
     Public DigiBands(,) As Double
     Public SSBBands(,) As Double
-    Public AppStyles As ApplicationStyles
+    Public AppStyles As New ApplicationStyles
 
     Public IsRandomizeSpots As Boolean
     Public MaxRandomizationValue As Integer
