@@ -549,9 +549,10 @@ Partial Module AlleRelCommon
     Public QTCNumberForBandMap As Integer
     Public QTCRequest_Auto As Boolean
 
+    ' The help pages and the download library, on the hosts the code names elsewhere.
     Public CYRETECUrlPrefix As String
-    Public CYRETECHelpPrefix As String
-    Public CYRETECLibPrefix As String
+    Public CYRETECHelpPrefix As String = "https://loggerdocs.example/"
+    Public CYRETECLibPrefix As String = "https://downloads.example/"
     Public IsReverseCw() As Boolean
     Public EWFreqTuningIndicator As Boolean
     Public IsDontSetRunBox As Boolean

@@ -29,7 +29,7 @@ Partial Module DBSupport
     End Sub
 
     Public Sub Upgrade9adx(Optional ByVal Force As Boolean = False)
-        UpgradeLookupFromResource("_9ADX", Force)
+        UpgradeLookupFromResource("9ADX", Force)
     End Sub
 
     Public Sub UpgradeYudx(Optional ByVal Force As Boolean = False)

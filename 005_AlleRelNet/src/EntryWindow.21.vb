@@ -623,6 +623,11 @@ files that you want to preserve to the new location.
 
     Public Sub SetCallFrameTextAndColor(ByRef p As PacketSpot, noSCP As Boolean, Optional useCachedMultCount As Boolean = True)
         Dim ctmp As Short
+        ' No spot at the frequency: the frame empties.
+        If p Is Nothing Then
+            SetCallFrame("", Nothing, False, noSCP)
+            Return
+        End If
         ' Dupe status wins over mult status. Otherwise a count above one gives the multi-mult
         ' color, exactly one gives the mult color, and an unworkable spot gets the dupe color.
         If p.IsDupe Then

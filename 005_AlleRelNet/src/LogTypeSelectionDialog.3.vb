@@ -302,8 +302,8 @@ Partial Friend Class LogTypeSelectionDialog
     Private Sub LogTypeCombo_SelectedIndexChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles LogTypeCombo.SelectedIndexChanged
         Try
             ' Selection changes are ignored until formload is set, since the contest table may not
-            ' yet be filled.
-            If Not formload Then Exit Sub
+            ' yet be filled, and while no contest is selected.
+            If Not formload OrElse LogTypeCombo.SelectedIndex < 0 Then Exit Sub
 
             ' The combo index is used directly as the row index, so the combo items must be in the
             ' same order as dtContests; DispName is indexed the same way.

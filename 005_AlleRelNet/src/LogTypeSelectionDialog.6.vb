@@ -25,8 +25,9 @@ Partial Friend Class LogTypeSelectionDialog
         Dim SizeOfText As New SizeF()
         ' Ten M's set the item height and the abbreviation column width.
         SizeOfText = e.Graphics.MeasureString("MMMMMMMMMM", AppStyles.SmallFont)
-        LogTypeCombo.ItemHeight = SizeOfText.Height
-        LogTypeCombo.DropDownWidth = 550
+        ' Set only on a change: Mono repaints the box on every set, which would draw this item again.
+        If LogTypeCombo.ItemHeight <> CInt(SizeOfText.Height) Then LogTypeCombo.ItemHeight = SizeOfText.Height
+        If LogTypeCombo.DropDownWidth <> 550 Then LogTypeCombo.DropDownWidth = 550
 
         e.DrawBackground()
         ' Draw the background even when no item is being drawn (index -1).
