@@ -151,8 +151,8 @@ Public NotInheritable Class SharedLib
     ''' </summary>
     Private Shared Function ShortenFilePathsForErrorLog(ByVal s As String) As String
         Const devFolder As String = "C:\Users\DevUser\Documents\Visual Studio 2010\Projects\TeamFoundationServer\CYRETEC Logger on .NET"
-        s = SharedCode.ReplaceWithStringComparison(s, devFolder & "\CYRETEC ", "", StringComparison.InvariantCultureIgnoreCase)
-        Return SharedCode.ReplaceWithStringComparison(s, devFolder, "...", StringComparison.InvariantCultureIgnoreCase)
+        s = SharedCode.ReplaceWithStringComparison(s, devFolder & "\CYRETEC ", "", StringComparison.OrdinalIgnoreCase)
+        Return SharedCode.ReplaceWithStringComparison(s, devFolder, "...", StringComparison.OrdinalIgnoreCase)
     End Function
 
     ''' <summary>

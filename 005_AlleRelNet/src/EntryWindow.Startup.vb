@@ -21,6 +21,8 @@ Partial Public Class EntryWindow
             For i As Integer = 0 To 20
                 RotorFormInstance(i) = New RotorForm
             Next
+            ' The radios are set up (ports opened, or manual mode) before the bandmaps that show them.
+            SetUpRadiosAndBandmaps()
             For radio As Integer = 1 To 2
                 If IsWindowOpen("GraphicalBandmap " & radio) Then OpenBandmap(radio)
             Next
