@@ -58,7 +58,8 @@ Private Sub Exchange1Text_LostFocus(ByVal sender As Object, ByVal e As System.Ev
 End Sub
 
 Private Sub Exchange1Text_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Exchange1Text.TextChanged
-    DoWhileSuspendLayout(Me, AddressOf RaiseReadyForSuperCheckPartialEvent)
+    ' The typed exchange goes to the contact and the contest, which also feeds the check window.
+    DoWhileSuspendLayout(Me, AddressOf ProcessExchange1Change)
 End Sub
 
 Private Sub Exchange1Text_gotfocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Exchange1Text.GotFocus
