@@ -5,53 +5,39 @@
 ''' the program sets it at start from the [Tracing] section of its INI file.
 ''' </summary>
 Public NotInheritable Class CYRETECTracer
-    Private Shared ReadOnly source As New TraceSource("CYRETECTracer", SourceLevels.All)
-    Public Shared Property Enabled As Boolean
-    Public Shared Sub Information(format As String, ParamArray args As Object())
-        TraceWriter.Write(source, Enabled, TraceEventType.Information, format, args)
-    End Sub
-    Public Shared Sub Warning(format As String, ParamArray args As Object())
-        TraceWriter.Write(source, Enabled, TraceEventType.Warning, format, args)
-    End Sub
-    Public Shared Sub [Error](format As String, ParamArray args As Object())
-        TraceWriter.Write(source, Enabled, TraceEventType.Error, format, args)
-    End Sub
+    Inherits CYRETECTracerBase(Of CYRETECTracer)
 End Class
 
 Public NotInheritable Class CYRETECPerformanceTracer
-    Private Shared ReadOnly source As New TraceSource("CYRETECPerformanceTracer", SourceLevels.All)
-    Public Shared Property Enabled As Boolean
-    Public Shared Sub Information(format As String, ParamArray args As Object())
-        TraceWriter.Write(source, Enabled, TraceEventType.Information, format, args)
-    End Sub
-    Public Shared Sub Warning(format As String, ParamArray args As Object())
-        TraceWriter.Write(source, Enabled, TraceEventType.Warning, format, args)
-    End Sub
-    Public Shared Sub [Error](format As String, ParamArray args As Object())
-        TraceWriter.Write(source, Enabled, TraceEventType.Error, format, args)
-    End Sub
+    Inherits CYRETECTracerBase(Of CYRETECPerformanceTracer)
 End Class
 
 Public NotInheritable Class CYRETECSqlitePerformanceTracer
-    Private Shared ReadOnly source As New TraceSource("CYRETECSqlitePerformanceTracer", SourceLevels.All)
-    Public Shared Property Enabled As Boolean
-    Public Shared Sub Information(format As String, ParamArray args As Object())
-        TraceWriter.Write(source, Enabled, TraceEventType.Information, format, args)
-    End Sub
-    Public Shared Sub Warning(format As String, ParamArray args As Object())
-        TraceWriter.Write(source, Enabled, TraceEventType.Warning, format, args)
-    End Sub
-    Public Shared Sub [Error](format As String, ParamArray args As Object())
-        TraceWriter.Write(source, Enabled, TraceEventType.Error, format, args)
-    End Sub
+    Inherits CYRETECTracerBase(Of CYRETECSqlitePerformanceTracer)
 End Class
 
-Friend Module TraceWriter
-    Sub Write(source As TraceSource, enabled As Boolean, eventType As TraceEventType, format As String, args As Object())
+''' <summary>
+''' What the three tracers share; each closed type (one per tracer) has its own source, named after
+''' the tracer class, and its own Enabled.
+''' </summary>
+Public MustInherit Class CYRETECTracerBase(Of TTracer)
+    Private Shared ReadOnly source As New TraceSource(GetType(TTracer).Name, SourceLevels.All)
+    Public Shared Property Enabled As Boolean
+    Public Shared Sub Information(format As String, ParamArray args As Object())
+        Write(TraceEventType.Information, format, args)
+    End Sub
+    Public Shared Sub Warning(format As String, ParamArray args As Object())
+        Write(TraceEventType.Warning, format, args)
+    End Sub
+    Public Shared Sub [Error](format As String, ParamArray args As Object())
+        Write(TraceEventType.Error, format, args)
+    End Sub
+
+    Private Shared Sub Write(eventType As TraceEventType, format As String, args As Object())
         ' Without arguments the text is written as it is, so braces in a message need no escaping.
-        If enabled Then
+        If Enabled Then
             source.TraceEvent(eventType, 0, If(args Is Nothing OrElse args.Length = 0, format, String.Format(format, args)))
             source.Flush()
         End If
     End Sub
-End Module
+End Class

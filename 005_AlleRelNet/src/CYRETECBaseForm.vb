@@ -79,5 +79,21 @@ Public Class CYRETECBaseForm
         _isCounted = False
         MyBase.OnFormClosed(e)
     End Sub
+
+    ''' <summary>
+    ''' Fills a two-column table with a caption and a text box per field (fields(i, 0) names the
+    ''' box, fields(i, 1) is its caption) and returns the boxes in field order.
+    ''' </summary>
+    Protected Shared Function AddFieldRows(ByVal table As TableLayoutPanel, ByVal fields As String(,)) As List(Of TextBox)
+        Dim boxes As New List(Of TextBox)
+        For i As Integer = 0 To fields.GetLength(0) - 1
+            table.RowStyles.Add(New RowStyle(SizeType.AutoSize))
+            table.Controls.Add(New Label With {.Text = fields(i, 1), .AutoSize = True, .Anchor = AnchorStyles.Left}, 0, i)
+            Dim tb As New TextBox With {.Name = fields(i, 0) & "Text", .Dock = DockStyle.Fill}
+            boxes.Add(tb)
+            table.Controls.Add(tb, 1, i)
+        Next
+        Return boxes
+    End Function
 End Class
 End Namespace

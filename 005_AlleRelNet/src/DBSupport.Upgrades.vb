@@ -72,8 +72,7 @@ Partial Module DBSupport
     ''' The King of Spain contest checks provinces against the CNCW lists.
     ''' </summary>
     Public Sub UpgradeKINGEA(Optional ByVal Force As Boolean = False)
-        UpgradeLookupFromResource("cncw", Force)
-        UpgradeLookupFromResource("cncw_hq", Force)
+        UpgradeCNCW(Force)
     End Sub
 
     Public Sub UpgradeNAUR(Optional ByVal Force As Boolean = False)

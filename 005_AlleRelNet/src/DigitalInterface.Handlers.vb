@@ -372,34 +372,35 @@ Partial Public Class DigitalInterface
         Next
     End Sub
 
+    ''' <summary>
+    ''' A TNC menu choice (the number in the item's Tag): stored under settingName, ticked among its
+    ''' items and sent to the TNC when one is open. The multi-RX window's TNC menu uses it too.
+    ''' </summary>
+    Friend Shared Sub ChooseTNCSetting(ByVal settingName As String, ByVal items() As ToolStripMenuItem, ByVal sender As Object, ByVal tnc As Dxp38TNC, ByVal send As Action(Of Dxp38TNC))
+        Dim index As Integer = CInt(Val(CType(sender, ToolStripItem).Tag))
+        SaveCYRETECSetting(settingName, index)
+        TickOne(items, index)
+        If tnc IsNot Nothing Then send(tnc)
+    End Sub
+
     Private Sub mnuTNCTuningInd_Click(sender As Object, e As EventArgs) Handles mnuTNCTuningInd0.Click, mnuTNCTuningInd1.Click
-        SaveCYRETECSetting("DXP38TuningInd", RXIndex(sender))
-        TickOne({mnuTNCTuningInd0, mnuTNCTuningInd1}, RXIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetTuningInd()
+        ChooseTNCSetting("DXP38TuningInd", {mnuTNCTuningInd0, mnuTNCTuningInd1}, sender, DXP38, Sub(t) t.SetTuningInd())
     End Sub
 
     Private Sub mnuTNCEchoControl_Click(sender As Object, e As EventArgs) Handles mnuTNCEchoControl0.Click, mnuTNCEchoControl1.Click
-        SaveCYRETECSetting("DXP38Echo", RXIndex(sender))
-        TickOne({mnuTNCEchoControl0, mnuTNCEchoControl1}, RXIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetEcho()
+        ChooseTNCSetting("DXP38Echo", {mnuTNCEchoControl0, mnuTNCEchoControl1}, sender, DXP38, Sub(t) t.SetEcho())
     End Sub
 
     Private Sub mnuTNCTonesControl_Click(sender As Object, e As EventArgs) Handles mnuTNCTonesControl0.Click, mnuTNCTonesControl1.Click
-        SaveCYRETECSetting("DXP38NorInvTones", RXIndex(sender))
-        TickOne({mnuTNCTonesControl0, mnuTNCTonesControl1}, RXIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetToneSense()
+        ChooseTNCSetting("DXP38NorInvTones", {mnuTNCTonesControl0, mnuTNCTonesControl1}, sender, DXP38, Sub(t) t.SetToneSense())
     End Sub
 
     Private Sub mnuTNCRFGain_Click(sender As Object, e As EventArgs) Handles mnuTNCRFGain0.Click, mnuTNCRFGain1.Click, mnuTNCRFGain2.Click
-        SaveCYRETECSetting("DXP38RFGain", RXIndex(sender))
-        TickOne({mnuTNCRFGain0, mnuTNCRFGain1, mnuTNCRFGain2}, RXIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetRFGain()
+        ChooseTNCSetting("DXP38RFGain", {mnuTNCRFGain0, mnuTNCRFGain1, mnuTNCRFGain2}, sender, DXP38, Sub(t) t.SetRFGain())
     End Sub
 
     Private Sub mnuTNCSetFilterWidth_Click(sender As Object, e As EventArgs) Handles mnuTNCSetFilterWidth0.Click, mnuTNCSetFilterWidth1.Click, mnuTNCSetFilterWidth2.Click
-        SaveCYRETECSetting("DXP38FilterWidth", RXIndex(sender))
-        TickOne({mnuTNCSetFilterWidth0, mnuTNCSetFilterWidth1, mnuTNCSetFilterWidth2}, RXIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetFilterWidth()
+        ChooseTNCSetting("DXP38FilterWidth", {mnuTNCSetFilterWidth0, mnuTNCSetFilterWidth1, mnuTNCSetFilterWidth2}, sender, DXP38, Sub(t) t.SetFilterWidth())
     End Sub
 
     Private Sub mnuTNCTX_Click(sender As Object, e As EventArgs) Handles mnuTNCTX.Click

@@ -141,23 +141,27 @@ Partial Public Class DigitalInterface
         SetupInterfaceMenu()
         Select Case MyInterfacenr
             Case 2
-                PSKEngine2 = New PSKEngine()
-                PSKEngine2.InitHostForm(Me, 2, 2)
-                PSKEngine2.Show()
-                PSKEngine2.myName = "PSKEngine2"
-                PSKEngine2.Name = "PSKEngine2"
+                StartPSKEngine(PSKEngine2, 2)
                 PSKLoaded2 = True
             Case Else
-                PSKEngine1 = New PSKEngine()
-                PSKEngine1.InitHostForm(Me, 1, 1)
-                PSKEngine1.Show()
-                PSKEngine1.myName = "PSKEngine1"
-                PSKEngine1.Name = "PSKEngine1"
+                StartPSKEngine(PSKEngine1, 1)
                 PSKLoaded1 = True
         End Select
         LoadPSKini()
         Text = "DI" & MyInterfacenr & " - MMVARI"
         LOADING = False
+    End Sub
+
+    ''' <summary>
+    ''' Makes the MMVARI engine window of interface nr into engine (the module's PSKEngine1 or
+    ''' PSKEngine2, set before the window starts) and shows it, named "PSKEngine" and the number.
+    ''' </summary>
+    Private Sub StartPSKEngine(ByRef engine As PSKEngine, ByVal nr As Short)
+        engine = New PSKEngine()
+        engine.InitHostForm(Me, nr, nr)
+        engine.Show()
+        engine.myName = "PSKEngine" & nr
+        engine.Name = "PSKEngine" & nr
     End Sub
 
     ''' <summary>

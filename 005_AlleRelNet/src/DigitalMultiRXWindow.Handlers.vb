@@ -160,44 +160,25 @@ Partial Public Class DigitalMultiRXWindow
         SendInitString(If(ReaderMode, "DICWTNCInitString" & MyRXWindowNumber, "DIRXWindowTNCInitString" & MyRXid))
     End Sub
 
-    Private Shared Function TagIndex(ByVal sender As Object) As Integer
-        Return CInt(Val(CType(sender, ToolStripItem).Tag))
-    End Function
-
-    Private Shared Sub TickOne(ByVal items() As ToolStripMenuItem, ByVal index As Integer)
-        For i As Integer = 0 To items.Length - 1
-            items(i).Checked = (i = index)
-        Next
-    End Sub
-
+    ' The TNC menu choices: stored, ticked and sent by the one routine the digital interface's menu uses.
     Private Sub mnuTNCTuningInd_Click(sender As Object, e As EventArgs) Handles mnuTNCTuningInd0.Click, mnuTNCTuningInd1.Click
-        SaveCYRETECSetting("DXP38TuningInd", TagIndex(sender))
-        TickOne({mnuTNCTuningInd0, mnuTNCTuningInd1}, TagIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetTuningInd()
+        DigitalInterface.ChooseTNCSetting("DXP38TuningInd", {mnuTNCTuningInd0, mnuTNCTuningInd1}, sender, DXP38, Sub(t) t.SetTuningInd())
     End Sub
 
     Private Sub mnuTNCEchoControl_Click(sender As Object, e As EventArgs) Handles mnuTNCEchoControl0.Click, mnuTNCEchoControl1.Click
-        SaveCYRETECSetting("DXP38Echo", TagIndex(sender))
-        TickOne({mnuTNCEchoControl0, mnuTNCEchoControl1}, TagIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetEcho()
+        DigitalInterface.ChooseTNCSetting("DXP38Echo", {mnuTNCEchoControl0, mnuTNCEchoControl1}, sender, DXP38, Sub(t) t.SetEcho())
     End Sub
 
     Private Sub mnuTNCTonesControl_Click(sender As Object, e As EventArgs) Handles mnuTNCTonesControl0.Click, mnuTNCTonesControl1.Click
-        SaveCYRETECSetting("DXP38NorInvTones", TagIndex(sender))
-        TickOne({mnuTNCTonesControl0, mnuTNCTonesControl1}, TagIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetToneSense()
+        DigitalInterface.ChooseTNCSetting("DXP38NorInvTones", {mnuTNCTonesControl0, mnuTNCTonesControl1}, sender, DXP38, Sub(t) t.SetToneSense())
     End Sub
 
     Private Sub mnuTNCRFGain_Click(sender As Object, e As EventArgs) Handles mnuTNCRFGain0.Click, mnuTNCRFGain1.Click, mnuTNCRFGain2.Click
-        SaveCYRETECSetting("DXP38RFGain", TagIndex(sender))
-        TickOne({mnuTNCRFGain0, mnuTNCRFGain1, mnuTNCRFGain2}, TagIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetRFGain()
+        DigitalInterface.ChooseTNCSetting("DXP38RFGain", {mnuTNCRFGain0, mnuTNCRFGain1, mnuTNCRFGain2}, sender, DXP38, Sub(t) t.SetRFGain())
     End Sub
 
     Private Sub mnuTNCSetFilterWidth_Click(sender As Object, e As EventArgs) Handles mnuTNCSetFilterWidth0.Click, mnuTNCSetFilterWidth1.Click, mnuTNCSetFilterWidth2.Click
-        SaveCYRETECSetting("DXP38FilterWidth", TagIndex(sender))
-        TickOne({mnuTNCSetFilterWidth0, mnuTNCSetFilterWidth1, mnuTNCSetFilterWidth2}, TagIndex(sender))
-        If DXP38 IsNot Nothing Then DXP38.SetFilterWidth()
+        DigitalInterface.ChooseTNCSetting("DXP38FilterWidth", {mnuTNCSetFilterWidth0, mnuTNCSetFilterWidth1, mnuTNCSetFilterWidth2}, sender, DXP38, Sub(t) t.SetFilterWidth())
     End Sub
 
     Private Sub mnuTNCReset_Click(sender As Object, e As EventArgs) Handles mnuTNCReset.Click

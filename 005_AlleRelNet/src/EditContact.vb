@@ -22,19 +22,13 @@ Public Class EditContact
         {"QTH", "QTH"}, {"GridSquare", "Grid"}, {"Power", "Power"}, {"Exchange1", "Exchange"},
         {"MiscText", "Misc"}, {"Comment", "Comment"}}
 
-    Private ReadOnly Boxes As New List(Of TextBox)
+    Private ReadOnly Boxes As List(Of TextBox)
     Private OldTimestamp As Date
     Private OldCall As String = ""
 
     Public Sub New()
         InitializeComponent()
-        For i As Integer = 0 To Fields.GetLength(0) - 1
-            FieldTable.RowStyles.Add(New RowStyle(SizeType.AutoSize))
-            FieldTable.Controls.Add(New Label With {.Text = Fields(i, 1), .AutoSize = True, .Anchor = AnchorStyles.Left}, 0, i)
-            Dim tb As New TextBox With {.Name = Fields(i, 0) & "Text", .Dock = DockStyle.Fill}
-            Boxes.Add(tb)
-            FieldTable.Controls.Add(tb, 1, i)
-        Next
+        Boxes = AddFieldRows(FieldTable, Fields)
     End Sub
 
     Private Sub EditContact_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load

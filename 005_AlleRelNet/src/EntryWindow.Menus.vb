@@ -368,11 +368,12 @@ Partial Public Class EntryWindow
         ShowReport(Runs(If(IsMultiUser, Environment.MachineName, "")))
     End Sub
 
-    ''' <summary>A text report in a message window.</summary>
-    Private Sub ShowReport(ByVal aText As String)
+    ''' <summary>A text report in a message window (titled aTitle when one is given).</summary>
+    Private Sub ShowReport(ByVal aText As String, Optional ByVal aTitle As String = Nothing)
         Try
             Dim report As New MsgForm
             report.MessageText.Text = aText
+            If aTitle IsNot Nothing Then report.Text = aTitle
             report.Show()
         Catch ex As Exception
             HandleError(ex)
@@ -711,10 +712,7 @@ Partial Public Class EntryWindow
 
     Private Sub mnu_HelpShowErrorLog_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnu_HelpShowErrorLog.Click
         Try
-            Dim report As New MsgForm
-            report.MessageText.Text = If(IO.File.Exists(FilePathMgr.LogErrorTxt.FilePath), IO.File.ReadAllText(FilePathMgr.LogErrorTxt.FilePath), "")
-            report.Text = FilePathMgr.LogErrorTxt.FilePath
-            report.Show()
+            ShowReport(If(IO.File.Exists(FilePathMgr.LogErrorTxt.FilePath), IO.File.ReadAllText(FilePathMgr.LogErrorTxt.FilePath), ""), FilePathMgr.LogErrorTxt.FilePath)
         Catch ex As Exception
             HandleError(ex)
         End Try

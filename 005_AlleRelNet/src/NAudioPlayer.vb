@@ -50,16 +50,17 @@ Public NotInheritable Class NAudioPlayer
 
 #Region "Devices"
     Private Shared Function OutputDeviceCount() As Integer
-        Try
-            Return WaveOut.DeviceCount
-        Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
-            Return 0
-        End Try
+        Return DeviceCount(Function() WaveOut.DeviceCount)
     End Function
 
     Private Shared Function InputDeviceCount() As Integer
+        Return DeviceCount(Function() WaveIn.DeviceCount)
+    End Function
+
+    ''' <summary>The count the sound library gives, 0 where the system has none.</summary>
+    Private Shared Function DeviceCount(ByVal count As Func(Of Integer)) As Integer
         Try
-            Return WaveIn.DeviceCount
+            Return count()
         Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
             Return 0
         End Try
@@ -67,18 +68,17 @@ Public NotInheritable Class NAudioPlayer
 
     ''' <summary>The output devices, comma-separated ("Default" when there is no sound card).</summary>
     Public Shared Function GetOutputDevices(ByVal kind As String) As String
-        Dim names As New List(Of String)
-        For i As Integer = 0 To OutputDeviceCount() - 1
-            names.Add(WaveOut.GetCapabilities(i).ProductName.Replace(",", " "))
-        Next
-        If names.Count = 0 Then names.Add("Default")
-        Return String.Join(",", names)
+        Return DeviceNames(OutputDeviceCount(), Function(i) WaveOut.GetCapabilities(i).ProductName)
     End Function
 
     Public Shared Function GetInputDevices(ByVal kind As String) As String
+        Return DeviceNames(InputDeviceCount(), Function(i) WaveIn.GetCapabilities(i).ProductName)
+    End Function
+
+    Private Shared Function DeviceNames(ByVal count As Integer, ByVal productName As Func(Of Integer, String)) As String
         Dim names As New List(Of String)
-        For i As Integer = 0 To InputDeviceCount() - 1
-            names.Add(WaveIn.GetCapabilities(i).ProductName.Replace(",", " "))
+        For i As Integer = 0 To count - 1
+            names.Add(productName(i).Replace(",", " "))
         Next
         If names.Count = 0 Then names.Add("Default")
         Return String.Join(",", names)

@@ -96,12 +96,7 @@ Partial Public Class NetworkStatus
     End Sub
 
     Private Sub NetworkTabs_DrawItem(sender As Object, e As DrawItemEventArgs) Handles NetworkTabs.DrawItem
-        Dim selected As Boolean = (e.Index = NetworkTabs.SelectedIndex)
-        Using back As New SolidBrush(If(selected, BackColor, ControlPaint.Dark(BackColor, 0.05!)))
-            e.Graphics.FillRectangle(back, e.Bounds)
-        End Using
-        TextRenderer.DrawText(e.Graphics, NetworkTabs.TabPages(e.Index).Text, NetworkTabs.Font, e.Bounds, ForeColor,
-                              TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        DrawTabCaption(NetworkTabs, e, BackColor, ForeColor)
     End Sub
 
     ''' <summary>The run this computer is on (Run1 or Run2/Mult) is framed in the mult colour.</summary>

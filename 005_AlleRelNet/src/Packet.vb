@@ -175,12 +175,7 @@ Friend NotInheritable Class Packet
                                                    ByVal qsx As Double, ByVal aSpotter As String, Optional ByVal IsWorked As Boolean = False,
                                                    Optional ByVal IsSendToNetwork As Boolean = False, Optional ByVal ct As Contact = Nothing,
                                                    Optional ByVal IsCallStackCall As Boolean = False)
-        Dim ps As PacketSpot = NewSpot(aCall, ts, aFreq, aComment, qsx, aSpotter, ct)
-        ps.Source = If(IsCallStackCall, "call stack", "local spot")
-        HandOn({ps})
-        If IsSendToNetwork AndAlso IsMultiUser AndAlso MultiOpMgr IsNot Nothing Then
-            MultiOpMgr.AddSpot(aCall, uTS(ts), aFreq, aComment, qsx, aSpotter, IsWorked)
-        End If
+        AddRow(aCall, ts, aFreq, aComment, qsx, aSpotter, IsWorked, IsSendToNetwork, ct, If(IsCallStackCall, "call stack", "local spot"), True)
     End Sub
 
     ''' <summary>
@@ -191,9 +186,19 @@ Friend NotInheritable Class Packet
                                                  ByVal qsx As Double, ByVal aSpotter As String, Optional ByVal IsWorked As Boolean = False,
                                                  Optional ByVal IsSendToNetwork As Boolean = False, Optional ByVal ct As Contact = Nothing,
                                                  Optional ByVal IsCallStackCall As Boolean = False)
+        AddRow(aCall, ts, aFreq, aComment, qsx, aSpotter, IsWorked, IsSendToNetwork, ct, "network", False)
+    End Sub
+
+    ''' <summary>
+    ''' The spot from source, handed on now (immediate) or with the next batch, and passed to the
+    ''' network's other stations when IsSendToNetwork is set on a networked station.
+    ''' </summary>
+    Private Shared Sub AddRow(ByVal aCall As String, ByVal ts As Date, ByVal aFreq As Double, ByVal aComment As String,
+                              ByVal qsx As Double, ByVal aSpotter As String, ByVal IsWorked As Boolean, ByVal IsSendToNetwork As Boolean,
+                              ByVal ct As Contact, ByVal source As String, ByVal immediate As Boolean)
         Dim ps As PacketSpot = NewSpot(aCall, ts, aFreq, aComment, qsx, aSpotter, ct)
-        ps.Source = "network"
-        Enqueue(ps)
+        ps.Source = source
+        If immediate Then HandOn({ps}) Else Enqueue(ps)
         If IsSendToNetwork AndAlso IsMultiUser AndAlso MultiOpMgr IsNot Nothing Then
             MultiOpMgr.AddSpot(aCall, uTS(ts), aFreq, aComment, qsx, aSpotter, IsWorked)
         End If

@@ -279,12 +279,7 @@ Partial Module SharedCode
                 If instField IsNot Nothing AndAlso Integer.TryParse(key, number) Then instField.SetValue(w, Convert.ChangeType(number, instField.FieldType))
             End If
         End If
-        If Not w.Visible Then w.Show()
-        If w.WindowState = FormWindowState.Minimized Then w.WindowState = FormWindowState.Normal
-        If activate Then
-            w.BringToFront()
-            w.Activate()
-        End If
+        ShowRestored(w, activate)
         Return w
     End Function
 
@@ -301,14 +296,32 @@ Partial Module SharedCode
             End If
             w = CType(Activator.CreateInstance(formType), Form)
         End If
+        ShowRestored(w, activate)
+        Return w
+    End Function
+
+    ''' <summary>
+    ''' Draws a tab's caption, centred, for a tab control drawn by its owner: the selected tab in the
+    ''' window's back colour, the others a shade darker.
+    ''' </summary>
+    Public Sub DrawTabCaption(ByVal tabs As TabControl, ByVal e As DrawItemEventArgs, ByVal backColor As Color, ByVal foreColor As Color)
+        Dim selected As Boolean = (e.Index = tabs.SelectedIndex)
+        Using back As New SolidBrush(If(selected, backColor, ControlPaint.Dark(backColor, 0.05!)))
+            e.Graphics.FillRectangle(back, e.Bounds)
+        End Using
+        TextRenderer.DrawText(e.Graphics, tabs.TabPages(e.Index).Text, tabs.Font, e.Bounds, foreColor,
+                              TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+    End Sub
+
+    ''' <summary>Shows the window, restored if it was minimized, and brings it to the front when activate is set.</summary>
+    Private Sub ShowRestored(ByVal w As Form, ByVal activate As Boolean)
         If Not w.Visible Then w.Show()
         If w.WindowState = FormWindowState.Minimized Then w.WindowState = FormWindowState.Normal
         If activate Then
             w.BringToFront()
             w.Activate()
         End If
-        Return w
-    End Function
+    End Sub
 
     ''' <summary>
     ''' The handle of the first top-level window whose title contains the text (or equals it, with

@@ -437,12 +437,7 @@ Partial Public Class SpectrumWindow
     End Sub
 
     Private Sub SpectrumTab_DrawItem(sender As Object, e As DrawItemEventArgs) Handles SpectrumTab.DrawItem
-        Dim selected As Boolean = (e.Index = SpectrumTab.SelectedIndex)
-        Using back As New SolidBrush(If(selected, BackColor, ControlPaint.Dark(BackColor, 0.05!)))
-            e.Graphics.FillRectangle(back, e.Bounds)
-        End Using
-        TextRenderer.DrawText(e.Graphics, SpectrumTab.TabPages(e.Index).Text, SpectrumTab.Font, e.Bounds, ForeColor,
-                              TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        DrawTabCaption(SpectrumTab, e, BackColor, ForeColor)
     End Sub
 
     Private Sub FontSizer_ValueChanged(sender As Object, e As EventArgs) Handles FontSizer.ValueChanged

@@ -319,17 +319,21 @@ Partial Public Class SpectrumWindow
 
     ''' <summary>The receiver passband above the dial frequency, in kHz (below for LSB).</summary>
     Private Function BandwidthSpacingAbove() As Double
-        Select Case Radio.Mode
-            Case "USB" : Return SpectrumData.CQSSBWidth()
-            Case "LSB" : Return 0
-            Case Else : Return If(Radio.IsBandwidthNarrow, 0.125, 0.25)
-        End Select
+        Return BandwidthSpacing("USB", "LSB")
     End Function
 
     Private Function BandwidthSpacingBelow() As Double
+        Return BandwidthSpacing("LSB", "USB")
+    End Function
+
+    ''' <summary>
+    ''' The passband on one side of the dial: the SSB width in the mode whose sideband lies there,
+    ''' none in the other sideband, the narrow or wide half-width in any other mode.
+    ''' </summary>
+    Private Function BandwidthSpacing(ByVal sidebandHere As String, ByVal sidebandThere As String) As Double
         Select Case Radio.Mode
-            Case "LSB" : Return SpectrumData.CQSSBWidth()
-            Case "USB" : Return 0
+            Case sidebandHere : Return SpectrumData.CQSSBWidth()
+            Case sidebandThere : Return 0
             Case Else : Return If(Radio.IsBandwidthNarrow, 0.125, 0.25)
         End Select
     End Function

@@ -11,17 +11,11 @@ Public Class StationDialog
         {"State", "State"}, {"Zip", "Zip"}, {"Country", "Country"}, {"GridSquare", "Grid Square"},
         {"ARRLSection", "Section"}, {"CQZone", "CQ Zone"}, {"IARUZone", "ITU Zone"}, {"Club", "Club"}}
 
-    Private ReadOnly Boxes As New List(Of TextBox)
+    Private ReadOnly Boxes As List(Of TextBox)
 
     Public Sub New()
         InitializeComponent()
-        For i As Integer = 0 To Fields.GetLength(0) - 1
-            FieldTable.RowStyles.Add(New RowStyle(SizeType.AutoSize))
-            FieldTable.Controls.Add(New Label With {.Text = Fields(i, 1), .AutoSize = True, .Anchor = AnchorStyles.Left}, 0, i)
-            Dim tb As New TextBox With {.Name = Fields(i, 0) & "Text", .Dock = DockStyle.Fill}
-            Boxes.Add(tb)
-            FieldTable.Controls.Add(tb, 1, i)
-        Next
+        Boxes = AddFieldRows(FieldTable, Fields)
     End Sub
 
     Private Sub StationDialog_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
