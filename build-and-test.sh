@@ -10,6 +10,8 @@ sh stubs/sdr/build.sh
 dotnet build AlleRel.sln -nologo -v q
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: *//')
 runner="$packages/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe"
+# the logger's paths hold backslashes: as its start command, the tests run with MONO_IOMAP=all
+export MONO_IOMAP=all
 run=(mono)
 if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then run=(xvfb-run -a mono); fi
 status=0

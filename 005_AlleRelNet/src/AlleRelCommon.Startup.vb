@@ -121,13 +121,14 @@ Partial Module AlleRelCommon
 
     ''' <summary>
     ''' The rest of the start once the main entry window is loading: the log database's own setup
-    ''' (settings import, station row, contest list, country prefixes), the saved preferences, the
-    ''' contest to work, then the broadcast interface (it reads its settings and the main window's
-    ''' score timer).
+    ''' (settings import, station row, contest list, country prefixes), the sub-band tables, the
+    ''' saved preferences, the contest to work, then the broadcast interface (it reads its settings
+    ''' and the main window's score timer).
     ''' </summary>
     Public Sub Program_Initialize()
         Try
             Database_Initialize()
+            LoadBands()
             ReadSettings()
             ChooseAContest()
             N1MMIF.Initialize()

@@ -1,0 +1,123 @@
+Imports System.Data.SQLite
+Imports System.Windows.Forms
+
+''' <summary>The jobs of the main entry window, driven through its own handlers on its thread.</summary>
+<Collection("Logger")>
+Public Class EntryWindowTests
+    Private ReadOnly logger As StartedLogger
+    Private ReadOnly w As EntryWindow
+
+    Public Sub New(logger As StartedLogger)
+        Me.logger = logger
+        w = logger.Window
+    End Sub
+
+    ''' <summary>The call typed into the call box and Enter pressed (no ESM: Enter logs).</summary>
+    Private Sub EnterCall(ByVal aCall As String)
+        logger.OnUi(Sub()
+                        w.CallSign.Text = aCall
+                        w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                    End Sub)
+    End Sub
+
+    ''' <summary>The serial numbers the call was logged with in the current contest.</summary>
+    Private Function SerialsOf(ByVal aCall As String) As List(Of Integer)
+        Dim serials As New List(Of Integer)
+        Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", aCall), New SQLiteParameter("@NR", Station.CurrentContestInstance.ContestNR)}
+        Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery("Select SentNr from DXLOG where Call = @Call and ContestNr = @NR", p)
+            While rdr.Read()
+                serials.Add(CInt(rdr("SentNr")))
+            End While
+        End Using
+        Return serials
+    End Function
+
+    <Fact>
+    Public Sub EnterInTheCallBoxLogsTheContactWithTheNextSerialNumber()
+        EnterCall("K1ABC")
+        ' The first contact of a fresh log (the only test that logs) is number 1.
+        Assert.Equal(1, Assert.Single(SerialsOf("K1ABC")))
+        ' The window is wiped for the next contact, which gets the next number.
+        Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
+        EnterCall("W1AW")
+        Assert.Equal(2, Assert.Single(SerialsOf("W1AW")))
+
+        ' The contest rules refuse a call with a "?" unless forced: nothing is logged.
+        EnterCall("K1A?")
+        Assert.Empty(SerialsOf("K1A?"))
+        Assert.Equal("K1A?", logger.OnUi(Function() w.CallSign.Text))
+        logger.OnUi(Sub() w.CallSign.Text = "")
+    End Sub
+
+    <Fact>
+    Public Sub TheCheckWindowListsTheMasterCallsMatchingTheCallBeingTyped()
+        logger.OnUi(Sub() w.mnu_WindowCheck.PerformClick())
+        Dim check As SuperCheckPartial = logger.OnUi(Function() Application.OpenForms.OfType(Of SuperCheckPartial).Single)
+        Try
+            logger.OnUi(Sub() w.CallSign.Text = "W1A")
+            Dim results = Function() check.Controls.OfType(Of RichTextBox).Single.Text.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+            ' The exact match first, then the call one letter off; the other master calls are too far.
+            Dim expected As String() = {"W1AW", "W1MX"}
+            Assert.True(logger.WaitFor(Function() results().SequenceEqual(expected)), "the check window shows: " & String.Join(" ", logger.OnUi(results)))
+        Finally
+            logger.OnUi(Sub()
+                            w.CallSign.Text = ""
+                            check.Close()
+                        End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>A cluster line as the cluster sends it, at the given UTC time.</summary>
+    Private Shared Function SpotLine(ByVal aCall As String, ByVal freq As String, ByVal at As Date) As String
+        Return "DX de K1TTT-#:    " & freq & "  " & aCall & "       CW 12 dB 25 WPM CQ      " & at.ToString("HHmm") & "Z" & vbCr & vbLf
+    End Function
+
+    <Fact>
+    Public Sub TheTelnetWindowTurnsSpotLinesIntoBandmapSpotsThatAgeOut()
+        logger.OnUi(Sub() w.mnu_WindowTelnet.PerformClick())
+        Dim telnet As TelnetClient = logger.OnUi(Function() Application.OpenForms.OfType(Of TelnetClient).Single)
+        Try
+            Dim now As Date = SharedCode.GMTNow()
+            Dim before As Integer = PacketManager.count
+            ' The lines as the cluster connection hands them to the window, in turn; an
+            ' announcement is no spot.
+            telnet.EnqueueReceivedPacketMessage("To ALL de K1TTT: 14025.0 is busy" & vbCr & vbLf)
+            telnet.EnqueueReceivedPacketMessage(SpotLine("DL1ABC", "14025.0", now))
+            telnet.EnqueueReceivedPacketMessage(SpotLine("DL2OLD", "14030.0", now.AddMinutes(-40)))
+            Dim spot = Function(aCall As String) PacketManager.AllSpots().FirstOrDefault(Function(ps) ps.CallSign = aCall)
+            Assert.True(logger.WaitFor(Function() spot("DL1ABC") IsNot Nothing AndAlso spot("DL2OLD") IsNot Nothing), "the spots did not reach the bandmap")
+            Assert.Equal(before + 2, PacketManager.count)
+            Dim ps1 As PacketSpot = spot("DL1ABC")
+            Assert.Equal((14025.0, "K1TTT", "CW", 14.0!), (ps1.Freq, ps1.Spotter, ps1.Mode, ps1.Band))
+
+            ' The entry window's spot timer ages spots out after MaxSpotAge minutes.
+            logger.OnUi(Sub() PacketManager.DeleteOldSpots(30, False))
+            Assert.Null(spot("DL2OLD"))
+            Assert.NotNull(spot("DL1ABC"))
+        Finally
+            logger.OnUi(Sub() telnet.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ASkinsColoursReachTheEntryWindowWhenTheyChange()
+        Dim skin As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserSkinsAndLayouts, "TestSkin.xml")
+        File.WriteAllText(skin, "<Styles><FormBackColor>#203040</FormBackColor></Styles>")
+        Dim raised As Integer = 0
+        Dim counter As ApplicationStyles.ColorsChangedEventHandler = Sub() raised += 1
+        AddHandler AppStyles.ColorsChanged, counter
+        Try
+            ' A fonts-only load leaves the colours alone.
+            logger.OnUi(Sub() AppStyles.LoadSkin(skin, "Fonts"))
+            Assert.Equal(0, raised)
+            logger.OnUi(Sub() AppStyles.LoadSkin(skin, "Colors"))
+            Assert.Equal(1, raised)
+            Assert.Equal(Color.FromArgb(&H20, &H30, &H40).ToArgb, logger.OnUi(Function() w.BackColor.ToArgb))
+            ' The same colours again change nothing, so the windows aren't redrawn.
+            logger.OnUi(Sub() AppStyles.LoadSkin(skin, "Colors"))
+            Assert.Equal(1, raised)
+        Finally
+            RemoveHandler AppStyles.ColorsChanged, counter
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,75 @@
+Imports System.Globalization
+Imports System.Threading
+
+''' <summary>
+''' The rules the jobs rest on: band lookups (spots, contacts, band maps), the tokenizers of the
+''' network messages and exchanges, the culture-free forms of dates and numbers the databases, the
+''' settings and the network carry.
+''' </summary>
+<Collection("Logger")>
+Public Class RulesTests
+
+    <Fact>
+    Public Sub BandsIncludeTheirEdgesAndNothingBeside()
+        Dim edges As (Low As Double, High As Double, Band As Single)() = {
+            (1800, 2000, 1.8!), (3500, 4000, 3.5!), (7000, 7300, 7), (10100, 10150, 10), (14000, 14350, 14),
+            (18068, 18168, 18), (21000, 21450, 21), (24890, 24990, 24), (28000, 29700, 28), (50000, 54000, 50), (144000, 148000, 144)}
+        For Each e In edges
+            Assert.Equal(e.Band, BandFor(e.Low))
+            Assert.Equal(e.Band, BandFor(e.High))
+            Assert.Equal(0!, BandFor(e.Low - 0.01))
+            Assert.Equal(0!, BandFor(e.High + 0.01))
+        Next
+        Assert.Equal(0.136!, BandFor(135.7))
+        Assert.Equal(400000000.0!, BandFor(400000000000.0))
+        Assert.Equal((1, 160), (BandIndexFor(1800), MeterBandFor(1800)))
+        Assert.Equal((13, 2), (BandIndexFor(144000), MeterBandFor(144000)))
+        ' A round name below the band's edge is no frequency of it.
+        Assert.Equal((0, 0), (BandIndexFor(10000), MeterBandFor(10000)))
+    End Sub
+
+    <Fact>
+    Public Sub ModeSegmentsOfABandComeFromTheLoadedBandTables()
+        ' The started program has loaded the standard segments (80 m: CW 3500-3600, SSB 3600-4000).
+        Assert.Equal((3500.0, 3600.0), (BandBottom(3550, "CW"), BandTop(3550, "CW")))
+        Assert.Equal((3600.0, 4000.0), (BandBottom(3550, "LSB"), BandTop(3550, "LSB")))
+        ' A digital mode without a segment of its own takes the CW one; no mode, the whole band.
+        Assert.Equal(3600.0, BandTop(3550, "RTTY"))
+        Assert.Equal((3500.0, 4000.0), (BandBottom(3550), BandTop(3550)))
+        ' The band's name times 1000 (BandFor(f) * 1000) names the band too; outside the bands, 0.
+        Assert.Equal(10100.0, BandBottom(10000, "CW"))
+        Assert.Equal(0.0, BandBottom(9000, "CW"))
+    End Sub
+
+    <Fact>
+    Public Sub TokenizersSplitMessagesAndExchanges()
+        Dim msg As String = "05%K1ABC%QSO%"
+        Assert.Equal("05", NextToken(msg))
+        Assert.Equal("K1ABC%QSO%", msg)
+        msg = "abc"
+        Assert.Equal("abc", NextToken(msg))
+        Assert.Equal("", msg)
+        Assert.Equal("5NN", FirstToken("  5NN  14 ", " "))
+        Assert.Equal("14", LastToken("  5NN  14 ", " "))
+        Assert.Equal("A 1", AllButLastToken("A 1  B", " "))
+        Assert.Equal("", AllButLastToken("B", " "))
+    End Sub
+
+    <Fact>
+    Public Sub DatesAndNumbersRoundTripUnderACommaDecimalCulture()
+        Dim saved As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+        Try
+            Dim ts As Date = #2024-03-05 14:07:09#
+            Assert.Equal("2024-03-05 14:07:09", uTS(ts))
+            Assert.Equal(ts, CDate(uTS(ts)))
+            Assert.Equal("14025.50", uNum(14025.5))
+            Assert.Equal(14025.5, LocalNum(uNum(14025.5)))
+            Assert.Equal(14025.5D, uDecimal("14025.5"))
+            ' The user's own form is still read.
+            Assert.Equal(14025.5D, uDecimal("14025,5"))
+        Finally
+            Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
+End Class

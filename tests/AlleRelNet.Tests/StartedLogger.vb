@@ -1,0 +1,105 @@
+Imports System.Threading
+Imports System.Windows.Forms
+
+' The logger keeps its state in modules and singletons: every test runs in one collection, on one
+' started program.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The logger as a new user starts it, once per test run: a fresh user folder, then the main entry
+''' window made and run on its own thread as My.Application does (its constructor writes the user
+''' files and makes the program-wide objects, its Load opens the databases and picks the contest).
+''' The station's call is given before Load, as the station dialog would. The message boxes the
+''' program shows on its UI thread (a fresh start reports and offers the country file import) are
+''' answered as a user pressing Enter would.
+''' </summary>
+Public NotInheritable Class StartedLogger
+    Implements IDisposable
+    Public ReadOnly UserRoot As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "AlleRelNet.Tests-" & Guid.NewGuid().ToString("N"))).FullName
+    Public Window As EntryWindow
+    Private ReadOnly ui As Thread
+    ''' <summary>The exceptions the start wrote to the error log.</summary>
+    Public ReadOnly StartExceptions As String()
+
+    Public Sub New()
+        NorveNix.FilePathManagerBase.PathRoot = UserRoot
+        Dim shown As New ManualResetEventSlim
+        Dim failure As Exception = Nothing
+        ui = New Thread(Sub()
+                        Try
+                            Dim answerer As New System.Windows.Forms.Timer With {.Interval = 100}
+                            AddHandler answerer.Tick, AddressOf AnswerDialogs
+                            answerer.Start()
+                            Window = New EntryWindow
+                            Station.MyCall = "N1TST"
+                            AddHandler Window.Shown, Sub() shown.Set()
+                            Application.Run(Window)
+                        Catch ex As Exception
+                            failure = ex
+                            shown.Set()
+                        End Try
+                    End Sub) With {.IsBackground = True, .Name = "Main UI Thread"}
+        ui.SetApartmentState(ApartmentState.STA)
+        ui.Start()
+        If Not shown.Wait(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("The entry window did not come up.")
+        If failure IsNot Nothing Then Throw New InvalidOperationException("The entry window failed to start.", failure)
+        StartExceptions = LoggedExceptions()
+    End Sub
+
+    Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If Not f.Modal Then Continue For
+            Dim accept As IButtonControl = If(f.AcceptButton, f.Controls.OfType(Of Button).FirstOrDefault)
+            If accept Is Nothing Then Continue For
+            accept.PerformClick()
+        Next
+    End Sub
+
+    ''' <summary>Runs the action on the window's thread and waits for it.</summary>
+    Public Sub OnUi(ByVal action As Action)
+        Window.Invoke(action)
+    End Sub
+
+    ''' <summary>Runs the function on the window's thread and returns its result.</summary>
+    Public Function OnUi(Of T)(ByVal f As Func(Of T)) As T
+        Return CType(Window.Invoke(f), T)
+    End Function
+
+    ''' <summary>
+    ''' Asks the window's thread until the condition holds (the program hands work on through
+    ''' timers and background threads); False after ten seconds.
+    ''' </summary>
+    Public Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
+        Dim until As Date = Date.UtcNow.AddSeconds(10)
+        Do
+            If OnUi(condition) Then Return True
+            Thread.Sleep(100)
+        Loop While Date.UtcNow < until
+        Return False
+    End Function
+
+    ''' <summary>The exceptions the program wrote to its error log (which also takes notes).</summary>
+    Public Function LoggedExceptions() As String()
+        Dim f As String = SharedCode.FilePathMgr.LogErrorTxt.FilePath
+        If Not File.Exists(f) Then Return {}
+        Return File.ReadAllLines(f).Where(Function(l) l.StartsWith("System.") AndAlso l.Contains("Exception")).ToArray
+    End Function
+
+    ''' <summary>
+    ''' The program ends as File > Exit ends it (its exit question answered), so that no window is
+    ''' left running when the process ends; the user folder goes with the run.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Window.BeginInvoke(New Action(AddressOf Window.Close))
+        ui.Join(TimeSpan.FromSeconds(30))
+        Try
+            Directory.Delete(UserRoot, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+End Class
+
+<CollectionDefinition("Logger")>
+Public Class LoggerCollection
+    Implements ICollectionFixture(Of StartedLogger)
+End Class
