@@ -15,8 +15,9 @@ Friend NotInheritable Class Packet
     Private Sub New()
     End Sub
 
-    ' DX de SPOTTER-#:  14025.0  K1ABC   CW 12 dB 25 WPM CQ   1204Z FN42
-    Private Shared ReadOnly SpotLine As New Regex("^DX de\s+([^:\s]+?)-?#?:?\s+(\d+(?:\.\d+)?)\s+(\S+)\s*(.*?)\s*(\d{4})Z(?:\s+(\S+))?\s*$",
+    ' DX de SPOTTER-#:  14025.0  K1ABC   CW 12 dB 25 WPM CQ   1204Z FN42 (the spotter keeps its "-#",
+    ' which marks a skimmer for the bandmap)
+    Private Shared ReadOnly SpotLine As New Regex("^DX de\s+([^:\s]+):?\s+(\d+(?:\.\d+)?)\s+(\S+)\s*(.*?)\s*(\d{4})Z(?:\s+(\S+))?\s*$",
                                                     RegexOptions.IgnoreCase Or RegexOptions.Compiled)
     ' Answer to SH/DX:  14025.0  K1ABC   12-Jan-2024 1204Z  comment  <SPOTTER>
     Private Shared ReadOnly OldSpotLine As New Regex("^\s*(\d+\.\d+)\s+(\S+)\s+(\d{1,2}-[A-Za-z]{3}-\d{4})\s+(\d{4})Z\s*(.*?)\s*<([^>]+)>\s*$",

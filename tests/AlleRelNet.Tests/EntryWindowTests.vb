@@ -88,7 +88,7 @@ Public Class EntryWindowTests
             Assert.True(logger.WaitFor(Function() spot("DL1ABC") IsNot Nothing AndAlso spot("DL2OLD") IsNot Nothing), "the spots did not reach the bandmap")
             Assert.Equal(before + 2, PacketManager.count)
             Dim ps1 As PacketSpot = spot("DL1ABC")
-            Assert.Equal((14025.0, "K1TTT", "CW", 14.0!), (ps1.Freq, ps1.Spotter, ps1.Mode, ps1.Band))
+            Assert.Equal((14025.0, "K1TTT-#", "CW", 14.0!), (ps1.Freq, ps1.Spotter, ps1.Mode, ps1.Band))
 
             ' The entry window's spot timer ages spots out after MaxSpotAge minutes.
             logger.OnUi(Sub() PacketManager.DeleteOldSpots(30, False))
