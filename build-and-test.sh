@@ -13,7 +13,8 @@ runner="$packages/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe"
 # the logger's paths hold backslashes: as its start command, the tests run with MONO_IOMAP=all
 export MONO_IOMAP=all
 run=(mono)
-if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then run=(xvfb-run -a mono); fi
+# -noreset: Xvfb resets when its last client (a program a test started) leaves, and refuses connections meanwhile
+if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then run=(xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono); fi
 status=0
 for project in $(dotnet sln AlleRel.sln list | tr '\\' / | grep '^tests/.*\.Tests\.[a-z]*proj$'); do
   name=$(basename "${project%.*}")
