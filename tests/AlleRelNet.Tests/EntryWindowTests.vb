@@ -34,13 +34,14 @@ Public Class EntryWindowTests
 
     <Fact>
     Public Sub EnterInTheCallBoxLogsTheContactWithTheNextSerialNumber()
+        Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", Station.CurrentContestInstance.ContestNR)}
+        Dim last As Integer = CInt(DXLogDb.ExecuteScalar("Select ifnull(max(SentNr), 0) from DXLOG where ContestNr = @NR", p))
         EnterCall("K1ABC")
-        ' The first contact of a fresh log (the only test that logs) is number 1.
-        Assert.Equal(1, Assert.Single(SerialsOf("K1ABC")))
+        Assert.Equal(last + 1, Assert.Single(SerialsOf("K1ABC")))
         ' The window is wiped for the next contact, which gets the next number.
         Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
         EnterCall("W1AW")
-        Assert.Equal(2, Assert.Single(SerialsOf("W1AW")))
+        Assert.Equal(last + 2, Assert.Single(SerialsOf("W1AW")))
 
         ' The contest rules refuse a call with a "?" unless forced: nothing is logged.
         EnterCall("K1A?")
