@@ -363,9 +363,9 @@ Namespace AlleRel.Net
 
     ''' <summary>
     ''' This cache is not cleared by InitializeCachedData, so it outlives a reload of the other
-    ''' caches.
+    ''' caches; ImportSettings clears it when it replaces the Settings table.
     ''' </summary>
-    Private ReadOnly DefaultSettingsDict As New ConcurrentDictionary(Of String, Tuple(Of String, String))
+    Friend ReadOnly DefaultSettingsDict As New ConcurrentDictionary(Of String, Tuple(Of String, String))
     ''' <summary>
     ''' Returns a two-element array: the section first, then the default value.
     ''' </summary>

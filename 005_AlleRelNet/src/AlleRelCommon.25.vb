@@ -222,6 +222,8 @@ Partial Module AlleRelCommon
 
             AdminDb.ExecuteNonQuery(FirstSqlString)
             AdminDb.CommitTransaction()
+            ' Keys looked up before the import (and missed) find their defaults now.
+            AdminDb.DefaultSettingsDict.Clear()
 
             FileClose(FileNr)
 

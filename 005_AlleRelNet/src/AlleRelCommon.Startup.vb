@@ -27,6 +27,9 @@ Partial Module AlleRelCommon
 
             AdminDb = AdminDatabase.GetSingletonInstance
             FilePathMgr.ChangeDxLogDbName(GetCYRETECSetting("DXLog Name", FilePathMgr.DxLogDb.FileName))
+            ' No log database yet (a new user): the entry window's load then has one created and
+            ' the station entered, and the notices about an empty log wait till then.
+            CreateNewDXLogDB = Not FilePathMgr.DxLogDb.Exists
             DXLogDb = DXLogDatabase.GetSingletonInstance
             PacketDb = PacketDatabase.GetSingletonInstance
 
