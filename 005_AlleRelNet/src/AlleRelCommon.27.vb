@@ -554,7 +554,7 @@ Partial Module AlleRelCommon
     Public Function BackupLogName() As String
         ' The name is the log file name, contest name, instance start date and contest number,
         ' joined by " - " and ending in ".TRN".
-        Return DXLogDb.FileName & " - " &
+        Return IO.Path.GetFileName(DXLogDb.FileName) & " - " &
             Station.CurrentContest.Name & " - " &
             uDate(Station.CurrentContestInstance.StartDate) & " - " & Station.CurrentContestInstance.ContestNR & ".TRN"
     End Function

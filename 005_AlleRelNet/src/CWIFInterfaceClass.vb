@@ -22,7 +22,15 @@ Public Class CWIFInterfaceClass
     Public Event MessageCompleted()
     Public Event WinkeyVersion(ByVal revision As Integer)
 
+    ''' <summary>The program's one sending flag (SharedCode.IsSending), which the sends set.</summary>
     Public Property IsSending As Boolean
+        Get
+            Return SharedCode.IsSending
+        End Get
+        Set(value As Boolean)
+            SharedCode.IsSending = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Sends one setting of a port to its port thread: up to three attribute/value pairs of the

@@ -234,7 +234,16 @@ Partial Public Class EntryWindow
                 Exit Sub
             End If
 
+            ' The previous operator's settings are saved and the new one's (with key maps) read.
             DoWhileSuspendLayoutAndDrawing(Me, Sub()
+                                                   Dim newOp As String = UCase(Trim(InputBoxWSrc.InputBoxW(Me("ENTEROPERCALL"), Me("OPERCHANGE"), CurrentOperator, 0, 0, True, True)))
+                                                   If newOp.Length < 3 OrElse Not newOp.All(Function(ch As Char) Char.IsLetterOrDigit(ch)) Then
+                                                       MsgBox(Me("OPERUNCHANGED"), MsgBoxStyle.Information, Me("OPERCHANGE"))
+                                                       Return
+                                                   End If
+                                                   SaveOperatorSettings(CurrentOperator)
+                                                   CurrentOperator = newOp
+                                                   LoadOperatorSettings(CurrentOperator)
                                                End Sub)
         Finally
 

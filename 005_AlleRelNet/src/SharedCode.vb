@@ -417,8 +417,13 @@ Partial Module SharedCode
 
 #Region "Time"
 
+    ''' <summary>
+    ''' UTC now to the whole second, as the log keys contacts by their TS text (uTS) and as the
+    ''' database stores it (GMTNowMsec gives the milliseconds).
+    ''' </summary>
     Public Function GMTNow() As Date
-        Return DateTime.UtcNow
+        Dim n As Date = DateTime.UtcNow
+        Return New Date(n.Year, n.Month, n.Day, n.Hour, n.Minute, n.Second)
     End Function
 
     Public Function GMT() As Date

@@ -1,0 +1,231 @@
+Imports System.Data.SQLite
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' The entry window's own jobs as the keys and buttons start them: logging, dupe check, messages,
+''' recording, run/S&amp;P, wipe/note/undelete, operator, CW speed, spots, lookups.
+''' </summary>
+<Collection("Logger")>
+Public Class EntryJobsTests
+    Private ReadOnly logger As StartedLogger
+    Private ReadOnly w As EntryWindow
+
+    Public Sub New(logger As StartedLogger)
+        Me.logger = logger
+        w = logger.Window
+    End Sub
+
+    Private Function Ctl(Of T As Control)(ByVal name As String) As T
+        Return CType(w.Controls.Find(name, True).Single, T)
+    End Function
+
+    Private Sub Key(ByVal k As Keys)
+        logger.OnUi(Sub() w.EntryWindow_KeyDown(w, New KeyEventArgs(k)))
+    End Sub
+
+    Private Sub LogCall(ByVal aCall As String)
+        logger.OnUi(Sub() w.CallSign.Text = aCall)
+        Key(Keys.Return)
+    End Sub
+
+    Private Function Rows(ByVal where As String, ParamArray values() As Object) As List(Of Object())
+        Dim p As New List(Of SQLiteParameter)
+        For i As Integer = 0 To values.Length - 1
+            p.Add(New SQLiteParameter("@p" & i, values(i)))
+        Next
+        Dim result As New List(Of Object())
+        Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery("Select Call, ContestNr, Comment, Operator from DXLOG where " & where, p)
+            While rdr.Read()
+                result.Add({rdr(0), rdr(1), rdr(2), rdr(3)})
+            End While
+        End Using
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Runs the action with the text typed into the first modal window that asks for one, as soon
+    ''' as the window waits for input (before the start-up answerer presses its accept button).
+    ''' </summary>
+    Private Sub WithTyped(ByVal text As String, ByVal action As Action)
+        Dim done As Boolean = False
+        Dim typer As EventHandler = Sub(sender, e)
+                                        If done Then Return
+                                        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                            Dim box As TextBox = f.Controls.OfType(Of TextBox).FirstOrDefault
+                                            If f.Modal AndAlso box IsNot Nothing Then
+                                                box.Text = text
+                                                done = True
+                                            End If
+                                        Next
+                                    End Sub
+        logger.OnUi(Sub() AddHandler Application.Idle, typer)
+        Try
+            logger.OnUi(action)
+            Assert.True(done, "no window asked for the text")
+        Finally
+            logger.OnUi(Sub() RemoveHandler Application.Idle, typer)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LoggingAContactWritesItsTransactionLineAndTheNewCountToTheStatusBar()
+        ' The status bar's score breakdown starts with the valid contacts of the contest.
+        Dim validQs = Function() CInt(Val(logger.OnUi(Function() Ctl(Of StatusStrip)("StatusStrip1").Items(1).Text)))
+        Dim before As Integer = validQs()
+        LogCall("K4ENT")
+        Dim nr As Integer = Station.CurrentContestInstance.ContestNR
+        Assert.Single(Rows("Call = @p0 and ContestNr = @p1", "K4ENT", nr))
+        Assert.Equal(before + 1, validQs())
+        ' The transaction log lies in its own folder, named after the log file and contest.
+        Dim trn As String = SharedCode.FilePathMgr.TransactionLog.FilePath
+        Assert.Equal(SharedCode.FilePathMgr.FolderPathUserTransactionLogs, Path.GetDirectoryName(trn))
+        Assert.Equal(IO.Path.GetFileName(DXLogDb.FileName) & " - DX - 1900-01-01 - " & nr & ".TRN", Path.GetFileName(trn))
+        Assert.Contains(File.ReadAllLines(trn), Function(l) l.StartsWith("QSO%") AndAlso l.Contains("%K4ENT%"))
+    End Sub
+
+    <Fact>
+    Public Sub ACallAlreadyLoggedShowsAsADupeWhileTyped()
+        LogCall("K4DUP")
+        ' The dupe check looks at contacts logged before the second ahead of the one typed.
+        Thread.Sleep(2100)
+        Dim dupe As Label = logger.OnUi(Function() Ctl(Of Label)("lbl_Dupe"))
+        Try
+            logger.OnUi(Sub() w.CallSign.Text = "K4DUP")
+            Assert.True(logger.OnUi(Function() dupe.Visible))
+            Assert.Equal(AppStyles.DupeColor, logger.OnUi(Function() w.CallSign.ForeColor))
+            logger.OnUi(Sub() w.CallSign.Text = "K4DUQ")
+            Assert.False(logger.OnUi(Function() dupe.Visible))
+        Finally
+            logger.OnUi(Sub() w.CallSign.Text = "")
+        End Try
+    End Sub
+
+    ''' <summary>A second of silence as a wav file.</summary>
+    Private Shared Sub WriteSilence(ByVal fileName As String)
+        Using writer As New NAudio.Wave.WaveFileWriter(fileName, New NAudio.Wave.WaveFormat(8000, 16, 1))
+            writer.Write(New Byte(15999) {}, 0, 16000)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub F1InVoiceModePlaysTheCQWaveOnTheSoundOutput()
+        ' The program sends voice messages in capitals.
+        Dim wav As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserWav, "CQ.WAV")
+        WriteSilence(wav)
+        Dim labels As New List(Of String)
+        Dim h As StationClass.AudioPlayerMessageArrivedEventHandler = Sub(s, c) labels.Add(s)
+        AddHandler Station.AudioPlayerMessageArrived, h
+        Try
+            Assert.Equal("USB", logger.OnUi(Function() ModeClass.ContactMode(1)))
+            Key(Keys.F1)
+            Assert.True(NAudioPlayer.IsNAudioPlaying, "nothing plays")
+            Assert.NotEmpty(labels)
+        Finally
+            RemoveHandler Station.AudioPlayerMessageArrived, h
+            ' Escape stops the message, and the window sends again.
+            Key(Keys.Escape)
+            Assert.True(logger.WaitFor(Function() Not IsSending AndAlso Not NAudioPlayer.IsNAudioPlaying), "still sending")
+            File.Delete(wav)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CtrlShiftF3RecordsTheTUMessageUntilPressedAgain()
+        Dim wav As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserWav, "TU.wav")
+        File.Delete(wav)
+        Try
+            Key(Keys.F3 Or Keys.Control Or Keys.Shift)
+            Assert.True(NAudioPlayer.IsNaudioRecording)
+            Thread.Sleep(500)
+            Key(Keys.F3 Or Keys.Control Or Keys.Shift)
+            Assert.False(NAudioPlayer.IsNaudioRecording)
+            Using reader As New NAudio.Wave.WaveFileReader(wav)
+                Assert.True(reader.TotalTime.TotalMilliseconds >= 300, "recorded " & reader.TotalTime.ToString)
+            End Using
+        Finally
+            File.Delete(wav)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RunAndSearchAndPounceCQRepeatAndDuelingCQs()
+        Dim runBox As CheckBox = logger.OnUi(Function() Ctl(Of CheckBox)("RunBox"))
+        Dim wasRun As Boolean = logger.OnUi(Function() runBox.Checked)
+        Dim wasRepeat As Boolean = IsCQRepeat
+        Try
+            logger.OnUi(Sub() Ctl(Of RadioButton)("btnRun").PerformClick())
+            Assert.True(logger.OnUi(Function() runBox.Checked))
+            logger.OnUi(Sub() Ctl(Of RadioButton)("btnSP").PerformClick())
+            Assert.False(logger.OnUi(Function() runBox.Checked), "run")
+
+            ' Alt+R turns CQ repeat on; dueling CQs then turns it off again.
+            If IsCQRepeat Then Key(Keys.R Or Keys.Alt)
+            Key(Keys.R Or Keys.Alt)
+            Assert.True(IsCQRepeat)
+            Assert.Equal("R", logger.OnUi(Function() Ctl(Of Label)("RepeatMode").Text))
+            Key(Keys.B Or Keys.Control)
+            Assert.True(IsDuelingCQs)
+            Assert.False(IsCQRepeat, "repeat")
+            Key(Keys.B Or Keys.Control)
+            Assert.False(IsDuelingCQs, "dueling")
+        Finally
+            If IsCQRepeat <> wasRepeat Then Key(Keys.R Or Keys.Alt)
+            logger.OnUi(Sub() Ctl(Of RadioButton)(If(wasRun, "btnRun", "btnSP")).PerformClick())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WipeBringsBackTheWipedCallAndANoteGoesOnTheLastContact()
+        logger.OnUi(Sub() w.CallSign.Text = "K4WIP")
+        Key(Keys.W Or Keys.Alt)
+        Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
+        ' On an empty entry, wipe brings the wiped contact back.
+        Key(Keys.W Or Keys.Alt)
+        Assert.Equal("K4WIP", logger.OnUi(Function() w.CallSign.Text))
+        Key(Keys.W Or Keys.Alt)
+
+        LogCall("K4NOT")
+        WithTyped("QSB", Sub() w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.N Or Keys.Control)))
+        Assert.Equal("QSB", Rows("Call = @p0", "K4NOT").Single()(2))
+    End Sub
+
+    <Fact>
+    Public Sub CtrlShiftDUndeletesTheLastDeletedContact()
+        LogCall("K4DEL")
+        Dim nr As Integer = Station.CurrentContestInstance.ContestNR
+        ' Deleted as the log window deletes: the row moves to contest -1.
+        DXLogDb.ExecuteNonQuery("Update DXLOG set ContestNr = -1 where Call = @Call", New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4DEL")})
+        ' The question whether to undelete is answered yes.
+        Key(Keys.D Or Keys.Control Or Keys.Shift)
+        Assert.Equal(CLng(nr), CLng(Rows("Call = @p0", "K4DEL").Single()(1)))
+    End Sub
+
+    <Fact>
+    Public Sub CtrlOChangesTheOperatorWhoseCallTheNextContactCarries()
+        Dim before As String = CurrentOperator
+        Try
+            WithTyped("k4opr", Sub() w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.O Or Keys.Control)))
+            Assert.Equal("K4OPR", CurrentOperator)
+            LogCall("K4OPQ")
+            Assert.Equal("K4OPR", Rows("Call = @p0", "K4OPQ").Single()(3))
+            ' A blank or too short call leaves the operator as it is.
+            WithTyped("K4", Sub() w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.O Or Keys.Control)))
+            Assert.Equal("K4OPR", CurrentOperator)
+        Finally
+            CurrentOperator = before
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheCWSpeedBoxSetsTheRadiosSpeed()
+        Dim box As NumericUpDown = logger.OnUi(Function() Ctl(Of NumericUpDown)("CWSpeed"))
+        Dim before As Integer = Station.ActiveRadio.CWSpeed
+        Try
+            logger.OnUi(Sub() box.Value = 33)
+            Assert.Equal(33, CInt(Station.ActiveRadio.CWSpeed))
+        Finally
+            logger.OnUi(Sub() box.Value = before)
+        End Try
+    End Sub
+End Class
