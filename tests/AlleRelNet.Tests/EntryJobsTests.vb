@@ -228,4 +228,42 @@ Public Class EntryJobsTests
             logger.OnUi(Sub() box.Value = before)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub MarkAndStorePutTheFrequencyAndTheCallOnTheBandmap()
+        Dim spotAt = Function(prefix As String) PacketManager.AllSpots().FirstOrDefault(Function(ps) ps.CallSign.StartsWith(prefix) AndAlso ps.Freq = Station.ActiveRadio.Frequency)
+        Try
+            Key(Keys.M Or Keys.Alt)
+            Assert.True(logger.WaitFor(Function() spotAt("Busy@") IsNot Nothing), "no mark at the frequency")
+            logger.OnUi(Sub() w.CallSign.Text = "K4STO")
+            Key(Keys.O Or Keys.Alt)
+            Assert.True(logger.WaitFor(Function() spotAt("K4STO") IsNot Nothing), "the call was not stored")
+            Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
+        Finally
+            logger.OnUi(Sub()
+                            For Each ps In PacketManager.AllSpots().Where(Function(s) s.CallSign.StartsWith("Busy@") OrElse s.CallSign = "K4STO").ToList
+                                PacketManager.DeleteSpot(ps.CallSign, ps.Freq)
+                            Next
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CallHistoryFillsTheNameOfAKnownCall()
+        Dim was As Boolean = IsCallHistoryLookup
+        AdminDb.ExecuteNonQuery("Insert or replace into CallHist (Call, Name) values (@Call, @Name)", New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4CHS"), New SQLiteParameter("@Name", "JOE")})
+        Try
+            IsCallHistoryLookup = True
+            ' Space in the call box moves on to the exchange, filling it in.
+            logger.OnUi(Sub()
+                            w.CallSign.Text = "K4CHS"
+                            w.CallSign_KeyPress(w.CallSign, New KeyPressEventArgs(" "c))
+                        End Sub)
+            Assert.Equal("JOE", logger.OnUi(Function() Ctl(Of TextBox)("NameText").Text))
+        Finally
+            IsCallHistoryLookup = was
+            Key(Keys.W Or Keys.Alt)
+            AdminDb.ExecuteNonQuery("Delete from CallHist where Call = @Call", New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4CHS")})
+        End Try
+    End Sub
 End Class
