@@ -114,6 +114,7 @@ Partial Public Class EntryWindow
 
     ''' <summary>A column list for SELECT where the named columns take the given parameter instead.</summary>
     Private Shared Function SelectListReplacing(ByVal columns As String, ByVal replacements As Dictionary(Of String, String)) As String
+        replacements = New Dictionary(Of String, String)(replacements, StringComparer.OrdinalIgnoreCase)
         Dim parts As New List(Of String)
         For Each col As String In columns.Split(","c)
             Dim name As String = col.Trim()

@@ -193,7 +193,7 @@ Partial Friend Class StationClass
                 Case 241000
                     sBand = "248 GHz"
                     sBandnum = CStr(1)
-                Case ""
+                Case 0
                     sBand = "Unknown"
                     sBandnum = CStr(1)
                 Case Else
