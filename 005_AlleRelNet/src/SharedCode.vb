@@ -417,8 +417,13 @@ Partial Module SharedCode
 
 #Region "Time"
 
+    ''' <summary>
+    ''' UTC now to the whole second, as contacts are stamped: the log finds a contact by its TS as uTS
+    ''' text, so the stored time carries no fraction and no UTC mark.
+    ''' </summary>
     Public Function GMTNow() As Date
-        Return DateTime.UtcNow
+        Dim now As Date = DateTime.UtcNow
+        Return New Date(now.Year, now.Month, now.Day, now.Hour, now.Minute, now.Second)
     End Function
 
     Public Function GMT() As Date

@@ -1,0 +1,258 @@
+Imports System.Data.SQLite
+Imports System.Windows.Forms
+
+''' <summary>
+''' The File menu's jobs: databases, logs, exports and imports. The file dialogs and questions
+''' are answered as the started logger answers them (the default file name, the first button).
+''' </summary>
+<Collection("Logger")>
+Public Class FileJobsTests
+    Private ReadOnly logger As StartedLogger
+    Private ReadOnly w As EntryWindow
+
+    Public Sub New(logger As StartedLogger)
+        Me.logger = logger
+        w = logger.Window
+    End Sub
+
+    ''' <summary>How often the call is in the log of the contest of that number.</summary>
+    Private Shared Function Logged(ByVal aCall As String, ByVal contestNr As Integer) As Integer
+        Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", aCall), New SQLiteParameter("@NR", contestNr)}
+        Return CInt(DXLogDb.ExecuteScalar("Select count(*) from DXLOG where Call = @Call and ContestNr = @NR", p))
+    End Function
+
+    ''' <summary>Logs the call in the current contest (Enter in the call box) unless it is there already.</summary>
+    Private Sub EnsureLogged(ByVal aCall As String)
+        If Logged(aCall, Station.CurrentContestInstance.ContestNR) > 0 Then Return
+        logger.OnUi(Sub()
+                        w.CallSign.Text = aCall
+                        w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                    End Sub)
+    End Sub
+
+    ''' <summary>The File menu's item of that name (the window keeps its items private).</summary>
+    Private Function Menu(ByVal name As String) As ToolStripItem
+        Dim found As ToolStripItem = Nothing
+        Dim search As Action(Of ToolStripItemCollection) = Nothing
+        search = Sub(items)
+                     For Each i As ToolStripItem In items
+                         If i.Name = name Then found = i
+                         If TypeOf i Is ToolStripDropDownItem Then search(DirectCast(i, ToolStripDropDownItem).DropDownItems)
+                     Next
+                 End Sub
+        logger.OnUi(Sub() search(w.Controls.OfType(Of MenuStrip).First(Function(m) m.Name = "MainMenu1").Items))
+        Return found
+    End Function
+
+    ''' <summary>The file the export dialog offers (its default name in the ADIF/Cabrillo folder), removed first.</summary>
+    Private Function ExportFile(ByVal suffix As String) As String
+        Dim f As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, Station.MyCallAsFileName & suffix)
+        File.Delete(f)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub CabrilloExportWritesTheHeaderAndAQsoLinePerContact()
+        EnsureLogged("VK9XFJ")
+        Dim contacts As Integer = Logged("VK9XFJ", Station.CurrentContestInstance.ContestNR)
+        Dim f As String = ExportFile(".log")
+        ' The rescore question is answered Yes: the contacts are rescored in place first.
+        logger.OnUi(Sub() Menu("mnu_FileExportCabrillo").PerformClick())
+        Dim lines As String() = File.ReadAllLines(f)
+        Assert.Equal("START-OF-LOG: 3.0", lines(0))
+        Assert.Contains("CALLSIGN: N1TST", lines)
+        Dim qso As New Text.RegularExpressions.Regex("^QSO: +14200 PH \d{4}-\d\d-\d\d \d{4} N1TST +59 +VK9XFJ +59\b")
+        Assert.Equal(contacts, lines.Count(Function(l) qso.IsMatch(l)))
+        Assert.Equal("END-OF-LOG:", lines.Last)
+    End Sub
+
+    <Fact>
+    Public Sub AdifExportWritesARecordPerContact()
+        EnsureLogged("VK9XFJ")
+        Dim f As String = ExportFile(".adi")
+        logger.OnUi(Sub() Menu("mnu_FileExportADIF").PerformClick())
+        Dim text As String = File.ReadAllText(f)
+        Assert.Contains("<EOH>", text)
+        Assert.Contains("<CALL:6>VK9XFJ", text)
+        Assert.Contains("<EOR>", text)
+    End Sub
+
+    <Fact>
+    Public Sub GenericExportByBandWritesAHeaderAndALinePerContact()
+        EnsureLogged("VK9XFJ")
+        Dim f As String = ExportFile(".txt")
+        logger.OnUi(Sub() Menu("mnu_FileExportToFileByBand").PerformClick())
+        Dim lines As String() = File.ReadAllLines(f)
+        Assert.StartsWith("Date     Time   Freq", lines(0))
+        Assert.Contains(lines, Function(l) l.Contains(" N1TST ") AndAlso l.Contains(" VK9XFJ "))
+    End Sub
+
+    <Fact>
+    Public Sub EdiExportWritesABandHeaderAndItsQsoRecords()
+        EnsureLogged("VK9XFJ")
+        logger.OnUi(Sub() Menu("mnu_FileExportREG1TESTByBand").PerformClick())
+        Dim files As String() = Directory.GetFiles(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, "*.edi")
+        Assert.NotEmpty(files)
+        Dim lines As String() = File.ReadAllLines(files(0))
+        Assert.Equal("[REG1TEST;1]", lines(0))
+        ' A band the format doesn't name is given in MHz.
+        Assert.Contains("PBand=14 MHz", lines)
+        Assert.Contains(lines, Function(l) l.StartsWith("[QSORecords;"))
+        Assert.Contains(lines, Function(l) l.Split(";"c).Length = 15 AndAlso l.Split(";"c)(2) = "VK9XFJ")
+    End Sub
+
+    <Fact>
+    Public Sub ScoreSummaryIsWrittenToAFile()
+        EnsureLogged("VK9XFJ")
+        Dim f As String = ExportFile("ScoreSummary.txt")
+        logger.OnUi(Sub() Menu("mnu_FilePrintScoreSummary").PerformClick())
+        Dim text As String = File.ReadAllText(f)
+        Assert.Contains("CallSign Used : N1TST", text)
+        Assert.Matches("Total +Both +\d+ ", text)
+    End Sub
+
+    <Fact>
+    Public Sub FunctionKeysAreExportedOneKeyALine()
+        logger.OnUi(Sub() ExportMacrosToFile(0, "TestExport.mc"))
+        Dim lines As String() = File.ReadAllLines(Path.Combine(SharedCode.FilePathMgr.FolderPathUserFunctionKeyMacros, "TestExport.mc"))
+        Assert.NotEmpty(lines)
+        Assert.StartsWith("F1 ", lines(0))
+        Assert.All(lines, Sub(l) Assert.Contains(",", l))
+    End Sub
+
+    <Fact>
+    Public Sub AdifImportLogsTheRecordsInTheCurrentContest()
+        Dim f As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, "import-test.adi")
+        File.WriteAllText(f, "made by hand" & vbCrLf & "<EOH>" & vbCrLf &
+                          "<CALL:6>ZD8XFJ <QSO_DATE:8>20240301 <TIME_ON:4>1234 <BAND:3>40M <FREQ:5>7.012 <MODE:2>CW <RST_SENT:3>599 <RST_RCVD:3>579 <EOR>" & vbCrLf)
+        logger.OnUi(Sub() ImportADIF(f))
+        Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "ZD8XFJ"), New SQLiteParameter("@NR", Station.CurrentContestInstance.ContestNR)}
+        Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery("Select * from DXLOG where Call = @Call and ContestNr = @NR", p)
+            Assert.True(rdr.Read())
+            Assert.Equal((7012.0, 7.0), (CDbl(rdr("Freq")), CDbl(rdr("Band"))))
+            Assert.Equal("CW", CStr(rdr("Mode")))
+            Assert.Equal("579", CStr(rdr("RCV")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CallHistoryImportStoresTheFieldsInTheFilesOrder()
+        Dim f As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserCallHistoryFiles, "import-test.txt")
+        File.WriteAllLines(f, {"# test", "!!Order!!,Call,Name,State", "KH0XFJ,Wilma,GU"})
+        logger.OnUi(Sub() w.GetType().GetMethod("ImportCallHistFromFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w, {f}))
+        Dim h As New CallHistory
+        Assert.True(h.Lookup("KH0XFJ"))
+        Assert.Equal(("WILMA", "GU"), (h.name.ToUpperInvariant, h.State))
+    End Sub
+
+    <Fact>
+    Public Sub StatesAndProvincesImportRefillsTheLookupTable()
+        AdminDb.LookupTable.DeleteByType("50S13P")
+        logger.OnUi(Sub() Menu("mnu_FileImportStateAndProvince").PerformClick())
+        Using rdr As SQLiteDataReader = AdminDb.LookupTable.SelectByType("50S13P", "Abbreviation", "")
+            Dim abbrevs As New List(Of String)
+            While rdr.Read()
+                abbrevs.Add(CStr(rdr("Abbreviation")))
+            End While
+            Assert.Contains("AK", abbrevs)
+        End Using
+    End Sub
+
+    ''' <summary>The recent-contest item for the contest of that number, clicked: the contest made current again.</summary>
+    Private Sub BackToContest(ByVal contestNr As Integer)
+        Dim item As ToolStripItem = Enumerable.Range(0, 9).Select(Function(i) Menu("_mnu_FileContests_" & i)).First(Function(m) m.Tag IsNot Nothing AndAlso CTestNumber(CStr(m.Tag)) = CStr(contestNr))
+        logger.OnUi(Sub() item.PerformClick())
+        Assert.Equal(contestNr, CInt(Station.CurrentContestInstance.ContestNR))
+    End Sub
+
+    ''' <summary>File > New Log with the contest dialog's OK: a new log of the same contest becomes current.</summary>
+    Private Function NewLog() As Integer
+        Dim before As Integer = Station.CurrentContestInstance.ContestNR
+        logger.OnUi(Sub() Menu("mnuSetLogType").PerformClick())
+        Dim nr As Integer = Station.CurrentContestInstance.ContestNR
+        Assert.NotEqual(before, nr)
+        Return nr
+    End Function
+
+    <Fact>
+    Public Sub NewLogThenBackThroughTheRecentList()
+        EnsureLogged("VK9XFJ")
+        Dim orig As Integer = Station.CurrentContestInstance.ContestNR
+        Try
+            Dim nr As Integer = NewLog()
+            Assert.Equal("DX", Station.CurrentContest.Name)
+            Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", nr)}
+            Assert.Equal(0, CInt(DXLogDb.ExecuteScalar("Select count(*) from DXLOG where ContestNr = @NR", p)))
+        Finally
+            BackToContest(orig)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RecoverQsosFromTheTransactionLog()
+        EnsureLogged("VK9XFJ")
+        Dim orig As Integer = Station.CurrentContestInstance.ContestNR
+        ' This contest's transaction log, cut to the test's call (a recovered contact leaves the contest it was in).
+        Dim trn As String = Path.Combine(Path.GetTempPath(), "FileJobsTests.TRN")
+        File.WriteAllLines(trn, File.ReadAllLines(SharedCode.FilePathMgr.TransactionLog.FilePath).Where(Function(l) l.Contains("%VK9XFJ%")))
+        Try
+            Dim nr As Integer = NewLog()
+            logger.OnUi(Sub() ImportTransactionLog(trn))
+            Assert.True(Logged("VK9XFJ", nr) > 0)
+        Finally
+            BackToContest(orig)
+            File.Delete(trn)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyThisContestToAnotherDatabase()
+        EnsureLogged("VK9XFJ")
+        Dim target As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserDatabases, "copy-target.s3db")
+        Dim nr As Integer = Station.CurrentContestInstance.ContestNR
+        Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", nr)}
+        Dim count As Integer = CInt(DXLogDb.ExecuteScalar("Select count(*) from DXLOG where ContestNr = @NR", p))
+        ' The target: a database with this one's contests but none of its contacts (a contact is
+        ' stored once a database).
+        Using src As New SQLiteConnection("Data Source=" & SharedCode.FilePathMgr.DxLogDb.FilePath), dst As New SQLiteConnection("Data Source=" & target)
+            src.Open()
+            dst.Open()
+            src.BackupDatabase(dst, "main", "main", -1, Nothing, 0)
+            Using cmd As New SQLiteCommand("Delete from DXLOG", dst)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Assert.Equal(count, logger.OnUi(Function() w.CopyContestToDatabase(nr, target)))
+        ' The contacts are in the target's new contest, which is of this contest's kind.
+        Using conn As New SQLiteConnection("Data Source=" & target)
+            conn.Open()
+            Using cmd As New SQLiteCommand("Select ContestName, (Select count(*) from DXLOG d where d.ContestNr = c.ContestNR) from ContestInstance c order by ContestNR desc limit 1", conn), rdr As SQLiteDataReader = cmd.ExecuteReader()
+                Assert.True(rdr.Read())
+                Assert.Equal((Station.CurrentContest.Name, count), (rdr.GetString(0), rdr.GetInt32(1)))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewDatabaseThenTheOldOneOpenedAgain()
+        Dim orig As String = SharedCode.FilePathMgr.DxLogDb.FilePath
+        Dim origNr As Integer = Station.CurrentContestInstance.ContestNR
+        Dim created As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserDatabases, "ham.s3db")
+        Try
+            logger.OnUi(Sub() Menu("mnu_FileCreate").PerformClick())
+            Assert.Equal(created, SharedCode.FilePathMgr.DxLogDb.FilePath)
+            Assert.Equal("DX", Station.CurrentContest.Name)
+            Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", Station.CurrentContestInstance.ContestNR)}
+            Assert.Equal(0, CInt(DXLogDb.ExecuteScalar("Select count(*) from DXLOG where ContestNr = @NR", p)))
+        Finally
+            ' File > Open Database, past its dialog.
+            SaveCYRETECSetting("Contest NR", origNr)
+            logger.OnUi(Sub()
+                            DXLogDatabase.CloseOldAndOpenOrCreateNewDb(orig)
+                            w.GetType().GetMethod("ChooseADatabase", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w, {orig, True, True, True})
+                        End Sub)
+        End Try
+        Assert.Equal(orig, SharedCode.FilePathMgr.DxLogDb.FilePath)
+        Assert.Equal(origNr, CInt(Station.CurrentContestInstance.ContestNR))
+    End Sub
+End Class
