@@ -277,7 +277,7 @@ Partial Public Class EntryWindow
 
                         cntStart.Append(sqlText(reader("IsMultiplier2")) & "', '" & sqlText(NullsOk(reader("Power"))) & "', '" & sqlText(reader("Band")) & "', '" & sqlText(reader("WPXPrefix")) & "', '")
 
-                        cntStart.Append(sqlText(reader("Exchange1")) & "', '" & sqlText(reader("RadioNR")) & "', '" & sqlText(reader("ContestNR")) & "', '" & sqlText(reader("isMultiplier3")) & "', '")
+                        cntStart.Append(sqlText(reader("Exchange1")) & "', '" & sqlText(reader("RadioNR")) & "', '" & newContestNumber & "', '" & sqlText(reader("isMultiplier3")) & "', '")
 
                         cntStart.Append(sqlText(reader("MiscText")) & "', '" & sqlText(reader("IsRunQSO")) & "', '" & sqlText(reader("ContactType")) & "', '" & sqlText(reader("Run1Run2")) & "', '")
 
@@ -287,7 +287,7 @@ Partial Public Class EntryWindow
 
                         ' Each copied contact gets a freshly generated GUID in this position
                         ' instead of the source value.
-                        cntStart.Append(Guid.NewGuid.ToString & "', '" & sqlText(reader("CLAIMEDQSO")) & "'")
+                        cntStart.Append(Guid.NewGuid.ToString("N") & "', '" & sqlText(reader("CLAIMEDQSO")) & "'")
 
                         sqlstatement = cntStart.ToString
 

@@ -135,6 +135,12 @@ Public Class MSAccessConversionClass
 
     End Sub
     Private Function TryDBVersionCheck() As Boolean
+        ' Jet's OLE DB provider is a part of Windows: elsewhere a connection can't even be made (and
+        ' the runtime's half-made one ends the program when it is collected), so nothing is converted.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then
+            errorConversionLog.AppendToStatusStrings($"OLE DB (Microsoft Access) is not available on this system.{Environment.NewLine}")
+            Return False
+        End If
         Dim mdbConnection = New OleDbConnection()
         Dim connString As String = ""
         Dim cmd As New OleDbCommand

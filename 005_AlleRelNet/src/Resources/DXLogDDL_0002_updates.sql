@@ -1,10 +1,9 @@
 -- DXLog database, version 2: contacts get the computer that logged them, whether this computer
--- logged them, the run flag, a unique id and the claimed flag.
+-- logged them, a unique id and the claimed flag.
 BEGIN TRANSACTION;
 
 ALTER TABLE DXLOG ADD COLUMN [NetBiosName] NVARCHAR(255) DEFAULT '';
 ALTER TABLE DXLOG ADD COLUMN [IsOriginal] BOOLEAN DEFAULT 1;
-ALTER TABLE DXLOG ADD COLUMN [IsRunQSO] INT DEFAULT 0;
 ALTER TABLE DXLOG ADD COLUMN [ID] NVARCHAR(32) DEFAULT '';
 ALTER TABLE DXLOG ADD COLUMN [CLAIMEDQSO] INT DEFAULT 1;
 CREATE INDEX IF NOT EXISTS [DXLogID] ON [DXLOG]([ID]);
