@@ -255,4 +255,16 @@ Public Class FileJobsTests
         Assert.Equal(orig, SharedCode.FilePathMgr.DxLogDb.FilePath)
         Assert.Equal(origNr, CInt(Station.CurrentContestInstance.ContestNR))
     End Sub
+
+    <Fact>
+    Public Sub ALegacyDatabaseIsNotConvertedWithoutOleDbAndTheProgramGoesOn()
+        Dim mdb As String = Path.Combine(Path.GetTempPath(), "FileJobsTests.mdb")
+        File.WriteAllText(mdb, "not an Access file")
+        ' The routine File > Convert runs after its file and name questions.
+        Assert.False(logger.OnUi(Function() MSAccessConversion.TryMigrateAllTablesFromMdbFile(mdb)))
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Assert.Contains("OLE DB (Microsoft Access) is not available", File.ReadAllText(SharedCode.FilePathMgr.LogErrorTxt.FilePath))
+        File.Delete(mdb)
+    End Sub
 End Class
