@@ -555,10 +555,10 @@ Class AsynchronousClient
             End If
             leng = rcvdata.Length
 
-            ' Each call queues at most one line. Any further complete lines are handled by
-            ' recursing with no new bytes, one level per line, and text after the last CR waits
-            ' for the next call.
-            If rcvdata.Contains(vbCr) Then
+            ' Each call queues at most one line. Any further complete lines, or a login prompt
+            ' that came after a line, are handled by recursing with no new bytes, one level per
+            ' line, and other text after the last CR waits for the next call.
+            If rcvdata.Contains(vbCr) OrElse (holdPlace > 1 AndAlso Len(rcvdata) > 4) Then
                 OnComm(0, "")
             End If
 

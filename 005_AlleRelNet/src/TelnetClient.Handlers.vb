@@ -43,6 +43,8 @@ Partial Class TelnetClient
             End If
             BtnCollection = New CommandButtonCollection(Me)
             KeepScrollingTimer = New System.Windows.Forms.Timer With {.Interval = 15000}
+            ' The label shows only while the mouse pauses the scrolling.
+            ScrollingStatus.Visible = False
             AutoLogonTimer.Interval = autoLoginTimerIntervalInMs
             TelnetTabs.DrawMode = TabDrawMode.OwnerDrawFixed
             LoadSettingsIntoControls()
@@ -135,6 +137,14 @@ Partial Class TelnetClient
         CountBlacklists()
         DoNotSaveBandUpdates = False
         IsLoaded = True
+    End Sub
+
+    ''' <summary>
+    ''' Saves a setting of this window that has no default in the settings table (so
+    ''' SaveCYRETECSetting refuses it) where GetCYRETECSetting reads such keys.
+    ''' </summary>
+    Private Shared Sub SaveTelnetSetting(ByVal item As String, ByVal value As Object)
+        SharedCode.WritePrivateProfileString("Configurer", item, CStr(value), INIFileName)
     End Sub
 
     Private Function BandCheckBox(ByVal index As Integer) As CheckBox
@@ -258,8 +268,8 @@ Partial Class TelnetClient
         OKLabelLocal.Visible = True
         OKLabelWeb.Visible = False
         ThisCluster = ClusterTypeFor(node.Key & " " & node.Value)
-        SaveCYRETECSetting("Telnet Cluster", node.Key)
-        SaveCYRETECSetting("Telnet Cluster Source", "Local")
+        SaveTelnetSetting("Telnet Cluster", node.Key)
+        SaveTelnetSetting("Telnet Cluster Source", "Local")
     End Sub
 
     Private Shared Function ClusterTypeFor(ByVal description As String) As ClusterType
@@ -303,7 +313,7 @@ Partial Class TelnetClient
             End If
             AdminDb.LookupTable.DeleteByTypeAndAbbreviation("NODE", ClusterLiveSelectedName)
             AdminDb.LookupTable.InsertInto("NODE", ClusterLiveSelectedName, ClusterLiveSelectedURL)
-            SaveCYRETECSetting("Telnet Cluster", ClusterLiveSelectedName)
+            SaveTelnetSetting("Telnet Cluster", ClusterLiveSelectedName)
             LoadStoredClusterSelection()
         Catch ex As Exception
             HandleError(ex, "", "", "")
@@ -321,7 +331,7 @@ Partial Class TelnetClient
     Private Sub ClusterLiveContinentFilterCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles ClusterLiveContinentFilterCheckBox.CheckedChanged
         If Not IsLoaded Then Exit Sub
         IsClusterLiveContinentFilter = ClusterLiveContinentFilterCheckBox.Checked
-        SaveCYRETECSetting("Cluster Live Continent Filter", IsClusterLiveContinentFilter)
+        SaveTelnetSetting("Cluster Live Continent Filter", IsClusterLiveContinentFilter)
         FillClusterLiveList()
     End Sub
 
@@ -372,7 +382,7 @@ Partial Class TelnetClient
         ThisCluster = ClusterTypeFor(node.Key & " " & node.Value)
         OKLabelWeb.Visible = True
         OKLabelLocal.Visible = False
-        SaveCYRETECSetting("Telnet Cluster Source", "Web")
+        SaveTelnetSetting("Telnet Cluster Source", "Web")
     End Sub
 
     Private Sub AutoLogonCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles AutoLogonCheckBox.CheckedChanged
@@ -390,7 +400,7 @@ Partial Class TelnetClient
     Private Sub LogonCall_TextChanged(sender As Object, e As EventArgs) Handles LogonCall.TextChanged
         If Not IsLoaded Then Exit Sub
         LogonCallsign = UCase(Trim(LogonCall.Text))
-        SaveCYRETECSetting("Telnet Logon Call", LogonCallsign)
+        SaveTelnetSetting("Telnet Logon Call", LogonCallsign)
     End Sub
 
     Private Sub LogonCall_KeyPress(sender As Object, e As KeyPressEventArgs) Handles LogonCall.KeyPress
@@ -404,12 +414,12 @@ Partial Class TelnetClient
     Private Sub ShowTelnetButtonsCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles ShowTelnetButtonsCheckBox.CheckedChanged
         IsShowTelnetButtons = ShowTelnetButtonsCheckBox.Checked
         TelnetButtonsTLP.Visible = IsShowTelnetButtons
-        If IsLoaded Then SaveCYRETECSetting("Show Telnet Buttons", IsShowTelnetButtons)
+        If IsLoaded Then SaveTelnetSetting("Show Telnet Buttons", IsShowTelnetButtons)
     End Sub
 
     Private Sub ClusterKeepAlive_ValueChanged(sender As Object, e As EventArgs) Handles ClusterKeepAlive.ValueChanged
         StayAliveTimer.Interval = CInt(Math.Max(1, ClusterKeepAlive.Value) * 60000)
-        If IsLoaded Then SaveCYRETECSetting("Cluster Keep Alive", ClusterKeepAlive.Value)
+        If IsLoaded Then SaveTelnetSetting("Cluster Keep Alive", ClusterKeepAlive.Value)
     End Sub
 
 #End Region
@@ -785,7 +795,7 @@ Partial Class TelnetClient
     Private Sub ShowOnlyCHSpots_CheckedChanged(sender As Object, e As EventArgs) Handles ShowOnlyCHSpots.CheckedChanged
         If Not IsLoaded Then Exit Sub
         SpottingFilter.ShowOnlyCHSpots = ShowOnlyCHSpots.Checked
-        SaveCYRETECSetting("ShowOnlyCHSpots", ShowOnlyCHSpots.Checked)
+        SaveTelnetSetting("ShowOnlyCHSpots", ShowOnlyCHSpots.Checked)
     End Sub
 
     Private Sub BustedSpotsCheckbox_CheckedChanged(sender As Object, e As EventArgs) Handles BustedSpotsCheckbox.CheckedChanged
@@ -942,13 +952,13 @@ Partial Class TelnetClient
     Private Sub Text1_TextChanged(sender As Object, e As EventArgs) Handles Text1.TextChanged
         If Not IsLoaded Then Exit Sub
         SpotComment = Text1.Text
-        SaveCYRETECSetting("Spot Comment", SpotComment)
+        SaveTelnetSetting("Spot Comment", SpotComment)
     End Sub
 
     Private Sub SelfComment_TextChanged(sender As Object, e As EventArgs) Handles SelfComment.TextChanged
         If Not IsLoaded Then Exit Sub
         SelfSpotComment = SelfComment.Text
-        SaveCYRETECSetting("Self Spot Comment", SelfSpotComment)
+        SaveTelnetSetting("Self Spot Comment", SelfSpotComment)
     End Sub
 
     Private Sub ClearButton_Click(sender As Object, e As EventArgs) Handles ClearButton.Click
