@@ -880,7 +880,7 @@ Partial Module AlleRelCommon
     Public Const EntryWipelogTimerVal As Integer = 60000
     Public Const EntryStatsTimerVal As Integer = 10000
     Public Const EntryScheduleTimerVal As Integer = 100
-    Public BandMapPaintTimerVal As Integer
+    Public BandMapPaintTimerVal As Integer = 100 ' ms; nothing else sets it, and an interval of 0 stops the bandmap timer's repaint
     Public Const AvailablePopupTimerVal As Integer = 1
     Public Const UpdateTimerVal As Integer = 4000
     Public Const InfoRefreshTimerVal As Integer = 60000

@@ -134,6 +134,7 @@ Partial Public Class GraphicalBandmap
             ClickIndex = -1
             Callsign = New NorveNix.LabelCollection(Me)
             Freqlbl = New NorveNix.LabelCollection(Me)
+            AddFreq(0)
             dictRemoteStationPreviouslyPaintedAtFreq = New ConcurrentDictionary(Of String, Double)
             dictRemoteStationArrowLabel = New ConcurrentDictionary(Of String, Label)
             blackPen = New Pen(Color.Black)
@@ -226,14 +227,20 @@ Partial Public Class GraphicalBandmap
             ComputeBaseFreq()
             ResizeBandPanels()
             ForceTicks = True
-            Refresh()
+            ' Invalidate, not Refresh: PaintBandMap calls this on a band change before it
+            ' notes the band, so a paint here and now would call it again without end.
+            Invalidate()
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try
     End Sub
 
     Private Sub GraphicalBandmap_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
-        If IsFormLoaded Then PaintBandMap(e)
+        ' PaintBandMap redraws the window when it ends and clears AlreadyPainting after that,
+        ' so the paint that redraw asks for is skipped here.
+        If Not IsFormLoaded OrElse AlreadyPainting Then Exit Sub
+        AlreadyPainting = True
+        PaintBandMap(e)
     End Sub
 
     Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Panel1.Paint
