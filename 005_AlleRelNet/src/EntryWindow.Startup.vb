@@ -180,6 +180,10 @@ Partial Public Class EntryWindow
                 MultiOpMgr.SendQSO(ct)
             End If
             PacketManager.StationWorked(ct)
+            ' Config > Automatically Spot New S&P QSOs: an S&P contact goes to the cluster.
+            If IsSpotAllNonRunQSOsActive AndAlso Not RunBox.Checked AndAlso Not ct.IsDupe Then
+                ManualPacketCmds("DX " & Format(ct.Freq, "0.0") & " " & ct.CallSign & " " & ExpandSpotComment(If(SpotComment, ""), ct))
+            End If
             Dim loggedCall As String = ct.CallSign
             DeleteCallFromCallstack(loggedCall)
 
