@@ -1,0 +1,170 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Text
+Imports System.Windows.Forms
+Imports System.Xml.Linq
+
+''' <summary>
+''' The jobs around spots and other programs: the DX cluster connection, the bandmap, spotting,
+''' the outgoing broadcasts and the score reports, each against a listener of the test's own on
+''' the loopback address.
+''' </summary>
+<Collection("Logger")>
+Public Class SpotNetJobsTests
+    Private ReadOnly logger As StartedLogger
+    Private ReadOnly w As EntryWindow
+
+    Public Sub New(logger As StartedLogger)
+        Me.logger = logger
+        w = logger.Window
+    End Sub
+
+    Private Sub EnterCall(ByVal aCall As String)
+        logger.OnUi(Sub()
+                        w.CallSign.Text = aCall
+                        w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                    End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A cluster on a port of its own: it greets with a banner and the login prompt in one
+    ''' packet, as clusters do, and hands the lines the logger sends to the test.
+    ''' </summary>
+    Private Sub WithCluster(ByVal action As Action(Of TelnetClient, StreamReader))
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim before As String = TelnetHostSelection
+        logger.OnUi(Sub() w.mnu_WindowTelnet.PerformClick())
+        Dim telnet As TelnetClient = logger.OnUi(Function() Application.OpenForms.OfType(Of TelnetClient).Single)
+        Try
+            TelnetHostSelection = "127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port
+            logger.OnUi(Sub() telnet.btnReconnect.PerformClick())
+            Dim accept = listener.AcceptTcpClientAsync()
+            Assert.True(accept.Wait(10000), "the telnet window did not connect")
+            Using client As TcpClient = accept.Result, s As NetworkStream = client.GetStream, reader As New StreamReader(s, Encoding.ASCII)
+                s.ReadTimeout = 10000
+                Dim greeting As Byte() = Encoding.ASCII.GetBytes("Welcome to the test node" & vbCrLf & "login: ")
+                s.Write(greeting, 0, greeting.Length)
+                ' The logon call goes out once the prompt is seen.
+                Assert.Equal("N1TST", reader.ReadLine())
+                action(telnet, reader)
+            End Using
+        Finally
+            logger.OnUi(Sub() telnet.Close())
+            TelnetHostSelection = before
+            listener.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheTelnetWindowLogsOnToTheClusterAndSendsItsButtonsCommands()
+        WithCluster(Sub(telnet, reader)
+                        logger.OnUi(Sub() telnet.TelnetButtonsTLP.Controls.OfType(Of Button).First(Function(b) b.Text = "Spots").PerformClick())
+                        Assert.Equal("SH/DX", reader.ReadLine())
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnSandPContactGoesToTheClusterWhenAllSandPContactsAreSpotted()
+        WithCluster(Sub(telnet, reader)
+                        IsSpotAllNonRunQSOs = True
+                        Try
+                            logger.OnUi(Sub() w.RunBox.Checked = False)
+                            Dim freq As Double = logger.OnUi(Function() Station.ActiveRadio.Frequency)
+                            EnterCall("ZD8SPT")
+                            Assert.Equal("DX " & freq.ToString("0.0", Globalization.CultureInfo.InvariantCulture) & " ZD8SPT", reader.ReadLine().TrimEnd())
+                        Finally
+                            IsSpotAllNonRunQSOs = False
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ABandmapSpotClickedTunesTheRadioAndRemoveTakesItOff()
+        logger.OnUi(Sub() w.mnu_WindowBandmap.PerformClick())
+        Dim bandmap As GraphicalBandmap = logger.OnUi(Function() Application.OpenForms.OfType(Of GraphicalBandmap).First)
+        Dim radio As RadioInterface = logger.OnUi(Function() Station.ActiveRadio)
+        Dim before As Double = logger.OnUi(Function() radio.Frequency)
+        Dim spotFreq As Double = Math.Round(before) + 2
+        Try
+            logger.OnUi(Sub() Packet.AddRowForImmediateProcessing("ZD6SPT", SharedCode.GMTNow(), spotFreq, "CQ", 0, "K9TST"))
+            Dim label = Function() bandmap.Controls.OfType(Of Label).FirstOrDefault(Function(l) l.Visible AndAlso l.Text.StartsWith("ZD6SPT"))
+            Assert.True(logger.WaitFor(Function() label() IsNot Nothing), "the spot is not on the bandmap")
+            ' A left click on the call, as the mouse gives it.
+            logger.OnUi(Sub() GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(label(), {New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)}))
+            Assert.Equal(spotFreq, logger.OnUi(Function() radio.Frequency))
+            logger.OnUi(Sub() bandmap.mnu_ViewRemove.PerformClick())
+            Assert.Null(PacketManager.FindExactSpot("ZD6SPT", spotFreq))
+        Finally
+            logger.OnUi(Sub()
+                            radio.SetFrequency(before)
+                            w.CallSign.Text = ""
+                            bandmap.Close()
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ALoggedContactIsBroadcastAsContactXml()
+        Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+            Dim wasOn As Boolean = N1MMIF.IsBroadcastContactNonRealtime
+            Dim addrs As String() = N1MMIF.BroadcastContactAddrs
+            N1MMIF.BroadcastContactAddrs = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
+            N1MMIF.IsBroadcastContactNonRealtime = True
+            Try
+                EnterCall("ZD9SPT")
+                Dim received = udp.ReceiveAsync()
+                Assert.True(received.Wait(10000), "no datagram")
+                Dim xml As XElement = XElement.Parse(Encoding.UTF8.GetString(received.Result.Buffer))
+                Assert.Equal(("contactinfo", "ZD9SPT"), (xml.Name.LocalName, xml.Element("call").Value))
+            Finally
+                N1MMIF.IsBroadcastContactNonRealtime = wasOn
+                N1MMIF.BroadcastContactAddrs = addrs
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheScoreReportTimerPostsTheScoreToTheConfiguredAddress()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim location As String = RunningScoreLocation
+        Dim wasOn As Boolean = N1MMIF.IsBroadcastScore
+        Dim interval As Integer = logger.OnUi(Function() w.ScoreReportingTimer.Interval)
+        Try
+            RunningScoreLocation = SetRunningScoreURL("http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/score", "")
+            N1MMIF.IsBroadcastScore = True
+            logger.OnUi(Sub()
+                            w.ScoreReportingTimer.Interval = 100
+                            w.ScoreReportingTimer.Enabled = True
+                        End Sub)
+            Dim accept = listener.AcceptTcpClientAsync()
+            Assert.True(accept.Wait(10000), "no score report came")
+            logger.OnUi(Sub() w.ScoreReportingTimer.Enabled = False)
+            Using client As TcpClient = accept.Result, s As NetworkStream = client.GetStream, reader As New StreamReader(s, Encoding.ASCII)
+                s.ReadTimeout = 10000
+                Assert.Equal("POST /score HTTP/1.1", reader.ReadLine())
+                Dim length As Integer = 0
+                Dim line As String = reader.ReadLine()
+                Do While line.Length > 0
+                    If line.StartsWith("Content-Length:", StringComparison.OrdinalIgnoreCase) Then length = CInt(line.Substring(15).Trim)
+                    line = reader.ReadLine()
+                Loop
+                Dim body(length - 1) As Char
+                reader.ReadBlock(body, 0, length)
+                Assert.Contains("<dynamicresults>", Uri.UnescapeDataString(New String(body)))
+                Dim ok As Byte() = Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: 0" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                s.Write(ok, 0, ok.Length)
+            End Using
+        Finally
+            logger.OnUi(Sub()
+                            w.ScoreReportingTimer.Enabled = False
+                            w.ScoreReportingTimer.Interval = interval
+                        End Sub)
+            N1MMIF.IsBroadcastScore = wasOn
+            RunningScoreLocation = location
+            listener.Stop()
+        End Try
+    End Sub
+End Class
