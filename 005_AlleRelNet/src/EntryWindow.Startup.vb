@@ -55,7 +55,7 @@ Partial Public Class EntryWindow
             If IsWindowOpen("InfoWindow") Then ShowAWindow(Of InfoWindow)(Nothing, False)
             If IsWindowOpen("TelnetClient") Then ShowAWindow(Of TelnetClient)(Nothing, False)
             If IsWindowOpen("SuperCheckPartial") Then ShowAWindow(Of SuperCheckPartial)(Nothing, False)
-            If IsWindowOpen("AvailableMultsAndQs") Then ShowAWindow(Of AvailableMultsAndQs)(Nothing, False)
+            If IsWindowOpen("AvailableMultsAndQs") Then ShowAWindow(Of AvailableMultsAndQs)("1", False)
             If IsMultiUser AndAlso IsWindowOpen("NetworkStatus") Then ShowAWindow(Of NetworkStatus)(Nothing, False)
         Catch ex As Exception
             HandleError(ex)

@@ -243,11 +243,14 @@ Public Class PacketSpot
         End Get
     End Property
 
-    ''' <summary>Signal to noise ratio given in the comment ("12 dB"), or "".</summary>
+    ''' <summary>
+    ''' Signal to noise ratio given in the comment ("12 dB"), or Nothing: the list shows it empty
+    ''' and its SN sort, which takes the value as a number, as 0 ("" would stop that sort).
+    ''' </summary>
     Public ReadOnly Property SNR As String
         Get
             Dim m As Match = Regex.Match(Comment, "(-?\d+)\s*dB", RegexOptions.IgnoreCase)
-            Return If(m.Success, m.Groups(1).Value, "")
+            Return If(m.Success, m.Groups(1).Value, Nothing)
         End Get
     End Property
 
@@ -291,12 +294,15 @@ Public Class PacketSpot
         End Get
     End Property
 
-    ''' <summary>Seconds since the spectrum display last heard the spot, in tens; "" when not heard lately.</summary>
-    Public ReadOnly Property LastHeardRounded As String
+    ''' <summary>
+    ''' Seconds since the spectrum display last heard the spot, in tens and negative (-30); 1 when
+    ''' not heard lately, which the list's column shows empty (it shows 0 and below only).
+    ''' </summary>
+    Public ReadOnly Property LastHeardRounded As Integer
         Get
             Dim ms As Long = TimeGetTime() - LastHeard
-            If LastHeard < 0 OrElse ms > 600000 Then Return ""
-            Return CStr((ms \ 10000) * 10)
+            If LastHeard < 0 OrElse ms > 600000 Then Return 1
+            Return -CInt((ms \ 10000) * 10)
         End Get
     End Property
 #End Region

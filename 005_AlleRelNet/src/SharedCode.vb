@@ -269,13 +269,15 @@ Partial Module SharedCode
         Dim wantedName As String = If(key Is Nothing, Nothing, GetType(T).Name & " " & key)
         Dim w As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) wantedName Is Nothing OrElse String.Equals(f.Name, wantedName, StringComparison.OrdinalIgnoreCase))
         If w Is Nothing OrElse w.IsDisposed Then
-            ' Singleton windows have a private constructor and a Shared GetInstance.
+            ' Singleton windows have a private constructor and a Shared GetInstance; a window
+            ' made per radio may take the number its key gives.
             Dim getInstance As Reflection.MethodInfo = GetType(T).GetMethod("GetInstance", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static, Nothing, Type.EmptyTypes, Nothing)
-            w = If(getInstance IsNot Nothing, CType(getInstance.Invoke(Nothing, Nothing), T), CType(Activator.CreateInstance(GetType(T), True), T))
+            Dim number As Integer
+            Dim byNumber As Reflection.ConstructorInfo = If(Integer.TryParse(key, number), GetType(T).GetConstructor({GetType(Integer)}), Nothing)
+            w = If(getInstance IsNot Nothing, CType(getInstance.Invoke(Nothing, Nothing), T), If(byNumber IsNot Nothing, CType(byNumber.Invoke({number}), T), CType(Activator.CreateInstance(GetType(T), True), T)))
             If wantedName IsNot Nothing Then
                 w.Name = wantedName
                 Dim instField As Reflection.FieldInfo = GetType(T).GetField("inst")
-                Dim number As Integer
                 If instField IsNot Nothing AndAlso Integer.TryParse(key, number) Then instField.SetValue(w, Convert.ChangeType(number, instField.FieldType))
             End If
         End If
