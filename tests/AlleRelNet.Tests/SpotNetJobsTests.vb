@@ -4,6 +4,7 @@ Imports System.Reflection
 Imports System.Text
 Imports System.Windows.Forms
 Imports System.Xml.Linq
+Imports BrightIdeasSoftware
 
 ''' <summary>
 ''' The jobs around spots and other programs: the DX cluster connection, the bandmap, spotting,
@@ -101,6 +102,38 @@ Public Class SpotNetJobsTests
                             radio.SetFrequency(before)
                             w.CallSign.Text = ""
                             bandmap.Close()
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheAvailableWindowSortsItsSpotsBySignalToNoiseFromTheSNHeader()
+        logger.OnUi(Sub() w.mnu_WindowAvailableMultsAndQs.PerformClick())
+        Dim amq As AvailableMultsAndQs = logger.OnUi(Function() Application.OpenForms.OfType(Of AvailableMultsAndQs).Single)
+        Dim sn As OLVColumn = logger.OnUi(Function() amq.MultList.AllColumns.First(Function(c) c.AspectName = "SNR"))
+        Dim shown As Boolean = logger.OnUi(Function() sn.IsVisible)
+        Dim mine As String() = {"ZD1SPT", "ZD2SPT", "ZD3SPT", "ZD4SPT"}
+        Try
+            ' Skimmer spots give a signal-to-noise figure, a spot from a person gives none.
+            logger.OnUi(Sub()
+                            For i As Integer = 0 To 3
+                                Packet.AddRowForImmediateProcessing(mine(i), SharedCode.GMTNow(), 14021 + i, {"CW 12 dB", "CW -5 dB", "CW 9 dB", "CQ"}(i), 0, "K9TST")
+                            Next
+                        End Sub)
+            Dim listed = Function() amq.MultList.Objects.Cast(Of PacketSpot).Select(Function(p) p.CallSign).Where(Function(c) mine.Contains(c)).ToArray
+            Assert.True(logger.WaitFor(Function() listed().Length = 4), "the window lists " & String.Join(" ", logger.OnUi(listed)))
+            If Not shown Then logger.OnUi(Sub() amq.mnu_SN.PerformClick())
+            logger.OnUi(Sub() GetType(ListView).GetMethod("OnColumnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(amq.MultList, {New ColumnClickEventArgs(sn.Index)}))
+            ' Lowest first, as numbers; the spot without a figure counts as 0.
+            Dim expected As String() = {"ZD2SPT", "ZD4SPT", "ZD3SPT", "ZD1SPT"}
+            Assert.True(logger.WaitFor(Function() listed().SequenceEqual(expected)), "the window lists " & String.Join(" ", logger.OnUi(listed)))
+        Finally
+            logger.OnUi(Sub()
+                            If sn.IsVisible <> shown Then amq.mnu_SN.PerformClick()
+                            For i As Integer = 0 To 3
+                                PacketManager.DeleteExactSpot(mine(i), 14021 + i)
+                            Next
+                            amq.Close()
                         End Sub)
         End Try
     End Sub
