@@ -55,7 +55,7 @@ Partial Public Class EntryWindow
             If IsWindowOpen("InfoWindow") Then ShowAWindow(Of InfoWindow)(Nothing, False)
             If IsWindowOpen("TelnetClient") Then ShowAWindow(Of TelnetClient)(Nothing, False)
             If IsWindowOpen("SuperCheckPartial") Then ShowAWindow(Of SuperCheckPartial)(Nothing, False)
-            If IsWindowOpen("AvailableMultsAndQs") Then ShowAWindow(Of AvailableMultsAndQs)(Nothing, False)
+            If IsWindowOpen("AvailableMultsAndQs") Then ShowAWindow(Of AvailableMultsAndQs)("1", False)
             If IsMultiUser AndAlso IsWindowOpen("NetworkStatus") Then ShowAWindow(Of NetworkStatus)(Nothing, False)
         Catch ex As Exception
             HandleError(ex)
@@ -180,6 +180,10 @@ Partial Public Class EntryWindow
                 MultiOpMgr.SendQSO(ct)
             End If
             PacketManager.StationWorked(ct)
+            ' Config > Automatically Spot New S&P QSOs: an S&P contact goes to the cluster.
+            If IsSpotAllNonRunQSOsActive AndAlso Not RunBox.Checked AndAlso Not ct.IsDupe Then
+                ManualPacketCmds("DX " & Format(ct.Freq, "0.0") & " " & ct.CallSign & " " & ExpandSpotComment(If(SpotComment, ""), ct))
+            End If
             Dim loggedCall As String = ct.CallSign
             DeleteCallFromCallstack(loggedCall)
 
