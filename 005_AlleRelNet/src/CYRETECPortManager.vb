@@ -1,10 +1,11 @@
 Namespace AlleRel.Net
 ''' <summary>
-''' The logger's ports (the global CYRETECPorts): COM ports 1-8 and LPT ports 11-13, each a
+''' The logger's ports (the global CYRETECPorts): COM ports 1-8 and LPT ports 9-11, each a
 ''' CYRETECPort with its saved settings and its comm object. Finds the port that serves a radio
 ''' for CAT, CW, PTT, DVK, digital modes or the two-radio controller, and passes the station's
 ''' switching (transmit, active radio, stereo, antennas) to the ports that do it. The configuration
-''' dialog edits a copy (CopyFrom) and checks it before it is taken.
+''' dialog edits a copy (CopyFrom) and checks it before it is taken; its rows are the list's
+''' positions and port numbers, so the list starts with an unused port 0.
 ''' </summary>
 Friend Class CYRETECPortManager
 
@@ -18,10 +19,7 @@ Friend Class CYRETECPortManager
         SyncLock instanceLock
             If _instance Is Nothing Then
                 _instance = New CYRETECPortManager
-                For n As Short = 1 To NumberOfComPorts
-                    _instance.Ports.Add(NewPort(n))
-                Next
-                For n As Short = 11 To 13
+                For n As Short = 0 To NumberOfComPorts + 3
                     _instance.Ports.Add(NewPort(n))
                 Next
             End If

@@ -128,6 +128,48 @@ Partial Friend Class Configurer
         SetCheckBoxVar(CutNumbers, AlleRelCommon.IsCutNumbers, "Cut Numbers")
         SetCheckBoxVar(CheckForUpdates, AlleRelCommon.IsCheckForUpdates, "Check for updates")
         SetCheckBoxVar(DisableStereoKey, AlleRelCommon.IsDisableStereoKey, "DisableSO1VStereoKey")
+
+        ' The message keys of the Function Keys tab; the operator's settings file keeps them.
+        AlleRelCommon.CQButton = CQKeyBox.SelectedIndex
+        AlleRelCommon.ExchangeButton = ExchangeKeyBox.SelectedIndex
+        AlleRelCommon.TUButton = EndofQSOKeyBox.SelectedIndex
+        AlleRelCommon.HisCallButton = HisCallKeyBox.SelectedIndex
+        AlleRelCommon.MyCallButton = MyCallKeyBox.SelectedIndex
+        AlleRelCommon.AgainButton = AgainKeyBox.SelectedIndex
+        AlleRelCommon.DupeButton = QSOB4KeyBox.SelectedIndex
+        AlleRelCommon.NextCallButton = NextCallKeyBox.SelectedIndex
+        AlleRelCommon.CutNumbersStyle = CutNumberStyle.SelectedIndex
+        SaveCYRETECSetting("Cut Number Style", AlleRelCommon.CutNumbersStyle)
+
+        ' The Winkey tab, under the keys the program reads at start.
+        AlleRelCommon.KeyingMode = WinkeyKeyingMode.SelectedIndex
+        SaveCYRETECSetting("Winkey Keying Mode", AlleRelCommon.KeyingMode)
+        SetCheckBoxVar(Winkey2PinPot, AlleRelCommon.IsWinkeyTwoLeadPot, "Winkey Two Lead Pot")
+        SetCheckBoxVar(WinkeyAutospace, AlleRelCommon.IsWinkeyAutospace, "Winkey Autospace")
+        AlleRelCommon.WinkeyPin5Func = WinkeyPin5Function.SelectedIndex
+        SaveCYRETECSetting("Winkey Pin 5 Function", AlleRelCommon.WinkeyPin5Func)
+        AlleRelCommon.WinkeyToneFreq = WinkeyToneFrequency.SelectedIndex
+        SaveCYRETECSetting("Winkey Tone Frequency", AlleRelCommon.WinkeyToneFreq)
+        SetCheckBoxVar(ReversePaddles, AlleRelCommon.IsReversePaddles, "ReversePaddles")
+        SetCheckBoxVar(WinkeySidetone, AlleRelCommon.IsWinkeySidetone, "Winkey SideTone")
+        SetCheckBoxVar(WinkeyUse2ndOutput, AlleRelCommon.IsWinkeyUse2ndOutput, "Winkey Use2ndOutput")
+        SetCheckBoxVar(WinkeyPaddleOnlySidetone, AlleRelCommon.IsWinkeyPaddleOnlySidetone, "Winkey PaddleOnlySideTone")
+        AlleRelCommon.WinkeyLeadTime = Val(WinkeyLeadTimeText.Text)
+        SaveCYRETECSetting("Winkey LeadTime", AlleRelCommon.WinkeyLeadTime)
+        AlleRelCommon.WinkeyTailTime = Val(WinkeyTailTimeText.Text)
+        SaveCYRETECSetting("Winkey TailTime", AlleRelCommon.WinkeyTailTime)
+        AlleRelCommon.WinkeyCharExtension = Val(WinkeyCharExtensionText.Text)
+        SaveCYRETECSetting("Winkey CharExtension", AlleRelCommon.WinkeyCharExtension)
+        AlleRelCommon.WinkeyKeyCompensation = Val(WinkeyKeyComp.Text)
+        SaveCYRETECSetting("Winkey KeyingCompensation", AlleRelCommon.WinkeyKeyCompensation)
+        AlleRelCommon.WinkeyHangTime = HangTime.SelectedIndex
+        SaveCYRETECSetting("Winkey HangTime", AlleRelCommon.WinkeyHangTime)
+        AlleRelCommon.IgnoreWinkeyPot = IgnoreSpeedPot.Checked
+        SaveCYRETECSetting("Winkey IgnorePot", AlleRelCommon.IgnoreWinkeyPot)
+        AlleRelCommon.UseWinkeyPot = UseSpeedPot.Checked
+        SaveCYRETECSetting("Winkey UsePot", AlleRelCommon.UseWinkeyPot)
+        AlleRelCommon.UseIndependentPot = IndependentPot.Checked
+        SaveCYRETECSetting("Winkey IndependentPot", AlleRelCommon.UseIndependentPot)
         SaveCYRETECSetting("AHKFile", Trim(Ahk_file.Text))
         SaveEmailCabrilloToSuperCheckPartialSetting(chkEmailCabrilloFile.Checked)
 

@@ -31,8 +31,9 @@ Partial Class Configurer
                 Exit Sub
             End If
             SaveCurrentSettings()
+            ' Port 0 only fills row 0 of the port rows; it has no settings.
             For Each p As CYRETECPort In newCYRETECPorts.Ports
-                p.SaveSettings()
+                If p.PortNumber > 0 Then p.SaveSettings()
             Next
             CYRETECPorts.GetSettings()
             DialogResult = DialogResult.OK

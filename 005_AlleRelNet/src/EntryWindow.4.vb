@@ -472,10 +472,10 @@ Partial Public Class EntryWindow
             End Select
 
             ' Window state, position and size are stored under this window's RadioNr, so the two
-            ' entry windows keep separate layouts.
-            SaveFormWindowState(Me, RadioNr, "Normal")
-            SaveFormPosition(Me, RadioNr, "Normal")
-            SaveFormSize(Me, RadioNr, "Normal")
+            ' entry windows keep separate layouts, in the INI file the start reads them from.
+            SaveFormWindowState(Me, RadioNr)
+            SaveFormPosition(Me, RadioNr)
+            SaveFormSize(Me, RadioNr)
 
             My.Settings.Save()      'Save settings
             ' Every entry window writes the spectrum scale direction, not just RadioNr 1.

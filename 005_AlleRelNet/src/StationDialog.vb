@@ -34,7 +34,7 @@ Public Class StationDialog
             For i As Integer = 0 To Boxes.Count - 1
                 Dim name As String = Fields(i, 0)
                 Dim text As String = Trim(Boxes(i).Text)
-                If TypeOf CallByName(Station, name, CallType.Get) Is String Then
+                If Station.GetType().GetProperty(name).PropertyType Is GetType(String) Then
                     CallByName(Station, name, CallType.Let, If(name = "MyCall" OrElse name = "GridSquare", text.ToUpperInvariant(), text))
                 Else
                     CallByName(Station, name, CallType.Let, CInt(Val(text)))
