@@ -18,6 +18,13 @@ Public Class FunctionKeyEditor
 
     Private Sub FunctionKeyEditor_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         If Not dataUpdated Then Exit Sub
+        ' The contest's .mc file of the set is what the next start (or Configurer OK) loads.
+        Dim index As Integer = Array.IndexOf({"SSBBUTTON", "CWBUTTON", "RTTYBTN"}, Typ)
+        If index >= 0 Then
+            Dim folder As String = FilePathMgr.FolderPathUserFunctionKeyMacros & "\"
+            Dim mcFile As String = GetAddNameOfFile(index)
+            If mcFile.StartsWith(folder, StringComparison.OrdinalIgnoreCase) Then ExportMacrosToFile(index, mcFile.Substring(folder.Length))
+        End If
         For nr As Short = 1 To 2
             Dim w As EntryWindow = Station.EntryWindowFor(nr)
             If w IsNot Nothing Then w.LoadButtons(False, True, False)
