@@ -581,14 +581,18 @@ Partial Public Class EntryWindow
             Dim target As String = FilePathMgr.FolderPathUserSupportFiles & "\" & DBSupport.MasterDTAFor(Station.CurrentContest.Name, Station.CurrentContestInstance.SubType)
             Dim wc As New System.Net.WebClient
             AddHandler wc.DownloadFileCompleted, Sub(s As Object, args As System.ComponentModel.AsyncCompletedEventArgs)
+                                                     ' The file is fetched beside the one in use, which a failure leaves as it was.
                                                      If args.Cancelled OrElse args.Error IsNot Nothing Then
+                                                         IO.File.Delete(target & ".download")
                                                          ShowStatus(Me("CHKPARTIALFAILED"), True, False, RadioNr, False)
                                                      Else
+                                                         IO.File.Copy(target & ".download", target, True)
+                                                         IO.File.Delete(target & ".download")
                                                          MasterDtaCallsArray.GetInstance.InitializeData()
                                                          ShowStatus(Me("CHKPARTIALCOMPLETE"), False, False, RadioNr, False)
                                                      End If
                                                  End Sub
-            wc.DownloadFileAsync(New Uri("http://www.supercheckpartial.com/" & IO.Path.GetFileName(target)), target)
+            wc.DownloadFileAsync(New Uri("http://www.supercheckpartial.com/" & IO.Path.GetFileName(target)), target & ".download")
         Catch ex As Exception
             ShowStatus(Me("CHKPARTIALFAILED"), True, False, RadioNr, False)
             HandleError(ex)
@@ -737,10 +741,14 @@ Partial Public Class EntryWindow
                 Exit Sub
             End If
             Dim wc As New System.Net.WebClient
+            Dim target As String = FilePathMgr.FolderPathUserSupportFiles & "\manual.pdf"
+            ' A failed download leaves the empty file it began, which Help, Manual would open.
             AddHandler wc.DownloadFileCompleted, Sub(s As Object, args As System.ComponentModel.AsyncCompletedEventArgs)
-                                                     If args.Error IsNot Nothing Then ShowStatus(args.Error.Message, True, False, RadioNr, False)
+                                                     If args.Error Is Nothing Then Exit Sub
+                                                     IO.File.Delete(target)
+                                                     ShowStatus(args.Error.Message, True, False, RadioNr, False)
                                                  End Sub
-            wc.DownloadFileAsync(New Uri(CYRETECHelpPrefix & "manual.pdf"), FilePathMgr.FolderPathUserSupportFiles & "\manual.pdf")
+            wc.DownloadFileAsync(New Uri(CYRETECHelpPrefix & "manual.pdf"), target)
         Catch ex As Exception
             HandleError(ex)
         End Try
