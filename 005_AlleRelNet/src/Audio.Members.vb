@@ -165,6 +165,10 @@ Partial Friend Class Audio
 
 #Region "Start"
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Private Sub Audio_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             AppStyler = AppStyles
