@@ -23,6 +23,12 @@ End Class
 Public MustInherit Class CYRETECTracerBase(Of TTracer)
     Private Shared ReadOnly source As New TraceSource(GetType(TTracer).Name, SourceLevels.All)
     Public Shared Property Enabled As Boolean
+    ''' <summary>Where the tracer writes, besides what the application's config names.</summary>
+    Public Shared ReadOnly Property Listeners As TraceListenerCollection
+        Get
+            Return source.Listeners
+        End Get
+    End Property
     Public Shared Sub Information(format As String, ParamArray args As Object())
         Write(TraceEventType.Information, format, args)
     End Sub

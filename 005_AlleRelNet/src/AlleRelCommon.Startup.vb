@@ -71,6 +71,11 @@ Partial Module AlleRelCommon
         CYRETECTracer.Enabled = IsNormalTracingOn
         CYRETECPerformanceTracer.Enabled = IsPerformanceTracingOn
         CYRETECSqlitePerformanceTracer.Enabled = IsSqlitePerformanceTracingOn
+        ' A tracer that is on writes into the Diagnostics folder, as the tracing menu says.
+        Dim folder As String = FilePathMgr.FolderPathUserDiagnostics
+        If IsNormalTracingOn Then CYRETECTracer.Listeners.Add(New TextWriterTraceListener(IO.Path.Combine(folder, "CYRETECTracer.log")))
+        If IsPerformanceTracingOn Then CYRETECPerformanceTracer.Listeners.Add(New TextWriterTraceListener(IO.Path.Combine(folder, "CYRETECPerformanceTracer.log")))
+        If IsSqlitePerformanceTracingOn Then CYRETECSqlitePerformanceTracer.Listeners.Add(New TextWriterTraceListener(IO.Path.Combine(folder, "CYRETECSqlitePerformanceTracer.log")))
     End Sub
 
     Private Function IsTracingKeyOn(ByVal key As String) As Boolean
