@@ -196,6 +196,8 @@ Partial Public Class EntryWindow
             If Not IsNotObject(Score) Then
                 ToolStripStatusLabel2.Text = Score.ScoreBreakdown()
                 ToolStripStatusLabel3.Text = Score.ScoreString & ""
+                ' The new score goes out to the score broadcast port when that is on.
+                If N1MMIF.IsBroadcastScoreUDP Then N1MMIF.BroadcastScoreIfEnabled(Score.XMLDescription)
             End If
             If PerformClearRxCk AndAlso IsDigital() Then DigitalLoggerIf.DIO_ClearRX(RadioNr)
 

@@ -139,21 +139,30 @@ Public Class SpotNetJobsTests
     End Sub
 
     <Fact>
-    Public Sub ALoggedContactIsBroadcastAsContactXml()
+    Public Sub ALoggedContactAndTheNewScoreAreBroadcastAsXml()
         Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
-            Dim wasOn As Boolean = N1MMIF.IsBroadcastContactNonRealtime
-            Dim addrs As String() = N1MMIF.BroadcastContactAddrs
-            N1MMIF.BroadcastContactAddrs = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
+            Dim addr As String() = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
+            Dim before = (N1MMIF.IsBroadcastContactNonRealtime, N1MMIF.IsBroadcastScoreUDP, N1MMIF.BroadcastContactAddrs, N1MMIF.BroadcastScoreAddrs)
+            N1MMIF.BroadcastContactAddrs = addr
+            N1MMIF.BroadcastScoreAddrs = addr
             N1MMIF.IsBroadcastContactNonRealtime = True
+            N1MMIF.IsBroadcastScoreUDP = True
             Try
                 EnterCall("ZD9SPT")
-                Dim received = udp.ReceiveAsync()
-                Assert.True(received.Wait(10000), "no datagram")
-                Dim xml As XElement = XElement.Parse(Encoding.UTF8.GetString(received.Result.Buffer))
-                Assert.Equal(("contactinfo", "ZD9SPT"), (xml.Name.LocalName, xml.Element("call").Value))
+                Dim roots As New List(Of String)
+                For i As Integer = 1 To 2
+                    Dim received = udp.ReceiveAsync()
+                    Assert.True(received.Wait(10000), "no datagram")
+                    Dim xml As XElement = XElement.Parse(Encoding.UTF8.GetString(received.Result.Buffer))
+                    roots.Add(xml.Name.LocalName)
+                    If xml.Name.LocalName = "contactinfo" Then Assert.Equal("ZD9SPT", xml.Element("call").Value)
+                Next
+                Assert.Equal({"contactinfo", "dynamicresults"}, roots.OrderBy(Function(r) r))
             Finally
-                N1MMIF.IsBroadcastContactNonRealtime = wasOn
-                N1MMIF.BroadcastContactAddrs = addrs
+                N1MMIF.IsBroadcastContactNonRealtime = before.Item1
+                N1MMIF.IsBroadcastScoreUDP = before.Item2
+                N1MMIF.BroadcastContactAddrs = before.Item3
+                N1MMIF.BroadcastScoreAddrs = before.Item4
             End Try
         End Using
     End Sub
