@@ -1,3 +1,4 @@
+Imports System.Data.SQLite
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
@@ -135,6 +136,38 @@ Public Class SpotNetJobsTests
                             Next
                             amq.Close()
                         End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>The rows of the call in the current contest.</summary>
+    Private Shared Function RowsOf(ByVal aCall As String) As Integer
+        Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", aCall), New SQLiteParameter("@NR", Station.CurrentContestInstance.ContestNR)}
+        Return CInt(DXLogDb.ExecuteScalar("Select count(*) from DXLOG where Call = @Call and ContestNr = @NR", p))
+    End Function
+
+    <Fact>
+    Public Sub AContactANetworkedStationLogsIsLoggedHereAndGoesWhenThatStationDeletesIt()
+        Dim manager As MultiOpManager = MultiOpMgr
+        Try
+            ' A station of the network, its messages handed over as its connection does.
+            Dim peer As MultiStation = logger.OnUi(Function()
+                                                       MultiOpMgr = New MultiOpManager
+                                                       MultiOpMgr.Add(MultiOpMgr.CreateStation(Utility.LocalIP, Utility.LocalHostName, True))
+                                                       Return MultiOpMgr.CreateStation("127.0.0.1", "PEERSPT")
+                                                   End Function)
+            Dim c As Contact = logger.OnUi(Function()
+                                               Dim ct As New Contact With {.CallSign = "ZD5SPT"}
+                                               ct.NetBiosName = "PEERSPT"
+                                               ct.UpdateContactInfoOn(Station.ActiveRadio)
+                                               ct.Timestamp = ct.Timestamp.AddTicks(-(ct.Timestamp.Ticks Mod TimeSpan.TicksPerSecond))
+                                               Return ct
+                                           End Function)
+            logger.OnUi(Sub() peer.DataArrivalProcessing("QSO", PctAppend(uTS(#1/1/1900#)) & c.QSOString))
+            Assert.Equal(1, RowsOf("ZD5SPT"))
+            logger.OnUi(Sub() peer.DataArrivalProcessing("QSODELETE", PctAppend(c.CallSign) & PctAppend(uTS(c.Timestamp))))
+            Assert.Equal(0, RowsOf("ZD5SPT"))
+        Finally
+            MultiOpMgr = manager
         End Try
     End Sub
 
