@@ -211,7 +211,7 @@ Partial Module AlleRelCommon
 
     Public Two_Keyboards As Boolean
 
-    Public oldstereovalue As String
+    Public oldstereovalue As String = "1False" ' radio and stereo state as the stereo switch writes it; off until switched
 
     Public NORDARIO_special As Boolean
     Public MIVEVEX_special As Boolean

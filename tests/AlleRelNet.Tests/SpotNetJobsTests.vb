@@ -201,6 +201,29 @@ Public Class SpotNetJobsTests
     End Sub
 
     <Fact>
+    Public Sub ATunedRadioIsBroadcastAsRadioInfo()
+        Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+            Dim before = (N1MMIF.IsBroadcastRadio, N1MMIF.BroadcastRadioAddrs)
+            Dim radio As RadioInterface = logger.OnUi(Function() Station.ActiveRadio)
+            Dim freq As Double = logger.OnUi(Function() radio.Frequency)
+            N1MMIF.BroadcastRadioAddrs = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
+            N1MMIF.IsBroadcastRadio = True
+            Try
+                ' No stereo switch has been made yet.
+                logger.OnUi(Sub() radio.SetFrequency(freq + 1))
+                Dim received = udp.ReceiveAsync()
+                Assert.True(received.Wait(10000), "no datagram")
+                Dim xml As XElement = XElement.Parse(Encoding.UTF8.GetString(received.Result.Buffer))
+                Assert.Equal(("RadioInfo", CLng((freq + 1) * 100), "False"), (xml.Name.LocalName, CLng(xml.Element("Freq").Value), xml.Element("IsStereo").Value))
+            Finally
+                N1MMIF.IsBroadcastRadio = before.Item1
+                N1MMIF.BroadcastRadioAddrs = before.Item2
+                logger.OnUi(Sub() radio.SetFrequency(freq))
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheScoreReportTimerPostsTheScoreToTheConfiguredAddress()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
