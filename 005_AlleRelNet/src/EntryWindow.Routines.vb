@@ -1706,7 +1706,7 @@ Partial Public Class EntryWindow
         If TryGetFormIfOpen(tc) AndAlso tc.IsTelnetConnected() Then
             tc.Output(Trim(aCommand), True)
         ElseIf IsMultiUser AndAlso MultiOpMgr IsNot Nothing Then
-            MultiOpMgr.SendPacketString(Trim(aCommand))
+            MultiOpMgr.SendPacketMessage(Trim(aCommand))
         Else
             ShowStatus("No DX cluster connection: " & aCommand, True, False, RadioNr, False)
         End If

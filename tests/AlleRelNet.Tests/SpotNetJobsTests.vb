@@ -172,6 +172,52 @@ Public Class SpotNetJobsTests
     End Sub
 
     <Fact>
+    Public Sub ASpotFromAStationWithoutAClusterGoesToTheNetworkMaster()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
+        Dim manager As MultiOpManager = MultiOpMgr
+        Dim networked As Boolean = IsMultiUser
+        Dim master As MultiStation = Nothing
+        Try
+            ' The master of the network has the cluster; this station has none open.
+            master = logger.OnUi(Function()
+                                     MultiOpMgr = New MultiOpManager
+                                     Dim m As MultiStation = MultiOpMgr.CreateStation("127.0.0.1", "MASTERSPT")
+                                     m.Port = CUInt(port)
+                                     m.IsMaster = True
+                                     MultiOpMgr.Add(m)
+                                     m.OpenWriterConnection()
+                                     Return m
+                                 End Function)
+            Dim accept = listener.AcceptTcpClientAsync()
+            Assert.True(accept.Wait(10000) AndAlso logger.WaitFor(Function() master.IsWriterConnected()), "no connection to the master")
+            IsMultiUser = True
+            Dim freq As Double = logger.OnUi(Function() Station.ActiveRadio.Frequency)
+            logger.OnUi(Sub()
+                            w.CallSign.Text = "ZD4NET"
+                            w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Alt Or Keys.P))
+                        End Sub)
+            Using client As TcpClient = accept.Result, s As NetworkStream = client.GetStream
+                s.ReadTimeout = 10000
+                Dim text As New StringBuilder
+                Do Until text.ToString.Contains("~")
+                    text.Append(ChrW(s.ReadByte()))
+                Loop
+                Assert.EndsWith("%PACKETSTRING%DX " & freq.ToString("0.0", Globalization.CultureInfo.InvariantCulture) & " ZD4NET%~", text.ToString)
+            End Using
+        Finally
+            IsMultiUser = networked
+            logger.OnUi(Sub()
+                            master?.CloseWriter()
+                            MultiOpMgr = manager
+                            w.CallSign.Text = ""
+                        End Sub)
+            listener.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ALoggedContactAndTheNewScoreAreBroadcastAsXml()
         Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
             Dim addr As String() = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
