@@ -1,3 +1,4 @@
+Imports System.Data.SQLite
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
@@ -138,22 +139,132 @@ Public Class SpotNetJobsTests
         End Try
     End Sub
 
+    ''' <summary>The rows of the call in the current contest.</summary>
+    Private Shared Function RowsOf(ByVal aCall As String) As Integer
+        Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", aCall), New SQLiteParameter("@NR", Station.CurrentContestInstance.ContestNR)}
+        Return CInt(DXLogDb.ExecuteScalar("Select count(*) from DXLOG where Call = @Call and ContestNr = @NR", p))
+    End Function
+
     <Fact>
-    Public Sub ALoggedContactIsBroadcastAsContactXml()
+    Public Sub AContactANetworkedStationLogsIsLoggedHereAndGoesWhenThatStationDeletesIt()
+        Dim manager As MultiOpManager = MultiOpMgr
+        Try
+            ' A station of the network, its messages handed over as its connection does.
+            Dim peer As MultiStation = logger.OnUi(Function()
+                                                       MultiOpMgr = New MultiOpManager
+                                                       MultiOpMgr.Add(MultiOpMgr.CreateStation(Utility.LocalIP, Utility.LocalHostName, True))
+                                                       Return MultiOpMgr.CreateStation("127.0.0.1", "PEERSPT")
+                                                   End Function)
+            Dim c As Contact = logger.OnUi(Function()
+                                               Dim ct As New Contact With {.CallSign = "ZD5SPT"}
+                                               ct.NetBiosName = "PEERSPT"
+                                               ct.UpdateContactInfoOn(Station.ActiveRadio)
+                                               ct.Timestamp = ct.Timestamp.AddTicks(-(ct.Timestamp.Ticks Mod TimeSpan.TicksPerSecond))
+                                               Return ct
+                                           End Function)
+            logger.OnUi(Sub() peer.DataArrivalProcessing("QSO", PctAppend(uTS(#1/1/1900#)) & c.QSOString))
+            Assert.Equal(1, RowsOf("ZD5SPT"))
+            logger.OnUi(Sub() peer.DataArrivalProcessing("QSODELETE", PctAppend(c.CallSign) & PctAppend(uTS(c.Timestamp))))
+            Assert.Equal(0, RowsOf("ZD5SPT"))
+        Finally
+            MultiOpMgr = manager
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ASpotFromAStationWithoutAClusterGoesToTheNetworkMaster()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
+        Dim manager As MultiOpManager = MultiOpMgr
+        Dim networked As Boolean = IsMultiUser
+        Dim master As MultiStation = Nothing
+        Try
+            ' The master of the network has the cluster; this station has none open.
+            master = logger.OnUi(Function()
+                                     MultiOpMgr = New MultiOpManager
+                                     Dim m As MultiStation = MultiOpMgr.CreateStation("127.0.0.1", "MASTERSPT")
+                                     m.Port = CUInt(port)
+                                     m.IsMaster = True
+                                     MultiOpMgr.Add(m)
+                                     m.OpenWriterConnection()
+                                     Return m
+                                 End Function)
+            Dim accept = listener.AcceptTcpClientAsync()
+            Assert.True(accept.Wait(10000) AndAlso logger.WaitFor(Function() master.IsWriterConnected()), "no connection to the master")
+            IsMultiUser = True
+            Dim freq As Double = logger.OnUi(Function() Station.ActiveRadio.Frequency)
+            logger.OnUi(Sub()
+                            w.CallSign.Text = "ZD4NET"
+                            w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Alt Or Keys.P))
+                        End Sub)
+            Using client As TcpClient = accept.Result, s As NetworkStream = client.GetStream
+                s.ReadTimeout = 10000
+                Dim text As New StringBuilder
+                Do Until text.ToString.Contains("~")
+                    text.Append(ChrW(s.ReadByte()))
+                Loop
+                Assert.EndsWith("%PACKETSTRING%DX " & freq.ToString("0.0", Globalization.CultureInfo.InvariantCulture) & " ZD4NET%~", text.ToString)
+            End Using
+        Finally
+            IsMultiUser = networked
+            logger.OnUi(Sub()
+                            master?.CloseWriter()
+                            MultiOpMgr = manager
+                            w.CallSign.Text = ""
+                        End Sub)
+            listener.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ALoggedContactAndTheNewScoreAreBroadcastAsXml()
         Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
-            Dim wasOn As Boolean = N1MMIF.IsBroadcastContactNonRealtime
-            Dim addrs As String() = N1MMIF.BroadcastContactAddrs
-            N1MMIF.BroadcastContactAddrs = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
+            Dim addr As String() = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
+            Dim before = (N1MMIF.IsBroadcastContactNonRealtime, N1MMIF.IsBroadcastScoreUDP, N1MMIF.BroadcastContactAddrs, N1MMIF.BroadcastScoreAddrs)
+            N1MMIF.BroadcastContactAddrs = addr
+            N1MMIF.BroadcastScoreAddrs = addr
             N1MMIF.IsBroadcastContactNonRealtime = True
+            N1MMIF.IsBroadcastScoreUDP = True
             Try
                 EnterCall("ZD9SPT")
+                Dim roots As New List(Of String)
+                For i As Integer = 1 To 2
+                    Dim received = udp.ReceiveAsync()
+                    Assert.True(received.Wait(10000), "no datagram")
+                    Dim xml As XElement = XElement.Parse(Encoding.UTF8.GetString(received.Result.Buffer))
+                    roots.Add(xml.Name.LocalName)
+                    If xml.Name.LocalName = "contactinfo" Then Assert.Equal("ZD9SPT", xml.Element("call").Value)
+                Next
+                Assert.Equal({"contactinfo", "dynamicresults"}, roots.OrderBy(Function(r) r))
+            Finally
+                N1MMIF.IsBroadcastContactNonRealtime = before.Item1
+                N1MMIF.IsBroadcastScoreUDP = before.Item2
+                N1MMIF.BroadcastContactAddrs = before.Item3
+                N1MMIF.BroadcastScoreAddrs = before.Item4
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ATunedRadioIsBroadcastAsRadioInfo()
+        Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+            Dim before = (N1MMIF.IsBroadcastRadio, N1MMIF.BroadcastRadioAddrs)
+            Dim radio As RadioInterface = logger.OnUi(Function() Station.ActiveRadio)
+            Dim freq As Double = logger.OnUi(Function() radio.Frequency)
+            N1MMIF.BroadcastRadioAddrs = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
+            N1MMIF.IsBroadcastRadio = True
+            Try
+                ' No stereo switch has been made yet.
+                logger.OnUi(Sub() radio.SetFrequency(freq + 1))
                 Dim received = udp.ReceiveAsync()
                 Assert.True(received.Wait(10000), "no datagram")
                 Dim xml As XElement = XElement.Parse(Encoding.UTF8.GetString(received.Result.Buffer))
-                Assert.Equal(("contactinfo", "ZD9SPT"), (xml.Name.LocalName, xml.Element("call").Value))
+                Assert.Equal(("RadioInfo", CLng((freq + 1) * 100), "False"), (xml.Name.LocalName, CLng(xml.Element("Freq").Value), xml.Element("IsStereo").Value))
             Finally
-                N1MMIF.IsBroadcastContactNonRealtime = wasOn
-                N1MMIF.BroadcastContactAddrs = addrs
+                N1MMIF.IsBroadcastRadio = before.Item1
+                N1MMIF.BroadcastRadioAddrs = before.Item2
+                logger.OnUi(Sub() radio.SetFrequency(freq))
             End Try
         End Using
     End Sub
