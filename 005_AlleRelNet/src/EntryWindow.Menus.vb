@@ -215,7 +215,7 @@ Partial Public Class EntryWindow
     Private Sub mnu_FileExportADIFByMultiUserNumber_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnu_FileExportADIFByMultiUserNumber.Click
         Try
             IsResetRadios = True
-            Dim computer As String = InputBoxWSrc.InputBoxW(Me("ENTERCOMPNAME"), Me("EXPCOMPNAME"), Environment.MachineName, 0, 0, True, True)
+            Dim computer As String = InputBoxWSrc.InputBoxW(Me("ENTERCOMPNAME"), Me("EXPCOMPNAME"), Utility.LocalHostName(), 0, 0, True, True)
             If Len(Trim(computer)) = 0 Then Exit Sub
             Using rdr = DXLogDb.ExecuteQuery("Select * from DXLog where " & Station.CurrentContest.SQLWhereString & " and NetBiosName = @Name order by TS",
                                              New List(Of SQLiteParameter) From {New SQLiteParameter("@Name", Trim(computer))})

@@ -75,6 +75,10 @@ Public Class FileJobsTests
         Assert.Contains("<EOH>", text)
         Assert.Contains("<CALL:6>VK9XFJ", text)
         Assert.Contains("<EOR>", text)
+        ' By station: the name offered is the computer's as the contacts carry it.
+        File.Delete(f)
+        logger.OnUi(Sub() Menu("mnu_FileExportADIFByMultiUserNumber").PerformClick())
+        Assert.Contains("<CALL:6>VK9XFJ", File.ReadAllText(f))
     End Sub
 
     <Fact>
