@@ -579,6 +579,7 @@ Partial Public Class EntryWindow
                 End With
             End Using
             Station.CurrentContestInstance = instance
+            LogType = instance.ContestName
             SaveCYRETECSetting("Contest Type", instance.ContestName)
             SaveCYRETECSetting("Contest NR", instance.ContestNR)
             SaveContestList(instance.ContestName, instance.StartDate, databaseName, CStr(instance.ContestNR), Trim(instance.SubType))

@@ -131,6 +131,8 @@ Partial Friend Class LogTypeSelectionDialog
             ' The form values go into ci before ToRow stores it, or the stored row would keep the
             ' old categories.
             UpdateContestInstance()
+            ' The log chosen in the list is of its own contest.
+            AlleRelCommon.LogType = ci.ContestName
 
             ci.ToRow(False)
             AlleRelCommon.Station.CurrentContestInstance = ci

@@ -167,6 +167,8 @@ Public Class FileJobsTests
         Dim item As ToolStripItem = Enumerable.Range(0, 9).Select(Function(i) Menu("_mnu_FileContests_" & i)).First(Function(m) m.Tag IsNot Nothing AndAlso CTestNumber(CStr(m.Tag)) = CStr(contestNr))
         logger.OnUi(Sub() item.PerformClick())
         Assert.Equal(contestNr, CInt(Station.CurrentContestInstance.ContestNR))
+        ' Its kind of contest is the current one too (a new log's dialog starts from it).
+        Assert.Equal(CTestName(CStr(item.Tag)), LogType)
     End Sub
 
     ''' <summary>File > New Log with the contest dialog's OK: a new log of the same contest becomes current.</summary>
@@ -270,5 +272,34 @@ Public Class FileJobsTests
         GC.WaitForPendingFinalizers()
         Assert.Contains("OLE DB (Microsoft Access) is not available", File.ReadAllText(SharedCode.FilePathMgr.LogErrorTxt.FilePath))
         File.Delete(mdb)
+    End Sub
+    <Fact>
+    Public Sub OpenLogMakesTheChosenLogAndItsContestCurrent()
+        Dim orig As Integer = Station.CurrentContestInstance.ContestNR
+        Dim other As New ContestInstance With {.ContestName = "ARRLDXCW", .StartDate = #2/21/2026#, .ContestNR = CShort(NextContestNR()),
+            .OperatorCategory = "SINGLE-OP", .BandCategory = "ALL", .PowerCategory = "HIGH", .ModeCategory = "CW", .OverlayCategory = "N/A",
+            .StationCategory = "FIXED", .AssistedCategory = "NON-ASSISTED", .TransmitterCategory = "ONE", .TimeCategory = "N/A", .SentExchange = "KW", .Operators = "N1TST"}
+        logger.OnUi(Sub() other.ToRow())
+        ' The program's contest dialog (its default instance); when it has listed the logs, the
+        ' other log is picked as a click in the list picks it. The dialog's OK is then pressed.
+        Dim dlg As Form = logger.OnUi(Function()
+                                          Dim myProject As Type = GetType(EntryWindow).Assembly.GetType("My.MyProject")
+                                          Dim forms As Object = myProject.GetProperty("Forms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+                                          Return DirectCast(forms.GetType().GetProperty("LogTypeSelectionDialog").GetValue(forms), Form)
+                                      End Function)
+        Dim field = Function(name As String) dlg.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim pick As EventHandler = Sub(sender, e)
+                                       Dim rows = DirectCast(field("previous_contest_rows").GetValue(dlg), DataRow())
+                                       Dim i As Integer = Array.FindIndex(rows, Function(r) CInt(r("ContestNR")) = other.ContestNR)
+                                       dlg.GetType().GetMethod("UpdateContestGrid", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dlg, {i})
+                                   End Sub
+        AddHandler dlg.Load, pick
+        Try
+            logger.OnUi(Sub() Menu("mnu_FileOpenLog").PerformClick())
+            Assert.Equal(("ARRLDXCW", CInt(other.ContestNR)), (Station.CurrentContest.Name, CInt(Station.CurrentContestInstance.ContestNR)))
+            Assert.Equal("ARRLDXCW", GetCYRETECSetting("Contest Type", ""))
+        Finally
+            BackToContest(orig)
+        End Try
     End Sub
 End Class
