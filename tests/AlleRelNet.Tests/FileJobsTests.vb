@@ -162,13 +162,15 @@ Public Class FileJobsTests
         End Using
     End Sub
 
-    ''' <summary>The recent-contest item for the contest of that number, clicked: the contest made current again.</summary>
+    ''' <summary>The recent-contest item for the contest of that number in this database, clicked: the contest made current again.</summary>
     Private Sub BackToContest(ByVal contestNr As Integer)
-        Dim item As ToolStripItem = Enumerable.Range(0, 9).Select(Function(i) Menu("_mnu_FileContests_" & i)).First(Function(m) m.Tag IsNot Nothing AndAlso CTestNumber(CStr(m.Tag)) = CStr(contestNr))
+        Dim item As ToolStripItem = Enumerable.Range(0, 9).Select(Function(i) Menu("_mnu_FileContests_" & i)).First(Function(m) m.Tag IsNot Nothing AndAlso CTestNumber(CStr(m.Tag)) = CStr(contestNr) AndAlso
+                                                                                                   CTestDatabase(CStr(m.Tag)).EndsWith(SharedCode.FilePathMgr.DxLogDb.FileName))
+        Dim kind As String = CTestName(CStr(item.Tag))
         logger.OnUi(Sub() item.PerformClick())
         Assert.Equal(contestNr, CInt(Station.CurrentContestInstance.ContestNR))
         ' Its kind of contest is the current one too (a new log's dialog starts from it).
-        Assert.Equal(CTestName(CStr(item.Tag)), LogType)
+        Assert.Equal(kind, LogType)
     End Sub
 
     ''' <summary>File > New Log with the contest dialog's OK: a new log of the same contest becomes current.</summary>
