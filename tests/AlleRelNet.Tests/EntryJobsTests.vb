@@ -266,4 +266,35 @@ Public Class EntryJobsTests
             AdminDb.ExecuteNonQuery("Delete from CallHist where Call = @Call", New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4CHS")})
         End Try
     End Sub
+
+    <Fact>
+    Public Sub CtrlQBringsBackTheLastContactAndEnterSavesTheCorrection()
+        LogCall("K4QEA")
+        ' Quick edit looks at contacts before the second ahead of now.
+        Thread.Sleep(2100)
+        Key(Keys.Q Or Keys.Control)
+        Assert.Equal("K4QEA", logger.OnUi(Function() w.CallSign.Text))
+        LogCall("K4QEB")
+        Assert.Empty(Rows("Call = @p0", "K4QEA"))
+        Assert.Single(Rows("Call = @p0", "K4QEB"))
+    End Sub
+
+    <Fact>
+    Public Sub ARemappedKeyDoesWhatItsMappingSays()
+        logger.OnUi(Sub() w.CallSign.Text = "K4MAP")
+        Key(Keys.F9 Or Keys.Control Or Keys.Shift Or Keys.Alt)
+        Assert.Equal("K4MAP", logger.OnUi(Function() w.CallSign.Text))
+        AdminDb.LookupTable.InsertInto(KeyMapsName, "Ctl+Shift+Alt+F9", "Alt+W")
+        Try
+            logger.OnUi(Sub() w.RemapKeyCode(0, False, False, False, True))
+            Key(Keys.F9 Or Keys.Control Or Keys.Shift Or Keys.Alt)
+            Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
+        Finally
+            AdminDb.LookupTable.DeleteByTypeAndAbbreviation(KeyMapsName, "Ctl+Shift+Alt+F9")
+            logger.OnUi(Sub()
+                            w.RemapKeyCode(0, False, False, False, True)
+                            w.CallSign.Text = ""
+                        End Sub)
+        End Try
+    End Sub
 End Class
