@@ -297,4 +297,32 @@ Public Class EntryJobsTests
                         End Sub)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ASkedEnteredInTheSkedsWindowIsAnnouncedWhenDue()
+        logger.OnUi(Sub() w.SkedsToolStripMenuItem.PerformClick())
+        Dim skedsWindow As Skeds = logger.OnUi(Function() Application.OpenForms.OfType(Of Skeds).Single)
+        Try
+            logger.OnUi(Sub()
+                            Dim entry As FlowLayoutPanel = skedsWindow.Controls.OfType(Of FlowLayoutPanel).Single
+                            Dim boxes As List(Of TextBox) = entry.Controls.OfType(Of TextBox).ToList
+                            boxes(0).Text = Format(SharedCode.GMTNow().AddMinutes(-1), "yyyy-MM-dd HH:mm")
+                            boxes(1).Text = "K4SKD"
+                            entry.Controls.OfType(Of Button).First.PerformClick()
+                        End Sub)
+            Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4SKD")}
+            Assert.Equal(1L, CLng(DXLogDb.ExecuteScalar("Select count(*) from Skeds where Call = @Call and Deleted = 0", p)))
+            ' The entry window's minute check announces the sked that is due.
+            logger.OnUi(Sub() w.SkedCheck())
+            Assert.Contains(logger.OnUi(Function() Application.OpenForms.OfType(Of SkedNotify).Select(Function(n) n.Callsign).ToList), Function(c) c = "K4SKD")
+        Finally
+            logger.OnUi(Sub()
+                            For Each f In Application.OpenForms.OfType(Of SkedNotify).ToList
+                                f.Close()
+                            Next
+                            skedsWindow.Close()
+                        End Sub)
+            DXLogDb.ExecuteNonQuery("Delete from Skeds where Call = @Call", New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4SKD")})
+        End Try
+    End Sub
 End Class
