@@ -325,4 +325,27 @@ Public Class EntryJobsTests
             DXLogDb.ExecuteNonQuery("Delete from Skeds where Call = @Call", New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4SKD")})
         End Try
     End Sub
+
+    <Fact>
+    Public Sub WithCQRepeatOnTheCQIsSentAgainAfterTheRepeatTime()
+        Dim wav As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserWav, "CQ.WAV")
+        WriteSilence(wav)
+        Dim sent As Integer = 0
+        Dim h As StationClass.AudioPlayerMessageArrivedEventHandler = Sub(s, c) sent += 1
+        Dim wasTime As Integer = RepeatTime
+        AddHandler Station.AudioPlayerMessageArrived, h
+        Try
+            If Not IsCQRepeat Then Key(Keys.R Or Keys.Alt)
+            RepeatTime = 300
+            Key(Keys.F1)
+            Assert.True(logger.WaitFor(Function() sent >= 2), "the CQ was sent " & sent & " times")
+        Finally
+            RemoveHandler Station.AudioPlayerMessageArrived, h
+            If IsCQRepeat Then Key(Keys.R Or Keys.Alt)
+            Key(Keys.Escape)
+            RepeatTime = wasTime
+            logger.WaitFor(Function() Not IsSending AndAlso Not NAudioPlayer.IsNAudioPlaying AndAlso Not w.RepeatTimer.Enabled)
+            File.Delete(wav)
+        End Try
+    End Sub
 End Class
