@@ -348,4 +348,13 @@ Public Class EntryJobsTests
             File.Delete(wav)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ANewUsersFirstStartHasHisLogDatabaseCreatedAndRemembered()
+        ' The start found no log database: the load had one made (the save dialog's name, answered)
+        ' and the station asked for, and the name is kept for the next start.
+        Assert.False(CreateNewDXLogDB)
+        Assert.Equal("ham.s3db", SharedCode.FilePathMgr.DxLogDb.FileName)
+        Assert.Equal("ham.s3db", GetCYRETECSetting("DXLog Name", ""))
+    End Sub
 End Class
