@@ -357,4 +357,25 @@ Public Class EntryJobsTests
         Assert.Equal("ham.s3db", SharedCode.FilePathMgr.DxLogDb.FileName)
         Assert.Equal("ham.s3db", GetCYRETECSetting("DXLog Name", ""))
     End Sub
+
+    <Fact>
+    Public Sub CtrlAltGStacksTheCallWhileRunningAndTheStackGivesItBack()
+        Dim wasRun As Boolean = logger.OnUi(Function() Ctl(Of CheckBox)("RunBox").Checked)
+        Try
+            logger.OnUi(Sub() Ctl(Of RadioButton)("btnRun").PerformClick())
+            logger.OnUi(Sub() w.CallSign.Text = "K4STK")
+            Key(Keys.G Or Keys.Control Or Keys.Alt)
+            Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
+            Dim stack As CallStack = logger.OnUi(Function() Application.OpenForms.OfType(Of CallStack).Single)
+            Assert.Contains("K4STK", logger.OnUi(Function() stack.Controls.OfType(Of ListBox).Single.Items.Cast(Of Object).Select(Function(i) CStr(i)).ToList))
+            ' On an empty entry the next stacked call comes back.
+            logger.OnUi(Sub() w.SOCallStack())
+            Assert.Equal("K4STK", logger.OnUi(Function() w.CallSign.Text))
+        Finally
+            logger.OnUi(Sub()
+                            w.CallSign.Text = ""
+                            Ctl(Of RadioButton)(If(wasRun, "btnRun", "btnSP")).PerformClick()
+                        End Sub)
+        End Try
+    End Sub
 End Class
