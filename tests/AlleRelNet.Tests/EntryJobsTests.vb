@@ -266,4 +266,116 @@ Public Class EntryJobsTests
             AdminDb.ExecuteNonQuery("Delete from CallHist where Call = @Call", New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4CHS")})
         End Try
     End Sub
+
+    <Fact>
+    Public Sub CtrlQBringsBackTheLastContactAndEnterSavesTheCorrection()
+        LogCall("K4QEA")
+        ' Quick edit looks at contacts before the second ahead of now.
+        Thread.Sleep(2100)
+        Key(Keys.Q Or Keys.Control)
+        Assert.Equal("K4QEA", logger.OnUi(Function() w.CallSign.Text))
+        LogCall("K4QEB")
+        Assert.Empty(Rows("Call = @p0", "K4QEA"))
+        Assert.Single(Rows("Call = @p0", "K4QEB"))
+    End Sub
+
+    <Fact>
+    Public Sub ARemappedKeyDoesWhatItsMappingSays()
+        logger.OnUi(Sub() w.CallSign.Text = "K4MAP")
+        Key(Keys.F9 Or Keys.Control Or Keys.Shift Or Keys.Alt)
+        Assert.Equal("K4MAP", logger.OnUi(Function() w.CallSign.Text))
+        AdminDb.LookupTable.InsertInto(KeyMapsName, "Ctl+Shift+Alt+F9", "Alt+W")
+        Try
+            logger.OnUi(Sub() w.RemapKeyCode(0, False, False, False, True))
+            Key(Keys.F9 Or Keys.Control Or Keys.Shift Or Keys.Alt)
+            Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
+        Finally
+            AdminDb.LookupTable.DeleteByTypeAndAbbreviation(KeyMapsName, "Ctl+Shift+Alt+F9")
+            logger.OnUi(Sub()
+                            w.RemapKeyCode(0, False, False, False, True)
+                            w.CallSign.Text = ""
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ASkedEnteredInTheSkedsWindowIsAnnouncedWhenDue()
+        logger.OnUi(Sub() w.SkedsToolStripMenuItem.PerformClick())
+        Dim skedsWindow As Skeds = logger.OnUi(Function() Application.OpenForms.OfType(Of Skeds).Single)
+        Try
+            logger.OnUi(Sub()
+                            Dim entry As FlowLayoutPanel = skedsWindow.Controls.OfType(Of FlowLayoutPanel).Single
+                            Dim boxes As List(Of TextBox) = entry.Controls.OfType(Of TextBox).ToList
+                            boxes(0).Text = Format(SharedCode.GMTNow().AddMinutes(-1), "yyyy-MM-dd HH:mm")
+                            boxes(1).Text = "K4SKD"
+                            entry.Controls.OfType(Of Button).First.PerformClick()
+                        End Sub)
+            Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4SKD")}
+            Assert.Equal(1L, CLng(DXLogDb.ExecuteScalar("Select count(*) from Skeds where Call = @Call and Deleted = 0", p)))
+            ' The entry window's minute check announces the sked that is due.
+            logger.OnUi(Sub() w.SkedCheck())
+            Assert.Contains(logger.OnUi(Function() Application.OpenForms.OfType(Of SkedNotify).Select(Function(n) n.Callsign).ToList), Function(c) c = "K4SKD")
+        Finally
+            logger.OnUi(Sub()
+                            For Each f In Application.OpenForms.OfType(Of SkedNotify).ToList
+                                f.Close()
+                            Next
+                            skedsWindow.Close()
+                        End Sub)
+            DXLogDb.ExecuteNonQuery("Delete from Skeds where Call = @Call", New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4SKD")})
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WithCQRepeatOnTheCQIsSentAgainAfterTheRepeatTime()
+        Dim wav As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserWav, "CQ.WAV")
+        WriteSilence(wav)
+        Dim sent As Integer = 0
+        Dim h As StationClass.AudioPlayerMessageArrivedEventHandler = Sub(s, c) sent += 1
+        Dim wasTime As Integer = RepeatTime
+        AddHandler Station.AudioPlayerMessageArrived, h
+        Try
+            If Not IsCQRepeat Then Key(Keys.R Or Keys.Alt)
+            RepeatTime = 300
+            Key(Keys.F1)
+            Assert.True(logger.WaitFor(Function() sent >= 2), "the CQ was sent " & sent & " times")
+        Finally
+            RemoveHandler Station.AudioPlayerMessageArrived, h
+            If IsCQRepeat Then Key(Keys.R Or Keys.Alt)
+            Key(Keys.Escape)
+            RepeatTime = wasTime
+            logger.WaitFor(Function() Not IsSending AndAlso Not NAudioPlayer.IsNAudioPlaying AndAlso Not w.RepeatTimer.Enabled)
+            File.Delete(wav)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ANewUsersFirstStartHasHisLogDatabaseCreatedAndRemembered()
+        ' The start found no log database: the load had one made (the save dialog's name, answered)
+        ' and the station asked for, and the name is kept for the next start.
+        Assert.False(CreateNewDXLogDB)
+        Assert.Equal("ham.s3db", SharedCode.FilePathMgr.DxLogDb.FileName)
+        Assert.Equal("ham.s3db", GetCYRETECSetting("DXLog Name", ""))
+    End Sub
+
+    <Fact>
+    Public Sub CtrlAltGStacksTheCallWhileRunningAndTheStackGivesItBack()
+        Dim wasRun As Boolean = logger.OnUi(Function() Ctl(Of CheckBox)("RunBox").Checked)
+        Try
+            logger.OnUi(Sub() Ctl(Of RadioButton)("btnRun").PerformClick())
+            logger.OnUi(Sub() w.CallSign.Text = "K4STK")
+            Key(Keys.G Or Keys.Control Or Keys.Alt)
+            Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
+            Dim stack As CallStack = logger.OnUi(Function() Application.OpenForms.OfType(Of CallStack).Single)
+            Assert.Contains("K4STK", logger.OnUi(Function() stack.Controls.OfType(Of ListBox).Single.Items.Cast(Of Object).Select(Function(i) CStr(i)).ToList))
+            ' On an empty entry the next stacked call comes back.
+            logger.OnUi(Sub() w.SOCallStack())
+            Assert.Equal("K4STK", logger.OnUi(Function() w.CallSign.Text))
+        Finally
+            logger.OnUi(Sub()
+                            w.CallSign.Text = ""
+                            Ctl(Of RadioButton)(If(wasRun, "btnRun", "btnSP")).PerformClick()
+                        End Sub)
+        End Try
+    End Sub
 End Class
