@@ -44,28 +44,13 @@ Public Class EntryJobsTests
     End Function
 
     ''' <summary>
-    ''' Runs the action with the text typed into the first modal window that asks for one, as soon
-    ''' as the window waits for input (before the start-up answerer presses its accept button).
+    ''' Runs the action with the text typed into the first modal window that asks for one, as
+    ''' the start-up answerer presses its accept button.
     ''' </summary>
     Private Sub WithTyped(ByVal text As String, ByVal action As Action)
-        Dim done As Boolean = False
-        Dim typer As EventHandler = Sub(sender, e)
-                                        If done Then Return
-                                        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                            Dim box As TextBox = f.Controls.OfType(Of TextBox).FirstOrDefault
-                                            If f.Modal AndAlso box IsNot Nothing Then
-                                                box.Text = text
-                                                done = True
-                                            End If
-                                        Next
-                                    End Sub
-        logger.OnUi(Sub() AddHandler Application.Idle, typer)
-        Try
-            logger.OnUi(action)
-            Assert.True(done, "no window asked for the text")
-        Finally
-            logger.OnUi(Sub() RemoveHandler Application.Idle, typer)
-        End Try
+        logger.TypedAnswer = text
+        logger.OnUi(action)
+        Assert.True(logger.TypedAnswer Is Nothing, "no window asked for the text")
     End Sub
 
     <Fact>

@@ -245,8 +245,10 @@ Public Class FileJobsTests
     Public Sub NewDatabaseThenTheOldOneOpenedAgain()
         Dim orig As String = SharedCode.FilePathMgr.DxLogDb.FilePath
         Dim origNr As Integer = Station.CurrentContestInstance.ContestNR
-        Dim created As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserDatabases, "ham.s3db")
+        Dim created As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserDatabases, "FileJobsNew.s3db")
         Try
+            ' The first start made the offered ham.s3db: the user names another.
+            logger.TypedAnswer = Path.GetFileName(created)
             logger.OnUi(Sub() Menu("mnu_FileCreate").PerformClick())
             Assert.Equal(created, SharedCode.FilePathMgr.DxLogDb.FilePath)
             Assert.Equal("DX", Station.CurrentContest.Name)

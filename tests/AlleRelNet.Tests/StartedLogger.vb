@@ -46,12 +46,28 @@ Public NotInheritable Class StartedLogger
         StartExceptions = LoggedExceptions()
     End Sub
 
+    ''' <summary>
+    ''' The text the next dialog that asks for one is answered with (a file name, an operator's
+    ''' call), in place of what it offers; Nothing again once answered.
+    ''' </summary>
+    Public TypedAnswer As String
+
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If Not f.Modal Then Continue For
+            If TypedAnswer IsNot Nothing Then
+                ' A file dialog's name box is its one editable combo box; an input box has a text box.
+                Dim box As Control = f.Controls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                If box Is Nothing Then box = f.Controls.OfType(Of TextBox).FirstOrDefault
+                If box IsNot Nothing Then
+                    box.Text = TypedAnswer
+                    TypedAnswer = Nothing
+                End If
+            End If
             Dim accept As IButtonControl = If(f.AcceptButton, f.Controls.OfType(Of Button).FirstOrDefault)
             If accept Is Nothing Then Continue For
-            accept.PerformClick()
+            ' Posted, so that a box the click opens is answered by a later tick (a tick in progress doesn't fire again).
+            f.BeginInvoke(New Action(AddressOf accept.PerformClick))
         Next
     End Sub
 
