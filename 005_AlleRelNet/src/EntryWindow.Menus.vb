@@ -361,11 +361,11 @@ Partial Public Class EntryWindow
     End Sub
 
     Private Sub mnu_ViewOffTimes_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnu_ViewOffTimes.Click
-        ShowReport(CStr(TimeOff()))
+        ShowReport(CStr(TimeOff().report))
     End Sub
 
     Private Sub mnu_ViewRuns_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnu_ViewRuns.Click
-        ShowReport(Runs(If(IsMultiUser, Environment.MachineName, "")))
+        ShowReport(Runs(Utility.LocalHostName()))
     End Sub
 
     ''' <summary>A text report in a message window (titled aTitle when one is given).</summary>
