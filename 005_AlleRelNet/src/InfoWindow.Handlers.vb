@@ -86,6 +86,7 @@ Partial Friend Class InfoWindow
             mnu_points.Checked = Not mnu_contacts.Checked
             SetRateChartToolTip()
             SetTimerCheckMark(CShort(Val(GetCYRETECSetting("QsoTimerOption", "3"))))
+            SetCheckMark(CShort(Val(GetCYRETECSetting("GraphAverage", "60"))))
             FontSizer.Value = Math.Max(FontSizer.Minimum, Math.Min(FontSizer.Maximum, AppStyles.GetFontSizeAdjustment(Name)))
             FontSizer2.Value = Math.Max(FontSizer2.Minimum, Math.Min(FontSizer2.Maximum, AppStyles.GetFontSizeAdjustment(Name & "2")))
             FontSizer.Visible = IsShowFontSizers
