@@ -380,6 +380,7 @@ Partial Module DBSupport
         Try
             AdminDb.CommitTransaction()
             AdminDb.InitializeCachedData()
+            Station.InitCountry()
             FileClose(FileNumber)
             ChDir(AppPath)
         Catch Ex As Exception

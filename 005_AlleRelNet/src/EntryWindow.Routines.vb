@@ -981,6 +981,14 @@ Partial Public Class EntryWindow
     Private Sub ContestChangedInEntryWindow(ByVal IsClearSerialNumbers As Boolean)
         Try
             If IsClearSerialNumbers AndAlso RadioNr = 1 Then ClearSerialNumbers(False)
+            ' The score shown is the new contest's, built from its log.
+            If RadioNr = 1 Then
+                Score = New ScoreClass
+                Using sr As SQLiteDataReader = ScoreRecordset(False)
+                    Score.init(sr)
+                End Using
+            End If
+            UpdateContactCounts(Nothing)
             QTCMode = "QSO"
             mnu_EditWipe_Click(mnu_EditWipe, New EventArgs)
             SetUpForQTCsOrNot(ct)
