@@ -241,10 +241,19 @@ Partial Public Class QTCWindow
         End If
     End Sub
 
-    ''' <summary>A row's Cfm button confirms the received QTC and moves to the next row.</summary>
+    ''' <summary>A row's Cfm button confirms the received QTC, saves it to the log and moves to the next row.</summary>
     Private Sub CfmBtn_Click(sender As Object, e As EventArgs)
         Dim i As Integer = CInt(CType(sender, Button).Tag)
-        If RQTCErrorCheck(i + 1) AndAlso QTCLinesA(i).BackColor = Color.Red Then Exit Sub
+        If RQTCErrorCheck(i + 1) AndAlso {QTCLinesA(i), QTCLinesB(i), QTCLinesC(i)}.Any(Function(b) b.BackColor = Color.Red) Then Exit Sub
+        If Not QTCSaved(i) AndAlso QTCHeader.Text <> "" AndAlso SaveQTC(ct, DigitalMMTYIo.SQTCCall, Me, i) Then
+            QTCSaved(i) = True
+            For Each box As TextBox In {QTCLinesA(i), QTCLinesB(i), QTCLinesC(i)}
+                box.BackColor = Color.LightGreen
+                box.ReadOnly = True
+            Next
+            CfmBtn(i).Enabled = False
+            QTCBtn(i).Enabled = False
+        End If
         CfmBtn(i).BackColor = Color.LightGreen
         If HostForm IsNot Nothing AndAlso Not chkUseVoiceMsgs.Checked Then HostForm.SendInfo(TUButton, CWTuMsg.Text)
         If i < 9 Then QTCLinesA(i + 1).Focus() Else BtnSaveQTC.Focus()
