@@ -78,8 +78,9 @@ Namespace AlleRel.Net
                 Do While ((TimeGetTime() - llTime) < LengthMs) And ((TimeGetTime() - llTime) > -1)
                     CW.sSleep(5)
                     ' DoEvents keeps the forms responsive during the wait, so other event handlers
-                    ' can run before KillTime returns.
-                    Application.DoEvents()
+                    ' can run before KillTime returns. A thread without a message loop (the update
+                    ' check's task) has no forms to keep responsive and only sleeps.
+                    If Application.MessageLoop Then Application.DoEvents()
                 Loop
             Catch ex As Exception
                 HandleError(ex, "", "", "")
