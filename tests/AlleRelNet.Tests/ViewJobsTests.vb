@@ -1,0 +1,215 @@
+Imports System.Data.SQLite
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' The view jobs (reports, statistics, score, multiplier, info and log windows), rescoring, a few
+''' contests' scores against their published rules and WAE QTC traffic, each in a contest of its own
+''' that the test makes and leaves again.
+''' </summary>
+<Collection("Logger")>
+Public Class ViewJobsTests
+    Private ReadOnly logger As StartedLogger
+    Private ReadOnly w As EntryWindow
+
+    Public Sub New(logger As StartedLogger)
+        Me.logger = logger
+        w = logger.Window
+    End Sub
+
+    ''' <summary>The entry window's menu item of that name (most are private to the window).</summary>
+    Private Function MenuItem(ByVal name As String) As ToolStripMenuItem
+        Dim all As Func(Of ToolStripItemCollection, IEnumerable(Of ToolStripMenuItem)) = Nothing
+        all = Function(items) items.OfType(Of ToolStripMenuItem).SelectMany(Function(m) {m}.Concat(all(m.DropDownItems)))
+        Return logger.OnUi(Function() w.Controls.OfType(Of MenuStrip).SelectMany(Function(ms) all(ms.Items)).Single(Function(m) m.Name = name))
+    End Function
+
+    ''' <summary>Clicks the menu item and returns the window it opened.</summary>
+    Private Function Opened(Of T As Form)(ByVal item As String) As T
+        Dim before As List(Of Form) = logger.OnUi(Function() Application.OpenForms.Cast(Of Form).ToList)
+        Dim mi As ToolStripMenuItem = MenuItem(item)
+        logger.OnUi(Sub() mi.PerformClick())
+        Return logger.OnUi(Function() Application.OpenForms.OfType(Of T).Single(Function(f) Not before.Contains(f)))
+    End Function
+
+    ''' <summary>
+    ''' Runs the action in a new contest of that name, made as the log-type dialog makes one and
+    ''' loaded as the {SwapContests} macro loads one; the contest before is loaded again after.
+    ''' </summary>
+    Private Sub InContest(ByVal name As String, ByVal action As Action(Of Integer))
+        Dim oldNr As Integer = Station.CurrentContestInstance.ContestNR
+        Dim nr As Integer = logger.OnUi(Function()
+                                            Dim ci As New ContestInstance With {.ContestName = name, .StartDate = SharedCode.GMTNow.Date,
+                                                .OperatorCategory = "SINGLE-OP", .BandCategory = "ALL", .PowerCategory = "HIGH",
+                                                .ModeCategory = "MIXED", .OverlayCategory = "N/A", .Operators = Station.MyCall}
+                                            ci.ContestNR = CShort(NextContestNR())
+                                            ci.ToRow()
+                                            LoadSwappedContest({CStr(oldNr), CStr(ci.ContestNR)})
+                                            Return CInt(ci.ContestNR)
+                                        End Function)
+        Try
+            Assert.Equal(name, Station.CurrentContest.Name)
+            action(nr)
+        Finally
+            logger.OnUi(Sub()
+                            w.CallSign.Text = ""
+                            LoadSwappedContest({CStr(nr), CStr(oldNr)})
+                        End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Logs the call with the exchange boxes given ("Box=value") as Enter does; two seconds apart, as
+    ''' the multiplier check counts only contacts logged a second before.
+    ''' </summary>
+    Private Sub LogCall(ByVal aCall As String, ParamArray boxes As String())
+        logger.OnUi(Sub()
+                        w.CallSign.Text = aCall
+                        For Each b As String In boxes
+                            w.Controls.Find(b.Split("="c)(0), True).Single.Text = b.Split("="c)(1)
+                        Next
+                        w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                    End Sub)
+        Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
+        Thread.Sleep(2100)
+    End Sub
+
+    Private Shared Function Scalar(ByVal sql As String, ByVal nr As Integer) As Object
+        Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery(sql, New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", nr)})
+            Return If(rdr.Read(), rdr(0), Nothing)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub TheTextReportsAndStatisticsDescribeTheContestsLog()
+        InContest("DX", Sub(nr)
+                            LogCall("VK9VWX")
+                            LogCall("ZS6VWX")
+                            Dim report = Function(item As String)
+                                             Dim f As MsgForm = Opened(Of MsgForm)(item)
+                                             Return logger.OnUi(Function()
+                                                                    Dim text As String = f.MessageText.Text
+                                                                    f.Close()
+                                                                    Return text
+                                                                End Function)
+                                         End Function
+                            Assert.Contains(Station.MyCall & " - Off Times >= ", report("mnu_ViewOffTimes"))
+                            ' The runs of this computer, where its contacts were logged.
+                            Assert.Contains(Station.MyCall & " Runs >10 QSOs: for computer named: " & Utility.LocalHostName(), report("mnu_ViewRuns"))
+                            Assert.Contains("2 QSOs", report("mnu_ViewMaxRates"))
+                            Dim stats As StatsGrid = Opened(Of StatsGrid)("mnu_Statistics")
+                            Try
+                                Assert.Equal({"Total", "2", "2"}, logger.OnUi(Function() stats.Grid.Rows.Cast(Of DataGridViewRow).Last.Cells.Cast(Of DataGridViewCell).Take(3).Select(Function(c) CStr(c.Value)).ToArray))
+                            Finally
+                                logger.OnUi(Sub() stats.Close())
+                            End Try
+                        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ACqwwScoreCountsContinentPointsZonesAndCountries()
+        InContest("CQWWSSB", Sub(nr)
+                                 ' A new contest starts with a score of its own, whatever the one before had.
+                                 Assert.Equal("0/0/0", logger.OnUi(Function() Score.ScoreBreakdown()))
+                                 ' From a US station: another continent 3 points, North America 2,
+                                 ' the own country 0 but a zone and country multiplier all the same.
+                                 LogCall("ZL2VWX", "CQZoneText=32")
+                                 LogCall("JA1VWX", "CQZoneText=25")
+                                 LogCall("VE3VWX", "CQZoneText=4")
+                                 LogCall("K0VWX", "CQZoneText=4")
+                                 Assert.Equal((8L, 3L, 4L), (CLng(Scalar("Select sum(Points) from DXLog where ContestNR = @NR", nr)),
+                                     CLng(Scalar("Select sum(IsMultiplier1) from DXLog where ContestNR = @NR", nr)), CLng(Scalar("Select sum(IsMultiplier2) from DXLog where ContestNR = @NR", nr))))
+                                 Assert.True(logger.WaitFor(Function() Score.ScoreBreakdown() = "4/3/4" AndAlso Score.ScoreString = "56"))
+                                 Dim summary As ScoreSummary = Opened(Of ScoreSummary)("mnu_ViewScoreSummary")
+                                 Dim zones As ZoneMults = Opened(Of ZoneMults)("ZonesToolStripMenuItem")
+                                 Try
+                                     Assert.EndsWith("Score : 56", logger.OnUi(Function() summary.SummaryText.Text.Trim))
+                                     Assert.StartsWith("Zones - 3 worked", logger.OnUi(Function() zones.Text))
+                                 Finally
+                                     logger.OnUi(Sub()
+                                                     summary.Close()
+                                                     zones.Close()
+                                                 End Sub)
+                                 End Try
+                             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AWpxScoreCountsPrefixesAndARescoreRestoresThePoints()
+        InContest("CQWPXSSB", Sub(nr)
+                                  ' 20 m from a US station: other continents 3, North America 2,
+                                  ' the own country 1; each prefix once.
+                                  LogCall("ZL2VWX", "RcvNrText=5")
+                                  LogCall("JA1VWX", "RcvNrText=6")
+                                  LogCall("VE3VWX", "RcvNrText=7")
+                                  LogCall("K0VWX", "RcvNrText=8")
+                                  LogCall("K0VWY", "RcvNrText=9")
+                                  Assert.True(logger.WaitFor(Function() Score.ScoreBreakdown() = "5/4" AndAlso Score.ScoreString = "40"), Score.ScoreBreakdown() & " " & Score.ScoreString)
+                                  DXLogDb.ExecuteNonQuery("Update DXLog set Points = 0 where ContestNR = " & nr)
+                                  logger.OnUi(Sub() MenuItem("mnu_ToolsRescoreContest").PerformClick())
+                                  Assert.True(logger.WaitFor(Function() CLng(Scalar("Select sum(Points) from DXLog where ContestNR = @NR", nr)) = 10))
+                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheInfoAndLogWindowsShowTheLogAndTheLogChangesTheOperator()
+        InContest("DX", Sub(nr)
+                            LogCall("VK9VWY")
+                            Dim errors As Integer = logger.LoggedExceptions.Length
+                            Dim info As InfoWindow = Opened(Of InfoWindow)("mnu_WindowInfo")
+                            Dim log As Log = Opened(Of Log)("mnu_WindowLog")
+                            Try
+                                ' The rate graph steps by the saved interval (an hour by default).
+                                Assert.Empty(logger.LoggedExceptions.Skip(errors))
+                                Dim c As Contact = logger.OnUi(Function() log.grd_log.Objects.Cast(Of Contact).Single(Function(x) x.CallSign = "VK9VWY"))
+                                logger.OnUi(Sub()
+                                                log.grd_log.SelectedObject = c
+                                                log.ChangeData(1, "vw1op")
+                                            End Sub)
+                                Assert.Equal("VW1OP", CStr(Scalar("Select Operator from DXLog where ContestNR = @NR", nr)))
+                            Finally
+                                logger.OnUi(Sub()
+                                                info.Close()
+                                                log.Close()
+                                            End Sub)
+                            End Try
+                        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AReceivedQtcIsLoggedWhenItsRowIsConfirmed()
+        Dim myCall As String = Station.MyCall
+        ' Only European stations receive QTCs.
+        logger.OnUi(Sub()
+                        Station.MyCall = "DL5VWX"
+                        Station.InitCountry()
+                    End Sub)
+        Try
+            InContest("WAECW", Sub(nr)
+                                   Dim qtc As QTCWindow = logger.OnUi(Function()
+                                                                          w.CallSign.Text = "K1VWX"
+                                                                          w.mnu_WAEQTCMode_Click(w, EventArgs.Empty)
+                                                                          Return QTCWindow1
+                                                                      End Function)
+                                   Try
+                                       logger.OnUi(Sub()
+                                                       qtc.QTCHeader.Text = "3/2"
+                                                       qtc.QTCLinesA(0).Text = "1234"
+                                                       qtc.QTCLinesB(0).Text = "W2VWX"
+                                                       qtc.QTCLinesC(0).Text = "5"
+                                                       qtc.CfmBtn(0).PerformClick()
+                                                   End Sub)
+                                       Assert.Equal("K1VWX RQTC 3/2 1234 W2VWX 5", CStr(Scalar("Select Call || ' ' || Exchange1 || ' ' || MiscText || ' ' || SNT || ' ' || RCV || ' ' || NR from DXLog where ContestNR = @NR", nr)))
+                                       Assert.False(logger.OnUi(Function() qtc.CfmBtn(0).Enabled))
+                                   Finally
+                                       logger.OnUi(Sub() w.mnu_WAEQTCMode_Click(w, EventArgs.Empty))
+                                   End Try
+                               End Sub)
+        Finally
+            logger.OnUi(Sub()
+                            Station.MyCall = myCall
+                            Station.InitCountry()
+                        End Sub)
+        End Try
+    End Sub
+End Class
