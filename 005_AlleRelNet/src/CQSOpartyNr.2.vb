@@ -74,8 +74,10 @@ Partial Class CQSOpartyNr
                 End Select
             Case "CA"   ' original
                 Select Case True
-                    Case MyCW, MyFM
+                    Case MyCW
                         Return 3
+                    Case MyFM
+                        Return 2
                     Case Else
                         Return 0
                 End Select
