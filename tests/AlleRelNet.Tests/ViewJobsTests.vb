@@ -36,12 +36,12 @@ Public Class ViewJobsTests
     ''' Runs the action in a new contest of that name, made as the log-type dialog makes one and
     ''' loaded as the {SwapContests} macro loads one; the contest before is loaded again after.
     ''' </summary>
-    Private Sub InContest(ByVal name As String, ByVal action As Action(Of Integer))
+    Private Sub InContest(ByVal name As String, ByVal action As Action(Of Integer), Optional ByVal subType As String = "")
         Dim oldNr As Integer = Station.CurrentContestInstance.ContestNR
         Dim nr As Integer = logger.OnUi(Function()
                                             Dim ci As New ContestInstance With {.ContestName = name, .StartDate = SharedCode.GMTNow.Date,
                                                 .OperatorCategory = "SINGLE-OP", .BandCategory = "ALL", .PowerCategory = "HIGH",
-                                                .ModeCategory = "MIXED", .OverlayCategory = "N/A", .Operators = Station.MyCall}
+                                                .ModeCategory = "MIXED", .OverlayCategory = "N/A", .Operators = Station.MyCall, .SubType = subType}
                                             ci.ContestNR = CShort(NextContestNR())
                                             ci.ToRow()
                                             LoadSwappedContest({CStr(oldNr), CStr(ci.ContestNR)})
@@ -149,6 +149,48 @@ Public Class ViewJobsTests
                                   logger.OnUi(Sub() MenuItem("mnu_ToolsRescoreContest").PerformClick())
                                   Assert.True(logger.WaitFor(Function() CLng(Scalar("Select sum(Points) from DXLog where ContestNR = @NR", nr)) = 10))
                               End Sub)
+    End Sub
+
+    ''' <summary>Logs the contacts ("CALL&Box=value&...") in a new contest and reads the status bar's score.</summary>
+    Private Function ScoreOf(ByVal contest As String, ByVal subType As String, ParamArray contacts As String()) As String
+        Dim shown As String = Nothing
+        InContest(contest, Sub(nr)
+                               For Each c As String In contacts
+                                   LogCall(c.Split("&"c)(0), c.Split("&"c).Skip(1).ToArray)
+                               Next
+                               logger.WaitFor(Function() Score.TotalRow.ValidQs = contacts.Length)
+                               shown = logger.OnUi(Function() Score.ScoreBreakdown() & " " & Score.ScoreString)
+                           End Sub, subType)
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub ASweepstakesScoreIsTwoPointsAContactTimesTheSections()
+        Assert.Equal("4/3 24", ScoreOf("SSSSB", "", "W1VWX&SSExchange=5 A 99 CT", "K2VWX&SSExchange=7 B 88 ENY", "W6VWX&SSExchange=9 A 77 SCV", "W1VWY&SSExchange=12 A 66 CT"))
+    End Sub
+
+    <Fact>
+    Public Sub ACaliforniaQsoPartyScoresPhoneTwoPointsTimesTheCounties()
+        ' From outside California: phone 2 points (CW 3), the counties once.
+        Assert.Equal("3/2 12", ScoreOf("QSOPARTY", "CA", "W6VWX&RcvNrText=5&Exchange1Text=ALAM", "K6VWX&RcvNrText=12&Exchange1Text=KERN", "N6VWX&RcvNrText=3&Exchange1Text=ALAM"))
+    End Sub
+
+    <Fact>
+    Public Sub AVhfScoreCountsOnePointOnSixMetresTimesTheGridsPerBand()
+        Dim freq As Double = logger.OnUi(Function() Station.RadioFor(1).Frequency())
+        Try
+            ' The frequency typed in the call box tunes the radio.
+            logger.OnUi(Sub()
+                            w.CallSign.Text = "50125"
+                            w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                        End Sub)
+            Assert.Equal("3/2 6", ScoreOf("ARRLVHFJAN", "", "W1VWX&GridSquareText=FN31", "K2VWX&GridSquareText=FN20", "W1VWY&GridSquareText=FN31"))
+        Finally
+            logger.OnUi(Sub()
+                            w.CallSign.Text = CStr(freq)
+                            w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                        End Sub)
+        End Try
     End Sub
 
     <Fact>
