@@ -176,6 +176,15 @@ Public Class ViewJobsTests
     End Sub
 
     <Fact>
+    Public Sub AUserDefinedContestScoresByTheRulesOfItsFile()
+        ' Two points a contact, each country once per band, score points times countries.
+        File.WriteAllLines(Path.Combine(SharedCode.FilePathMgr.FolderPathUserUdc, "VWXTEST.udc"),
+            {"[Contest]", "Name=VWXTEST", "Mode=MIXED", "PointsPerContact=2", "NumMults=1", "MultSqlString=COUNTRY", "IsMultPer=1", "MultMult=1"})
+        logger.OnUi(Sub() UserDefContest.LoadUserChoiceContest())
+        Assert.Equal("3/2 12", ScoreOf("VWXTEST", "", "ZL2VWX", "JA1VWX", "JA2VWX"))
+    End Sub
+
+    <Fact>
     Public Sub AVhfScoreCountsOnePointOnSixMetresTimesTheGridsPerBand()
         Dim freq As Double = logger.OnUi(Function() Station.RadioFor(1).Frequency())
         Try
