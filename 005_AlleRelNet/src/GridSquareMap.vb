@@ -37,6 +37,7 @@ Friend Class GridSquareMap
         Name = "GridSquareMap"
         WindowName = "Grid Square - Current Band & Mode"
         MultType = "GridSquare"
+        If Len(GridCenter) < 4 Then GridCenter = Station.GridSquare
     End Sub
 
     Friend Overrides Sub stn_ContactChanged(ByRef c As Contact)

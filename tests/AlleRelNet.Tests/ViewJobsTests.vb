@@ -176,6 +176,24 @@ Public Class ViewJobsTests
     End Sub
 
     <Fact>
+    Public Sub TheGridSquareMapCentresOnTheStationsSquare()
+        Dim grid As String = Station.GridSquare
+        Dim errors As Integer = logger.LoggedExceptions.Length
+        logger.OnUi(Sub() Station.GridSquare = "FN31")
+        Dim map As GridSquareMap = Opened(Of GridSquareMap)("GridSquaresMapMenuItem")
+        Try
+            Assert.Empty(logger.LoggedExceptions.Skip(errors))
+            ' The squares around the station's are on the map, its own among them.
+            Assert.True(logger.OnUi(Function() map.Mults.ContainsKey("FN31") AndAlso map.Mults.ContainsKey("FN20") AndAlso map.Mults.Count > 9))
+        Finally
+            logger.OnUi(Sub()
+                            map.Close()
+                            Station.GridSquare = grid
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AUserDefinedContestScoresByTheRulesOfItsFile()
         ' Two points a contact, each country once per band, score points times countries.
         File.WriteAllLines(Path.Combine(SharedCode.FilePathMgr.FolderPathUserUdc, "VWXTEST.udc"),
