@@ -417,8 +417,12 @@ Partial Module SharedCode
 
 #Region "Time"
 
+    ''' <summary>
+    ''' UTC now in whole seconds, as the log's contacts are stamped and found again (uTS keys).
+    ''' </summary>
     Public Function GMTNow() As Date
-        Return DateTime.UtcNow
+        Dim n As Date = DateTime.UtcNow
+        Return New Date(n.Year, n.Month, n.Day, n.Hour, n.Minute, n.Second)
     End Function
 
     Public Function GMT() As Date
