@@ -221,9 +221,10 @@ Public Class ViewJobsTests
     End Sub
 
     <Fact>
-    Public Sub TheInfoAndLogWindowsShowTheLogAndTheLogChangesTheOperator()
+    Public Sub TheInfoAndLogWindowsShowTheLogAndTheLogChangesOperatorAndFrequency()
         InContest("DX", Sub(nr)
                             LogCall("VK9VWY")
+                            Dim freq As Double = logger.OnUi(Function() Station.RadioFor(1).Frequency())
                             Dim errors As Integer = logger.LoggedExceptions.Length
                             Dim info As InfoWindow = Opened(Of InfoWindow)("mnu_WindowInfo")
                             Dim log As Log = Opened(Of Log)("mnu_WindowLog")
@@ -236,10 +237,20 @@ Public Class ViewJobsTests
                                                 log.ChangeData(1, "vw1op")
                                             End Sub)
                                 Assert.Equal("VW1OP", CStr(Scalar("Select Operator from DXLog where ContestNR = @NR", nr)))
+                                ' A changed frequency moves the contact to its band; the radio jumps to it.
+                                logger.OnUi(Sub()
+                                                log.grd_log.SelectedObject = log.grd_log.Objects.Cast(Of Contact).Single(Function(x) x.CallSign = "VK9VWY")
+                                                log.ChangeData(3, "7025")
+                                            End Sub)
+                                Assert.Equal("7025.0 7.0", CStr(Scalar("Select printf('%.1f %.1f', Freq, Band) from DXLog where ContestNR = @NR", nr)))
+                                logger.OnUi(Sub() log.mnu_ToolsJumpToFrequency_Click(log, EventArgs.Empty))
+                                Assert.Equal(7025.0, logger.OnUi(Function() Station.RadioFor(1).Frequency()))
                             Finally
                                 logger.OnUi(Sub()
                                                 info.Close()
                                                 log.Close()
+                                                w.CallSign.Text = CStr(freq)
+                                                w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
                                             End Sub)
                             End Try
                         End Sub)
