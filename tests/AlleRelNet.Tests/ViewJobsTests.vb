@@ -221,7 +221,7 @@ Public Class ViewJobsTests
     End Sub
 
     <Fact>
-    Public Sub TheInfoAndLogWindowsShowTheLogAndTheLogChangesOperatorAndFrequency()
+    Public Sub TheInfoAndLogWindowsShowTheLogWhichChangesAndDeletesContacts()
         InContest("DX", Sub(nr)
                             LogCall("VK9VWY")
                             Dim freq As Double = logger.OnUi(Function() Station.RadioFor(1).Frequency())
@@ -245,6 +245,12 @@ Public Class ViewJobsTests
                                 Assert.Equal("7025.0 7.0", CStr(Scalar("Select printf('%.1f %.1f', Freq, Band) from DXLog where ContestNR = @NR", nr)))
                                 logger.OnUi(Sub() log.mnu_ToolsJumpToFrequency_Click(log, EventArgs.Empty))
                                 Assert.Equal(7025.0, logger.OnUi(Function() Station.RadioFor(1).Frequency()))
+                                ' Delete (its question answered Yes) moves the contact out of the contest.
+                                logger.OnUi(Sub()
+                                                log.grd_log.SelectedObject = log.grd_log.Objects.Cast(Of Contact).Single(Function(x) x.CallSign = "VK9VWY")
+                                                log.mnu_EditDelete.PerformClick()
+                                            End Sub)
+                                Assert.Equal(0L, CLng(Scalar("Select count(*) from DXLog where ContestNR = @NR", nr)))
                             Finally
                                 logger.OnUi(Sub()
                                                 info.Close()
