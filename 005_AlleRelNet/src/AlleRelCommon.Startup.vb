@@ -130,7 +130,7 @@ Partial Module AlleRelCommon
     ''' <summary>
     ''' The rest of the start once the main entry window is loading: the log database's own setup
     ''' (settings import, station row, contest list, country prefixes), the sub-band tables, the
-    ''' saved preferences, the contest to work, then the broadcast interface (it reads its settings
+    ''' saved preferences and skin, the contest to work, then the broadcast interface (it reads its settings
     ''' and the main window's score timer).
     ''' </summary>
     Public Sub Program_Initialize()
@@ -138,6 +138,12 @@ Partial Module AlleRelCommon
             Database_Initialize()
             LoadBands()
             ReadSettings()
+            ' The skin last chosen in the skins editor.
+            Dim skin As String = GetCYRETECSetting("Skin", "")
+            If IsFilePathValid(skin) Then
+                AppStyles.ReadFontSizeAdjustments(skin)
+                AppStyles.LoadSkin(skin, "Both")
+            End If
             ChooseAContest()
             N1MMIF.Initialize()
         Catch ex As Exception

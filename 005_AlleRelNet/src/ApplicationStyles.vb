@@ -41,9 +41,22 @@ Public Class ApplicationStyles
     End Sub
 
 #Region "Colours"
-    Private Function ColorNamed(ByVal name As String) As Color
+    Public Function ColorNamed(ByVal name As String) As Color
         Return colors(name)
     End Function
+
+    Public ReadOnly Property ColorNames As ICollection(Of String)
+        Get
+            Return colors.Keys
+        End Get
+    End Property
+
+    ''' <summary>Gives one colour of the look a new value; open windows restyle (ColorsChanged).</summary>
+    Public Sub SetColor(ByVal name As String, ByVal c As Color)
+        colors(name) = c
+        _checkMark = Nothing
+        RaiseEvent ColorsChanged()
+    End Sub
 
     Public ReadOnly Property FormBackColor As Color
         Get
@@ -221,6 +234,22 @@ Public Class ApplicationStyles
         End Get
     End Property
 
+    Public Function FontNamed(ByVal name As String) As Font
+        Return fontSpecs(name)
+    End Function
+
+    Public ReadOnly Property FontNames As ICollection(Of String)
+        Get
+            Return fontSpecs.Keys
+        End Get
+    End Property
+
+    ''' <summary>Gives one font of the look a new value; open windows restyle (FontsChanged).</summary>
+    Public Sub SetFont(ByVal name As String, ByVal f As Font)
+        fontSpecs(name) = CreateOrGetFont(f.FontFamily.Name, f.Size, f.Style)
+        RaiseEvent FontsChanged()
+    End Sub
+
     ''' <summary>
     ''' One shared Font per family, size and style, so that windows restyled again and again do not
     ''' pile up font handles. A style that is no FontStyle (such as -1) gives the regular style.
@@ -323,6 +352,22 @@ Public Class ApplicationStyles
             RaiseEvent ColorsChanged()
         End If
         If fontsChangedNow Then RaiseEvent FontsChanged()
+    End Sub
+
+    ''' <summary>
+    ''' Writes the look as a skin that LoadSkin and ReadFontSizeAdjustments read back: the colours
+    ''' and fonts as XMLListOfStyles gives them, and the font size steps of each window whose sizer is
+    ''' off zero (a window without a sizer has no setting to take steps).
+    ''' </summary>
+    Public Sub SaveSkin(ByVal skinFile As String)
+        Dim skin As XElement = XElement.Parse(XMLListOfStyles()).Element("styles")
+        skin.Name = "Skin"
+        SyncLock fontSizeAdjustments
+            For Each kv In fontSizeAdjustments.Where(Function(a) a.Value <> 0)
+                skin.Add(New XElement("FontSizeAdjustment", New XAttribute("window", kv.Key), kv.Value))
+            Next
+        End SyncLock
+        skin.Save(skinFile)
     End Sub
 
     Private Shared Function ColorFromText(ByVal text As String) As Color

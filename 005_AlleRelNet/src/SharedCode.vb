@@ -215,10 +215,11 @@ Partial Module SharedCode
     End Function
 
     ''' <summary>
-    ''' Moves a window that lies partly off its screen back inside that screen's working area.
+    ''' Moves a window that lies partly off its screen back inside that screen's working area, when
+    ''' snapping windows is on (IsSnapWindows).
     ''' </summary>
     Public Sub SnapWindowToScreen(ByVal aForm As Form)
-        If aForm.WindowState <> FormWindowState.Normal Then Return
+        If Not IsSnapWindows OrElse aForm.WindowState <> FormWindowState.Normal Then Return
         Dim area As Rectangle = Screen.FromControl(aForm).WorkingArea
         Dim left As Integer = Math.Max(area.Left, Math.Min(aForm.Left, area.Right - aForm.Width))
         Dim top As Integer = Math.Max(area.Top, Math.Min(aForm.Top, area.Bottom - aForm.Height))
