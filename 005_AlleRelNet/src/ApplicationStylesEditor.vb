@@ -45,14 +45,14 @@ Public Class ApplicationStylesEditor
         SkinLabel.Text = "Skin: " & Path.GetFileNameWithoutExtension(GetCYRETECSetting("Skin", ""))
         ToolTipCombo.SelectedItem = If(ToolTipStyle = "None" OrElse ToolTipStyle = "Balloon", ToolTipStyle, "Standard")
         SnapCheck.Checked = IsSnapWindows
-        AppStyler_ColorsChanged()
+        AppStyler_Changed()
     End Sub
 
     Private Sub ApplicationStylesEditor_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         AppStyler = Nothing
     End Sub
 
-    Private Sub AppStyler_ColorsChanged() Handles AppStyler.ColorsChanged, AppStyler.FontsChanged
+    Private Sub AppStyler_Changed() Handles AppStyler.ColorsChanged, AppStyler.FontsChanged
         BackColor = AppStyles.FormBackColor
         ForeColor = AppStyles.FormForeColor
         StyleList_SelectedIndexChanged(Me, EventArgs.Empty)
