@@ -6,12 +6,15 @@ cd "$(dirname "$0")"
 # the stand-in devices in stubs/ (C, built with cc) first: 006's build copies stubs/sdr/bin beside PridaVo.exe
 cc -O2 -o stubs/rotor/rotorsim stubs/rotor/rotorsim.c
 cc -shared -fPIC -o stubs/rotor/libptyshim.so stubs/rotor/ptyshim.c -ldl
+cc -O2 -o stubs/rig/rigsim stubs/rig/rigsim.c
 sh stubs/sdr/build.sh
 dotnet build AlleRel.sln -nologo -v q
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: *//')
 runner="$packages/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe"
 # the logger's paths hold backslashes: as its start command, the tests run with MONO_IOMAP=all
 export MONO_IOMAP=all
+# the radio tests open a pseudo-terminal as a serial port, which Mono does only with the modem-line shim
+export LD_PRELOAD="$PWD/stubs/rotor/libptyshim.so"
 run=(mono)
 # -noreset: Xvfb resets when its last client (a program a test started) leaves, and refuses connections meanwhile
 if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then run=(xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono); fi

@@ -4,9 +4,9 @@ Namespace AlleRel.Net
 ''' <summary>
 ''' The logger's side of the CW interface (CWIF): the keying events the entry windows handle, and
 ''' the orders that go to the port threads of CWIFMain. An order names the logger's port (1-8 COM,
-''' 11 and up LPT) and one setting, e.g. &lt;Port Number="3"&gt;&lt;PortOpen Value="True"/&gt;&lt;/Port&gt;;
+''' 9-11 LPT) and one setting, e.g. &lt;Port Number="3"&gt;&lt;PortOpen Value="True"/&gt;&lt;/Port&gt;;
 ''' UDPClass carries it to the PortManager of that port. Data for a port goes the same way, with
-''' the port number as two leading digits ("03FA;").
+''' the port's COM number as two leading digits ("05FA;" for COM5).
 ''' </summary>
 Public Class CWIFInterfaceClass
 
@@ -37,7 +37,7 @@ Public Class CWIFInterfaceClass
         Post(New XElement("Port", New XAttribute("Number", portNumber), order))
     End Sub
 
-    ''' <summary>Sends data to a port; text and bytes start with the two-digit port number.</summary>
+    ''' <summary>Sends data to a port; text and bytes start with the two-digit COM number.</summary>
     Public Sub SendRadioData(ByVal aText As String, ByVal data As Byte())
         If data Is Nothing Then data = System.Text.Encoding.ASCII.GetBytes(aText)
         If data.Length < 2 Then Return

@@ -56,7 +56,7 @@ Class CYRETECPort
 
     Public Property PortNumber As Short
         '1 - 8: COM1-8, if these are standard ports 
-        '11 and up = LPT ports, these are different than real LPT ports
+        '9 - 11 = LPT ports, these are different than real LPT ports
         '12 - 99 CYRETEC internal, used for footswitches that are a keyboard.
         Get
             PortNumber = mvarPortNumber
@@ -523,7 +523,7 @@ Class CYRETECPort
             CYRETECCommPort.PortNumber = PortNumber
         Else
 
-            ' Sends PortNumber plus 92, e.g. port 11 sends 103.
+            ' Sends PortNumber plus 92, e.g. port 9 sends 101 (LPT1).
             CW.CWPort.SendXMLPortString(PortNumber, "LptPortandPortNum", "Value", (PortNumber + 92), "", "", "", "")
 
         End If

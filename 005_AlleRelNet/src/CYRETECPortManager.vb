@@ -1,6 +1,6 @@
 Namespace AlleRel.Net
 ''' <summary>
-''' The logger's ports (the global CYRETECPorts): COM ports 1-8 and LPT ports 11-13, each a
+''' The logger's ports (the global CYRETECPorts): COM ports 1-8 and LPT ports 9-11, each a
 ''' CYRETECPort with its saved settings and its comm object. Finds the port that serves a radio
 ''' for CAT, CW, PTT, DVK, digital modes or the two-radio controller, and passes the station's
 ''' switching (transmit, active radio, stereo, antennas) to the ports that do it. The configuration
@@ -21,7 +21,7 @@ Friend Class CYRETECPortManager
                 For n As Short = 1 To NumberOfComPorts
                     _instance.Ports.Add(NewPort(n))
                 Next
-                For n As Short = 11 To 13
+                For n As Short = 9 To 11
                     _instance.Ports.Add(NewPort(n))
                 Next
             End If

@@ -238,10 +238,10 @@ Partial Friend Class Configurer
     Private Sub RadioCombo_SelectedIndexChanged(sender As Object, e As EventArgs)
         If formload Then
             If sender.Tag <> Nothing Then
-                ' Tag holds the one-based port number, so Tag - 1 indexes Ports. A Tag of 0 or
-                ' less is ignored.
+                ' Tags start at 1 with the hidden box 0, so Tag - 1 is the row's port number. A
+                ' Tag of 0 or less is ignored.
                 If CInt(sender.Tag - 1) >= 0 Then
-                    With CType(newCYRETECPorts.Ports(sender.Tag - 1), CYRETECPort)
+                    With CType(newCYRETECPorts(sender.Tag - 1), CYRETECPort)
                         .RadioType = CShort(sender.SelectedItem.ItemData)
                         .RadioName = sender.SelectedItem.Name.ToString
                         ' A radio type above 0 excludes the WinKey and MK2R roles on the same
@@ -261,7 +261,7 @@ Partial Friend Class Configurer
         If formload Then
             If sender.Tag <> Nothing Then
                 If CInt(sender.Tag - 1) >= 0 Then
-                    With CType(newCYRETECPorts.Ports(sender.Tag - 1), CYRETECPort)
+                    With CType(newCYRETECPorts(sender.Tag - 1), CYRETECPort)
                         Dim tmp As String
                         tmp = sender.SelectedItem.Name.ToString
                         If tmp = "TCP" Then
@@ -293,7 +293,7 @@ Partial Friend Class Configurer
     Private Sub DigitalCheckBox_CheckChanged(sender As Object, e As EventArgs)
         If formload AndAlso Not Ignoreflag3 Then
             If sender.Tag <> Nothing Then
-                With newCYRETECPorts.Ports(sender.Tag - 1)
+                With newCYRETECPorts(sender.Tag - 1)
                     ' This toggles the flag instead of reading Checked, so the flag stays in step
                     ' only if every change to the checkbox made by code happens while Ignoreflag3
                     ' is True.
@@ -311,7 +311,7 @@ Partial Friend Class Configurer
 
     Private Sub CWCheckBox_CheckChanged(sender As Object, e As EventArgs)
         If formload AndAlso Not Ignoreflag3 Then
-            With CType(newCYRETECPorts.Ports(sender.Tag - 1), CYRETECPort)
+            With CType(newCYRETECPorts(sender.Tag - 1), CYRETECPort)
                 ' This also toggles, so it has the same Ignoreflag3 rule as the digital checkbox.
                 .IsOtherPort = Not .IsOtherPort
                 If .IsOtherPort Then
@@ -330,7 +330,7 @@ Partial Friend Class Configurer
     Private Sub DialogCommandButton_OnClick(sender As Object, e As EventArgs)
         Dim CfgDlg As ConfigurerDialog
         If formload Then
-            Dim selectedPort As CYRETECPort = CType(newCYRETECPorts.Ports(sender.Tag - 1), CYRETECPort)
+            Dim selectedPort As CYRETECPort = CType(newCYRETECPorts(sender.Tag - 1), CYRETECPort)
             ' This is set from the checkbox before the dialog opens, so the dialog sees the
             ' current state of _so2r_1.
             IsSo2rTemp = _so2r_1.Checked

@@ -25,12 +25,12 @@ Partial Friend Class Configurer
             ' validation message changes.
             If (formload) Then
                 If Not sender.Tag = Nothing Then
-                    ' Tag is a 1-based port position, so Tag 1 writes Ports(0). A Tag of 0 or less
-                    ' is skipped.
+                    ' Tag - 1 is the row's port number (the hidden box 0 has Tag 1). A Tag of 0 or
+                    ' less is skipped.
                     If (CInt(sender.Tag - 1) >= 0) Then
                         ' This writes to newCYRETECPorts, not to the CYRETECPorts list that
                         ' IsMK2RorOTRSP reads.
-                        CType(newCYRETECPorts.Ports(sender.Tag - 1), CYRETECPort).TCPAddress = sender.Text
+                        CType(newCYRETECPorts(sender.Tag - 1), CYRETECPort).TCPAddress = sender.Text
                     End If
                 End If
             End If

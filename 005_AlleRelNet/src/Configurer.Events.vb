@@ -31,8 +31,9 @@ Partial Class Configurer
                 Exit Sub
             End If
             SaveCurrentSettings()
+            ' The settings table keeps port keys for the COM ports (1-8) only.
             For Each p As CYRETECPort In newCYRETECPorts.Ports
-                p.SaveSettings()
+                If p.IsComport() Then p.SaveSettings()
             Next
             CYRETECPorts.GetSettings()
             DialogResult = DialogResult.OK

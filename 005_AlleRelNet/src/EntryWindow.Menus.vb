@@ -439,15 +439,20 @@ Partial Public Class EntryWindow
 
     ''' <summary>
     ''' The main settings window (ports, radios, keyer, modes); afterwards the ports and the
-    ''' function keys are read again.
+    ''' function keys are read again, and after OK the radios are set up on the new ports.
     ''' </summary>
     Private Sub mnu_ToolsConfigure_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnu_ToolsConfigure.Click
         Try
             IsResetRadios = True
+            Dim result As DialogResult
             Using cfg As New Configurer
-                cfg.ShowDialog(Me)
+                result = cfg.ShowDialog(Me)
             End Using
             CYRETECPorts.GetSettings()
+            If result = DialogResult.OK Then
+                CYRETECPorts.SetRTSDTR()
+                SetUpRadiosAndBandmaps()
+            End If
             LoadFunctionKeysAndFiles(True)
             RefreshDynamicMenuLabels()
         Catch ex As Exception

@@ -952,13 +952,16 @@ Partial Public Class EntryWindow
         End If
     End Sub
 
-    ''' <summary>The radios without CAT polling are read on these timers (radio 1, radio 2).</summary>
+    ''' <summary>
+    ''' The radios' polling timers (their RadioTimer: radio 1, radio 2), which the radio's setup
+    ''' starts for a radio on a port and stops in manual mode.
+    ''' </summary>
     Private Sub Radio1Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Radio1Timer.Tick
-        If IsFormloadComplete AndAlso RadioNr = 1 Then RadioInterrupt()
+        Station.RadioFor(1).TimerPop()
     End Sub
 
     Private Sub Radio2Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Radio2Timer.Tick
-        If IsFormloadComplete AndAlso RadioNr = 2 Then RadioInterrupt()
+        Station.RadioFor(2).TimerPop()
     End Sub
 
     ''' <summary>Clears the band panel's colours a few clock ticks after a spot was shown on it.</summary>
@@ -1113,10 +1116,22 @@ Partial Public Class EntryWindow
                              End Sub)
     End Sub
 
-    ''' <summary>Data the CW interface read from a serial port is handled by the keyer (HandleMessage).</summary>
+    ''' <summary>
+    ''' Data the CW interface read from the logger's port portNumber goes into that port's input
+    ''' buffer (bytes or text, by its InputMode), and the radio on the port reads it (OnComm), in
+    ''' that radio's window.
+    ''' </summary>
     Private Sub CWIFInt_ReceivedCommData(ByVal portNumber As Integer, ByVal data As Byte()) Handles CWIFInt.ReceivedCommData
         If data Is Nothing OrElse data.Length = 0 Then Exit Sub
-        HandleMessage(data)
+        Dim p As CYRETECPort = CYRETECPorts(portNumber)
+        Dim r As RadioInterface = {Station.RadioFor(1), Station.RadioFor(2)}.FirstOrDefault(Function(x) x.Port IsNot Nothing AndAlso x.Port Is p AndAlso x.RadioInterfaceType <> RadioCodes.kVFORadio)
+        If r Is Nothing OrElse Station.EntryWindowFor(r.RadioNr) IsNot Me Then Exit Sub
+        If p.CYRETECCommPort.InputMode = 1 Then
+            p.CYRETECCommPort.InpByte = data
+        Else
+            p.CYRETECCommPort.InpString = System.Text.Encoding.ASCII.GetString(data)
+        End If
+        r.OnComm()
     End Sub
 
     Private Sub AppStyler_ColorsChanged() Handles AppStyler.ColorsChanged
@@ -1982,6 +1997,15 @@ Partial Public Class EntryWindow
     ''' </summary>
     Public Shared Sub SetUpRadiosAndBandmaps()
         Try
+            ' Each radio takes its port and kind from the port settings: a radio on its own port
+            ' (kNormalRadio); in SO2V radio 1's radio is the main one (kRelayRadio) and radio 2 its
+            ' VFO B (kVFORadio); without a port, manual (kNoRadio).
+            Dim port1 As CYRETECPort = CYRETECPorts.BaseRadioPortFor(1)
+            Dim port2 As CYRETECPort = If(IsSO2V, port1, CYRETECPorts.BaseRadioPortFor(2))
+            Station.leftRadio.Port = port1
+            Station.leftRadio.RadioInterfaceType = If(port1 Is Nothing, RadioCodes.kNoRadio, If(IsSO2V, RadioCodes.kRelayRadio, RadioCodes.kNormalRadio))
+            Station.rightRadio.Port = port2
+            Station.rightRadio.RadioInterfaceType = If(port2 Is Nothing, RadioCodes.kNoRadio, If(IsSO2V, RadioCodes.kVFORadio, RadioCodes.kNormalRadio))
             Station.leftRadio.Initialize(1)
             Station.rightRadio.Initialize(2)
             If LeftBandMap IsNot Nothing AndAlso Not LeftBandMap.IsDisposed Then InvokeIfRequired(LeftBandMap, Sub() LeftBandMap.InitRadio(Station.leftRadio))

@@ -21,7 +21,10 @@ Partial Public Class EntryWindow
             For i As Integer = 0 To 20
                 RotorFormInstance(i) = New RotorForm
             Next
-            ' The radios are set up (ports opened, or manual mode) before the bandmaps that show them.
+            ' The radios are set up (ports opened, or manual mode) before the bandmaps that show them;
+            ' this window's timers poll them.
+            Station.leftRadio.RadioTimer = Radio1Timer
+            Station.rightRadio.RadioTimer = Radio2Timer
             SetUpRadiosAndBandmaps()
             For radio As Integer = 1 To 2
                 If IsWindowOpen("GraphicalBandmap " & radio) Then OpenBandmap(radio)

@@ -158,6 +158,9 @@ Public Class SafeSerialPort
         Dim portarraylist As New ArrayList
         Dim portnamearray() As String
         portnamearray = System.IO.Ports.SerialPort.GetPortNames
+        ' Mono lists device paths (/dev/ttyS0) and opens a port name as a path: here the COMn ports
+        ' are the links of that name in the working folder.
+        If IO.Path.DirectorySeparatorChar = "/"c Then portnamearray = IO.Directory.GetFiles(".", "COM*").Select(Function(f) IO.Path.GetFileName(f)).ToArray
         ' With no ports, UBound is -1 and the loop does not run, so an empty array is returned.
         For index = 0 To UBound(portnamearray)
             If portarraylist.Contains(portnamearray(index)) = False Then

@@ -64,7 +64,8 @@ Public Class UDPClass
                     End If
                     If mgr IsNot Nothing Then mgr.PortNum = portNumber
                 Case "Data"
-                    Dim mgr As PortManager = PortManager.ForPortNum(portNumber)
+                    ' Data names its port by the COM number (CYRETECComm.Output's prefix).
+                    Dim mgr As PortManager = PortManager.ForHardware(portNumber)
                     If mgr IsNot Nothing Then mgr.Write(Convert.FromBase64String(value))
                 Case "Reset"
                     RaiseEvent Reset()

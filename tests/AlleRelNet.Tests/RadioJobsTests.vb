@@ -1,0 +1,92 @@
+Imports System.Data.SQLite
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' The radio jobs of the entry window. The radio is the stand-in stubs/rig/rigsim (Kenwood text
+''' CAT) on a pseudo-terminal linked as COM47 in the working folder, which Mono opens only with
+''' stubs/rotor/libptyshim.so preloaded into the test run (build-and-test.sh does it).
+''' </summary>
+<Collection("Logger")>
+Public Class RadioJobsTests
+    Private ReadOnly logger As StartedLogger
+    Private ReadOnly w As EntryWindow
+
+    Public Sub New(logger As StartedLogger)
+        Me.logger = logger
+        w = logger.Window
+    End Sub
+
+    Private Shared Function RepoFile(ByVal relative As String) As String
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(dir, relative))
+            dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
+        Loop
+        Return Path.Combine(dir, relative)
+    End Function
+
+    ''' <summary>A menu item of the entry window by name.</summary>
+    Private Function MenuItem(ByVal name As String, Optional ByVal items As ToolStripItemCollection = Nothing) As ToolStripMenuItem
+        For Each item As ToolStripMenuItem In If(items, w.MainMenu1.Items).OfType(Of ToolStripMenuItem)
+            Dim found As ToolStripMenuItem = If(item.Name = name, item, MenuItem(name, item.DropDownItems))
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Port 1 set for a radio, and Config > Configure Ports closed with OK (the test's dialog
+    ''' answerer presses it): the radios are set up on the ports.
+    ''' </summary>
+    Private Sub ConfigureRadio1(ByVal comPort As Integer, ByVal radioType As Integer, ByVal radioName As String)
+        logger.OnUi(Sub()
+                        SaveCYRETECSetting("ComPortNum1", comPort)
+                        SaveCYRETECSetting("RadioType1", radioType)
+                        SaveCYRETECSetting("RadioName1", radioName)
+                        CYRETECPorts.GetSettings()
+                        MenuItem("mnu_ToolsConfigure").PerformClick()
+                    End Sub)
+    End Sub
+
+    Private Sub EnterInCallBox(ByVal text As String)
+        logger.OnUi(Sub()
+                        w.CallSign.Text = text
+                        w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheRadiosFrequencyAndModeShowGoIntoTheContactAndATypedFrequencyTunesIt()
+        Dim rigFreq As Long = 0
+        Dim rig As Process = Process.Start(New ProcessStartInfo(RepoFile("stubs/rig/rigsim"), "-l COM47 -f 7012000 -m 3") With {
+                                           .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True, .RedirectStandardError = True})
+        AddHandler rig.OutputDataReceived, Sub(s, e)
+                                               If e.Data IsNot Nothing AndAlso e.Data.StartsWith("freq ") Then rigFreq = CLng(e.Data.Split(" "c)(1))
+                                           End Sub
+        rig.BeginOutputReadLine()
+        Dim manualFreq As Double = logger.OnUi(Function() Station.leftRadio.Frequency)
+        Try
+            Assert.True(SpinWait.SpinUntil(Function() rigFreq = 7012000, 5000))
+            ConfigureRadio1(47, 100, "Kenwood")
+            Assert.True(logger.WaitFor(Function() w.Text.StartsWith("7012.00 CW Kenwood")), "the entry window shows: " & logger.OnUi(Function() w.Text))
+
+            ' The operator turns the radio to USB; a frequency typed in the call box tunes it.
+            rig.StandardInput.WriteLine("MD2;")
+            EnterInCallBox("14030")
+            Assert.True(SpinWait.SpinUntil(Function() rigFreq = 14030000, 5000), "the radio is at " & rigFreq)
+            Assert.True(logger.WaitFor(Function() w.Text.StartsWith("14030.00 USB")), "the entry window shows: " & logger.OnUi(Function() w.Text))
+
+            EnterInCallBox("N1RIG")
+            Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "N1RIG")}
+            Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery("Select Freq, Mode, RadioInterfaced from DXLOG where Call = @Call order by ID desc", p)
+                Assert.True(rdr.Read())
+                Assert.Equal((14030.0, "USB", 1), (CDbl(rdr("Freq")), CStr(rdr("Mode")), CInt(rdr("RadioInterfaced"))))
+            End Using
+        Finally
+            rig.Kill()
+            ConfigureRadio1(0, 0, "Manual")
+            logger.OnUi(Sub() Station.leftRadio.SetFrequency(manualFreq, False, False, False, True))
+        End Try
+    End Sub
+
+End Class
