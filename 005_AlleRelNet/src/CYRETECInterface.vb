@@ -942,7 +942,7 @@ Namespace AlleRel.Net
             'Use this routine in case Cyretec is launched after melvilor.net
             Try
                 If IsRotorExeOpen() = False Then
-                    Shell(Chr(34) & FilePathMgr.FolderPathApplication & "\MelviLor.Net.exe" & Chr(34), AppWinStyle.NormalNoFocus)
+                    Shell(Chr(34) & IO.Path.Combine(FilePathMgr.FolderPathApplication, "MelviLor.Net.exe") & Chr(34), AppWinStyle.NormalNoFocus)
                 End If
                 SetFocusMain(True)
             Catch ex As Exception

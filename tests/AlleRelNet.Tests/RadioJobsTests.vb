@@ -89,4 +89,23 @@ Public Class RadioJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AltJSendsTheRotorProgramTheTypedBearing()
+        Dim rotorProgram As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0))
+        rotorProgram.Client.ReceiveTimeout = 5000
+        Dim startPort As Integer = N1MMIF.RotorStartPort
+        Try
+            N1MMIF.RotorStartPort = CType(rotorProgram.Client.LocalEndPoint, Net.IPEndPoint).Port
+            logger.OnUi(Sub()
+                            w.CallSign.Text = "90"
+                            w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.J Or Keys.Alt))
+                        End Sub)
+            Dim order As String = System.Text.Encoding.ASCII.GetString(rotorProgram.Receive(Nothing))
+            Assert.Contains("<goazi>90.0</goazi>", order)
+        Finally
+            N1MMIF.RotorStartPort = startPort
+            rotorProgram.Close()
+        End Try
+    End Sub
+
 End Class
