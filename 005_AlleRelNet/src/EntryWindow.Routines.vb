@@ -1098,10 +1098,20 @@ Partial Public Class EntryWindow
                              End Sub)
     End Sub
 
-    ''' <summary>The next element decoded by the digital interface is shown with the sent characters.</summary>
+    ''' <summary>
+    ''' The next exchange element clicked in the digital interface's receive window goes into the
+    ''' entry: a grid square into the grid box (when the contest shows it), anything else into the
+    ''' exchange box.
+    ''' </summary>
     Friend Sub stn_NextDigitalElementReceived(ByVal aStr As String) Handles stn.NextDigitalElementReceived
         If Station.FocusWindowNr <> RadioNr Then Exit Sub
-        InvokeIfRequired(Me, Sub() If DisplaySentCWInEntryWindow Then ShowStatus(aStr, False, False, RadioNr, False))
+        InvokeIfRequired(Me, Sub()
+                                 If GridSquareText.Visible AndAlso IsValidGridCheck(aStr, Len(aStr)) Then
+                                     PopulateGridSqBox(aStr)
+                                 Else
+                                     PopulateExchangeBox(aStr)
+                                 End If
+                             End Sub)
     End Sub
 
     ''' <summary>The mode of the radio changed: function keys of that mode, colours and band panel.</summary>

@@ -108,4 +108,14 @@ Public Class RadioJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnElementClickedInTheDigitalReceiveWindowGoesIntoTheExchange()
+        Try
+            logger.OnUi(Sub() w.stn_NextDigitalElementReceived("TX14"))
+            Assert.Equal("TX14", logger.OnUi(Function() w.Exchange1Text.Text))
+        Finally
+            logger.OnUi(Sub() w.Exchange1Text.Text = "")
+        End Try
+    End Sub
+
 End Class
