@@ -118,4 +118,46 @@ Public Class RadioJobsTests
         End Try
     End Sub
 
+    ''' <summary>A big-endian field list as the weak-signal program's UDP messages carry them.</summary>
+    Private Shared Function QtFields(ParamArray fields As Object()) As Byte()
+        Dim bytes As New List(Of Byte)
+        For Each f As Object In fields
+            Dim b As Byte() = If(TypeOf f Is String, System.Text.Encoding.UTF8.GetBytes(CStr(f)), BitConverter.GetBytes(CUInt(f)))
+            If TypeOf f Is String Then bytes.AddRange(BitConverter.GetBytes(CUInt(b.Length)).Reverse())
+            bytes.AddRange(If(TypeOf f Is String, b, b.Reverse()))
+        Next
+        Return bytes.ToArray
+    End Function
+
+    <Fact>
+    Public Sub AContactTheWeakSignalProgramLogsOverUdpIsLogged()
+        Dim reader As WSJTCode = Nothing
+        Try
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("EnableWSJTJTDXUDPReader", True)
+                            SaveCYRETECSetting("WSJTJTDXUDPPort", 52237)
+                            ' as the entry window's start makes radio 1's reader
+                            reader = New WSJTCode()
+                            reader.Initialize(1)
+                            reader.Show()
+                            reader.Visible = False
+                            DigitalMMTYIo.WSJTCode1 = reader
+                        End Sub)
+            Dim adif As String = "<call:5>N1WSJ <band:3>20m <mode:3>FT8 <freq:9>14.074500 <qso_date:8>" & Date.UtcNow.ToString("yyyyMMdd") & " <time_on:6>" & Date.UtcNow.ToString("HHmmss") & " <rst_sent:3>-10 <rst_rcvd:3>-12 <eor>"
+            Using program As New Net.Sockets.UdpClient()
+                Dim datagram As Byte() = QtFields(&HADBCCBDAUI, 2UI, 12UI, "WSJT-X", adif)
+                program.Send(datagram, datagram.Length, "127.0.0.1", 52237)
+            End Using
+            Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "N1WSJ")}
+            Assert.True(logger.WaitFor(Function() CInt(DXLogDb.ExecuteScalar("Select count(*) from DXLOG where Call = @Call and Mode = 'FT8'", p)) > 0))
+        Finally
+            logger.OnUi(Sub()
+                            reader?.Close()
+                            DigitalMMTYIo.WSJTCode1 = Nothing
+                            SaveCYRETECSetting("EnableWSJTJTDXUDPReader", False)
+                            SaveCYRETECSetting("WSJTJTDXUDPPort", 2237)
+                        End Sub)
+        End Try
+    End Sub
+
 End Class
