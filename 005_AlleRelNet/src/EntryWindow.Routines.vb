@@ -952,13 +952,16 @@ Partial Public Class EntryWindow
         End If
     End Sub
 
-    ''' <summary>The radios without CAT polling are read on these timers (radio 1, radio 2).</summary>
+    ''' <summary>
+    ''' The radios' polling timers (their RadioTimer: radio 1, radio 2), which the radio's setup
+    ''' starts for a radio on a port and stops in manual mode.
+    ''' </summary>
     Private Sub Radio1Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Radio1Timer.Tick
-        If IsFormloadComplete AndAlso RadioNr = 1 Then RadioInterrupt()
+        Station.RadioFor(1).TimerPop()
     End Sub
 
     Private Sub Radio2Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Radio2Timer.Tick
-        If IsFormloadComplete AndAlso RadioNr = 2 Then RadioInterrupt()
+        Station.RadioFor(2).TimerPop()
     End Sub
 
     ''' <summary>Clears the band panel's colours a few clock ticks after a spot was shown on it.</summary>
@@ -1103,10 +1106,20 @@ Partial Public Class EntryWindow
                              End Sub)
     End Sub
 
-    ''' <summary>The next element decoded by the digital interface is shown with the sent characters.</summary>
+    ''' <summary>
+    ''' The next exchange element clicked in the digital interface's receive window goes into the
+    ''' entry: a grid square into the grid box (when the contest shows it), anything else into the
+    ''' exchange box.
+    ''' </summary>
     Friend Sub stn_NextDigitalElementReceived(ByVal aStr As String) Handles stn.NextDigitalElementReceived
         If Station.FocusWindowNr <> RadioNr Then Exit Sub
-        InvokeIfRequired(Me, Sub() If DisplaySentCWInEntryWindow Then ShowStatus(aStr, False, False, RadioNr, False))
+        InvokeIfRequired(Me, Sub()
+                                 If GridSquareText.Visible AndAlso IsValidGridCheck(aStr, Len(aStr)) Then
+                                     PopulateGridSqBox(aStr)
+                                 Else
+                                     PopulateExchangeBox(aStr)
+                                 End If
+                             End Sub)
     End Sub
 
     ''' <summary>The mode of the radio changed: function keys of that mode, colours and band panel.</summary>
@@ -1121,10 +1134,22 @@ Partial Public Class EntryWindow
                              End Sub)
     End Sub
 
-    ''' <summary>Data the CW interface read from a serial port is handled by the keyer (HandleMessage).</summary>
+    ''' <summary>
+    ''' Data the CW interface read from the logger's port portNumber goes into that port's input
+    ''' buffer (bytes or text, by its InputMode), and the radio on the port reads it (OnComm), in
+    ''' that radio's window.
+    ''' </summary>
     Private Sub CWIFInt_ReceivedCommData(ByVal portNumber As Integer, ByVal data As Byte()) Handles CWIFInt.ReceivedCommData
         If data Is Nothing OrElse data.Length = 0 Then Exit Sub
-        HandleMessage(data)
+        Dim p As CYRETECPort = CYRETECPorts(portNumber)
+        Dim r As RadioInterface = {Station.RadioFor(1), Station.RadioFor(2)}.FirstOrDefault(Function(x) x.Port IsNot Nothing AndAlso x.Port Is p AndAlso x.RadioInterfaceType <> RadioCodes.kVFORadio)
+        If r Is Nothing OrElse Station.EntryWindowFor(r.RadioNr) IsNot Me Then Exit Sub
+        If p.CYRETECCommPort.InputMode = 1 Then
+            p.CYRETECCommPort.InpByte = data
+        Else
+            p.CYRETECCommPort.InpString = System.Text.Encoding.ASCII.GetString(data)
+        End If
+        r.OnComm()
     End Sub
 
     Private Sub AppStyler_ColorsChanged() Handles AppStyler.ColorsChanged
@@ -1990,6 +2015,15 @@ Partial Public Class EntryWindow
     ''' </summary>
     Public Shared Sub SetUpRadiosAndBandmaps()
         Try
+            ' Each radio takes its port and kind from the port settings: a radio on its own port
+            ' (kNormalRadio); in SO2V radio 1's radio is the main one (kRelayRadio) and radio 2 its
+            ' VFO B (kVFORadio); without a port, manual (kNoRadio).
+            Dim port1 As CYRETECPort = CYRETECPorts.BaseRadioPortFor(1)
+            Dim port2 As CYRETECPort = If(IsSO2V, port1, CYRETECPorts.BaseRadioPortFor(2))
+            Station.leftRadio.Port = port1
+            Station.leftRadio.RadioInterfaceType = If(port1 Is Nothing, RadioCodes.kNoRadio, If(IsSO2V, RadioCodes.kRelayRadio, RadioCodes.kNormalRadio))
+            Station.rightRadio.Port = port2
+            Station.rightRadio.RadioInterfaceType = If(port2 Is Nothing, RadioCodes.kNoRadio, If(IsSO2V, RadioCodes.kVFORadio, RadioCodes.kNormalRadio))
             Station.leftRadio.Initialize(1)
             Station.rightRadio.Initialize(2)
             If LeftBandMap IsNot Nothing AndAlso Not LeftBandMap.IsDisposed Then InvokeIfRequired(LeftBandMap, Sub() LeftBandMap.InitRadio(Station.leftRadio))
