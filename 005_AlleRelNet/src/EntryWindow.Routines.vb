@@ -2018,6 +2018,9 @@ Partial Public Class EntryWindow
             ' Each radio takes its port and kind from the port settings: a radio on its own port
             ' (kNormalRadio); in SO2V radio 1's radio is the main one (kRelayRadio) and radio 2 its
             ' VFO B (kVFORadio); without a port, manual (kNoRadio).
+            ' The radios let their old ports go first: a port taken out of the settings stayed open.
+            Station.leftRadio.ClosePort()
+            Station.rightRadio.ClosePort()
             Dim port1 As CYRETECPort = CYRETECPorts.BaseRadioPortFor(1)
             Dim port2 As CYRETECPort = If(IsSO2V, port1, CYRETECPorts.BaseRadioPortFor(2))
             Station.leftRadio.Port = port1

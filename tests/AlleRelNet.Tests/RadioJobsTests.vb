@@ -83,19 +83,23 @@ Public Class RadioJobsTests
                 Assert.Equal((14030.0, "USB", 1), (CDbl(rdr("Freq")), CStr(rdr("Mode")), CInt(rdr("RadioInterfaced"))))
             End Using
         Finally
-            rig.Kill()
+            ' The port is let go while the radio still answers: a vanished device makes its reads fail.
             ConfigureRadio1(0, 0, "Manual")
+            rig.Kill()
             logger.OnUi(Sub() Station.leftRadio.SetFrequency(manualFreq, False, False, False, True))
         End Try
+        ' The port taken out of the settings is let go.
+        Assert.True(logger.WaitFor(Function() Not PortManager.ForHardware(47).SerialPort.IsOpen), "COM47 stays open")
     End Sub
 
     <Fact>
     Public Sub AltJSendsTheRotorProgramTheTypedBearing()
         Dim rotorProgram As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0))
         rotorProgram.Client.ReceiveTimeout = 5000
-        Dim startPort As Integer = N1MMIF.RotorStartPort
+        ' The rotor program's address as the Configurer stores it (its OK turns the default into an address).
+        Dim rotorAddrs As String() = N1MMIF.BroadcastRotorAddrs
         Try
-            N1MMIF.RotorStartPort = CType(rotorProgram.Client.LocalEndPoint, Net.IPEndPoint).Port
+            N1MMIF.BroadcastRotorAddrs = {"127.0.0.1:" & CType(rotorProgram.Client.LocalEndPoint, Net.IPEndPoint).Port}
             logger.OnUi(Sub()
                             w.CallSign.Text = "90"
                             w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.J Or Keys.Alt))
@@ -103,7 +107,7 @@ Public Class RadioJobsTests
             Dim order As String = System.Text.Encoding.ASCII.GetString(rotorProgram.Receive(Nothing))
             Assert.Contains("<goazi>90.0</goazi>", order)
         Finally
-            N1MMIF.RotorStartPort = startPort
+            N1MMIF.BroadcastRotorAddrs = rotorAddrs
             rotorProgram.Close()
         End Try
     End Sub
