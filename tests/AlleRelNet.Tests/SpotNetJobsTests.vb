@@ -88,6 +88,7 @@ Public Class SpotNetJobsTests
         Dim bandmap As GraphicalBandmap = logger.OnUi(Function() Application.OpenForms.OfType(Of GraphicalBandmap).First)
         Dim radio As RadioInterface = logger.OnUi(Function() Station.ActiveRadio)
         Dim before As Double = logger.OnUi(Function() radio.Frequency)
+        Dim mode As String = logger.OnUi(Function() radio.Mode)
         Dim spotFreq As Double = Math.Round(before) + 2
         Try
             logger.OnUi(Sub() Packet.AddRowForImmediateProcessing("ZD6SPT", SharedCode.GMTNow(), spotFreq, "CQ", 0, "K9TST"))
@@ -101,6 +102,8 @@ Public Class SpotNetJobsTests
         Finally
             logger.OnUi(Sub()
                             radio.SetFrequency(before)
+                            ' The click may change the mode too; the later tests log in the one before.
+                            radio.SetMode(mode)
                             w.CallSign.Text = ""
                             bandmap.Close()
                         End Sub)
