@@ -407,7 +407,14 @@ Partial Module DBSupport
         RescoreRunStopwatch.Restart()
         Dim rescoreWorker As New Thread(
             Sub()
-                RescoreThread(aContest, StartPosition, ts, cts.Token)
+                Try
+                    RescoreThread(aContest, StartPosition, ts, cts.Token)
+                Finally
+                    ' The run is counted until it ends: a later rescore is then no longer refused.
+                    SyncLock RescoreLock
+                        RescoreRunCount -= 1
+                    End SyncLock
+                End Try
             End Sub)
         ' A background thread does not keep the process alive at exit.
         rescoreWorker.IsBackground = True
