@@ -12,24 +12,9 @@ Public Class ConfigJobsTests
         w = logger.Window
     End Sub
 
-    ''' <summary>The main window's menu item of that name.</summary>
-    Private Function MenuItem(ByVal name As String) As ToolStripItem
-        Dim all As New List(Of ToolStripItem)
-        Dim add As Action(Of ToolStripItemCollection) = Sub(items)
-                                                             For Each i As ToolStripItem In items
-                                                                 all.Add(i)
-                                                                 If TypeOf i Is ToolStripMenuItem Then add(DirectCast(i, ToolStripMenuItem).DropDownItems)
-                                                             Next
-                                                         End Sub
-        For Each m As MenuStrip In w.Controls.OfType(Of MenuStrip)
-            add(m.Items)
-        Next
-        Return all.First(Function(i) i.Name = name)
-    End Function
-
     ''' <summary>Clicks the main window's menu item of that name, as the user does.</summary>
     Private Sub Click(ByVal name As String)
-        logger.OnUi(Sub() MenuItem(name).PerformClick())
+        logger.OnUi(Sub() logger.MenuItem(name).PerformClick())
     End Sub
 
     ''' <summary>The first column of the first row the query gives.</summary>
@@ -120,7 +105,7 @@ Public Class ConfigJobsTests
     <Fact>
     Public Sub BandPlanEditorMovesTheCwSubBandEdge()
         Dim oldLow As Double = CWBands(1, 0)
-        w.BeginInvoke(New Action(Sub() MenuItem("_mnu_ChangeSubBands_0").PerformClick()))
+        w.BeginInvoke(New Action(Sub() logger.MenuItem("_mnu_ChangeSubBands_0").PerformClick()))
         Dim editor As EditLookupTable = OpenWindow(Of EditLookupTable)()
         Try
             logger.OnUi(Sub()
@@ -186,7 +171,7 @@ Public Class ConfigJobsTests
         Dim importedAt = Function() TextOf(AdminDb, "Select Abbreviation from lookup where Type = 'CTYDAT'")
         logger.OnUi(Sub() AdminDb.ExecuteNonQuery("Update lookup set Abbreviation = '2000-01-01 00:00:00' where Type = 'CTYDAT'", New List(Of SQLiteParameter)))
         ' The file dialog offers the country file of the support folder; its Open is what the user presses.
-        w.BeginInvoke(New Action(Sub() MenuItem("mnu_ReloadCTYDAT").PerformClick()))
+        w.BeginInvoke(New Action(Sub() logger.MenuItem("mnu_ReloadCTYDAT").PerformClick()))
         Dim until As Date = Date.UtcNow.AddSeconds(20)
         While importedAt() = "2000-01-01 00:00:00" AndAlso Date.UtcNow < until
             Threading.Thread.Sleep(200)

@@ -30,20 +30,6 @@ Public Class FileJobsTests
                     End Sub)
     End Sub
 
-    ''' <summary>The File menu's item of that name (the window keeps its items private).</summary>
-    Private Function Menu(ByVal name As String) As ToolStripItem
-        Dim found As ToolStripItem = Nothing
-        Dim search As Action(Of ToolStripItemCollection) = Nothing
-        search = Sub(items)
-                     For Each i As ToolStripItem In items
-                         If i.Name = name Then found = i
-                         If TypeOf i Is ToolStripDropDownItem Then search(DirectCast(i, ToolStripDropDownItem).DropDownItems)
-                     Next
-                 End Sub
-        logger.OnUi(Sub() search(w.Controls.OfType(Of MenuStrip).First(Function(m) m.Name = "MainMenu1").Items))
-        Return found
-    End Function
-
     ''' <summary>The file the export dialog offers (its default name in the ADIF/Cabrillo folder), removed first.</summary>
     Private Function ExportFile(ByVal suffix As String) As String
         Dim f As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, Station.MyCallAsFileName & suffix)
@@ -57,7 +43,7 @@ Public Class FileJobsTests
         Dim contacts As Integer = Logged("VK9XFJ", Station.CurrentContestInstance.ContestNR)
         Dim f As String = ExportFile(".log")
         ' The rescore question is answered Yes: the contacts are rescored in place first.
-        logger.OnUi(Sub() Menu("mnu_FileExportCabrillo").PerformClick())
+        logger.OnUi(Sub() logger.MenuItem("mnu_FileExportCabrillo").PerformClick())
         Dim lines As String() = File.ReadAllLines(f)
         Assert.Equal("START-OF-LOG: 3.0", lines(0))
         Assert.Contains("CALLSIGN: N1TST", lines)
@@ -70,14 +56,14 @@ Public Class FileJobsTests
     Public Sub AdifExportWritesARecordPerContact()
         EnsureLogged("VK9XFJ")
         Dim f As String = ExportFile(".adi")
-        logger.OnUi(Sub() Menu("mnu_FileExportADIF").PerformClick())
+        logger.OnUi(Sub() logger.MenuItem("mnu_FileExportADIF").PerformClick())
         Dim text As String = File.ReadAllText(f)
         Assert.Contains("<EOH>", text)
         Assert.Contains("<CALL:6>VK9XFJ", text)
         Assert.Contains("<EOR>", text)
         ' By station: the name offered is the computer's as the contacts carry it.
         File.Delete(f)
-        logger.OnUi(Sub() Menu("mnu_FileExportADIFByMultiUserNumber").PerformClick())
+        logger.OnUi(Sub() logger.MenuItem("mnu_FileExportADIFByMultiUserNumber").PerformClick())
         Assert.Contains("<CALL:6>VK9XFJ", File.ReadAllText(f))
     End Sub
 
@@ -85,7 +71,7 @@ Public Class FileJobsTests
     Public Sub GenericExportByBandWritesAHeaderAndALinePerContact()
         EnsureLogged("VK9XFJ")
         Dim f As String = ExportFile(".txt")
-        logger.OnUi(Sub() Menu("mnu_FileExportToFileByBand").PerformClick())
+        logger.OnUi(Sub() logger.MenuItem("mnu_FileExportToFileByBand").PerformClick())
         Dim lines As String() = File.ReadAllLines(f)
         Assert.StartsWith("Date     Time   Freq", lines(0))
         Assert.Contains(lines, Function(l) l.Contains(" N1TST ") AndAlso l.Contains(" VK9XFJ "))
@@ -94,7 +80,7 @@ Public Class FileJobsTests
     <Fact>
     Public Sub EdiExportWritesABandHeaderAndItsQsoRecords()
         EnsureLogged("VK9XFJ")
-        logger.OnUi(Sub() Menu("mnu_FileExportREG1TESTByBand").PerformClick())
+        logger.OnUi(Sub() logger.MenuItem("mnu_FileExportREG1TESTByBand").PerformClick())
         Dim files As String() = Directory.GetFiles(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, "*.edi")
         Assert.NotEmpty(files)
         Dim lines As String() = File.ReadAllLines(files(0))
@@ -109,7 +95,7 @@ Public Class FileJobsTests
     Public Sub ScoreSummaryIsWrittenToAFile()
         EnsureLogged("VK9XFJ")
         Dim f As String = ExportFile("ScoreSummary.txt")
-        logger.OnUi(Sub() Menu("mnu_FilePrintScoreSummary").PerformClick())
+        logger.OnUi(Sub() logger.MenuItem("mnu_FilePrintScoreSummary").PerformClick())
         Dim text As String = File.ReadAllText(f)
         Assert.Contains("CallSign Used : N1TST", text)
         Assert.Matches("Total +Both +\d+ ", text)
@@ -152,7 +138,7 @@ Public Class FileJobsTests
     <Fact>
     Public Sub StatesAndProvincesImportRefillsTheLookupTable()
         AdminDb.LookupTable.DeleteByType("50S13P")
-        logger.OnUi(Sub() Menu("mnu_FileImportStateAndProvince").PerformClick())
+        logger.OnUi(Sub() logger.MenuItem("mnu_FileImportStateAndProvince").PerformClick())
         Using rdr As SQLiteDataReader = AdminDb.LookupTable.SelectByType("50S13P", "Abbreviation", "")
             Dim abbrevs As New List(Of String)
             While rdr.Read()
@@ -164,7 +150,7 @@ Public Class FileJobsTests
 
     ''' <summary>The recent-contest item for the contest of that number in this database, clicked: the contest made current again.</summary>
     Private Sub BackToContest(ByVal contestNr As Integer)
-        Dim item As ToolStripItem = Enumerable.Range(0, 9).Select(Function(i) Menu("_mnu_FileContests_" & i)).First(Function(m) m.Tag IsNot Nothing AndAlso CTestNumber(CStr(m.Tag)) = CStr(contestNr) AndAlso
+        Dim item As ToolStripItem = Enumerable.Range(0, 9).Select(Function(i) logger.MenuItem("_mnu_FileContests_" & i)).First(Function(m) m.Tag IsNot Nothing AndAlso CTestNumber(CStr(m.Tag)) = CStr(contestNr) AndAlso
                                                                                                    CTestDatabase(CStr(m.Tag)).EndsWith(SharedCode.FilePathMgr.DxLogDb.FileName))
         Dim kind As String = CTestName(CStr(item.Tag))
         logger.OnUi(Sub() item.PerformClick())
@@ -176,7 +162,7 @@ Public Class FileJobsTests
     ''' <summary>File > New Log with the contest dialog's OK: a new log of the same contest becomes current.</summary>
     Private Function NewLog() As Integer
         Dim before As Integer = Station.CurrentContestInstance.ContestNR
-        logger.OnUi(Sub() Menu("mnuSetLogType").PerformClick())
+        logger.OnUi(Sub() logger.MenuItem("mnuSetLogType").PerformClick())
         Dim nr As Integer = Station.CurrentContestInstance.ContestNR
         Assert.NotEqual(before, nr)
         Return nr
@@ -249,7 +235,7 @@ Public Class FileJobsTests
         Try
             ' The first start made the offered ham.s3db: the user names another.
             logger.TypedAnswer = Path.GetFileName(created)
-            logger.OnUi(Sub() Menu("mnu_FileCreate").PerformClick())
+            logger.OnUi(Sub() logger.MenuItem("mnu_FileCreate").PerformClick())
             Assert.Equal(created, SharedCode.FilePathMgr.DxLogDb.FilePath)
             Assert.Equal("DX", Station.CurrentContest.Name)
             Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", Station.CurrentContestInstance.ContestNR)}
@@ -299,7 +285,7 @@ Public Class FileJobsTests
                                    End Sub
         AddHandler dlg.Load, pick
         Try
-            logger.OnUi(Sub() Menu("mnu_FileOpenLog").PerformClick())
+            logger.OnUi(Sub() logger.MenuItem("mnu_FileOpenLog").PerformClick())
             Assert.Equal(("ARRLDXCW", CInt(other.ContestNR)), (Station.CurrentContest.Name, CInt(Station.CurrentContestInstance.ContestNR)))
             Assert.Equal("ARRLDXCW", GetCYRETECSetting("Contest Type", ""))
         Finally

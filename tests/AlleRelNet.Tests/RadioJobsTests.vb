@@ -25,15 +25,6 @@ Public Class RadioJobsTests
         Return Path.Combine(dir, relative)
     End Function
 
-    ''' <summary>A menu item of the entry window by name.</summary>
-    Private Function MenuItem(ByVal name As String, Optional ByVal items As ToolStripItemCollection = Nothing) As ToolStripMenuItem
-        For Each item As ToolStripMenuItem In If(items, w.MainMenu1.Items).OfType(Of ToolStripMenuItem)
-            Dim found As ToolStripMenuItem = If(item.Name = name, item, MenuItem(name, item.DropDownItems))
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>
     ''' Port 1 set for a radio, and Config > Configure Ports closed with OK (the test's dialog
     ''' answerer presses it): the radios are set up on the ports.
@@ -44,7 +35,7 @@ Public Class RadioJobsTests
                         SaveCYRETECSetting("RadioType1", radioType)
                         SaveCYRETECSetting("RadioName1", radioName)
                         CYRETECPorts.GetSettings()
-                        MenuItem("mnu_ToolsConfigure").PerformClick()
+                        logger.MenuItem("mnu_ToolsConfigure").PerformClick()
                     End Sub)
     End Sub
 

@@ -71,6 +71,13 @@ Public NotInheritable Class StartedLogger
         Next
     End Sub
 
+    ''' <summary>The entry window's menu item of that name (most are private to the window).</summary>
+    Public Function MenuItem(ByVal name As String) As ToolStripMenuItem
+        Dim all As Func(Of ToolStripItemCollection, IEnumerable(Of ToolStripMenuItem)) = Nothing
+        all = Function(items) items.OfType(Of ToolStripMenuItem).SelectMany(Function(m) {m}.Concat(all(m.DropDownItems)))
+        Return OnUi(Function() Window.Controls.OfType(Of MenuStrip).SelectMany(Function(ms) all(ms.Items)).Single(Function(m) m.Name = name))
+    End Function
+
     ''' <summary>Runs the action on the window's thread and waits for it.</summary>
     Public Sub OnUi(ByVal action As Action)
         Window.Invoke(action)

@@ -17,17 +17,10 @@ Public Class ViewJobsTests
         w = logger.Window
     End Sub
 
-    ''' <summary>The entry window's menu item of that name (most are private to the window).</summary>
-    Private Function MenuItem(ByVal name As String) As ToolStripMenuItem
-        Dim all As Func(Of ToolStripItemCollection, IEnumerable(Of ToolStripMenuItem)) = Nothing
-        all = Function(items) items.OfType(Of ToolStripMenuItem).SelectMany(Function(m) {m}.Concat(all(m.DropDownItems)))
-        Return logger.OnUi(Function() w.Controls.OfType(Of MenuStrip).SelectMany(Function(ms) all(ms.Items)).Single(Function(m) m.Name = name))
-    End Function
-
     ''' <summary>Clicks the menu item and returns the window it opened.</summary>
     Private Function Opened(Of T As Form)(ByVal item As String) As T
         Dim before As List(Of Form) = logger.OnUi(Function() Application.OpenForms.Cast(Of Form).ToList)
-        Dim mi As ToolStripMenuItem = MenuItem(item)
+        Dim mi As ToolStripMenuItem = logger.MenuItem(item)
         logger.OnUi(Sub() mi.PerformClick())
         Return logger.OnUi(Function() Application.OpenForms.OfType(Of T).Single(Function(f) Not before.Contains(f)))
     End Function
@@ -146,7 +139,7 @@ Public Class ViewJobsTests
                                   LogCall("K0VWY", "RcvNrText=9")
                                   Assert.True(logger.WaitFor(Function() Score.ScoreBreakdown() = "5/4" AndAlso Score.ScoreString = "40"), Score.ScoreBreakdown() & " " & Score.ScoreString)
                                   DXLogDb.ExecuteNonQuery("Update DXLog set Points = 0 where ContestNR = " & nr)
-                                  logger.OnUi(Sub() MenuItem("mnu_ToolsRescoreContest").PerformClick())
+                                  logger.OnUi(Sub() logger.MenuItem("mnu_ToolsRescoreContest").PerformClick())
                                   Assert.True(logger.WaitFor(Function() CLng(Scalar("Select sum(Points) from DXLog where ContestNR = @NR", nr)) = 10))
                               End Sub)
     End Sub
