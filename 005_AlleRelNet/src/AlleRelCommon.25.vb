@@ -523,8 +523,8 @@ Partial Module AlleRelCommon
                 Else
                     ' A chosen file must lie beneath the macro folder. An existing file there is
                     ' overwritten only after confirmation.
-                    If InStr(aFileName, FilePathMgr.FolderPathUserFunctionKeyMacros & "\", CompareMethod.Text) <> 0 Then
-                        shortFileName = ReplaceWithStringComparison(aFileName, FilePathMgr.FolderPathUserFunctionKeyMacros + "\", "", StringComparison.InvariantCultureIgnoreCase)
+                    If InStr(aFileName, FilePathMgr.FolderPathUserFunctionKeyMacros & IO.Path.DirectorySeparatorChar, CompareMethod.Text) <> 0 Then
+                        shortFileName = ReplaceWithStringComparison(aFileName, FilePathMgr.FolderPathUserFunctionKeyMacros & IO.Path.DirectorySeparatorChar, "", StringComparison.InvariantCultureIgnoreCase)
                         If IsFilePathValid(FilePathMgr.FolderPathUserFunctionKeyMacros + "\" & shortFileName) Then
                             If MsgBox(shortFileName + " already exists.  Overwrite?", vbYesNo Or vbDefaultButton2) = vbNo Then
                                 DBSupport.CloseSQLiteDataReader(rdr)

@@ -49,8 +49,8 @@ Partial Module AlleRelCommon
                 If Len(FileName) = 0 Then
                     Exit Sub
                 End If
-                If InStr(FileName, SharedCode.FilePathMgr.FolderPathUserFunctionKeyMacros & "\", CompareMethod.Text) <> 0 Then
-                    RelativeFileName = SharedCode.ReplaceWithStringComparison(FileName, SharedCode.FilePathMgr.FolderPathUserFunctionKeyMacros & "\", "", StringComparison.InvariantCultureIgnoreCase)
+                If InStr(FileName, SharedCode.FilePathMgr.FolderPathUserFunctionKeyMacros & IO.Path.DirectorySeparatorChar, CompareMethod.Text) <> 0 Then
+                    RelativeFileName = SharedCode.ReplaceWithStringComparison(FileName, SharedCode.FilePathMgr.FolderPathUserFunctionKeyMacros & IO.Path.DirectorySeparatorChar, "", StringComparison.InvariantCultureIgnoreCase)
                     If Not IsFilePathValid(SharedCode.FilePathMgr.FolderPathUserFunctionKeyMacros & "\" & RelativeFileName) Then
                         MsgBox("File must be in " & SharedCode.FilePathMgr.FolderPathUserFunctionKeyMacros, MsgBoxStyle.Exclamation, "File not found")
                         Exit Sub

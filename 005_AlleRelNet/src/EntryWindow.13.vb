@@ -85,22 +85,24 @@ Partial Public Class EntryWindow
         Try
             Dim wc As New System.Net.WebClient
             Dim ctyuri As New UriBuilder("http://www.country-files.com/cty/wl_cty.dat")
-            AddHandler wc.DownloadFileCompleted, AddressOf Download_wlcty_completed
+            AddHandler wc.DownloadDataCompleted, AddressOf Download_wlcty_completed
             ' The download is asynchronous, so Catch only sees errors from starting it. Download
-            ' errors are reported in the completion handler.
-            wc.DownloadFileAsync(ctyuri.Uri, FilePathMgr.Wl_cty_Dat.FilePath)
+            ' errors are reported in the completion handler, which writes the file only when the
+            ' whole download arrived, so a failed download leaves the old file.
+            wc.DownloadDataAsync(ctyuri.Uri)
         Catch ex As Exception
             MessageBox.Show(ex.Message, ResString("CTYFILEERROR"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             HandleError(ex)
         End Try
     End Sub
 
-    Private Sub Download_wlcty_completed(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
+    Private Sub Download_wlcty_completed(ByVal sender As Object, ByVal e As System.Net.DownloadDataCompletedEventArgs)
 
         ' On cancel or error the country data is not reloaded.
         If e.Cancelled Or e.Error IsNot Nothing Then
             MsgBox(ResString("CTYFILEDNLOADERR"))
         Else
+            IO.File.WriteAllBytes(FilePathMgr.Wl_cty_Dat.FilePath, e.Result)
             LoadCtyData(True)
         End If
     End Sub

@@ -183,6 +183,11 @@ Partial Public Class EntryWindow
 
                     ConfigureControls()
 
+                    ' The ticks of the settings; the call-history tick before the contest's call
+                    ' history turns it on or off below, since its click handler toggles the tick.
+                    mnu_ConfigCallHistoryLookup.Checked = AlleRelCommon.IsCallHistoryLookup
+                    mnu_ConfigSpotAllQs.Checked = AlleRelCommon.IsSpotAllNonRunQSOs
+
                     If RadioNr = 1 Then
                         LoadFunctionKeysAndFiles(False)
 

@@ -111,6 +111,70 @@ Public Class FileJobsTests
     End Sub
 
     <Fact>
+    Public Sub AdifExportByDateOffersTheLastExportsTimeNextTime()
+        EnsureLogged("VK9XFJ")
+        Dim f As String = ExportFile(".adi")
+        ' The time offered (1900 at first) and the file dialog's name are taken as offered.
+        logger.OnUi(Sub() logger.MenuItem("mnu_FileExportADIFByDate").PerformClick())
+        Assert.Contains("<CALL:6>VK9XFJ", File.ReadAllText(f))
+        ' What the next export by date offers: this export's time.
+        Dim offered As Date = CDate(GetCYRETECSetting("Last ADIF Export", "1900-01-01 00:00:00"))
+        Assert.InRange((GMTNow() - offered).TotalMinutes, 0, 5)
+    End Sub
+
+    <Fact>
+    Public Sub CwFunctionKeysAreExportedToAndImportedFromTheFunctionKeysFolder()
+        Dim f As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserFunctionKeyMacros, "cwkeys.mc")
+        File.Delete(f)
+        ' Export > Function Keys > CW: the name typed in the dialog, which opens in that folder.
+        logger.TypedAnswer = "cwkeys.mc"
+        logger.OnUi(Sub() logger.MenuItem("mnu_ExportFunctionkeystoFile_1").PerformClick())
+        Dim lines As String() = File.ReadAllLines(f)
+        Assert.StartsWith("F1 ", lines(0))
+        Try
+            ' The file with F1's message changed, imported through the same dialog.
+            File.WriteAllLines(f, {lines(0).Split(","c)(0) & ",CQ QZQ TEST"}.Concat(lines.Skip(1)))
+            logger.TypedAnswer = "cwkeys.mc"
+            logger.OnUi(Sub() LoadMacrosFromFile(1))
+            Using rdr As SQLiteDataReader = AdminDb.ExecuteQuery("Select [Key] from lookup where Type = 'CWBUTTON' order by AutoNR limit 1", New List(Of SQLiteParameter))
+                Assert.True(rdr.Read())
+                Assert.Equal("CQ QZQ TEST", CStr(rdr(0)))
+            End Using
+        Finally
+            logger.OnUi(Sub() LoadFunctionKeyMacros())
+            File.Delete(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AFailedCountryFileDownloadLeavesTheOldFile()
+        Dim f As String = SharedCode.FilePathMgr.Wl_cty_Dat.FilePath
+        Dim old As Byte() = File.ReadAllBytes(f)
+        ' The download goes through a proxy on this machine, which answers with an error.
+        Dim proxy As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        proxy.Start()
+        Dim oldProxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+        Try
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & CType(proxy.LocalEndpoint, Net.IPEndPoint).Port)
+            logger.OnUi(Sub() logger.MenuItem("mnu_DownloadCTYDAT").PerformClick())
+            Dim accept = proxy.AcceptTcpClientAsync()
+            Assert.True(accept.Wait(TimeSpan.FromSeconds(10)), "the download did not start")
+            Using client As Net.Sockets.TcpClient = accept.Result, s As Net.Sockets.NetworkStream = client.GetStream(), r As New StreamReader(s)
+                While Len(r.ReadLine()) > 0
+                End While
+                Dim answer As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.1 503 Service Unavailable" & vbCrLf & "Content-Length: 0" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                s.Write(answer, 0, answer.Length)
+            End Using
+            ' The failure is reported (its box answered) and the old file is whole.
+            Threading.Thread.Sleep(1000)
+            Assert.Equal(old, File.ReadAllBytes(f))
+        Finally
+            Net.WebRequest.DefaultWebProxy = oldProxy
+            proxy.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AdifImportLogsTheRecordsInTheCurrentContest()
         Dim f As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, "import-test.adi")
         File.WriteAllText(f, "made by hand" & vbCrLf & "<EOH>" & vbCrLf &
