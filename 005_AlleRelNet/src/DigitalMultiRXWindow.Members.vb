@@ -63,7 +63,9 @@ Partial Public Class DigitalMultiRXWindow
             FldigiAlignCWMode = GetCYRETECSetting("DICWFldigiAlignCWMode" & MyRXWindowNumber, "USB")
         Else
             WindowType = Setting("Type", "None")
-            MMTTYPath = Setting("MMTTYPath", GetCYRETECSetting("MMTTYPath" & MyParentNumber, "Not Set"))
+            ' Not set for this window: the MMTTY path of its Digital Interface.
+            MMTTYPath = Setting("MMTTYPath", "Not Set")
+            If MMTTYPath = "Not Set" Then MMTTYPath = GetCYRETECSetting("MMTTYPath" & MyParentNumber, "Not Set")
             WindowSize = Setting("Size", "Small")
             OnTop = CBool(Setting("OnTop", "False"))
             GRITTYPath = Setting("GRITTYPath", "Not Set")
@@ -157,7 +159,7 @@ Partial Public Class DigitalMultiRXWindow
         Try
             Dim pre As String = If(reader, "DICWTNC", "DIRXWindowTNC")
             Dim id As String = If(reader, CStr(MyRXWindowNumber), MyRXid)
-            Dim portName As String = GetCYRETECSetting(pre & "ComPort" & id, "")
+            Dim portName As String = Trim(GetCYRETECSetting(pre & "ComPort" & id, ""))
             If portName = "" Then
                 MsgBox("No com port is set for the TNC. Please select Setup and set it.", MsgBoxStyle.Exclamation, Text)
                 Return False
