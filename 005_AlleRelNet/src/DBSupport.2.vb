@@ -361,6 +361,8 @@ Partial Module DBSupport
         Dim rescoreAlreadyRunning As Boolean = False
         Dim replacedRunning As Boolean = False
         Dim elapsedSeconds As Long = 0
+        ' The dupe check's call list holds every call of the log, imported ones too.
+        RefillCallsHashSetFromLog()
 
         SyncLock RescoreLock
 

@@ -402,6 +402,8 @@ Partial Friend Class StationClass
             RaiseEvent SpotsRefreshed()
             BonusStationCallsign = ""
             ClearAllMultiplierAndDupeCaches()
+            ' The dupe check's call list is the opened contest's log.
+            RefillCallsHashSetFromLog()
             If PacketManager IsNot Nothing Then
                 PacketManager.SetAllIsWorkable()
             End If
