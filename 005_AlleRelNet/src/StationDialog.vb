@@ -1,7 +1,8 @@
 Namespace AlleRel.Net
 ''' <summary>
 ''' The station's own data (call, name, address, grid, section, zones, club). OK stores it in the
-''' Station row; a changed grid square moves the station's latitude and longitude with it.
+''' Station row and looks up the call's country; a changed grid square moves the station's latitude
+''' and longitude with it.
 ''' </summary>
 Public Class StationDialog
     Inherits CYRETECBaseForm
@@ -45,6 +46,7 @@ Public Class StationDialog
                 Station.Longitude = LongFromGrid(Station.GridSquare)
             End If
             Station.ToRow()
+            Station.InitCountry()
             DialogResult = DialogResult.OK
             Close()
         Catch ex As Exception
