@@ -280,7 +280,8 @@ Partial Public Class EntryWindow
 
     ''' <summary>
     ''' Wipes the entry fields for a new contact: every box emptied, the contact replaced by a new
-    ''' one on this radio, the dupe and QTC marks cleared and the cursor back in the call box.
+    ''' one on this radio (with the radio's time, frequency and mode), the dupe and QTC marks
+    ''' cleared and the cursor back in the call box.
     ''' </summary>
     Public Sub mnu_EditWipe_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnu_EditWipe.Click
         Try
@@ -288,6 +289,8 @@ Partial Public Class EntryWindow
             IsDontUpdateCheckWindow = True
             If ReEditRadioNr <> RadioNr Then
                 ct = New Contact
+                ' Its time bounds the mult and dupe checks to the contacts logged before it.
+                ct.UpdateContactInfoOn(MyRadio())
                 Station.SetCurrentContact(RadioNr, ct)
             End If
             For Each box As TextBox In EntryTextBoxes()
