@@ -176,6 +176,10 @@ Partial Public Class EntryWindow
                 Exit Sub
             End If
 
+            ' The call's continent, and its zone where none was entered, as the digital logging and
+            ' the rescore store them.
+            ct.Continent = ct.Country.Continent
+            If ct.ZN = 0 Then ct.ZN = ct.ZoneForCurrentContest
             ct.LogContact()
 
             ct.BroadcastContactIfEnabled()
