@@ -398,6 +398,18 @@ Partial Module DBSupport
 
     End Sub
 
+    ''' <summary>
+    ''' Returns once no rescore is counted as running, so that a reader that asked for one reads its
+    ''' scores. The run writes its batches through the entry window's thread, which answers its
+    ''' messages meanwhile.
+    ''' </summary>
+    Public Sub WaitForRescore()
+        Do While RescoreRunCount > 0
+            System.Windows.Forms.Application.DoEvents()
+            sSleep(5)
+        Loop
+    End Sub
+
     Private Sub StartRescoreRun(aContest As Contest, StartPosition As Long, ts As Date)
 
         ' Must be called inside SyncLock

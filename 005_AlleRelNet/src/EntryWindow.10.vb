@@ -71,6 +71,7 @@ Partial Public Class EntryWindow
             If Answer = MsgBoxResult.Cancel Then Exit Sub
             If Answer = MsgBoxResult.Yes Then
                 mnu_ToolsRescoreContest_Click(mnu_ToolsRescoreContest, New EventArgs())
+                WaitForRescore()
             End If
             Cursor.Current = Cursors.WaitCursor
             cmd = ("Select * from DXLOG where ")
@@ -105,6 +106,7 @@ Partial Public Class EntryWindow
             If Answer = MsgBoxResult.Cancel Then Exit Sub
             If Answer = MsgBoxResult.Yes Then
                 mnu_ToolsRescoreContest_Click(mnu_ToolsRescoreContest, New EventArgs())
+                WaitForRescore()
             End If
             Cursor.Current = Cursors.WaitCursor
             cmd = ("Select * from DXLOG where ")
@@ -137,6 +139,7 @@ Partial Public Class EntryWindow
             If Answer = MsgBoxResult.Cancel Then Exit Sub
             If Answer = MsgBoxResult.Yes Then
                 mnu_ToolsRescoreContest_Click(mnu_ToolsRescoreContest, New EventArgs())
+                WaitForRescore()
             End If
             Cursor.Current = Cursors.WaitCursor
 

@@ -261,6 +261,13 @@ Partial Public Class EntryWindow
     Private Sub ContestScoreUpdated()
         stn.RaiseRefreshLogGrid()
         stn.RaiseRefreshDupeGrid(CallSign.Text)
+        ' The score shown is read again from the log that the rescore or import changed.
+        If RadioNr = 1 Then
+            Score = New ScoreClass
+            Using sr As SQLiteDataReader = ScoreRecordset(False)
+                Score.init(sr)
+            End Using
+        End If
         Dim aa As Contact = Nothing
         UpdateContactCounts(aa)
     End Sub

@@ -151,7 +151,10 @@ Partial Public Class EntryWindow
     ''' <summary>Yes rescores the contest first, No exports the stored scores, Cancel stops.</summary>
     Private Function AskToRescore() As MsgBoxResult
         Dim answer As MsgBoxResult = MsgBox(Me("RESCORE1"), MsgBoxStyle.YesNoCancel, Me("RESCORE2"))
-        If answer = MsgBoxResult.Yes Then mnu_ToolsRescoreContest_Click(mnu_ToolsRescoreContest, New EventArgs())
+        If answer = MsgBoxResult.Yes Then
+            mnu_ToolsRescoreContest_Click(mnu_ToolsRescoreContest, New EventArgs())
+            WaitForRescore()
+        End If
         Return answer
     End Function
 

@@ -336,12 +336,12 @@ Partial Friend Class StationClass
                     Cursor.Current = Cursors.WaitCursor
                     ctr = 0
                     cLogRecord = New Contact
-                    ' Score is created on first use. ClaimedScore is set before the header is
-                    ' built below.
-                    If Score Is Nothing Then
-                        Score = New ScoreClass
-                        Score.init(ScoreRecordset(False))
-                    End If
+                    ' The score is read from the log (as the score summary reads it), so it holds
+                    ' a rescore's points. ClaimedScore is set before the header is built below.
+                    Score = New ScoreClass
+                    Using sr As SQLite.SQLiteDataReader = ScoreRecordset(False)
+                        Score.init(sr)
+                    End Using
                     Station.CurrentContestInstance.ClaimedScore = Score.Score
                     Select Case Station.CurrentContest.Name
                         ' For these contests, each contact is written with IsPostCabrillo set.
