@@ -2,7 +2,8 @@ Namespace My
 
     ''' <summary>
     ''' The logger's start: the user folder named on the command line ("/UserDir=folder", the folder
-    ''' that holds the user files folder), then the main entry window. The program ends when that
+    ''' that holds the user files folder), then the main entry window and the program's expiry check
+    ''' (UtilityClass.IsProgramTooOld), which ends an expired program. The program ends when that
     ''' window closes; the second instance check is the CW interface's own (CWIFMain.CWIFStart).
     ''' </summary>
     Partial Friend Class MyApplication
@@ -23,6 +24,8 @@ Namespace My
                 Global.NorveNix.FilePathManagerBase.PathRoot = userDir.Trim
             End If
             Me.MainForm = New Global.AlleRel.Net.EntryWindow
+            ' The entry window has made the program-wide objects; an expired program ends here.
+            If Global.AlleRel.Net.AlleRelCommon.Utility.IsProgramTooOld() Then End
         End Sub
     End Class
 End Namespace
