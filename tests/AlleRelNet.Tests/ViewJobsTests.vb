@@ -144,6 +144,85 @@ Public Class ViewJobsTests
                               End Sub)
     End Sub
 
+    ''' <summary>The points of the contest's contacts in time order, "3 0" for two.</summary>
+    Private Shared Function PointsInOrder(ByVal nr As Integer) As String
+        Return CStr(Scalar("Select group_concat(Points, ' ') from (Select Points from DXLog where ContestNR = @NR order by TS)", nr))
+    End Function
+
+    <Fact>
+    Public Sub ACallLoggedBeforeARestartIsADupeAfterItAndAfterARescore()
+        InContest("CQWWCW", Sub(nr)
+                                LogCall("DL1VWX", "CQZoneText=14")
+                                ' A restart's dupe list is empty; the start's opening of the contest fills it from the log.
+                                logger.OnUi(Sub()
+                                                Calls.Clear()
+                                                Station.RaiseContestChanged(Station.CurrentContest.Name, nr)
+                                            End Sub)
+                                LogCall("DL1VWX", "CQZoneText=14")
+                                Assert.Equal("3 0", PointsInOrder(nr))
+                                Assert.Equal("D", CStr(Scalar("Select ContactType from DXLog where ContestNR = @NR order by TS desc", nr)))
+                                ' So does a rescore of the log (an imported one has no calls in the list either).
+                                logger.OnUi(Sub()
+                                                Calls.Clear()
+                                                logger.MenuItem("mnu_ToolsRescoreContest").PerformClick()
+                                                WaitForRescore()
+                                            End Sub)
+                                Assert.Equal("3 0", PointsInOrder(nr))
+                            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheCallGivenInTheStationDialogIsTheOwnCountryOfTheScores()
+        Dim myCall As String = Station.MyCall
+        ' A first start reads the country file before the station has a call.
+        logger.OnUi(Sub()
+                        Station.MyCall = ""
+                        Station.InitCountry()
+                        Dim d As New StationDialog
+                        d.Show()
+                        d.Controls.Find("MyCallText", True).Single.Text = "K1VWX"
+                        CType(d.Controls.Find("OKButton", True).Single, Button).PerformClick()
+                    End Sub)
+        Try
+            ' From the US in CQ WW: the own country 0 points, North America 2.
+            InContest("CQWWCW", Sub(nr)
+                                    LogCall("W1VWX", "CQZoneText=5")
+                                    LogCall("VE3VWX", "CQZoneText=4")
+                                    Assert.Equal("0 2", PointsInOrder(nr))
+                                End Sub)
+        Finally
+            logger.OnUi(Sub()
+                            Station.MyCall = myCall
+                            Station.InitCountry()
+                            Station.ToRow()
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheCabrilloClaimedScoreIsTheRescoredScoreOfTheSummary()
+        InContest("CQWPXSSB", Sub(nr)
+                                  ' Imported contacts have no points until the rescore the export asks for.
+                                  Dim adi As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, "rescore-test.adi")
+                                  File.WriteAllText(adi, "<EOH>" & vbCrLf &
+                                      "<CALL:6>ZL2VWX <QSO_DATE:8>20240301 <TIME_ON:4>1200 <FREQ:6>14.200 <MODE:3>SSB <RST_SENT:2>59 <RST_RCVD:2>59 <SRX:1>5 <EOR>" & vbCrLf &
+                                      "<CALL:6>JA1VWX <QSO_DATE:8>20240301 <TIME_ON:4>1201 <FREQ:6>14.200 <MODE:3>SSB <RST_SENT:2>59 <RST_RCVD:2>59 <SRX:1>6 <EOR>" & vbCrLf)
+                                  logger.OnUi(Sub() ImportADIF(adi))
+                                  Dim cabrillo As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, Station.MyCallAsFileName & ".log")
+                                  File.Delete(cabrillo)
+                                  ' The rescore question is answered Yes.
+                                  logger.OnUi(Sub() logger.MenuItem("mnu_FileExportCabrillo").PerformClick())
+                                  Dim summary As ScoreSummary = Opened(Of ScoreSummary)("mnu_ViewScoreSummary")
+                                  Try
+                                      ' Two contacts of 3 points, two prefixes.
+                                      Assert.EndsWith("Score : 12", logger.OnUi(Function() summary.SummaryText.Text.Trim))
+                                      Assert.Contains("CLAIMED-SCORE: 12", File.ReadAllLines(cabrillo))
+                                  Finally
+                                      logger.OnUi(Sub() summary.Close())
+                                  End Try
+                              End Sub)
+    End Sub
+
     ''' <summary>Logs the contacts ("CALL&Box=value&...") in a new contest and reads the status bar's score.</summary>
     Private Function ScoreOf(ByVal contest As String, ByVal subType As String, ParamArray contacts As String()) As String
         Dim shown As String = Nothing
