@@ -361,6 +361,8 @@ Partial Module DBSupport
         Dim rescoreAlreadyRunning As Boolean = False
         Dim replacedRunning As Boolean = False
         Dim elapsedSeconds As Long = 0
+        ' The dupe check's call list holds every call of the log, imported ones too.
+        RefillCallsHashSetFromLog()
 
         SyncLock RescoreLock
 
@@ -394,6 +396,18 @@ Partial Module DBSupport
             ShowStatus("Rescore cancelled - new rescore started.", False, False, 1, False)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Returns once no rescore is counted as running, so that a reader that asked for one reads its
+    ''' scores. The run writes its batches through the entry window's thread, which answers its
+    ''' messages meanwhile.
+    ''' </summary>
+    Public Sub WaitForRescore()
+        Do While RescoreRunCount > 0
+            System.Windows.Forms.Application.DoEvents()
+            sSleep(5)
+        Loop
     End Sub
 
     Private Sub StartRescoreRun(aContest As Contest, StartPosition As Long, ts As Date)
