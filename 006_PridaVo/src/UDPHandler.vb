@@ -55,6 +55,9 @@ Public Class UDPHandler
             Data = ReceivingUdpClient.EndReceive(state, Source)
         Catch ex As ObjectDisposedException
             Exit Sub
+        Catch ex As SocketException When ex.SocketErrorCode = SocketError.Interrupted
+            ' Mono's form of the same close: a pending receive ends "interrupted".
+            Exit Sub
         End Try
 
         Using r As XmlReader = XmlReader.Create(New StringReader(Encoding.ASCII.GetString(Data)), New XmlReaderSettings With {.CheckCharacters = False})
