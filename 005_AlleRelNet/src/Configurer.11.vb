@@ -191,13 +191,13 @@ Partial Friend Class Configurer
     End Sub
 
     ''' <summary>
-    ''' Has no Handles clause. The choice is saved as soon as it changes.
+    ''' The choice is saved as soon as it changes.
     ''' </summary>
-    Private Sub chkWSJTAutoLodBL1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkWSJTAutoLodBL1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkWSJTAutoLodBL1.CheckedChanged
         SaveCYRETECSetting("WSJTJTDXAutoOpenBL1", chkWSJTAutoLodBL1.Checked)
     End Sub
 
-    Private Sub chkWSJTAutoLodBL2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkWSJTAutoLodBL2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkWSJTAutoLodBL2.CheckedChanged
         SaveCYRETECSetting("WSJTJTDXAutoOpenBL2", chkWSJTAutoLodBL2.Checked)
     End Sub
 
