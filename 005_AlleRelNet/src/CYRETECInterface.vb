@@ -16,6 +16,7 @@ Namespace AlleRel.Net
     Friend Class CYRETECInterface
 
         Friend WithEvents stn As StationClass
+        Friend WithEvents AppStyler As ApplicationStyles
         Public Shared MessageList As New Queue
         Friend QSOData As New StringBuilder
         Friend PendingQSOData As New StringBuilder
@@ -98,9 +99,6 @@ Namespace AlleRel.Net
                 IsRealTimeScoring = False
                 MsgBox("Real Time Contesting requires an CYRETEC+ version < 30 days old.", MsgBoxStyle.OkOnly, "RTC is disabled")
             End If
-            If IsStartRotorProgram Then
-                StartRotorProgram()
-            End If
             IsFixedDirectionalAutoSelect = CBool(CommonWithPost.GetCYRETECSetting("IsFixedDirectionalAutoSelect", "False"))
             If IsBroadcastScore Then
                 MainEntryWindow.ScoreReportingTimer.Enabled = True
@@ -142,6 +140,11 @@ Namespace AlleRel.Net
             DestinationPort = CInt(Val(CommonWithPost.GetCYRETECSetting("DestinationPort", "12060")))
             RotorStartPort = CInt(Val(CommonWithPost.GetCYRETECSetting("RotorStartPort", "12040")))
             MultiBroadcastPort = 12099
+            ' Started once the rotor addresses are known: it sends the rotor program the colours.
+            If IsStartRotorProgram Then
+                StartRotorProgram()
+            End If
+            AppStyler = AppStyles
 
             Try
                 If ReceivingUdpClient Is Nothing Then
@@ -938,12 +941,24 @@ Namespace AlleRel.Net
 
         End Sub
 
+        ' A changed look goes to the running rotor program.
+        Private Sub AppStyler_ColorsChanged() Handles AppStyler.ColorsChanged
+            If IsRotorExeOpen() Then SendRotorColors()
+        End Sub
+
         Public Sub StartRotorProgram()
             'Use this routine in case Cyretec is launched after melvilor.net
             Try
                 If IsRotorExeOpen() = False Then
                     Shell(Chr(34) & IO.Path.Combine(FilePathMgr.FolderPathApplication, "MelviLor.Net.exe") & Chr(34), AppWinStyle.NormalNoFocus)
+                    ' The colours and the window handle go once the new rotor program listens for orders.
+                    Dim until As Date = Now.AddSeconds(10)
+                    Do Until IPGlobalProperties.GetIPGlobalProperties.GetActiveUdpListeners.Any(Function(ep) ep.Port = RotorStartPort) OrElse Now > until
+                        Thread.Sleep(100)
+                    Loop
                 End If
+                SendRotorColors()
+                RegisterEntryWindow(1)
                 SetFocusMain(True)
             Catch ex As Exception
                 HandleError(ex)

@@ -204,6 +204,10 @@ Partial Friend Class Configurer
             SaveCYRETECSetting("BroadcastSpotsAddr", BroadcastSpotsTextbox.Text.Trim)
 
             SaveCYRETECSetting("BroadcastRotorAddr", BroadcastRotorTextbox.Text.Trim)
+            SetCheckBoxVar(StartRotorProgram, .IsStartRotorProgram, "IsStartRotorProgram")
+            SetCheckBoxVar(FixedDirectionalAutoSelect, .IsFixedDirectionalAutoSelect, "IsFixedDirectionalAutoSelect")
+            SetCheckBoxVar(DisplayMyRotors, AlleRelCommon.IsDisplayMyRotors, "Display My Rotors")
+            SetCheckBoxVar(DisplayNetworkRotors, AlleRelCommon.IsDisplayNetworkRotors, "Display All Rotors")
 
             SetCheckBoxVar(BroadcastScoreCheckBox, .IsBroadcastScoreUDP, "IsBroadcastScoreUDP")
             SaveCYRETECSetting("BroadcastScoreAddr", BroadcastScoreTextbox.Text.Trim)

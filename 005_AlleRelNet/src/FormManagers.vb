@@ -71,12 +71,15 @@ Public Class RotorManager
 
             Else 'Need to add new rotor window
                 ' Unknown rotors get a window only when network rotors are set to be displayed;
-                ' otherwise the heading is dropped.
+                ' otherwise the heading is dropped. The window is made and shown on the UI thread:
+                ' shown from this thread, which has no message loop, it would never be drawn.
                 If AlleRelCommon.IsDisplayNetworkRotors Then
-                    Index = AlleRelCommon.RotorFormMgr.Add(RotorName)
-                    If Index >= 0 Then
-                        AlleRelCommon.RotorFormInstance(Index).ShowRotorInvoke(degrees, RotorName, True)
-                    End If
+                    InvokeIfRequired(AlleRelCommon.MainEntryWindow, Sub()
+                                                                        Index = AlleRelCommon.RotorFormMgr.Add(RotorName)
+                                                                        If Index >= 0 Then
+                                                                            AlleRelCommon.RotorFormInstance(Index).ShowRotorInvoke(degrees, RotorName, True)
+                                                                        End If
+                                                                    End Sub)
                 End If
             End If
 EndRotor:

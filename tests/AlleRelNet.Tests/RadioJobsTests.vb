@@ -104,6 +104,67 @@ Public Class RadioJobsTests
     End Sub
 
     <Fact>
+    Public Sub RotorBoxesTickedInTheConfigurerAreReadBackAtTheNextStart()
+        ' The rotor program runs (its settings in the test's user folder), so the OK that starts it finds it running.
+        Dim start As New ProcessStartInfo(RepoFile("003_MelviLorNet/src/bin/Debug/net48/MelviLor.Net.exe")) With {.UseShellExecute = False}
+        start.EnvironmentVariables("HOME") = logger.UserRoot
+        Dim rotorProgram As Process = Process.Start(start)
+        Try
+            logger.OnUi(Sub()
+                            Dim cfg As New Configurer
+                            cfg.Show(w)
+                            For Each box As CheckBox In {cfg.StartRotorProgram, cfg.FixedDirectionalAutoSelect, cfg.DisplayMyRotors, cfg.DisplayNetworkRotors}
+                                box.Checked = True
+                            Next
+                            cfg.cmdOk.PerformClick()
+                        End Sub)
+            ' What the next start reads back.
+            logger.OnUi(Sub()
+                            IsDisplayMyRotors = False
+                            IsDisplayNetworkRotors = False
+                            ReadSettings()
+                            N1MMIF.Initialize()
+                        End Sub)
+            Assert.Equal((True, True, True, True), (N1MMIF.IsStartRotorProgram, N1MMIF.IsFixedDirectionalAutoSelect, IsDisplayMyRotors, IsDisplayNetworkRotors))
+        Finally
+            logger.OnUi(Sub()
+                            For Each key As String In {"IsStartRotorProgram", "IsFixedDirectionalAutoSelect", "Display My Rotors", "Display All Rotors"}
+                                SaveCYRETECSetting(key, False)
+                            Next
+                            ReadSettings()
+                            N1MMIF.Initialize()
+                        End Sub)
+            rotorProgram.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AHeadingFromTheNetworkShowsInADrawnRotorWindow()
+        Dim heading = Sub(text As String)
+                          Using station As New Net.Sockets.UdpClient()
+                              Dim datagram As Byte() = System.Text.Encoding.ASCII.GetBytes(text)
+                              station.Send(datagram, datagram.Length, "127.0.0.1", 13010)
+                          End Using
+                      End Sub
+        Dim window = Function() If(RotorFormMgr.GetIndex("Beam40") < 0, Nothing, RotorFormInstance(RotorFormMgr.GetIndex("Beam40")))
+        Try
+            IsDisplayNetworkRotors = True
+            heading("Beam40@2700")
+            Assert.True(logger.WaitFor(Function() window() IsNot Nothing AndAlso window().Visible AndAlso window().AziLabel.Text = "270°"), "no window shows Beam40's heading")
+            ' Made on the window thread, whose message loop draws it and takes the next heading.
+            Assert.False(logger.OnUi(Function() window().InvokeRequired))
+            heading("Beam40@900")
+            Assert.True(logger.WaitFor(Function() window().AziLabel.Text = "90°"), "the window shows " & logger.OnUi(Function() window().AziLabel.Text))
+        Finally
+            IsDisplayNetworkRotors = False
+            ' Hidden by its own thread (a window of another thread would wait for it forever).
+            Dim f As RotorForm = window()
+            If f IsNot Nothing Then f.BeginInvoke(New Action(AddressOf f.Hide))
+            RotorFormMgr.Remove("Beam40")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnElementClickedInTheDigitalReceiveWindowGoesIntoTheExchange()
         Try
             logger.OnUi(Sub() w.stn_NextDigitalElementReceived("TX14"))
