@@ -30,6 +30,9 @@ Private Sub CallSign_TextChanged(ByVal eventSender As System.Object, ByVal event
                                          Exchange1Text.Text = Me.CallSign.Text.Substring(Me.CallSign.Text.IndexOf(" "c) + 1)
                                      End If
                                  End If
+                                 ' A call entered belongs to the frequency it is entered on; the
+                                 ' radio moving off it wipes the call (RadioInterrupt's QSY wipe).
+                                 If Len(CallSign.Text) > 0 Then SpotLocalCallFreq = MyRadio.Frequency
 
                                  DecideJSON()
                                  If BigStates IsNot Nothing Then
