@@ -287,6 +287,9 @@ Partial Public Class EntryWindow
 
                 ff = Replace(ff, "{OPERATOR}", OpOrStationCall, , , CompareMethod.Text)
                 ff = Replace(ff, "{WAVDIR}", WavDir, , , CompareMethod.Text)
+                ' Playback names the message file in capitals (SendSSB), so the recording
+                ' is named the same way; "tu.wav" records TU.WAV.
+                ff = UCase(ff)
                 ff = ReplaceAll(ff, "#", "")
                 ff = ReplaceAll(ff, "@", "")
                 ff = ReplaceAll(ff, "*", "")
