@@ -129,7 +129,7 @@ Partial Public Class EntryWindow
         End Select
 
     End Sub
-    Public Sub cwprt_StoppedSending(Optional SO2RV As Boolean = False)
+    Public Sub cwprt_StoppedSending(Optional SO2RV As Boolean = False) Handles CWIFInt.StoppedSending
         Dim TempStr As String = ""
 
         Dim DoCondJump As Boolean = False

@@ -221,7 +221,7 @@ Partial Public Class EntryWindow
                     If Station.OtherEntryWindow(RadioNr).RunBox.Checked = False Then
                         Station.OtherEntryWindow(RadioNr).RunBox.Checked = True
                     End If
-                    If CInt(DateDiff(DateInterval.Second, LogRecentContactTime, GMTNow())) <= 15 Then
+                    If DateDiff(DateInterval.Second, LogRecentContactTime, GMTNow()) <= 15 Then
                         If Not IsPostQSODuelingCQDone Then  'Don't re-enter here after we just sent a CQ for this guy..
                             IsPostQSODuelingCQDone = True
                             If RadioNr = 1 Then
