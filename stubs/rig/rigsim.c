@@ -2,10 +2,11 @@
  * Opens a pseudo-terminal, links it under the given name (e.g. COM5 in the logger's working
  * folder) and answers the Kenwood text CAT commands, each ending in ';': FA/FB (VFO A/B in Hz,
  * 11 digits), MD (mode 1 LSB, 2 USB, 3 CW, 4 FM, 5 AM, 6 FSK, 7 CW-R, 9 FSK-R), FR/FT (receive
- * and transmit VFO), AI, TX/RX, RT/XT/RC, and IF (the 38-character status). A command with
- * digits sets, without reads; an unknown one gets "?;". Lines on stdin are taken as commands
- * from the front panel (no answer). Each change is printed on stdout as "freq N mode M"; with -v
- * each command received too ("cmd FA").
+ * and transmit VFO), AI, TX/RX, RT/XT/RC, FL (the IF filters, 6 digits: 8.83 MHz and 455 kHz
+ * filter) and IF (the 38-character status). A command with digits sets, without reads; an
+ * unknown one gets "?;". Lines on stdin are taken as commands from the front panel (no answer).
+ * Each change is printed on stdout as "freq N mode M" (a filter change as "filter NNNNNN"); with
+ * -v each command received too ("cmd FA").
  * Build: cc -O2 -o stubs/rig/rigsim stubs/rig/rigsim.c
  * Run:   stubs/rig/rigsim -l COM5 [-f 14025000] [-m 3] [-v]   (with stubs/rotor/libptyshim.so preloaded
  *        into the program that opens the port) */
@@ -24,6 +25,7 @@ static const char *link_name;
 static long long vfo[2] = { 14025000, 14025000 };
 static int mode = 3, rx, tx, ai, transmit, rit, xit, reported_mode = -1;
 static long long reported_freq = -1;
+static char filter[7] = "007007", reported_filter[7] = "007007";
 
 static void quit(int sig) { (void)sig; if (link_name) unlink(link_name); _exit(0); }
 
@@ -54,6 +56,9 @@ static void command(const char *cmd, char *out, size_t size)
         int *which = cmd[0] == 'R' ? &rit : &xit;
         if (has) *which = atoi(arg) == 1;
         else snprintf(out, size, "%.2s%d;", cmd, *which);
+    } else if (!strncmp(cmd, "FL", 2)) {
+        if (has) snprintf(filter, sizeof filter, "%.6s", arg);
+        else snprintf(out, size, "FL%s;", filter);
     } else if (!strcmp(cmd, "RC")) {
         /* RIT/XIT offset is always 0 here */
     } else if (!strcmp(cmd, "IF")) {
@@ -102,6 +107,11 @@ int main(int argc, char **argv)
             reported_freq = vfo[rx];
             reported_mode = mode;
             printf("freq %lld mode %d\n", reported_freq, reported_mode);
+            fflush(stdout);
+        }
+        if (strcmp(filter, reported_filter)) {
+            strcpy(reported_filter, filter);
+            printf("filter %s\n", reported_filter);
             fflush(stdout);
         }
         if (poll(p, 2, 1000) <= 0) continue;
