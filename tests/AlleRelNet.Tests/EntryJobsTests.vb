@@ -116,8 +116,9 @@ Public Class EntryJobsTests
     End Sub
 
     <Fact>
-    Public Sub CtrlShiftF3RecordsTheTUMessageUntilPressedAgain()
-        Dim wav As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserWav, "TU.wav")
+    Public Sub CtrlShiftF3RecordsTheTUMessageUntilPressedAgainAndF3PlaysIt()
+        ' The program names message files in capitals, the recording as the playback.
+        Dim wav As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserWav, "TU.WAV")
         File.Delete(wav)
         Try
             Key(Keys.F3 Or Keys.Control Or Keys.Shift)
@@ -128,7 +129,11 @@ Public Class EntryJobsTests
             Using reader As New NAudio.Wave.WaveFileReader(wav)
                 Assert.True(reader.TotalTime.TotalMilliseconds >= 300, "recorded " & reader.TotalTime.ToString)
             End Using
+            Key(Keys.F3)
+            Assert.True(NAudioPlayer.IsNAudioPlaying, "the recorded message does not play")
         Finally
+            Key(Keys.Escape)
+            logger.WaitFor(Function() Not IsSending AndAlso Not NAudioPlayer.IsNAudioPlaying)
             File.Delete(wav)
         End Try
     End Sub
@@ -157,6 +162,32 @@ Public Class EntryJobsTests
         Finally
             If IsCQRepeat <> wasRepeat Then Key(Keys.R Or Keys.Alt)
             logger.OnUi(Sub() Ctl(Of RadioButton)(If(wasRun, "btnRun", "btnSP")).PerformClick())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub InSearchAndPounceATypedCallStaysOnItsFrequencyAndAMoveOfTwoKHzWipesIt()
+        Dim wasRun As Boolean = logger.OnUi(Function() Ctl(Of CheckBox)("RunBox").Checked)
+        Dim freq As Double = logger.OnUi(Function() Station.leftRadio.Frequency)
+        Try
+            ' Away from the last CQ frequency, where the window goes back to running.
+            logger.OnUi(Sub() Station.leftRadio.SetFrequency(freq + 10, False, False, False, True))
+            logger.OnUi(Sub() Ctl(Of RadioButton)("btnSP").PerformClick())
+            logger.OnUi(Sub() w.CallSign.Text = "K4SPA")
+            ' The radio reports again from the same frequency, as at each poll.
+            logger.OnUi(Sub() w.RadioInterrupt())
+            Assert.Equal("K4SPA", logger.OnUi(Function() w.CallSign.Text))
+            logger.OnUi(Sub() Station.leftRadio.SetFrequency(freq + 12, False, False, False, True))
+            Assert.Equal("", logger.OnUi(Function() w.CallSign.Text))
+        Finally
+            logger.OnUi(Sub()
+                            Station.leftRadio.SetFrequency(freq, False, False, False, True)
+                            w.CallSign.Text = ""
+                            For Each ps In PacketManager.AllSpots().Where(Function(s) s.CallSign = "K4SPA").ToList
+                                PacketManager.DeleteSpot(ps.CallSign, ps.Freq)
+                            Next
+                            Ctl(Of RadioButton)(If(wasRun, "btnRun", "btnSP")).PerformClick()
+                        End Sub)
         End Try
     End Sub
 
@@ -234,17 +265,19 @@ Public Class EntryJobsTests
     End Sub
 
     <Fact>
-    Public Sub CallHistoryFillsTheNameOfAKnownCall()
+    Public Sub AnImportedCallHistoryNameFillsTheNameOfItsCall()
         Dim was As Boolean = IsCallHistoryLookup
-        AdminDb.ExecuteNonQuery("Insert or replace into CallHist (Call, Name) values (@Call, @Name)", New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "K4CHS"), New SQLiteParameter("@Name", "JOE")})
+        Dim file As String = Path.Combine(logger.UserRoot, "names.txt")
+        IO.File.WriteAllText(file, "K4CHS,Joe" & vbCrLf)
         Try
+            WithTyped(file, Sub() logger.MenuItem("mnu_Import_CallHistory").PerformClick())
             IsCallHistoryLookup = True
             ' Space in the call box moves on to the exchange, filling it in.
             logger.OnUi(Sub()
                             w.CallSign.Text = "K4CHS"
                             w.CallSign_KeyPress(w.CallSign, New KeyPressEventArgs(" "c))
                         End Sub)
-            Assert.Equal("JOE", logger.OnUi(Function() Ctl(Of TextBox)("NameText").Text))
+            Assert.Equal("Joe", logger.OnUi(Function() Ctl(Of TextBox)("NameText").Text))
         Finally
             IsCallHistoryLookup = was
             Key(Keys.W Or Keys.Alt)
