@@ -785,7 +785,7 @@ Partial Public Class EntryWindow
             If NAudioPlayer.IsNAudioPlaying Then NAudioPlayer.WavePlayerStop()
             Station.SetXmit(False)
         Else
-            cwprt_StoppedSending(False)
+            CWPort.RaiseStoppedSending()
         End If
         SetDotColors(False)
     End Sub
