@@ -30,6 +30,9 @@ Private Sub CallSign_TextChanged(ByVal eventSender As System.Object, ByVal event
                                          Exchange1Text.Text = Me.CallSign.Text.Substring(Me.CallSign.Text.IndexOf(" "c) + 1)
                                      End If
                                  End If
+                                 ' A call entered belongs to the frequency it is entered on; the
+                                 ' radio moving off it wipes the call (RadioInterrupt's QSY wipe).
+                                 If Len(CallSign.Text) > 0 Then SpotLocalCallFreq = MyRadio.Frequency
 
                                  DecideJSON()
                                  If BigStates IsNot Nothing Then
@@ -598,6 +601,16 @@ leave3:
         If KeyAscii = 0 Then eventArgs.Handled = True
 
     End Sub
+
+    ''' <summary>
+    ''' The character of an Alt key already acted on (Alt+R) is swallowed here too. Windows drops it
+    ''' with the key down (SuppressKeyPress); under Mono it still comes, and unclaimed it puts the
+    ''' menu strip in keyboard mode, which then takes the next keys (F1).
+    ''' </summary>
+    Protected Overrides Function ProcessDialogChar(ByVal charCode As Char) As Boolean
+        If AlreadyHandled Then Return True
+        Return MyBase.ProcessDialogChar(charCode)
+    End Function
 
 End Class
 End Namespace
