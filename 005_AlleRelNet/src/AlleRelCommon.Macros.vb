@@ -162,8 +162,8 @@ Partial Module AlleRelCommon
     End Function
 
     ''' <summary>
-    ''' The CRC-32 (IEEE 802.3, as zip uses) of the text's UTF-8 bytes; "123456789" gives
-    ''' &amp;HCBF43926.
+    ''' The CRC-32 (IEEE 802.3, as zip uses) of the text's UTF-8 bytes as a signed 32-bit value,
+    ''' which the checksum callers' CInt takes; "123456789" (&amp;HCBF43926) gives -873187034.
     ''' </summary>
     Public Function CRC32(ByVal aStr As String) As Long
         Dim crc As UInteger = &HFFFFFFFFUI
@@ -173,7 +173,8 @@ Partial Module AlleRelCommon
                 crc = If((crc And 1UI) <> 0, (crc >> 1) Xor &HEDB88320UI, crc >> 1)
             Next
         Next
-        Return CLng(crc Xor &HFFFFFFFFUI)
+        crc = crc Xor &HFFFFFFFFUI
+        Return If(crc > Integer.MaxValue, CLng(crc) - &H100000000L, CLng(crc))
     End Function
 
     ''' <summary>
