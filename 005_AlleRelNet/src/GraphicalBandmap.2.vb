@@ -101,6 +101,8 @@ Partial Public Class GraphicalBandmap
                     ' at once, so the map stays still while the spot menu is open.
                     ClickIndex = Index
                     Callsign(Index).Font = AppStyles.CreateOrGetFont(Callsign(Index).Font, FontStyle.Italic Or FontStyle.Underline)
+                    ' The menu's spot items (Remove, Blacklist, Show) act on the spot clicked.
+                    SelectedPacketSpot = CType(GetSelectedPacketSpot(Callsign(Index)), PacketSpot)
 
                     mnu_ViewRemove.Enabled = True
                     mnu_ViewShowLast10.Enabled = True

@@ -160,6 +160,12 @@ Partial Public Class GraphicalBandmap
                 AddHandler .StationStatusUpdate, AddressOf stn_StationStatusUpdate
                 AddHandler .ActiveRadioChanged, AddressOf stn_ActiveRadioChanged
             End With
+            ' The right-click menu shows the items of its hidden View item as its own (each taken out
+            ' of the View item first: Mono keeps a moved item's old parent and does not draw it).
+            For Each item As ToolStripItem In mnu_View.DropDownItems.Cast(Of ToolStripItem).ToArray
+                mnu_View.DropDownItems.Remove(item)
+                BandmapContextMenu.Items.Add(item)
+            Next
             mnu_ReverseUpDown.Checked = IsReverseUpDown
             mnuDisableMouseWheel.Checked = UCase(GetCYRETECSetting("BandmapDisableMouseWheel " & RadioNR(), "False")) = "TRUE"
             StepSize = CLng(Val(GetCYRETECSetting("BandmapStepSize " & RadioNR(), "10")))
