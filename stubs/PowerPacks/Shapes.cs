@@ -1,6 +1,6 @@
 // Stand-in for Microsoft.VisualBasic.PowerPacks (ShapeContainer, Shape, LineShape), which is not to be had here.
 // Only the members that the rotor program (003) and the logger's bandmap (005) call: a container control
-// that draws the line shapes it holds.
+// that draws the line shapes it holds, behind its parent's other controls.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -18,6 +18,23 @@ namespace Microsoft.VisualBasic.PowerPacks
         }
 
         public ShapeCollection Shapes { get; private set; }
+
+        private Control host;
+
+        // The shapes lie under their parent's other controls, also those added later (the bandmap's
+        // spot labels): the container stays at the back of the parent's z-order.
+        protected override void OnParentChanged(EventArgs e)
+        {
+            if (host != null) host.ControlAdded -= SiblingAdded;
+            host = Parent;
+            if (host != null) { host.ControlAdded += SiblingAdded; SendToBack(); }
+            base.OnParentChanged(e);
+        }
+
+        private void SiblingAdded(object sender, ControlEventArgs e)
+        {
+            if (e.Control != this) SendToBack();
+        }
 
         protected override void OnPaint(PaintEventArgs e)
         {
