@@ -113,7 +113,7 @@ Partial Public Class GraphicalBandmap
 
     End Sub
 
-    Public Sub BandMapRadio_RadioInterrupt()
+    Public Sub BandMapRadio_RadioInterrupt() Handles BandmapRadio.RadioInterrupt
 
         ' A Static local is initialised once, on the first call, and then keeps its value across
         ' calls. It lets an orientation change be detected below.
