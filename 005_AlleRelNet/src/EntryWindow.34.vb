@@ -403,6 +403,8 @@ Partial Public Class EntryWindow
         ' happens once even with two entry windows.
         NorveNix.SharedCode.InvokeIfRequired(Me, Sub()
                                                         If RadioNr = 1 Then
+                                                            ' The program's start is told to the listeners of the application info.
+                                                            N1MMIF.BroadcastAppInfoIfEnabled()
                                                             If AlleRelCommon.IsSaveSpotsToDatabase Then
                                                                 AlleRelCommon.PacketManager.ReloadOldSpots()
                                                             End If

@@ -365,6 +365,8 @@ Partial Public Class EntryWindow
                     End If
                 End If
                 CW.CWPort.term()
+                ' The listeners of the application info hear that the program ends.
+                N1MMIF.BroadcastAppInfoIfEnabled()
             End If
 
 
