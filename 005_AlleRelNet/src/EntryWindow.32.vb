@@ -326,6 +326,16 @@ Partial Public Class EntryWindow
         AttachThreadInput(threadA, threadB, False)
     End Sub
 
+    ''' <summary>Brings a window of this program to the front (Form.Activate where the system call is missing).</summary>
+    Private Shared Sub SetForegroundWindow(ByVal hWnd As IntPtr)
+        Try
+            SafeNativeMethods.SetForegroundWindow(hWnd)
+        Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
+            Dim f As Control = Control.FromHandle(hWnd)
+            If TypeOf f Is Form Then DirectCast(f, Form).Activate()
+        End Try
+    End Sub
+
     Public Sub GrabJustFocus()
         Try
             SetForegroundWindow(Station.FocusWindow.Handle)
