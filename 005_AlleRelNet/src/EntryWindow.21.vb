@@ -454,6 +454,8 @@ files that you want to preserve to the new location.
 
                                  aContext.MakeActive = MakeActive
                                  b4cursor = PrepareCallForQsoAsIfSpottedFromContextAndGet(p1, aContext)
+                                 ' The call is the spot's: the radio going to the spot is no QSY away from it.
+                                 SpotLocalCallFreq = p1.Freq
 
                                  ' currentCallLetters was already mangled by PrepareCallbeforeqso, we have to check callsign
                                  If IsValidCall(_inputs.CurrentCallLetters) AndAlso Not aContext.ActiveIsEmpty AndAlso Not aContext.IsDupe Then
@@ -571,6 +573,7 @@ files that you want to preserve to the new location.
                                  End If
                                  WindowsManager.ChangeOperatingRadio(radio, True)
                                  LoadFromContact(p.ToContact)
+                                 SpotLocalCallFreq = p.Freq
 
                              End Sub)
     End Sub
