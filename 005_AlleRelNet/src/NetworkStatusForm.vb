@@ -251,7 +251,7 @@ Partial Public Class NetworkStatus
         UpDateMultiStationProperties()
     End Sub
 
-    Private Sub BlockTxBand_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub BlockTxBand_CheckedChanged(sender As Object, e As EventArgs) Handles BlockTxBandCheckBox.CheckedChanged
         If BlockTxBandCheckBox.Checked = True Then
             Me.BlockTXCheckBox.Checked = False
             Me.BlockTxBandModeCheckBox.Checked = False
