@@ -156,7 +156,8 @@ Partial Public Class EntryWindow
                 ct.SentNR = LastContactLogged(RadioNr).SentNR
             Else
                 If ReservedQSONumber(RadioNr) = 0 Then
-                    GetQSONrsByBand(False)
+                    ' Networked, the counts (with the numbers the other stations reserved) come from them.
+                    If Not IsMultiUserAndMultiOpMgr() Then GetQSONrsByBand(False)
                     SetReservedQsoNumber(RadioNr)
                 End If
                 ct.SentNR = ReservedQSONumber(RadioNr)
