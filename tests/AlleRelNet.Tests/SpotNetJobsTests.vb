@@ -111,6 +111,33 @@ Public Class SpotNetJobsTests
     End Sub
 
     <Fact>
+    Public Sub TheBandmapsRightClickMenuShowsItsSpotItemsAndRemovesTheSpotClicked()
+        logger.OnUi(Sub() w.mnu_WindowBandmap.PerformClick())
+        Dim bandmap As GraphicalBandmap = logger.OnUi(Function() Application.OpenForms.OfType(Of GraphicalBandmap).First)
+        Dim spotFreq As Double = Math.Round(logger.OnUi(Function() Station.ActiveRadio.Frequency)) + 2
+        Try
+            logger.OnUi(Sub() Packet.AddRowForImmediateProcessing("ZD6MNU", SharedCode.GMTNow(), spotFreq, "CQ", 0, "K9TST"))
+            Dim label = Function() bandmap.Controls.OfType(Of Label).FirstOrDefault(Function(l) l.Visible AndAlso l.Text.StartsWith("ZD6MNU"))
+            Assert.True(logger.WaitFor(Function() label() IsNot Nothing), "the spot is not on the bandmap")
+            ' A right click on the call, then the window's menu at the pointer.
+            logger.OnUi(Sub()
+                            GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(label(), {New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0)})
+                            bandmap.ContextMenuStrip.Show(label(), New Drawing.Point(2, 2))
+                        End Sub)
+            Assert.True(logger.WaitFor(Function() bandmap.mnu_ViewRemove.Visible AndAlso bandmap.mnu_BlacklistSpot.Visible AndAlso bandmap.mnu_Zoomin.Visible), "the menu shows no spot items")
+            Assert.Equal("Blacklist callsign ZD6MNU", logger.OnUi(Function() bandmap.mnu_BlacklistSpot.Text))
+            logger.OnUi(Sub() bandmap.mnu_ViewRemove.PerformClick())
+            Assert.Null(PacketManager.FindExactSpot("ZD6MNU", spotFreq))
+        Finally
+            logger.OnUi(Sub()
+                            bandmap.ContextMenuStrip.Close()
+                            PacketManager.DeleteExactSpot("ZD6MNU", spotFreq)
+                            bandmap.Close()
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheAvailableWindowSortsItsSpotsBySignalToNoiseFromTheSNHeader()
         logger.OnUi(Sub() w.mnu_WindowAvailableMultsAndQs.PerformClick())
         Dim amq As AvailableMultsAndQs = logger.OnUi(Function() Application.OpenForms.OfType(Of AvailableMultsAndQs).Single)
@@ -221,6 +248,60 @@ Public Class SpotNetJobsTests
     End Sub
 
     <Fact>
+    Public Sub AStationsChecksumOfALogWhoseCrcIsAtOrAbove2To31IsConfirmed()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim manager As MultiOpManager = MultiOpMgr
+        Dim atAll As Boolean = IsLogQsAtAllStations
+        Dim peer As MultiStation = Nothing
+        Try
+            ' A station of the network, its messages handed over as its connection does; this
+            ' station answers it on its own connection to that station.
+            peer = logger.OnUi(Function()
+                                   MultiOpMgr = New MultiOpManager
+                                   MultiOpMgr.Add(MultiOpMgr.CreateStation(Utility.LocalIP, Utility.LocalHostName, True))
+                                   Dim p As MultiStation = MultiOpMgr.CreateStation("127.0.0.1", "PEERCRC")
+                                   p.Port = CUInt(CType(listener.LocalEndpoint, IPEndPoint).Port)
+                                   MultiOpMgr.Add(p)
+                                   p.OpenWriterConnection()
+                                   Return p
+                               End Function)
+            Dim accept = listener.AcceptTcpClientAsync()
+            Assert.True(accept.Wait(10000) AndAlso logger.WaitFor(Function() peer.IsWriterConnected()), "no connection to the peer")
+            IsLogQsAtAllStations = True
+            ' Contacts are logged until this station's checksum of the last two hours is a CRC at
+            ' or above 2^31 (about every second log is).
+            Dim ts As Date = SharedCode.GMTNow().AddHours(-1)
+            ts = ts.AddTicks(-(ts.Ticks Mod TimeSpan.TicksPerMinute))
+            Dim crc = Function() ComputeCheckSum(ts, Utility.LocalHostName, 120, True) And &HFFFFFFFFL
+            Dim n As Integer = 0
+            Do While logger.OnUi(crc) < &H80000000L
+                n += 1
+                EnterCall("ZD" & n & "CRC")
+            Loop
+            Dim signed As Integer = CInt(logger.OnUi(crc) - &H100000000L)
+            ' The peer has the same contacts: its checksum is this station's.
+            logger.OnUi(Sub() peer.DataArrivalProcessing("CHECKSUM", PctAppend(uTS(ts)) & PctAppend(uTS(ts.AddMinutes(120))) & PctAppend(signed) &
+                                                          PctAppend(Station.CurrentContest.Name) & PctAppend(Station.MyCall) & PctAppend(120) & PctAppend(False) & PctAppend(False)))
+            Using client As TcpClient = accept.Result, s As NetworkStream = client.GetStream
+                s.ReadTimeout = 10000
+                Dim text As New StringBuilder
+                Do Until text.ToString.Contains("CONFIRMED%") AndAlso text.ToString.EndsWith("~")
+                    text.Append(ChrW(s.ReadByte()))
+                Loop
+                Assert.Contains("CONFIRMED%" & PctAppend(uTS(ts)) & PctAppend(uTS(ts.AddMinutes(120))) & PctAppend(signed) & PctAppend(120), text.ToString)
+            End Using
+        Finally
+            IsLogQsAtAllStations = atAll
+            logger.OnUi(Sub()
+                            peer?.CloseWriter()
+                            MultiOpMgr = manager
+                        End Sub)
+            listener.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ALoggedContactAndTheNewScoreAreBroadcastAsXml()
         Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
             Dim addr As String() = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
@@ -245,6 +326,26 @@ Public Class SpotNetJobsTests
                 N1MMIF.IsBroadcastScoreUDP = before.Item2
                 N1MMIF.BroadcastContactAddrs = before.Item3
                 N1MMIF.BroadcastScoreAddrs = before.Item4
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheApplicationInfoIsBroadcastWhenTheProgramHasStarted()
+        Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+            Dim before = (N1MMIF.IsBroadcastAppInfo, N1MMIF.BroadcastAppAddrs)
+            N1MMIF.BroadcastAppAddrs = {"127.0.0.1:" & CType(udp.Client.LocalEndPoint, IPEndPoint).Port}
+            N1MMIF.IsBroadcastAppInfo = True
+            Try
+                ' The work the main window does once it is loaded and shown.
+                logger.OnUi(Sub() w.GetType().GetMethod("DoAdditionalWorkAfterLoadAndShown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(w, Nothing))
+                Dim received = udp.ReceiveAsync()
+                Assert.True(received.Wait(10000), "no datagram")
+                Dim xml As XElement = XElement.Parse(Encoding.UTF8.GetString(received.Result.Buffer))
+                Assert.Equal(("AppInfo", CStr(Station.CurrentContestInstance.ContestNR)), (xml.Name.LocalName, xml.Element("contestnr").Value))
+            Finally
+                N1MMIF.IsBroadcastAppInfo = before.Item1
+                N1MMIF.BroadcastAppAddrs = before.Item2
             End Try
         End Using
     End Sub
