@@ -298,8 +298,12 @@ Partial Friend Class Configurer
                     ' only if every change to the checkbox made by code happens while Ignoreflag3
                     ' is True.
                     .IsDigitalPort = Not .IsDigitalPort
+                    ' A digital port serves the first Digital Interface window that no other
+                    ' digital port serves (two at most, as EnableControls allows).
+                    .AssociatedDigWndNr = 0
                     ' A digital port cannot also be a WinKey or MK2R port.
                     If .IsDigitalPort Then
+                        .AssociatedDigWndNr = If(newCYRETECPorts.DigitalPortForDigitalInterface(1) Is Nothing, 1S, 2S)
                         .IsWinKey = False
                         .IsMK2RPort = False
                     End If

@@ -497,10 +497,11 @@ Partial Public Class DigitalInterface
 
                 If IsSO2R Then
                     ' 1800 is the fallback when the setting is absent. Both windows get the same
-                    ' interval, so either radio repeats at the same rate.
+                    ' interval, so either radio repeats at the same rate; SO2R (the default) runs
+                    ' without the second window until it is opened.
                     RepeatTime = GetCYRETECSetting("Repeat time Digi", 1800)
                     MainEntryWindow.RepeatTimer.Interval = RepeatTime
-                    SO2RWindow.RepeatTimer.Interval = RepeatTime
+                    If SO2RWindow IsNot Nothing Then SO2RWindow.RepeatTimer.Interval = RepeatTime
                 End If
 
 

@@ -192,6 +192,9 @@ Partial Public Class DigitalInterface
 
     Private Sub rtfTX_MouseDown(sender As Object, e As MouseEventArgs) Handles rtfTX.MouseDown
         If e.Button = MouseButtons.Right Then rtfTXContextMenu.Show(rtfTX, e.Location)
+        ' Under Mono a click into the box of a window it did not activate leaves the keyboard
+        ' with the control focused before (the entry window's): the click takes it here.
+        If e.Button = MouseButtons.Left AndAlso Not rtfTX.Focused Then rtfTX.Focus()
     End Sub
 
     Private Sub rtfTX_MouseMove(sender As Object, e As MouseEventArgs) Handles rtfTX.MouseMove

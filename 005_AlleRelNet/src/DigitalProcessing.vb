@@ -696,6 +696,9 @@ Partial Public Class DigitalProcessing
             End If
 
             If sMsg = vbNullString Then Exit Sub
+            ' Mono's text boxes break a line at LF only (after a lone CR the text runs on over the
+            ' line), so there the line break printed is an LF.
+            If sMsg = vbCr AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then sMsg = vbLf
 
             If Hostform.rtfrx(Index) Is Nothing Then Exit Sub
 

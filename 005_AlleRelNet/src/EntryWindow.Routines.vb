@@ -1137,11 +1137,24 @@ Partial Public Class EntryWindow
     ''' <summary>
     ''' Data the CW interface read from the logger's port portNumber goes into that port's input
     ''' buffer (bytes or text, by its InputMode), and the radio on the port reads it (OnComm), in
-    ''' that radio's window.
+    ''' that radio's window. A digital port's text goes to the receive window of the Digital
+    ''' Interface it is associated with.
     ''' </summary>
     Private Sub CWIFInt_ReceivedCommData(ByVal portNumber As Integer, ByVal data As Byte()) Handles CWIFInt.ReceivedCommData
         If data Is Nothing OrElse data.Length = 0 Then Exit Sub
         Dim p As CYRETECPort = CYRETECPorts(portNumber)
+        If p IsNot Nothing AndAlso p.IsDigitalPort Then
+            Dim di As DigitalInterface = If(p.AssociatedDigWndNr = 2, DigitalInterface2, DigitalInterface1)
+            If di Is Nothing OrElse Station.EntryWindowFor(p.AssociatedDigWndNr) IsNot Me Then Exit Sub
+            ' One character at a time, as the decoders hand theirs on, so each word end is seen: a
+            ' Dxp38's text into the receive pane (4) as the window lays it out for the Dxp38, the
+            ' other TNCs' text into the lower pane (0) it keeps for their port data.
+            Dim pane As Integer = If(di.InterfaceType = "Dxp38", 4, 0)
+            For Each c As Char In System.Text.Encoding.ASCII.GetString(data)
+                di.FillIntRXWindow(c, pane)
+            Next
+            Exit Sub
+        End If
         Dim r As RadioInterface = {Station.RadioFor(1), Station.RadioFor(2)}.FirstOrDefault(Function(x) x.Port IsNot Nothing AndAlso x.Port Is p AndAlso x.RadioInterfaceType <> RadioCodes.kVFORadio)
         If r Is Nothing OrElse Station.EntryWindowFor(r.RadioNr) IsNot Me Then Exit Sub
         If p.CYRETECCommPort.InputMode = 1 Then
