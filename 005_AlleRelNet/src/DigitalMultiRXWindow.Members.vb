@@ -158,7 +158,7 @@ Partial Public Class DigitalMultiRXWindow
             Dim pre As String = If(reader, "DICWTNC", "DIRXWindowTNC")
             Dim id As String = If(reader, CStr(MyRXWindowNumber), MyRXid)
             Dim portName As String = GetCYRETECSetting(pre & "ComPort" & id, "")
-            If portName = "" Then
+            If portName = "" OrElse portName = "None" Then
                 MsgBox("No com port is set for the TNC. Please select Setup and set it.", MsgBoxStyle.Exclamation, Text)
                 Return False
             End If
@@ -186,6 +186,21 @@ Partial Public Class DigitalMultiRXWindow
                     MSComm1.Handshake = Handshake.None
             End Select
             MSComm1.Open()
+            ' Mono raises no DataReceived: there the port is read as the logger's port threads
+            ' read theirs, by asking it for what has arrived.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                Dim port As SerialPort = MSComm1
+                Dim portReader As New Threading.Thread(Sub()
+                                                           Try
+                                                               Do While port.IsOpen AndAlso Not Unloaded
+                                                                   If port.BytesToRead > 0 Then MSComm1_DataReceived(port, Nothing) Else Threading.Thread.Sleep(10)
+                                                               Loop
+                                                           Catch ex As InvalidOperationException
+                                                               ' the port was closed
+                                                           End Try
+                                                       End Sub) With {.IsBackground = True, .Name = "TNC reader"}
+                portReader.Start()
+            End If
             MSComm1.DtrEnable = (GetCYRETECSetting(pre & "DTR" & id, "Always On") <> "Always Off")
             If MSComm1.Handshake = Handshake.None OrElse MSComm1.Handshake = Handshake.XOnXOff Then
                 MSComm1.RtsEnable = (GetCYRETECSetting(pre & "RTS" & id, "Always On") <> "Always Off")
@@ -361,7 +376,7 @@ Partial Public Class DigitalMultiRXWindow
     ''' </summary>
     Private Sub LoadSetupBox()
         SetupLoaded = False
-        Dim ports() As String = SerialPort.GetPortNames()
+        Dim ports() As String = SafeSerialPort.GetPortNames()
         If ReaderMode Then
             EnableEngine1.Checked = (CWInterfacetype = "Fldigi")
             EnableEngine2.Checked = (CWInterfacetype = "CWGet")

@@ -1,0 +1,98 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' The digital jobs with a serial TNC. The TNC is a socat pseudo-terminal pair: one end linked
+''' under a COM name in the working folder (the logger's port), the other written as the TNC sends.
+''' Mono opens it only with stubs/rotor/libptyshim.so preloaded into the test run.
+''' </summary>
+<Collection("Logger")>
+Public Class DigitalJobsTests
+    Private ReadOnly logger As StartedLogger
+    Private ReadOnly w As EntryWindow
+
+    Public Sub New(logger As StartedLogger)
+        Me.logger = logger
+        w = logger.Window
+    End Sub
+
+    ''' <summary>A TNC linked as comName; its other end is the returned path's file.</summary>
+    Private Shared Function StartTnc(ByVal comName As String, ByRef tncEnd As String) As Process
+        tncEnd = Path.Combine(Path.GetTempPath(), comName & "-tnc-" & Guid.NewGuid().ToString("N"))
+        Dim socat As Process = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & comName & " pty,raw,echo=0,link=" & tncEnd) With {.UseShellExecute = False})
+        Dim linked As String = tncEnd
+        Assert.True(Threading.SpinWait.SpinUntil(Function() File.Exists(comName) AndAlso File.Exists(linked), 5000), "socat made no pty pair")
+        Return socat
+    End Function
+
+    ''' <summary>Text typed in the call box and Enter, as the user types a mode or a frequency.</summary>
+    Private Sub EnterInCallBox(ByVal text As String)
+        w.CallSign.Text = text
+        w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+    End Sub
+
+    <Fact>
+    Public Sub ALineTheTncSendsOnTheDigitalPortShowsInItsDigitalInterface()
+        Dim tncEnd As String = Nothing
+        Dim tnc As Process = StartTnc("COM48", tncEnd)
+        ' The Digital Interface puts the entry window in RTTY.
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Try
+            ' Port 2 is COM48, the digital port of Digital Interface 1, whose TNC is a Dxp38.
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("ComPortNum2", 48)
+                            SaveCYRETECSetting("IsDigitalPort2", True)
+                            SaveCYRETECSetting("AssociatedDigWndNr2", 1)
+                            SaveCYRETECSetting("DigitalType1", "Dxp38")
+                            SaveCYRETECSetting("DILastUsedInterface1", "Dxp38")
+                            CYRETECPorts.GetSettings()
+                            logger.MenuItem("mnu_WindowDigitalInterface1").PerformClick()
+                        End Sub)
+            Assert.True(logger.WaitFor(Function() DigitalInterface1 IsNot Nothing AndAlso DigitalInterface1.InterfaceType = "Dxp38"), "the Digital Interface did not start its TNC")
+            File.WriteAllText(tncEnd, "CQ TEST DE K1TNC K1TNC" & vbCrLf)
+            Assert.True(logger.WaitFor(Function() DigitalInterface1.rtfRX(4).Text.Contains("CQ TEST DE K1TNC K1TNC")), "the receive window shows: " & logger.OnUi(Function() DigitalInterface1.rtfRX(4).Text))
+        Finally
+            logger.OnUi(Sub()
+                            DigitalInterface1?.Close()
+                            EnterInCallBox(mode)
+                            CYRETECPorts(2).ClosePort()
+                            SaveCYRETECSetting("ComPortNum2", 0)
+                            SaveCYRETECSetting("IsDigitalPort2", False)
+                            SaveCYRETECSetting("AssociatedDigWndNr2", 0)
+                            SaveCYRETECSetting("DigitalType1", "None")
+                            SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
+                            CYRETECPorts.GetSettings()
+                        End Sub)
+            tnc.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheCwReadersTncPortIsReadIntoItsWindow()
+        Dim tncEnd As String = Nothing
+        Dim tnc As Process = StartTnc("COM49", tncEnd)
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Dim reader As DigitalMultiRXWindow = Nothing
+        Try
+            ' Radio 1's CW reader reads a TNC on COM49, as its setup box stores it.
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("DILastUsedCWInterface1", "TNC")
+                            SaveCYRETECSetting("DICWTNCComPort1", "COM49")
+                            EnterInCallBox("CW")
+                            logger.MenuItem("mnu_WindowCWReader").PerformClick()
+                        End Sub)
+            reader = logger.OnUi(Function() CType(CWReader1, DigitalMultiRXWindow))
+            Assert.True(logger.WaitFor(Function() reader.MSComm1.IsOpen), "the CW reader did not open its TNC port")
+            File.WriteAllText(tncEnd, "CQ CQ DE K9CWR K9CWR K" & vbCrLf)
+            Assert.True(logger.WaitFor(Function() reader.rtfRX0.Text.Contains("CQ CQ DE K9CWR K9CWR K")), "the CW reader shows: " & logger.OnUi(Function() reader.rtfRX0.Text))
+        Finally
+            logger.OnUi(Sub()
+                            reader?.Close()
+                            EnterInCallBox(mode)
+                            SaveCYRETECSetting("DILastUsedCWInterface1", "Fldigi")
+                            SaveCYRETECSetting("DICWTNCComPort1", "None")
+                        End Sub)
+            tnc.Kill()
+        End Try
+    End Sub
+
+End Class
