@@ -43,7 +43,7 @@ Partial Public Class DigitalInterface
                     ' A Soundcard interface cannot use a serial keyer or TNC, so any saved keyer
                     ' or TNC choice is replaced by MMTTY.
                     If sType(1) = "Soundcard" Then
-                        If InterfaceType = "DXP38" Or InterfaceType = "Other" Or InterfaceType = "TinyFSK" Or InterfaceType = "nanoIO" Or InterfaceType = "Winkey" Or InterfaceType = "Mortty2R" Then
+                        If InterfaceType = "Dxp38" Or InterfaceType = "Other" Or InterfaceType = "TinyFSK" Or InterfaceType = "nanoIO" Or InterfaceType = "Winkey" Or InterfaceType = "Mortty2R" Then
                             InterfaceType = "MMTTY"
                         End If
                     End If
@@ -57,7 +57,7 @@ Partial Public Class DigitalInterface
 
                     If sType(2) = "Soundcard" Then
                         ' This list has five names. Interface 1's list also includes Mortty2R.
-                        If InterfaceType = "DXP38" Or InterfaceType = "Other" Or InterfaceType = "TinyFSK" Or InterfaceType = "nanoIO" Or InterfaceType = "Winkey" Then
+                        If InterfaceType = "Dxp38" Or InterfaceType = "Other" Or InterfaceType = "TinyFSK" Or InterfaceType = "nanoIO" Or InterfaceType = "Winkey" Then
                             InterfaceType = "MMTTY"
                         End If
                     End If

@@ -409,6 +409,7 @@ Partial Public Class DigitalInterface
         Dim MyFldig As ProcessStartInfo
         Dim fldigipath As String
         Dim arguments As String
+        Dim fldigiProcess As Process = Nothing
         MyFldig = New ProcessStartInfo
         Try
             m_Fldigi = New FLDIGI.FLDIGI
@@ -437,7 +438,7 @@ Partial Public Class DigitalInterface
                     MyFldig.WorkingDirectory = Strings.Left(fldigipath, Len(fldigipath) - 11)   'This line is required otherwise fldigi defalt mode setting is not saved
                     MyFldig.FileName = fldigipath
                     MyFldig.Arguments = arguments
-                    Process.Start(MyFldig)
+                    fldigiProcess = Process.Start(MyFldig)
                 Case 2
                     m_Fldigi.XmlRpcServerName = "http://localhost:7366"
                     Fldigi1.Initialize(7366, m_Fldigi)
@@ -445,14 +446,23 @@ Partial Public Class DigitalInterface
                     MyFldig.WorkingDirectory = Strings.Left(fldigipath, Len(fldigipath) - 11)   'This line is required otherwise fldigi defalt mode setting is not saved
                     MyFldig.FileName = fldigipath
                     MyFldig.Arguments = arguments
-                    Process.Start(MyFldig)
+                    fldigiProcess = Process.Start(MyFldig)
             End Select
 
             FldigiLoaded = True
-            ' The first XML-RPC request below is made one second after the process is started.
+            ' The first XML-RPC request below is made one second after the process is started, and
+            ' again while Fldigi runs and does not answer yet (it serves XML-RPC once it is up, after
+            ' the setup wizard of its first start).
             sSleep(1000)
 
-            Fldigi1.sGetVersion()
+            Do
+                Try
+                    Fldigi1.sGetVersion()
+                    Exit Do
+                Catch ex As System.Net.WebException When fldigiProcess IsNot Nothing AndAlso Not fldigiProcess.HasExited
+                    sSleep(250)
+                End Try
+            Loop
 
             'Get window handle of the Fldigi Engine
             While FldigiHwnd = 0 'Get window handle first

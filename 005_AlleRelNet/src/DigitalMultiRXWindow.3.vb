@@ -244,10 +244,19 @@ Partial Public Class DigitalMultiRXWindow
                 Exit Sub
             End If
 
-            Process.Start(psi)
+            Dim fldigiProcess As Process = Process.Start(psi)
             FldigiLoaded = True
 
-            Fldigi1.sGetVersion()
+            ' Fldigi serves XML-RPC once it is up (after the setup wizard of its first start): the
+            ' first request is made again while it runs and does not answer yet.
+            Do
+                Try
+                    Fldigi1.sGetVersion()
+                    Exit Do
+                Catch ex As System.Net.WebException When fldigiProcess IsNot Nothing AndAlso Not fldigiProcess.HasExited
+                    CW.sSleep(250)
+                End Try
+            Loop
 
             Dim FldigiWindow As String = ""
             If ReaderMode Then

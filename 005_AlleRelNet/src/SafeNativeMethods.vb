@@ -65,8 +65,28 @@ Friend NotInheritable Class SafeNativeMethods
     Public Shared Function ShowWindow(ByVal hWnd As IntPtr, ByVal nCmdShow As SHOW_WINDOW) As <MarshalAs(UnmanagedType.Bool)> Boolean
     End Function
 
-    <DllImport("user32.dll")>
-    Public Shared Function GetWindowRect(ByVal hWnd As IntPtr, ByRef lpRect As RECT) As <MarshalAs(UnmanagedType.Bool)> Boolean
+    <DllImport("user32.dll", EntryPoint:="GetWindowRect")>
+    Private Shared Function NativeGetWindowRect(ByVal hWnd As IntPtr, ByRef lpRect As RECT) As <MarshalAs(UnmanagedType.Bool)> Boolean
+    End Function
+
+    ''' <summary>
+    ''' The window's rectangle on the screen; without user32, this program's window from the
+    ''' framework and another program's window (an X window id) from the X display.
+    ''' </summary>
+    Public Shared Function GetWindowRect(ByVal hWnd As IntPtr, ByRef lpRect As RECT) As Boolean
+        Try
+            Return NativeGetWindowRect(hWnd, lpRect)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            Dim c As Control = Control.FromHandle(hWnd)
+            Dim r As Rectangle
+            If c IsNot Nothing Then
+                r = If(c.Parent Is Nothing, c.Bounds, c.Parent.RectangleToScreen(c.Bounds))
+            ElseIf Not XWindowRect(hWnd, r) Then
+                Return False
+            End If
+            lpRect = New RECT With {.Left = r.Left, .Top = r.Top, .Right = r.Right, .Bottom = r.Bottom}
+            Return True
+        End Try
     End Function
 
     <DllImport("user32.dll")>
@@ -236,6 +256,108 @@ Friend NotInheritable Class SafeNativeMethods
 
     <DllImport("winmm.dll")>
     Public Shared Function waveInGetNumDevs() As UInteger
+    End Function
+
+#End Region
+
+#Region "libX11"
+
+    <DllImport("libX11")>
+    Private Shared Function XOpenDisplay(ByVal displayName As IntPtr) As IntPtr
+    End Function
+
+    <DllImport("libX11")>
+    Private Shared Function XCloseDisplay(ByVal display As IntPtr) As Integer
+    End Function
+
+    <DllImport("libX11")>
+    Private Shared Function XDefaultRootWindow(ByVal display As IntPtr) As IntPtr
+    End Function
+
+    <DllImport("libX11")>
+    Private Shared Function XQueryTree(ByVal display As IntPtr, ByVal w As IntPtr, ByRef root As IntPtr, ByRef parent As IntPtr, ByRef children As IntPtr, ByRef count As UInteger) As Integer
+    End Function
+
+    <DllImport("libX11")>
+    Private Shared Function XFetchName(ByVal display As IntPtr, ByVal w As IntPtr, ByRef name As IntPtr) As Integer
+    End Function
+
+    <DllImport("libX11")>
+    Private Shared Function XFree(ByVal data As IntPtr) As Integer
+    End Function
+
+    <DllImport("libX11")>
+    Private Shared Function XGetGeometry(ByVal display As IntPtr, ByVal w As IntPtr, ByRef root As IntPtr, ByRef x As Integer, ByRef y As Integer, ByRef width As UInteger, ByRef height As UInteger, ByRef border As UInteger, ByRef depth As UInteger) As Integer
+    End Function
+
+    <DllImport("libX11")>
+    Private Shared Function XTranslateCoordinates(ByVal display As IntPtr, ByVal source As IntPtr, ByVal dest As IntPtr, ByVal sourceX As Integer, ByVal sourceY As Integer, ByRef destX As Integer, ByRef destY As Integer, ByRef child As IntPtr) As Integer
+    End Function
+
+    ''' <summary>
+    ''' An X window's rectangle on the screen; False without an X display or such a window.
+    ''' </summary>
+    Private Shared Function XWindowRect(ByVal w As IntPtr, ByRef r As Rectangle) As Boolean
+        Dim display As IntPtr
+        Try
+            display = XOpenDisplay(IntPtr.Zero)
+        Catch ex As DllNotFoundException
+            Return False
+        End Try
+        If display = IntPtr.Zero Then Return False
+        Try
+            Dim root, child As IntPtr
+            Dim x, y, screenX, screenY As Integer
+            Dim width, height, border, depth As UInteger
+            If XGetGeometry(display, w, root, x, y, width, height, border, depth) = 0 Then Return False
+            XTranslateCoordinates(display, w, root, 0, 0, screenX, screenY, child)
+            r = New Rectangle(screenX, screenY, CInt(width), CInt(height))
+            Return True
+        Finally
+            XCloseDisplay(display)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Where there is no EnumWindows, the X display's top-level windows (those of other programs
+    ''' too, and the ones a window manager frames): the first whose title the match accepts, or
+    ''' IntPtr.Zero; also Zero without an X display.
+    ''' </summary>
+    Public Shared Function XTopLevelWindow(ByVal match As Func(Of String, Boolean)) As IntPtr
+        Dim display As IntPtr
+        Try
+            display = XOpenDisplay(IntPtr.Zero)
+        Catch ex As DllNotFoundException
+            Return IntPtr.Zero
+        End Try
+        If display = IntPtr.Zero Then Return IntPtr.Zero
+        Try
+            Return XChildWindow(display, XDefaultRootWindow(display), match, 2)
+        Finally
+            XCloseDisplay(display)
+        End Try
+    End Function
+
+    Private Shared Function XChildWindow(ByVal display As IntPtr, ByVal parentWindow As IntPtr, ByVal match As Func(Of String, Boolean), ByVal depth As Integer) As IntPtr
+        Dim root, parent, children As IntPtr
+        Dim count As UInteger
+        If depth = 0 OrElse XQueryTree(display, parentWindow, root, parent, children, count) = 0 Then Return IntPtr.Zero
+        Try
+            For i As Integer = 0 To CInt(count) - 1
+                Dim w As IntPtr = Marshal.ReadIntPtr(children, i * IntPtr.Size)
+                Dim name As IntPtr
+                If XFetchName(display, w, name) <> 0 AndAlso name <> IntPtr.Zero Then
+                    Dim title As String = Marshal.PtrToStringAnsi(name)
+                    XFree(name)
+                    If match(title) Then Return w
+                End If
+                Dim framed As IntPtr = XChildWindow(display, w, match, depth - 1)
+                If framed <> IntPtr.Zero Then Return framed
+            Next
+        Finally
+            If children <> IntPtr.Zero Then XFree(children)
+        End Try
+        Return IntPtr.Zero
     End Function
 
 #End Region

@@ -328,8 +328,8 @@ Partial Module SharedCode
 
     ''' <summary>
     ''' The handle of the first top-level window whose title contains the text (or equals it, with
-    ''' exactMatch), or IntPtr.Zero. Only this program's windows can be seen where the system
-    ''' offers no window enumeration.
+    ''' exactMatch), or IntPtr.Zero. Where the system offers no window enumeration, this program's
+    ''' windows and then the X display's top-level windows (an X window id) are searched.
     ''' </summary>
     Public Function FindWindowContaining(ByVal text As String, Optional ByVal exactMatch As Boolean = False) As IntPtr
         Dim found As IntPtr = IntPtr.Zero
@@ -347,7 +347,7 @@ Partial Module SharedCode
             For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                 If TitleMatches(f.Text, text, exactMatch) Then Return f.Handle
             Next
-            Return IntPtr.Zero
+            Return SafeNativeMethods.XTopLevelWindow(Function(title) TitleMatches(title, text, exactMatch))
         End Try
     End Function
 
