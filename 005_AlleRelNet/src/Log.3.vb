@@ -21,6 +21,10 @@ Partial Public Class Log
             col.IsEditable = True
             col.TextAlign = HorizontalAlignment.Left
             Select Case aStr
+                Case "TS"
+                    ' The contact keeps its time as Timestamp; the DX log shows the year too.
+                    col.AspectGetter = Function(x As Contact) x?.Timestamp
+                    col.AspectToStringFormat = If(Station.CurrentContest.Name = "DX", "{0:yyyy-MM-dd HH:mm}", "{0:MM-dd HH:mm}")
                 Case "Freq"
                     ' Two decimals: 14025.5 shows as "14025.50".
                     col.AspectToStringFormat = "{0:F2}"

@@ -37,6 +37,7 @@ Partial Public Class Log
             FontSizer.Value = Math.Max(FontSizer.Minimum, Math.Min(FontSizer.Maximum, AppStyles.GetFontSizeAdjustment(Name)))
             AppStyler_ColorsChanged()
             stn_ContestChanged(Station.CurrentContest, False)
+            grd_log.Visible = True
             IsFormLoaded = True
             Timer1.Enabled = True
         Catch ex As Exception

@@ -480,6 +480,23 @@ namespace BrightIdeasSoftware
         }
 
         // ---- layout
+        // Mono keeps a window made before its parent's (a Handle read while the form is still being
+        // built) under its hidden foster window; a hidden list isn't moved under its parent when that
+        // is made, so it is made again there when it is shown.
+        bool madeWithoutParent;
+
+        protected override void OnHandleCreated(EventArgs e)
+        {
+            madeWithoutParent = Parent == null || !Parent.IsHandleCreated;
+            base.OnHandleCreated(e);
+        }
+
+        protected override void OnVisibleChanged(EventArgs e)
+        {
+            if (Visible && madeWithoutParent && IsHandleCreated && Parent != null && Parent.IsHandleCreated) RecreateHandle();
+            base.OnVisibleChanged(e);
+        }
+
         protected override void OnResize(EventArgs e)
         {
             base.OnResize(e);
