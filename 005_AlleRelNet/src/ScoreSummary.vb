@@ -1,7 +1,7 @@
 Namespace AlleRel.Net
 ''' <summary>
 ''' The score by band and mode as ScoreClass describes it, refreshed when the scheduler asks
-''' (RefreshScoreSummary) and after each logged contact.
+''' (RefreshScoreSummary), after each logged contact, a rescore and a change of contest (New Log, an import).
 ''' </summary>
 Public Class ScoreSummary
     Inherits CYRETECBaseForm
@@ -30,6 +30,16 @@ Public Class ScoreSummary
     End Sub
 
     Private Sub stn_ContactLogged(ByVal c As Contact) Handles stn.ContactLogged
+        InvokeIfRequired(Me, Sub() RefreshScoreSummary())
+    End Sub
+
+    ''' <summary>A rescore shows the score again.</summary>
+    Private Sub stn_ContestScoreUpdated(ByVal sender As Object) Handles stn.ContestScoreUpdated
+        InvokeIfRequired(Me, Sub() RefreshScoreSummary())
+    End Sub
+
+    ''' <summary>Another contest, or the same one loaded again after an import, shows its score.</summary>
+    Private Sub stn_ContestChanged(ByRef c As Contest, ByVal IsClearSerialNumbers As Boolean) Handles stn.ContestChanged
         InvokeIfRequired(Me, Sub() RefreshScoreSummary())
     End Sub
 
