@@ -82,6 +82,30 @@ Partial Module DBSupport
         dr = Nothing
         TraceEnd("IsQTCSntRcvd", TraceOption.TracePerformance)
     End Function
+    ''' <summary>
+    ''' The QSOs that can still go to station c in QTCs (SQTC), oldest first: not made with c and
+    ''' not sent before (a SQTC row with the QSO's call and number), no more than count and no more
+    ''' than the 10 that c may receive in all.
+    ''' </summary>
+    Public Function QTCsToSend(ByVal c As Contact, ByVal count As Integer) As List(Of Contact)
+        Dim lst As New List(Of Contact)
+        Dim sent As Object = DXLogDb.ExecuteScalar("select count(*) from DXLog where " & Station.CurrentContest.SQLWhereString & " and Call = @Call and Exchange1 = 'SQTC'",
+                                                   New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", c.CallSign)})
+        count = Math.Min(count, 10 - CInt(Val(sent & "")))
+        If count <= 0 Then Return lst
+        Using dr As SQLiteDataReader = DXLogDb.ExecuteQuery("select * from DXLog as q where " & Station.CurrentContest.SQLWhereString & " and Exchange1 = 'QSO' and Call <> @Call" &
+                                                            " and not exists (select 1 from DXLog as s where s.ContestNR = q.ContestNR and s.Exchange1 = 'SQTC' and s.RCV = q.Call and s.NR = q.NR)" &
+                                                            " order by TS limit @Count",
+                                                            New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", c.CallSign), New SQLiteParameter("@Count", count)})
+            Do While dr.Read
+                Dim q As New Contact
+                q.FromRow(dr, False)
+                lst.Add(q)
+            Loop
+        End Using
+        Return lst
+    End Function
+
     Public Function CheckCall(ByVal aCall As String) As Boolean
 
         Dim dr As SQLiteDataReader = Nothing

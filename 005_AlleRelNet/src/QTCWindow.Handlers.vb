@@ -86,8 +86,27 @@ Partial Public Class QTCWindow
             Next
         Next
         If sending AndAlso Combo5.Text <> "" AndAlso Combo5.Text <> "Ask" Then QTCCount = CShort(Val(Combo5.Text))
+        If sending Then FillSQTCLines()
         SetMeWidthHeight()
         FindEmptyTextField()
+    End Sub
+
+    ''' <summary>
+    ''' Sending: the rows take the QSOs of the log still to be sent to the station (time HHMM, call,
+    ''' number received), the header the next series and its count ("series/count").
+    ''' </summary>
+    Private Sub FillSQTCLines()
+        Dim qsos As List(Of Contact) = QTCsToSend(ct, If(QTCCount > 0, QTCCount, 10))
+        For i As Integer = 0 To 9
+            Dim q As Contact = If(i < qsos.Count, qsos(i), Nothing)
+            QTCLinesA(i).Text = If(q Is Nothing, "", Format(q.Timestamp, "HHmm"))
+            QTCLinesB(i).Text = If(q Is Nothing, "", q.CallSign)
+            QTCLinesC(i).Text = If(q Is Nothing, "", CStr(q.NR))
+        Next
+        DigitalMMTYIo.QTCSendCount = CShort(qsos.Count)
+        DigitalMMTYIo.Sendingamt = qsos.Count
+        QTCHeader.Text = If(qsos.Count = 0, "", (LastSQTCSent(ct) + 1) & "/" & qsos.Count)
+        DigitalMMTYIo.QTCNum = QTCHeader.Text
     End Sub
 
     ''' <summary>The entry window leaves or enters QTC traffic with this window.</summary>
@@ -180,18 +199,18 @@ Partial Public Class QTCWindow
                 QTCPanel.Controls.AddRange({QTCLinesA(i), QTCLinesB(i), QTCLinesC(i), QTCBtn(i), CfmBtn(i)})
             Next
             For Each pair In SetupFields()
-                Dim value As String = GetCYRETECSetting(pair.Key, pair.Value.Text)
+                Dim value As String = GetPrivateSetting(Name, pair.Key, pair.Value.Text)
                 pair.Value.Text = value
             Next
-            BypassQRV = UCase(GetCYRETECSetting("QTC Bypass QRV", "False")) = "TRUE"
-            BypassCFM = UCase(GetCYRETECSetting("QTC Bypass Cfm", "False")) = "TRUE"
-            AgnClears = UCase(GetCYRETECSetting("QTC Agn Clears", "False")) = "TRUE"
-            HdrAgnClears = UCase(GetCYRETECSetting("QTC Hdr Agn Clears", "False")) = "TRUE"
+            BypassQRV = UCase(GetPrivateSetting(Name, "QTC Bypass QRV", "False")) = "TRUE"
+            BypassCFM = UCase(GetPrivateSetting(Name, "QTC Bypass Cfm", "False")) = "TRUE"
+            AgnClears = UCase(GetPrivateSetting(Name, "QTC Agn Clears", "False")) = "TRUE"
+            HdrAgnClears = UCase(GetPrivateSetting(Name, "QTC Hdr Agn Clears", "False")) = "TRUE"
             chkByPassQRV.Checked = BypassQRV
             chkBypassCfm.Checked = BypassCFM
             chkClearafterAgn.Checked = AgnClears
             chkClrHeader.Checked = HdrAgnClears
-            chkUseVoiceMsgs.Checked = UCase(GetCYRETECSetting("QTC Use Voice Messages", "False")) = "TRUE"
+            chkUseVoiceMsgs.Checked = UCase(GetPrivateSetting(Name, "QTC Use Voice Messages", "False")) = "TRUE"
             QTCSpacing = CWqtcFieldSpacing.Text
             ContestMode = Station.CurrentContest.Mode
             RestoreFormPosition(Me)
@@ -228,6 +247,13 @@ Partial Public Class QTCWindow
         If QTCMode = "SQTC" Then
             LastQTCGroupSent = CShort(i)
             LastWAEString = QTCLinesA(i).Text & QTCSpacing & QTCLinesB(i).Text & QTCSpacing & QTCLinesC(i).Text
+            ' The row goes into the log as a SQTC contact of the station as it is sent.
+            If Not QTCSaved(i) AndAlso QTCLinesB(i).Text <> "" AndAlso SaveQTC(ct, DigitalMMTYIo.SQTCCall, Me, i) Then
+                QTCSaved(i) = True
+                For Each box As TextBox In {QTCLinesA(i), QTCLinesB(i), QTCLinesC(i)}
+                    box.BackColor = Color.LightGreen
+                Next
+            End If
             HostForm.SendInfo(AgainButton, LastWAEString)
             QTCMsgSent(i) = True
         Else
@@ -272,11 +298,19 @@ Partial Public Class QTCWindow
         If DigitalMMTYIo.QTCWindow1 Is Me Then DigitalMMTYIo.QTCWindow1 = Nothing
     End Sub
 
+    ''' <summary>
+    ''' The window's settings are kept in its own section of the INI file (the program's settings
+    ''' table has no defaults for them).
+    ''' </summary>
+    Private Sub SaveQTCSetting(ByVal key As String, ByVal value As Object)
+        WritePrivateProfileString(Name, key, CStr(value), CommonWithPost.INIFileName)
+    End Sub
+
     Private Sub SaveSetup()
         For Each pair In SetupFields()
-            SaveCYRETECSetting(pair.Key, pair.Value.Text)
+            SaveQTCSetting(pair.Key, pair.Value.Text)
         Next
-        SaveCYRETECSetting("QTC Use Voice Messages", chkUseVoiceMsgs.Checked)
+        SaveQTCSetting("QTC Use Voice Messages", chkUseVoiceMsgs.Checked)
     End Sub
 
     Private Sub QTCWindow_Resize(sender As Object, e As EventArgs) Handles Me.Resize
@@ -374,7 +408,7 @@ Partial Public Class QTCWindow
 
     Private Sub Combo5_TextChanged(sender As Object, e As EventArgs) Handles Combo5.TextChanged
         If Loading Then Exit Sub
-        SaveCYRETECSetting("QTC Default Send Count", Combo5.Text)
+        SaveQTCSetting("QTC Default Send Count", Combo5.Text)
     End Sub
 
     Private Sub SSBSetup_GotFocus(sender As Object, e As EventArgs) Handles SSBSetup.GotFocus
@@ -383,26 +417,26 @@ Partial Public Class QTCWindow
 
     Private Sub chkByPassQRV_Click(sender As Object, e As EventArgs) Handles chkByPassQRV.Click
         BypassQRV = chkByPassQRV.Checked
-        SaveCYRETECSetting("QTC Bypass QRV", BypassQRV)
+        SaveQTCSetting("QTC Bypass QRV", BypassQRV)
     End Sub
 
     Private Sub chkBypassCfm_Click(sender As Object, e As EventArgs) Handles chkBypassCfm.Click
         BypassCFM = chkBypassCfm.Checked
-        SaveCYRETECSetting("QTC Bypass Cfm", BypassCFM)
+        SaveQTCSetting("QTC Bypass Cfm", BypassCFM)
     End Sub
 
     Private Sub chkClearafterAgn_Click(sender As Object, e As EventArgs) Handles chkClearafterAgn.Click
         AgnClears = chkClearafterAgn.Checked
-        SaveCYRETECSetting("QTC Agn Clears", AgnClears)
+        SaveQTCSetting("QTC Agn Clears", AgnClears)
     End Sub
 
     Private Sub chkClrHeader_Click(sender As Object, e As EventArgs) Handles chkClrHeader.Click
         HdrAgnClears = chkClrHeader.Checked
-        SaveCYRETECSetting("QTC Hdr Agn Clears", HdrAgnClears)
+        SaveQTCSetting("QTC Hdr Agn Clears", HdrAgnClears)
     End Sub
 
     Private Sub chkUseVoiceMsgs_Click(sender As Object, e As EventArgs) Handles chkUseVoiceMsgs.Click
-        SaveCYRETECSetting("QTC Use Voice Messages", chkUseVoiceMsgs.Checked)
+        SaveQTCSetting("QTC Use Voice Messages", chkUseVoiceMsgs.Checked)
     End Sub
 
     ''' <summary>
