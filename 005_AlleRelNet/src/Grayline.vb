@@ -94,7 +94,8 @@ Public Class Grayline
             g.DrawLines(p, line)
         End Using
         If Station IsNot Nothing Then
-            Dim sx As Single = CSng((Station.Longitude + 180) / 360.0 * w)
+            ' The station's longitude counts west positive (LongFromGrid), the map east positive.
+            Dim sx As Single = CSng((180 - Station.Longitude) / 360.0 * w)
             Dim sy As Single = CSng((90 - Station.Latitude) / 180.0 * h)
             g.FillEllipse(Brushes.Red, sx - 4, sy - 4, 8, 8)
         End If
