@@ -627,7 +627,7 @@ CountFiles_Err:
 
     ''' <summary>
     ''' The file is rewritten only when its first line does not end in CR LF. ReadAllLines splits on
-    ''' CR, LF or CR LF, and WriteAllLines ends each line with the platform newline.
+    ''' CR, LF or CR LF, and each line is written back ending in CR LF, whatever the platform's newline.
     ''' </summary>
     Private Sub ReplaceBadEol(ByVal fullName As String)
         If Not FirstLineEndsWithCrLf(fullName) Then
@@ -636,7 +636,7 @@ CountFiles_Err:
             ' The temp name ends in ".txt", so "X.udc_Temp.txt" does not match the "*.udc" pattern
             ' if it is left behind.
             Dim tmpFile As String = fullName & fileNamePostFix
-            File.WriteAllLines(tmpFile, data)
+            File.WriteAllText(tmpFile, String.Concat(data.Select(Function(l) l & vbCrLf)))
             ' The original is deleted only after the temp copy has been fully written.
             File.Delete(fullName)
             File.Move(tmpFile, fullName)
