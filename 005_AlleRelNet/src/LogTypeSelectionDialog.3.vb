@@ -295,7 +295,8 @@ Partial Friend Class LogTypeSelectionDialog
                 End Select
         End Select
         lblContacts.Text = ci.NumContacts & " Contacts"
-        SectionCombo.Refresh()
+        ' The state list is filled again, so a state just imported can be chosen.
+        SetVisibilityOfSectionControls(WorkingContestName())
     End Sub
 
 

@@ -594,7 +594,8 @@ Partial Friend Class MultsByBand
                                                    MultsWarning.Visible = False
                                                    If MultFont Is Nothing Then MultFont = Font
                                                    CellBorderSize = 0
-                                                   RowHeight = Math.Max(8, MultFont.Height - 2)
+                                                   ' A row holds its label's line of text (Mono draws no text in a label lower than its line).
+                                                   RowHeight = Math.Max(8, MultFont.Height + 2)
                                                    CellWidth = RowHeight
                                                    DescWidth = TextRenderer.MeasureText(Strings.Left("WWWWWWWWWWWWWWWWW", AllMultsMaxwidth()), MultFont).Width
                                                    Dim cols As Integer = BandColumns() * ModeColumns() + 1
