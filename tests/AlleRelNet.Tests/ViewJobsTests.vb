@@ -291,4 +291,78 @@ Public Class ViewJobsTests
                         End Sub)
         End Try
     End Sub
+    <Fact>
+    Public Sub TheLogWindowListsTheContactsUnderItsHeaders()
+        InContest("DX", Sub(nr)
+                            LogCall("VK9VWZ")
+                            LogCall("ZS6VWZ")
+                            Dim log As Log = Opened(Of Log)("mnu_WindowLog")
+                            Try
+                                ' The list shows one row per contact, its cells under the contest's columns.
+                                Dim shown = logger.OnUi(Function() (log.grd_log.Visible, log.grd_log.View,
+                                                                    String.Join("|", log.grd_log.Columns.Cast(Of ColumnHeader).Take(3).Select(Function(c) c.Text)),
+                                                                    log.grd_log.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(0).Text & " " & i.SubItems(1).Text).ToArray))
+                                Assert.Equal((True, View.Details, "Time|Call|Freq"), (shown.Item1, shown.Item2, shown.Item3))
+                                Dim t As String = CDate(Scalar("Select TS from DXLog where ContestNR = @NR order by TS", nr)).ToString("yyyy-MM-dd HH:mm")
+                                Assert.Equal({t & " VK9VWZ", "ZS6VWZ"}, {shown.Item4(0), shown.Item4(1).Split(" "c).Last})
+                            Finally
+                                logger.OnUi(Sub() log.Close())
+                            End Try
+                        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheScoreSummaryShowsTheScoreOfARescore()
+        InContest("CQWPXSSB", Sub(nr)
+                                  ' 20 m from a US station: other continents 3 points, each prefix once.
+                                  LogCall("ZL2VWZ", "RcvNrText=5")
+                                  LogCall("JA1VWZ", "RcvNrText=6")
+                                  DXLogDb.ExecuteNonQuery("Update DXLog set Points = 0 where ContestNR = @NR", New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", nr)})
+                                  Dim summary As ScoreSummary = Opened(Of ScoreSummary)("mnu_ViewScoreSummary")
+                                  Try
+                                      Assert.EndsWith("Score : 0", logger.OnUi(Function() summary.SummaryText.Text.Trim))
+                                      logger.OnUi(Sub() logger.MenuItem("mnu_ToolsRescoreContest").PerformClick())
+                                      Assert.True(logger.WaitFor(Function() summary.SummaryText.Text.Trim.EndsWith("Score : 12")), logger.OnUi(Function() summary.SummaryText.Text))
+                                  Finally
+                                      logger.OnUi(Sub() summary.Close())
+                                  End Try
+                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheSendQtcLinesAreTheLoggedContactsAndSendLogsThem()
+        ' A station outside Europe sends QTCs of its contacts to a European station (Ctrl+Z); a row
+        ' goes out on the Again key (F8 here, as the Function Keys settings give it).
+        Dim again As Integer = AgainButton
+        AgainButton = 7
+        Dim mode As String = logger.OnUi(Function() Station.RadioFor(1).Mode)
+        logger.OnUi(Sub()
+                        w.CallSign.Text = "CW"
+                        w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                    End Sub)
+        InContest("WAECW", Sub(nr)
+                               LogCall("DL1VWZ", "RcvNrText=11")
+                               LogCall("G3VWZ", "RcvNrText=12")
+                               Dim qtc As QTCWindow = logger.OnUi(Function()
+                                                                      w.CallSign.Text = "OK1VWZ"
+                                                                      w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Control Or Keys.Z))
+                                                                      Return QTCWindow1
+                                                                  End Function)
+                               Try
+                                   Dim t As String = CDate(Scalar("Select TS from DXLog where ContestNR = @NR order by TS", nr)).ToString("HHmm")
+                                   Assert.Equal({"1/2", t & " DL1VWZ 11", "G3VWZ 12", ""},
+                                                logger.OnUi(Function() {qtc.QTCHeader.Text, qtc.QTCLinesA(0).Text & " " & qtc.QTCLinesB(0).Text & " " & qtc.QTCLinesC(0).Text,
+                                                                        qtc.QTCLinesB(1).Text & " " & qtc.QTCLinesC(1).Text, qtc.QTCLinesB(2).Text}))
+                                   logger.OnUi(Sub() qtc.QTCBtn(0).PerformClick())
+                                   Assert.Equal("OK1VWZ SQTC 1/2 " & t & " DL1VWZ 11", CStr(Scalar("Select Call || ' ' || Exchange1 || ' ' || MiscText || ' ' || SNT || ' ' || RCV || ' ' || NR from DXLog where ContestNR = @NR and Exchange1 = 'SQTC'", nr)))
+                               Finally
+                                   logger.OnUi(Sub()
+                                                   If QTCWindow1 IsNot Nothing Then w.mnu_WAEQTCMode_Click(w, EventArgs.Empty)
+                                                   w.CallSign.Text = mode
+                                                   w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                                               End Sub)
+                                   AgainButton = again
+                               End Try
+                           End Sub)
+    End Sub
 End Class
