@@ -603,9 +603,10 @@ leave3:
     End Sub
 
     ''' <summary>
-    ''' The character of an Alt key already acted on (Alt+R) is swallowed here too. Windows drops it
-    ''' with the key down (SuppressKeyPress); under Mono it still comes, and unclaimed it puts the
-    ''' menu strip in keyboard mode, which then takes the next keys (F1).
+    ''' The character of an Alt key already acted on (Alt+R, Alt+P, Alt+W) is swallowed here too.
+    ''' Windows drops it with the key down (SuppressKeyPress); under Mono it still comes, and
+    ''' unclaimed it is taken as a button's mnemonic (Spot It and Wipe ran a second time) or puts
+    ''' the menu strip in keyboard mode, which then takes the next keys (F1).
     ''' </summary>
     Protected Overrides Function ProcessDialogChar(ByVal charCode As Char) As Boolean
         If AlreadyHandled Then Return True

@@ -461,25 +461,8 @@ Partial Public Class EntryWindow
             End If
         Catch ex As Exception
             HandleError(ex, "", "", "")
-        Finally
-            IsKeyPressSuppressed = eventArgs.SuppressKeyPress
         End Try
     End Sub
-
-    ''' <summary>True while the key the last key down handled (SuppressKeyPress) may still come as a character.</summary>
-    Private IsKeyPressSuppressed As Boolean
-
-    ''' <summary>
-    ''' An Alt key the key down has handled is not also a button's mnemonic (Alt+P, Alt+W): Windows
-    ''' drops the suppressed key's character, Mono still hands it on as a mnemonic.
-    ''' </summary>
-    Protected Overrides Function ProcessMnemonic(ByVal charCode As Char) As Boolean
-        If IsKeyPressSuppressed Then
-            IsKeyPressSuppressed = False
-            Return True
-        End If
-        Return MyBase.ProcessMnemonic(charCode)
-    End Function
 
 
 End Class
