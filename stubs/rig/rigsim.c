@@ -95,6 +95,8 @@ int main(int argc, char **argv)
         unlink(link_name);
         if (symlink(ptsname(master), link_name)) { perror("symlink"); return 1; }
     }
+    /* Unbuffered, so that a second panel line already written stays in the pipe for poll. */
+    setvbuf(stdin, NULL, _IONBF, 0);
     signal(SIGINT, quit);
     signal(SIGTERM, quit);
     signal(SIGHUP, quit);
