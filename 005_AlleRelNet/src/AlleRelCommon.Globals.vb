@@ -6,12 +6,15 @@ Partial Module AlleRelCommon
 
     ''' <summary>
     ''' Values the module's code reads before any routine sets them: the start-up lock of the entry
-    ''' windows, and the band edge and serial number tables (rows 1 to 28 are the bands of
-    ''' LoadBands, row 0 stands for "no band" and stays 0). The defaults of the user-defined contest
-    ''' settings are noted for ClearUDCvariables, and the phonetic tables get their defaults.
+    ''' windows, the SDR server's start and close locks, and the band edge and serial number tables
+    ''' (rows 1 to 28 are the bands of LoadBands, row 0 stands for "no band" and stays 0). The
+    ''' defaults of the user-defined contest settings are noted for ClearUDCvariables, and the
+    ''' phonetic tables get their defaults.
     ''' </summary>
     Sub New()
         GlobalEntryWindowStartUpSyncObject = New Object()
+        StartSDRsyncLockObject = New Object()
+        CloseSDRsyncLockObject = New Object()
         ReDim CWBands(MaxBands + 1, 1)
         ReDim DigiBands(MaxBands + 1, 1)
         ReDim SSBBands(MaxBands + 1, 1)
