@@ -1699,10 +1699,12 @@ Public Class AbstractSpectrumProcessing
                     si.Arguments = "/StartAll"
                 End If
 
-                si.FileName = "PridaVo.exe"
+                ' By its full path and with the system's separator: Mono looks for a file name in
+                ' its own current folder and starts nothing in a folder named with a backslash.
                 si.WindowStyle = ProcessWindowStyle.Minimized
-                si.WorkingDirectory = FilePathMgr.FolderPathApplication & "\"
-                fullPath = si.WorkingDirectory & si.FileName
+                si.WorkingDirectory = FilePathMgr.FolderPathApplication & IO.Path.DirectorySeparatorChar
+                si.FileName = si.WorkingDirectory & "PridaVo.exe"
+                fullPath = si.FileName
                 IsAlreadyTriedSDRServerStart = True
                 port = 0
                 Dim parts As String() = SDRServerConnectionAddress.Split(":")
@@ -1723,7 +1725,7 @@ Public Class AbstractSpectrumProcessing
 
                 End If
 
-                If IO.File.Exists(si.WorkingDirectory & si.FileName) Then
+                If IO.File.Exists(si.FileName) Then
                     StartedProcess = Process.Start(si)
                     ' Polls every 100 ms, up to about 102 s, for any process with the server name,
                     ' not only the one started here.
@@ -1752,12 +1754,12 @@ Public Class AbstractSpectrumProcessing
     End Sub
     Friend Function IsSDRServerRunning() As Boolean
         Dim name As String = "PridaVo"
-        Return Process.GetProcessesByName(name).Count > 0
+        Return AlleRelCommon.ProcessesByName(name).Count > 0
 
     End Function
     Friend Sub CloseAllSDRServers()
         SyncLock (AlleRelCommon.CloseSDRsyncLockObject)
-            For Each serverProcess In Process.GetProcessesByName("PridaVo")
+            For Each serverProcess In AlleRelCommon.ProcessesByName("PridaVo")
                 If (serverProcess.CloseMainWindow()) Then
                     serverProcess.WaitForExit(2000)
                 End If

@@ -15,7 +15,7 @@ Partial Module AlleRelCommon
 
 #Region "Import Logs"
     Sub KillAllPridaVos()
-        For Each proc As Process In Process.GetProcessesByName("PridaVo")
+        For Each proc As Process In ProcessesByName("PridaVo")
             Try
                 ' Errors are ignored so that a process which has already exited does not stop the
                 ' rest; each kill waits up to 5 seconds.
@@ -25,6 +25,27 @@ Partial Module AlleRelCommon
             End Try
         Next
     End Sub
+
+    ''' <summary>
+    ''' The running processes of a program, by its name. Mono runs a program as "mono Name.exe", a
+    ''' process of Mono's own name: there the program is the one its command line names.
+    ''' </summary>
+    Function ProcessesByName(ByVal name As String) As Process()
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return Process.GetProcessesByName(name)
+        Return Process.GetProcesses().Where(Function(p) String.Equals(MonoProgramName(p), name, StringComparison.OrdinalIgnoreCase)).ToArray
+    End Function
+
+    ''' <summary>The program a Mono process runs (its first argument that is no option), else the process's name.</summary>
+    Private Function MonoProgramName(ByVal p As Process) As String
+        Try
+            Dim args As String() = File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ChrW(0))
+            If Not Path.GetFileName(args(0)).StartsWith("mono") Then Return p.ProcessName
+            Return Path.GetFileNameWithoutExtension(args.Skip(1).FirstOrDefault(Function(a) Not a.StartsWith("-")))
+        Catch ex As Exception
+            ' The process ended meanwhile.
+            Return ""
+        End Try
+    End Function
 
 
     Sub HandleKillRadio(RadioNr As Integer)
