@@ -135,8 +135,7 @@ Partial Public Class SpectrumWindow
 
     Protected Overrides Sub DoAdditionalWorkAfterLoadAndShown()
 
-        InvokeIfRequired(Me, Sub()
-                             End Sub)
+        InvokeIfRequired(Me, AddressOf ArrangeControls)
 
     End Sub
 
@@ -272,7 +271,9 @@ Partial Public Class SpectrumWindow
             ' FindString returns -1 when no item matches, and SelectedIndex -1 leaves the combo
             ' box with no selection.
             FrequencyBinsComboBox.SelectedIndex = FrequencyBinsComboBox.FindString(ReadSetting("FrequencyBins", "65536"))
-            FrequencyBinsComboBox.SelectedText = "1048576"
+            ' Windows replaces the selected text only in a box that has its window (the I/Q tab
+            ' shown); Mono replaced it in any, so every load asked the source for 1048576 bins.
+            If FrequencyBinsComboBox.IsHandleCreated Then FrequencyBinsComboBox.SelectedText = "1048576"
             DisplayBinsComboBox.SelectedIndex = DisplayBinsComboBox.FindString(ReadSetting("DisplayBins", "1024"))
             DLLComboBox.SelectedIndex = DLLComboBox.FindString(ReadSetting("SelectedDLL", ""))
             SpectrumData.IsIQReversed = ReverseIQCheckBox.Checked

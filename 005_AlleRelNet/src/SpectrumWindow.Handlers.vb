@@ -78,6 +78,8 @@ Partial Public Class SpectrumWindow
             SpectrumBandwidthWarning.Visible = SpectrumData.Bandwidth() > 1000
             If SelfSpotSignals.Checked Then AddSignalSpots()
             LastDisplayTime = AlleRelCommon.TimeGetTime()
+            ' The chart stays hidden (as the designer leaves it) until there is a frame to show.
+            Spectrum.Visible = True
             Spectrum.Invalidate()
         Catch ex As Exception
             HandleError(ex, "", "", "")
@@ -581,16 +583,19 @@ Partial Public Class SpectrumWindow
         SizeChart()
     End Sub
 
+    ''' <summary>Both bin boxes: the bins the settings select at load reach the source too; a change by hand is also saved and sent.</summary>
     Private Sub DisplayBinsComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles DisplayBinsComboBox.SelectedIndexChanged
-        If Not IsLoaded OrElse SpectrumData Is Nothing Then Exit Sub
+        If SpectrumData Is Nothing Then Exit Sub
         SpectrumData.NewDisplayBins = CInt(Val(DisplayBinsComboBox.Text))
+        If Not IsLoaded Then Exit Sub
         WriteSetting("DisplayBins", DisplayBinsComboBox.Text)
         SpectrumData.SendSpectrumCmd()
     End Sub
 
     Private Sub FrequencyBinsComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles FrequencyBinsComboBox.SelectedIndexChanged
-        If Not IsLoaded OrElse SpectrumData Is Nothing Then Exit Sub
+        If SpectrumData Is Nothing Then Exit Sub
         SpectrumData.FrequencyBins = CInt(Val(FrequencyBinsComboBox.Text))
+        If Not IsLoaded Then Exit Sub
         WriteSetting("FrequencyBins", FrequencyBinsComboBox.Text)
         SpectrumData.SendSpectrumCmd()
     End Sub

@@ -291,6 +291,37 @@ Partial Public Class SpectrumWindow
         End Select
     End Function
 
+    ''' <summary>
+    ''' Places the controls the designer leaves over the middle of the chart, once the window is
+    ''' shown at its size: the controls tab at the window's right beside chart and waterfall, the
+    ''' toggle that hides it at the chart's right edge below the legend, the font sizer, zoom and the
+    ''' sliders at the chart's bottom right, the Center button at the window's bottom left. Anchored,
+    ''' they keep their places as the window and the splitter move.
+    ''' </summary>
+    Private Sub ArrangeControls()
+        SpectrumTab.Dock = DockStyle.Right
+        ' Docked before the splitter fills what is left of the window.
+        SpectrumTab.SendToBack()
+        PlaceAt(CenterButton, 0, ClientSize.Height - CenterButton.Height, AnchorStyles.Bottom Or AnchorStyles.Left)
+        Dim w As Integer = Splitter.Panel1.Width
+        Dim y As Integer = Splitter.Panel1.Height - 2 * Font.Height - StaticSenstivitySlider.Height
+        Dim bottomRight As AnchorStyles = AnchorStyles.Bottom Or AnchorStyles.Right
+        PlaceAt(SizeToggle, w - SizeToggle.Width, (Splitter.Panel1.Height - SizeToggle.Height) \ 2, AnchorStyles.Right)
+        PlaceAt(StaticSenstivitySlider, w - StaticSenstivitySlider.Width, y, bottomRight)
+        PlaceAt(StaticLabel, StaticSenstivitySlider.Left - StaticLabel.Width, y, bottomRight)
+        y -= ContrastSlider.Height + 4
+        PlaceAt(ContrastSlider, w - ContrastSlider.Width, y, bottomRight)
+        PlaceAt(ContrastLabel, ContrastSlider.Left - ContrastLabel.Width, y, bottomRight)
+        PlaceAt(ZoomOut, ContrastLabel.Left - ZoomOut.Width - 8, y, bottomRight)
+        PlaceAt(ZoomIn, ZoomOut.Left - ZoomIn.Width - 4, y, bottomRight)
+        PlaceAt(FontSizer, ZoomIn.Left - FontSizer.Width - 8, y, bottomRight)
+    End Sub
+
+    Private Shared Sub PlaceAt(ByVal c As Control, ByVal x As Integer, ByVal y As Integer, ByVal anchor As AnchorStyles)
+        c.Anchor = anchor
+        c.Location = New Point(x, y)
+    End Sub
+
     ''' <summary>The chart series of this name, made when it is not there yet.</summary>
     Private Function AddSeries(ByVal seriesName As String, ByVal legend As String, ByVal aColor As Color) As Series
         Dim s As Series = Spectrum.Series.FindByName(seriesName)

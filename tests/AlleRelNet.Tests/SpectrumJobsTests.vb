@@ -1,0 +1,65 @@
+Imports System.Net.Sockets
+Imports System.Text
+Imports System.Threading
+Imports System.Windows.Forms
+Imports System.Windows.Forms.DataVisualization.Charting
+
+''' <summary>
+''' The spectrum window (Window > Spectrum Display) with its source the SDR server: the spectra the
+''' server sends to the logger's UDP 13064 become the window's drawn trace.
+''' </summary>
+<Collection("Logger")>
+Public Class SpectrumJobsTests
+    Private ReadOnly logger As StartedLogger
+
+    Public Sub New(logger As StartedLogger)
+        Me.logger = logger
+    End Sub
+
+    ''' <summary>A Spectrum datagram as the server writes it: 1024 levels from low to high (kHz).</summary>
+    Private Shared Function Served(ByVal name As String, ByVal low As Double, ByVal high As Double, ByVal levels As Integer()) As Byte()
+        Return Encoding.UTF8.GetBytes(String.Format(Globalization.CultureInfo.InvariantCulture,
+            "<?xml version=""1.0"" encoding=""utf-8""?><Spectrum><Name>{0}</Name><LowScopeFrequency>{1}</LowScopeFrequency><HighScopeFrequency>{2}</HighScopeFrequency>" &
+            "<ScalingFactor>0.390625</ScalingFactor><DataCount>{3}</DataCount><SpectrumData>{4}</SpectrumData></Spectrum>",
+            name, low, high, levels.Length, String.Join(",", levels)))
+    End Function
+
+    <Fact>
+    Public Sub AServedSpectrumBecomesTheWindowsTrace()
+        Dim mi As ToolStripMenuItem = logger.MenuItem("SpectrumWindowDisplayToolStripMenuItem")
+        logger.OnUi(Sub() mi.PerformClick())
+        Dim sw As SpectrumWindow = logger.OnUi(Function() Application.OpenForms.OfType(Of SpectrumWindow).Single)
+        Try
+            ' The Connect tab's box makes the server the window's source.
+            logger.OnUi(Sub() sw.UseSDRServerCheckbox.Checked = True)
+            Dim f As Double = logger.OnUi(Function() sw.Radio.Frequency())
+            ' Noise at 20 and a carrier of 120 in bin 800: 17 kHz above the radio, 46.875 dB.
+            Dim levels As Integer() = Enumerable.Repeat(20, 1024).ToArray
+            levels(800) = 120
+            Dim frame As Byte() = Served("ExtIO_Stub.dll", f - 8, f + 24, levels)
+            Dim peak As Func(Of DataPoint) = Function()
+                                                  Dim trace As Series = sw.Spectrum.Series.FindByName("Instantaneous")
+                                                  If trace Is Nothing OrElse trace.Points.Count = 0 OrElse Not sw.Spectrum.Visible Then Return Nothing
+                                                  Return trace.Points.OrderByDescending(Function(p) p.YValues(0)).First
+                                              End Function
+            Dim drawn As DataPoint = Nothing
+            Using server As New UdpClient()
+                ' The first frame names the window's source, the next are drawn.
+                For i As Integer = 1 To 50
+                    server.Send(frame, frame.Length, "127.0.0.1", 13064)
+                    Thread.Sleep(200)
+                    drawn = logger.OnUi(peak)
+                    If drawn IsNot Nothing Then Exit For
+                Next
+            End Using
+            Assert.NotNull(drawn)
+            Assert.Equal(f + 17, drawn.XValue, 3)
+            Assert.Equal(46.875, drawn.YValues(0), 3)
+        Finally
+            logger.OnUi(Sub()
+                            sw.UseSDRServerCheckbox.Checked = False
+                            sw.Close()
+                        End Sub)
+        End Try
+    End Sub
+End Class
