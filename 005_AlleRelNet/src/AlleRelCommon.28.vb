@@ -318,11 +318,7 @@ Partial Module AlleRelCommon
 
         Try
 
-            Ops = Process.GetProcessesByName("MelviLor.Net")
-            If Ops.Count = 0 AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
-                ' Mono runs the rotor program as a mono process: its command line names the program.
-                Ops = Process.GetProcesses().Where(Function(p) IO.File.Exists("/proc/" & p.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("MelviLor.Net.exe")).ToArray
-            End If
+            Ops = ProcessesByName("MelviLor.Net")
             If Ops.Count > 0 Then
                 IsRotorExeOpen = True
             Else
