@@ -572,7 +572,8 @@ leave3:
 
             Else
                 If LastContactLogged(RadioNr).SentNR = 0 Then
-                    GetQSONrsByBand(False)
+                    ' Networked, the counts (with the numbers the other stations reserved) come from them.
+                    If Not IsMultiUserAndMultiOpMgr() Then GetQSONrsByBand(False)
                     LastContactLogged(RadioNr).SentNR = CInt(LastQSONr(RadioNr))
                 End If
                 SntNrText.Text = CStr(LastContactLogged(RadioNr).SentNR)
