@@ -312,6 +312,9 @@ Namespace AlleRel.Net
                     If CurrentOperator = "TEST" Then
                         ShowMessage("Broadcast received from: " & RemoteIpEndPoint.Address.ToString)
                     End If
+                    ' A known station heard from again (e.g. restarted) is connected to again.
+                    CheckForReConnect(mySender)
+                    ReConnect()
                     If Not IsPredefinedStations Then  'trying defined stations so ignore broadcasts
                         CreateOrGetMultiStationForNetBiosName(mySender, RemoteIpEndPoint.Address.ToString, lstArray(5))
                     End If
