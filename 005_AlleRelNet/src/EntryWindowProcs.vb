@@ -323,8 +323,8 @@ Partial Public Class EntryWindow
     Public Sub mnu_Config_Click(eventSender As Object, eventArgs As EventArgs) Handles mnu_Config.DropDownOpening
         mnu_ToolsMultiOp.Enabled = False
         mnu_ToolsMultiOp.Enabled = IsMultiUser
-        ' Enabled when a radio has a type configured.
-        mnu_ConfigSpotAllQs.Enabled = Station.leftRadio.RadioType <> RadioType.None Or Station.rightRadio.RadioType <> RadioType.None
+        ' Only enabled when both radios have a type configured.
+        mnu_ConfigSpotAllQs.Enabled = Station.leftRadio.RadioType <> RadioType.None And Station.rightRadio.RadioType <> RadioType.None
         If (AutoSendChars = 0) Then
             mnu_ConfigAutoSendThreshold.Checked = False
         Else
