@@ -708,16 +708,17 @@ Partial Module AlleRelCommon
     Public UsesDigitalTimeRoutine As Boolean
     Public DigitalReEditSntNr As Long
 
-    'Button allocations
-    Public CQButton As Integer
-    Public ExchangeButton As Integer
-    Public TUButton As Integer
-    Public HisCallButton As Integer
-    Public MyCallButton As Integer
-    Public AgainButton As Integer
-    Public DupeButton As Integer
+    'Button allocations (0 is F1). A new user's are the keys of the bundled function-key messages
+    '(F1 Cq, F2 Exch, F3 Tu, F4 my call, F5 his call, F8 Agn?); they have no QSO B4 or next-call key.
+    Public CQButton As Integer = 0
+    Public ExchangeButton As Integer = 1
+    Public TUButton As Integer = 2
+    Public HisCallButton As Integer = 4
+    Public MyCallButton As Integer = 3
+    Public AgainButton As Integer = 7
+    Public DupeButton As Integer = DisableButton
     Public Const DisableButton As Integer = 12
-    Public NextCallButton As Integer
+    Public NextCallButton As Integer = DisableButton
     Public F1Pressed As Boolean
     Public CallExchSeparator As String
     Public PacketPortSelection As Integer
