@@ -411,9 +411,7 @@ Public Class ViewJobsTests
     <Fact>
     Public Sub TheSendQtcLinesAreTheLoggedContactsAndSendLogsThem()
         ' A station outside Europe sends QTCs of its contacts to a European station (Ctrl+Z); a row
-        ' goes out on the Again key (F8 here, as the Function Keys settings give it).
-        Dim again As Integer = AgainButton
-        AgainButton = 7
+        ' goes out on the Again key, a new user's F8 (on the TU key the window would save and close).
         Dim mode As String = logger.OnUi(Function() Station.RadioFor(1).Mode)
         logger.OnUi(Sub()
                         w.CallSign.Text = "CW"
@@ -433,14 +431,15 @@ Public Class ViewJobsTests
                                                 logger.OnUi(Function() {qtc.QTCHeader.Text, qtc.QTCLinesA(0).Text & " " & qtc.QTCLinesB(0).Text & " " & qtc.QTCLinesC(0).Text,
                                                                         qtc.QTCLinesB(1).Text & " " & qtc.QTCLinesC(1).Text, qtc.QTCLinesB(2).Text}))
                                    logger.OnUi(Sub() qtc.QTCBtn(0).PerformClick())
-                                   Assert.Equal("OK1VWZ SQTC 1/2 " & t & " DL1VWZ 11", CStr(Scalar("Select Call || ' ' || Exchange1 || ' ' || MiscText || ' ' || SNT || ' ' || RCV || ' ' || NR from DXLog where ContestNR = @NR and Exchange1 = 'SQTC'", nr)))
+                                   logger.OnUi(Sub() qtc.QTCBtn(1).PerformClick())
+                                   Assert.Equal("OK1VWZ SQTC 1/2 " & t & " DL1VWZ 11", CStr(Scalar("Select Call || ' ' || Exchange1 || ' ' || MiscText || ' ' || SNT || ' ' || RCV || ' ' || NR from DXLog where ContestNR = @NR and Exchange1 = 'SQTC' order by TS", nr)))
+                                   Assert.Equal("G3VWZ 12", CStr(Scalar("Select RCV || ' ' || NR from DXLog where ContestNR = @NR and Exchange1 = 'SQTC' order by TS desc", nr)))
                                Finally
                                    logger.OnUi(Sub()
                                                    If QTCWindow1 IsNot Nothing Then w.mnu_WAEQTCMode_Click(w, EventArgs.Empty)
                                                    w.CallSign.Text = mode
                                                    w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
                                                End Sub)
-                                   AgainButton = again
                                End Try
                            End Sub)
     End Sub
