@@ -453,6 +453,25 @@ Partial Public Class Log
         RefreshLogTable()
     End Sub
 
+    ''' <summary>
+    ''' A contact logged while the window is open gets its row at the bottom, selected and shown. A
+    ''' contact logged before later ones has reloaded the grid already (LogContactChanged).
+    ''' </summary>
+    Private Sub LogManager_LogContactAdded(ByRef c As Contact, ByVal IsSilent As Boolean)
+        If InvokeRequired Then
+            Dim cc As Contact = c
+            BeginInvoke(Sub() LogManager_LogContactAdded(cc, IsSilent))
+            Exit Sub
+        End If
+        Try
+            If grd_log.Items.Count >= LogManager.ContactCount Then Exit Sub
+            grd_log.AddObject(c)
+            EnsureLastRowVisible()
+        Catch ex As Exception
+            HandleError(ex, "", "", "")
+        End Try
+    End Sub
+
     Private Sub stn_ContestScoreUpdated(sender As Object)
         ' BeginInvoke runs the refresh on the form's thread, whichever thread raised the score
         ' update.

@@ -30,6 +30,7 @@ Partial Public Class Log
             AddHandler AppStyler.ColorsChanged, AddressOf AppStyler_ColorsChanged
             AddHandler AppStyler.FontsChanged, AddressOf AppStyler_FontsChanged
             AddHandler LogManager.LogContactChanged, AddressOf LogManager_LogContactChanged
+            AddHandler LogManager.LogContactAdded, AddressOf LogManager_LogContactAdded
             RestoreFormPosition(Me)
             RestoreFormSize(Me)
             mnu_ToolsShowMode.Checked = UCase(GetPrivateSetting(Name, "Show Mode", "False")) = "TRUE"
@@ -84,6 +85,7 @@ Partial Public Class Log
                 RemoveHandler AppStyler.FontsChanged, AddressOf AppStyler_FontsChanged
             End If
             RemoveHandler LogManager.LogContactChanged, AddressOf LogManager_LogContactChanged
+            RemoveHandler LogManager.LogContactAdded, AddressOf LogManager_LogContactAdded
             stn = Nothing
         Finally
             _instance = Nothing
