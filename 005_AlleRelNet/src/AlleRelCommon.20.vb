@@ -525,6 +525,9 @@ Partial Module AlleRelCommon
                             If VariableCurrent.Equals("eor", StringComparison.InvariantCultureIgnoreCase) Then
                                 Contact.ContestName = Station.CurrentContest.Name
                                 Contact.ContestNR = Station.CurrentContestInstance.ContestNR
+                                ' A WAE contact without a type (QSO, RQTC, SQTC) is a QSO, as the
+                                ' contest's rules take a typed one.
+                                If Station.CurrentContest.IsWAE Then Station.CurrentContest.QsoErrorString(Contact)
                                 If Contact.Mode = "SSB" Then
                                     ' Plain SSB is stored as LSB below 14000 and as USB at 14000
                                     ' and above.
