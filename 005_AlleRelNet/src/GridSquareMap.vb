@@ -510,6 +510,12 @@ Friend Class GridSquareMap
                                                                   GridBoxWidth *= 1.5
                                                               End If
                                                               Dim GridStr As String = Microsoft.VisualBasic.Left(GridCenter, 4)
+                                                              ' A station saved without a grid square gives the map no centre: no squares,
+                                                              ' the warning instead.
+                                                              If GridStr.Length < 4 Then
+                                                                  MultsWarning.Visible = True
+                                                                  Return
+                                                              End If
 
                                                               Dim f4 = LegendLayoutPanel.Top + LegendLayoutPanel.Height + 5
                                                               ' Columns and Rows count squares on each side of the
