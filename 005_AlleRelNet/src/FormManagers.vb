@@ -72,14 +72,19 @@ Public Class RotorManager
             Else 'Need to add new rotor window
                 ' Unknown rotors get a window only when network rotors are set to be displayed;
                 ' otherwise the heading is dropped. The window is made and shown on the UI thread:
-                ' shown from this thread, which has no message loop, it would never be drawn.
+                ' shown from this thread, which has no message loop, it would never be drawn. This
+                ' thread is never the UI thread, so the call is always posted and awaited: while the
+                ' entry window's Load (which starts the rotor program) runs, Mono reports no
+                ' InvokeRequired and its Invoke runs the call on this thread.
                 If AlleRelCommon.IsDisplayNetworkRotors Then
-                    InvokeIfRequired(AlleRelCommon.MainEntryWindow, Sub()
-                                                                        Index = AlleRelCommon.RotorFormMgr.Add(RotorName)
-                                                                        If Index >= 0 Then
-                                                                            AlleRelCommon.RotorFormInstance(Index).ShowRotorInvoke(degrees, RotorName, True)
-                                                                        End If
-                                                                    End Sub)
+                    With AlleRelCommon.MainEntryWindow
+                        .EndInvoke(.BeginInvoke(Sub()
+                                                    Index = AlleRelCommon.RotorFormMgr.Add(RotorName)
+                                                    If Index >= 0 Then
+                                                        AlleRelCommon.RotorFormInstance(Index).ShowRotorInvoke(degrees, RotorName, True)
+                                                    End If
+                                                End Sub))
+                    End With
                 End If
             End If
 EndRotor:
