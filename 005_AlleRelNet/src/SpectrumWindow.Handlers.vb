@@ -342,6 +342,8 @@ Partial Public Class SpectrumWindow
                 If Not TypeOf SpectrumData Is Icom7300SpectrumProcessing Then TuneSource()
                 Waterfall.Invalidate()
             End If
+            ' The first source heard becomes the window's source (IsAutoConfig): tune it to the radio.
+            If SpectrumData.IsAutoConfig Then TuneSource()
             If AlleRelCommon.TimeGetTime() - LastUpdate > 1000 Then
                 LastUpdate = AlleRelCommon.TimeGetTime()
                 SizeChart()

@@ -116,8 +116,9 @@ Class WaterfallBandmapSpectrumProcessing
             If aFreq > 2147483647 OrElse aFreq < 10000 Then
                 Return
             End If
-            ' limit Spectrum zooming rate
-            If CurrentFrequency <> aFreq OrElse TimeGetTime - llasttic >= 10000 Then
+            ' limit Spectrum zooming rate; a source just taken as the window's own is tuned at once
+            If CurrentFrequency <> aFreq OrElse IsAutoConfig OrElse TimeGetTime - llasttic >= 10000 Then
+                IsAutoConfig = False
                 CurrentFrequency = aFreq
                 SendInfo()
                 llasttic = TimeGetTime
