@@ -310,7 +310,7 @@ Partial Public Class QTCWindow
                                         Select Case MyInterfacenr
                                             Case 1
                                                 ctrl = AgainButton
-                                                MainEntryWindow.SendInfo(ctrl, S)
+                                                EntryWindow.SendInfo(ctrl, S)
                                                 AgainButton = ctrl
                                             Case 2
                                                 ctrl = AgainButton

@@ -41,7 +41,7 @@ Partial Public Class QTCWindow
                             ' header box below is still cleared.
                             Select Case AlleRelCommon.Station.FocusWindowNr
                                 Case 1
-                                    MainEntryWindow.SendRTTY(t, "", 0)
+                                    EntryWindow.SendRTTY(t, "", 0)
 
                                 Case 2
                                     AlleRelCommon.SO2RWindow.SendRTTY(t, "", 0)
@@ -460,7 +460,7 @@ Partial Public Class QTCWindow
                                             ' The header is keyed through the window that matches
                                             ' this form's interface. Any other number keys
                                             ' nothing.
-                                            MainEntryWindow.SendInfo(AlleRelCommon.AgainButton, t)
+                                            EntryWindow.SendInfo(AlleRelCommon.AgainButton, t)
                                         Case 2
                                             AlleRelCommon.SO2RWindow.SendInfo(AlleRelCommon.AgainButton, t)
 

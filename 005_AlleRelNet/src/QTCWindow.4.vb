@@ -234,7 +234,7 @@ Partial Public Class QTCWindow
                                 focusWindow = Station.FocusWindowNr
                                 Select Case focusWindow
                                     Case 1
-                                        MainEntryWindow.SendRTTY("{TX}" & strSaveQTC & "{RX}", "", 0)
+                                        EntryWindow.SendRTTY("{TX}" & strSaveQTC & "{RX}", "", 0)
                                     Case 2
                                         SO2RWindow.SendRTTY("{TX}" & strSaveQTC & "{RX}", "", 0)
                                 End Select
@@ -259,7 +259,7 @@ Partial Public Class QTCWindow
                                 TuMsg = StringSubstitutions(TuMsg)
                                 Select Case MyInterfacenr
                                     Case 1
-                                        MainEntryWindow.SendInfo(AgainButton, TuMsg)
+                                        EntryWindow.SendInfo(AgainButton, TuMsg)
                                     Case 2
                                         SO2RWindow.SendInfo(AgainButton, TuMsg)
                                 End Select
@@ -273,7 +273,7 @@ Partial Public Class QTCWindow
                                 If UseVoiceMsgs Then
                                     Select Case MyInterfacenr
                                         Case 1
-                                            MainEntryWindow.SendInfo(AgainButton, QtcTUString)
+                                            EntryWindow.SendInfo(AgainButton, QtcTUString)
                                         Case 2
                                             SO2RWindow.SendInfo(AgainButton, QtcTUString)
                                     End Select
@@ -346,7 +346,7 @@ Partial Public Class QTCWindow
                             SaveQTCold(ct, SQTCCall, Me)
                             Select Case Station.FocusWindowNr
                                 Case 1
-                                    MainEntryWindow.SendRTTY("{TX}" & strSSaveQTC & "{RX}", "", 0)
+                                    EntryWindow.SendRTTY("{TX}" & strSSaveQTC & "{RX}", "", 0)
                                 Case 2
                                     SO2RWindow.SendRTTY("{TX}" & strSSaveQTC & "{RX}", "", 0)
                             End Select
@@ -359,7 +359,7 @@ Partial Public Class QTCWindow
                                 Else
                                     Select Case MyInterfacenr
                                         Case 1
-                                            MainEntryWindow.SendInfo(AgainButton, CWTuMsg.Text)
+                                            EntryWindow.SendInfo(AgainButton, CWTuMsg.Text)
                                         Case 2
                                             SO2RWindow.SendInfo(AgainButton, CWTuMsg.Text)
                                     End Select
@@ -371,7 +371,7 @@ Partial Public Class QTCWindow
                             If UseVoiceMsgs Then
                                 Select Case MyInterfacenr
                                     Case 1
-                                        MainEntryWindow.SendInfo(AgainButton, QtcTUString)
+                                        EntryWindow.SendInfo(AgainButton, QtcTUString)
                                     Case 2
                                         SO2RWindow.SendInfo(AgainButton, QtcTUString)
                                 End Select

@@ -7,8 +7,9 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' The logger as a new user starts it, once per test run: a fresh user folder, then the main entry
-''' window made and run on its own thread as My.Application does (its constructor writes the user
-''' files and makes the program-wide objects, its Load opens the databases and picks the contest).
+''' window, the form's default instance, made and run on its own thread as My.Application does (its
+''' constructor writes the user files and makes the program-wide objects, its Load opens the
+''' databases and picks the contest).
 ''' The station's call is given before Load, as the station dialog would. The message boxes the
 ''' program shows on its UI thread (a fresh start reports and offers the country file import) are
 ''' answered as a user pressing Enter would.
@@ -30,7 +31,7 @@ Public NotInheritable Class StartedLogger
                             Dim answerer As New System.Windows.Forms.Timer With {.Interval = 100}
                             AddHandler answerer.Tick, AddressOf AnswerDialogs
                             answerer.Start()
-                            Window = New EntryWindow
+                            Window = Global.My.MyProject.Forms.EntryWindow
                             Station.MyCall = "N1TST"
                             AddHandler Window.Shown, Sub() shown.Set()
                             Application.Run(Window)

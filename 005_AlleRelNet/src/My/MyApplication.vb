@@ -23,7 +23,8 @@ Namespace My
             If Global.AlleRel.Net.CommandLineArguments.TryGetCommandLineArgumentValue("UserDir", userDir) AndAlso userDir.Trim.Length > 0 Then
                 Global.NorveNix.FilePathManagerBase.PathRoot = userDir.Trim
             End If
-            Me.MainForm = New Global.AlleRel.Net.EntryWindow
+            ' The default instance, which the code reaches by the class name (EntryWindow.SendInfo, ...).
+            Me.MainForm = Global.AlleRel.Net.EntryWindow
             ' The entry window has made the program-wide objects; an expired program ends here.
             If Global.AlleRel.Net.AlleRelCommon.Utility.IsProgramTooOld() Then End
         End Sub
