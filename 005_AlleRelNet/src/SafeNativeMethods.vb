@@ -61,8 +61,17 @@ Friend NotInheritable Class SafeNativeMethods
     Public Shared Function SetWindowPos(ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As UInteger) As <MarshalAs(UnmanagedType.Bool)> Boolean
     End Function
 
-    <DllImport("user32.dll")>
-    Public Shared Function ShowWindow(ByVal hWnd As IntPtr, ByVal nCmdShow As SHOW_WINDOW) As <MarshalAs(UnmanagedType.Bool)> Boolean
+    <DllImport("user32.dll", EntryPoint:="ShowWindow")>
+    Private Shared Function NativeShowWindow(ByVal hWnd As IntPtr, ByVal nCmdShow As SHOW_WINDOW) As <MarshalAs(UnmanagedType.Bool)> Boolean
+    End Function
+
+    ''' <summary>Minimizes or restores a window; does nothing where the system has no such call.</summary>
+    Public Shared Function ShowWindow(ByVal hWnd As IntPtr, ByVal nCmdShow As SHOW_WINDOW) As Boolean
+        Try
+            Return NativeShowWindow(hWnd, nCmdShow)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            Return False
+        End Try
     End Function
 
     <DllImport("user32.dll", EntryPoint:="GetWindowRect")>
@@ -250,12 +259,30 @@ Friend NotInheritable Class SafeNativeMethods
 
 #Region "winmm"
 
-    <DllImport("winmm.dll")>
-    Public Shared Function waveOutGetNumDevs() As UInteger
+    <DllImport("winmm.dll", EntryPoint:="waveOutGetNumDevs")>
+    Private Shared Function NativeWaveOutGetNumDevs() As UInteger
     End Function
 
-    <DllImport("winmm.dll")>
+    <DllImport("winmm.dll", EntryPoint:="waveInGetNumDevs")>
+    Private Shared Function NativeWaveInGetNumDevs() As UInteger
+    End Function
+
+    ''' <summary>The number of sound output devices; none where the system has no winmm.</summary>
+    Public Shared Function waveOutGetNumDevs() As UInteger
+        Try
+            Return NativeWaveOutGetNumDevs()
+        Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
+            Return 0
+        End Try
+    End Function
+
+    ''' <summary>The number of sound input devices; none where the system has no winmm.</summary>
     Public Shared Function waveInGetNumDevs() As UInteger
+        Try
+            Return NativeWaveInGetNumDevs()
+        Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
+            Return 0
+        End Try
     End Function
 
 #End Region

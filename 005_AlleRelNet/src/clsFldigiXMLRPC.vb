@@ -824,7 +824,12 @@ L0:
 
     Public Sub nReleaseRigControl()
 
-        m_FLDIGI.Rig_Release_Control()
+        ' Debian's fldigi (4.1) has no rig.release_control and answers with a fault: there is no
+        ' control to give back, and the engine is still closed after it.
+        Try
+            m_FLDIGI.Rig_Release_Control()
+        Catch ex As InvalidOperationException
+        End Try
 
     End Sub
 
