@@ -42,12 +42,6 @@ Partial Public Class Contact
             Try
                 ToRow = True
 
-                ' A dupe is saved with 0 points. With NoLookup the dupe check is skipped.
-                If NoLookup = False Then
-                    If IsDupe() Then
-                        Points = 0
-                    End If
-                End If
                 ' BeginTransaction is paired with CommitTransaction and RollbackTransaction
                 ' further down. Both of those are also skipped when PartOfBulkUpdate is set.
                 If PartOfBulkUpdate = False Then
@@ -101,7 +95,6 @@ Partial Public Class Contact
                 AddSqlParam(sqlParams, "@CK", DbType.Byte, CK)
                 AddSqlParam(sqlParams, "@ZN", DbType.Byte, ZN)
                 AddSqlParam(sqlParams, "@SentNr", DbType.Int32, SentNR)
-                AddSqlParam(sqlParams, "@Points", DbType.Int32, Points)
                 Select Case Exchange1
                     Case "RQTC", "SQTC"
                         'Old RQTCs from an old log imported into a live log at the contest
@@ -135,6 +128,14 @@ Partial Public Class Contact
                             IsMultiplier3 = -1 * CShort(IsMultiplierThree(Me))
                         End If
                 End Select
+                ' A dupe is saved with 0 points. With NoLookup the dupe check is skipped. It follows the
+                ' multiplier flags, as the rescore does, since IsDupe's workable test reads them.
+                If NoLookup = False Then
+                    If IsDupe() Then
+                        Points = 0
+                    End If
+                End If
+                AddSqlParam(sqlParams, "@Points", DbType.Int32, Points)
                 AddSqlParam(sqlParams, "@IsMultiplier1", DbType.Byte, IsMultiplier1)
                 AddSqlParam(sqlParams, "@Ismultiplier2", DbType.Int32, IsMultiplier2)
                 AddSqlParam(sqlParams, "@Ismultiplier3", DbType.Int32, IsMultiplier3)

@@ -172,6 +172,22 @@ Public Class ViewJobsTests
     End Sub
 
     <Fact>
+    Public Sub AnOwnCountryContactThatIsANewMultiplierIsStoredWorkableAsARescoreStoresIt()
+        InContest("CQWWCW", Sub(nr)
+                                ' From the US in CQ WW the own country is workable only as a new multiplier ("N" when not).
+                                LogCall("W1VWX", "CQZoneText=5")
+                                LogCall("W1VWY", "CQZoneText=5")
+                                Dim types As Func(Of String) = Function() CStr(Scalar("Select group_concat(trim(ContactType), ',') from (Select ContactType from DXLog where ContestNR = @NR order by TS)", nr))
+                                Assert.Equal(",N", types())
+                                logger.OnUi(Sub()
+                                                logger.MenuItem("mnu_ToolsRescoreContest").PerformClick()
+                                                WaitForRescore()
+                                            End Sub)
+                                Assert.Equal(",N", types())
+                            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheCallGivenInTheStationDialogIsTheOwnCountryOfTheScores()
         Dim myCall As String = Station.MyCall
         ' A first start reads the country file before the station has a call.
