@@ -314,6 +314,9 @@ Partial Public Class Log
         aNIMB = New NonIntrusiveMsgBox(Me, 0, 10000, False)
         RowBorderDecor = New RowBorderDecoration()
         InitializeComponent()
+        ' Mono lays out no docked control of a form that sizes itself, so the grids would keep their
+        ' first size when the window is enlarged.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then AutoSize = False
         mnu_Tools.Renderer = New SharedCode.MyRenderer()
     End Sub
 
