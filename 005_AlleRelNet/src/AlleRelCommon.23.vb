@@ -53,8 +53,10 @@ Partial Module AlleRelCommon
             Case &H83 ' WM_NCCALCSIZE
                 ' A nonzero wParam with a zero result makes the client area cover the whole
                 ' window, so no standard frame or caption is reserved. A zero wParam falls through
-                ' to default handling.
-                If m.WParam <> Nothing Then
+                ' to default handling. Mono makes the X window smaller than the form by the frame it
+                ' leaves to the window manager, so there the client area keeps Mono's own size; a
+                ' whole-window one would reach past the window's edges and cut off its bottom row.
+                If m.WParam <> Nothing AndAlso Type.GetType("Mono.Runtime") Is Nothing Then
                     m.Result = System.IntPtr.Zero
                     Return True
                 End If
