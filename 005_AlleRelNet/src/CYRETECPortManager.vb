@@ -172,8 +172,11 @@ Friend Class CYRETECPortManager
         Return Find(Function(p) p.IsRadioPort() AndAlso p.AssociatedRadioNr = radioNr)
     End Function
 
-    Public Function RadioPortNumber(ByVal radioNr As Integer) As CYRETECPort
-        Return RadioPortFor(radioNr)
+    ''' <summary>The n-th radio port in the list (1 the first), whichever radio it serves.</summary>
+    Public Function RadioPortNumber(ByVal n As Integer) As CYRETECPort
+        SyncLock Ports.SyncRoot
+            Return Ports.Cast(Of CYRETECPort).Where(Function(p) p.IsRadioPort()).ElementAtOrDefault(n - 1)
+        End SyncLock
     End Function
 
     ''' <summary>The COM port set for a radio, whether or not a radio type is chosen for it.</summary>

@@ -421,6 +421,7 @@ Partial Friend Class Configurer
 
     Sub EnableControls()
 
+        SetUpSO2RMenus()
         SyncLock newCYRETECPorts.Ports.SyncRoot
             For Each Port As CYRETECPort In newCYRETECPorts.Ports
                 With Port

@@ -246,6 +246,38 @@ Public Class EntryJobsTests
     End Sub
 
     <Fact>
+    Public Sub ASecondRadioPortChosenInTheConfigurerServesRadio2()
+        ' Rows 7 and 8: the CW interface keeps a port bound to its COM port for the session, and the other tests use ports 1 and 2.
+        Try
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("ComPortNum7", 45)
+                            SaveCYRETECSetting("ComPortNum8", 46)
+                            CYRETECPorts.GetSettings()
+                            Dim cfg As New Configurer
+                            cfg.Show(w)
+                            For Each row As String In {"Radio 7", "Radio 8"}
+                                Dim radio As ComboBox = cfg.Frame1.Controls.OfType(Of ComboBox).Single(Function(c) c.AccessibleName = row)
+                                radio.SelectedIndex = radio.FindStringExact("Kenwood")
+                            Next
+                            cfg.cmdOk.PerformClick()
+                            Assert.True(cfg.IsDisposed, "the Configurer refused two radio ports")
+                            CYRETECPorts.GetSettings()
+                        End Sub)
+            Assert.Equal((45, 46), logger.OnUi(Function() (CInt(CYRETECPorts.RadioPortFor(1).ComPortNum), CInt(CYRETECPorts.RadioPortFor(2).ComPortNum))))
+        Finally
+            logger.OnUi(Sub()
+                            For Each n As Integer In {7, 8}
+                                SaveCYRETECSetting("ComPortNum" & n, 0)
+                                SaveCYRETECSetting("RadioType" & n, 0)
+                                SaveCYRETECSetting("RadioName" & n, "Manual")
+                                SaveCYRETECSetting("AssociatedRadioNr" & n, 1)
+                            Next
+                            CYRETECPorts.GetSettings()
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MarkAndStorePutTheFrequencyAndTheCallOnTheBandmap()
         Dim spotAt = Function(prefix As String) PacketManager.AllSpots().FirstOrDefault(Function(ps) ps.CallSign.StartsWith(prefix) AndAlso ps.Freq = Station.ActiveRadio.Frequency)
         Try
