@@ -138,6 +138,8 @@ Partial Module AlleRelCommon
             Database_Initialize()
             LoadBands()
             ReadSettings()
+            ' The station's call is the operator (and names the operator's settings file) until Ctrl+O names another.
+            CurrentOperator = Station.MyCall
             ' The skin last chosen in the skins editor.
             Dim skin As String = GetCYRETECSetting("Skin", "")
             If IsFilePathValid(skin) Then
