@@ -1595,7 +1595,7 @@ Partial Public Class EntryWindow
         Return ""
     End Function
 
-    ''' <summary>The contest dialog (new or existing log of this database, as the caller set it up).</summary>
+    ''' <summary>The contest dialog (new or existing log of this database, as the caller set it up); then the function keys and files it associates are read.</summary>
     Private Sub SelectNewOrExistingContest()
         Try
             IsResetRadios = True
@@ -1605,6 +1605,7 @@ Partial Public Class EntryWindow
             End If
             mnu_EditWipe_Click(mnu_EditWipe, New EventArgs)
             LogTypeSelectionDialog.ShowDialog(Me)
+            LoadFunctionKeysAndFiles(True)
             LoadRecentContests()
             SetFocusMain(True)
         Catch ex As Exception
