@@ -62,7 +62,12 @@ Public Class UDPClass
                         CWIFMain.AddAPort(hardware)
                         mgr = PortManager.ForHardware(hardware)
                     End If
-                    If mgr IsNot Nothing Then mgr.PortNum = portNumber
+                    If mgr IsNot Nothing Then
+                        ' A port number moved to another hardware port leaves the one it had.
+                        Dim old As PortManager = PortManager.ForPortNum(portNumber)
+                        If old IsNot Nothing AndAlso old IsNot mgr Then old.PortNum = 0
+                        mgr.PortNum = portNumber
+                    End If
                 Case "Data"
                     ' Data names its port by the COM number (CYRETECComm.Output's prefix).
                     Dim mgr As PortManager = PortManager.ForHardware(portNumber)
