@@ -208,6 +208,9 @@ Partial Friend Class Configurer
             SetCheckBoxVar(FixedDirectionalAutoSelect, .IsFixedDirectionalAutoSelect, "IsFixedDirectionalAutoSelect")
             SetCheckBoxVar(DisplayMyRotors, AlleRelCommon.IsDisplayMyRotors, "Display My Rotors")
             SetCheckBoxVar(DisplayNetworkRotors, AlleRelCommon.IsDisplayNetworkRotors, "Display All Rotors")
+            ' The Antennas grid: its rows, and the antenna map the radios read them through.
+            WriteAntCRUD()
+            AlleRelCommon.AntennaMapper.init()
 
             SetCheckBoxVar(BroadcastScoreCheckBox, .IsBroadcastScoreUDP, "IsBroadcastScoreUDP")
             SaveCYRETECSetting("BroadcastScoreAddr", BroadcastScoreTextbox.Text.Trim)
