@@ -195,9 +195,9 @@ Public Class ConfigJobsTests
                         w.ToolStripStatusLabel1.Text = "-"
                         w.mnu_HelpDownloadManual.PerformClick()
                     End Sub)
-        ' The download's failure is reported in the status bar.
-        Assert.True(logger.WaitFor(Function() w.ToolStripStatusLabel1.Text <> "-"), "the download did not end")
-        Assert.False(File.Exists(manual))
+        ' The download's failure is reported in the status bar once the begun file is deleted (another
+        ' status may come first).
+        Assert.True(logger.WaitFor(Function() w.ToolStripStatusLabel1.Text <> "-" AndAlso Not File.Exists(manual)), "the download left its file")
     End Sub
 
     <Fact>
