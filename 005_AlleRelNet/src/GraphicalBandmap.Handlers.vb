@@ -219,7 +219,9 @@ Partial Public Class GraphicalBandmap
         If Not IsFormLoaded OrElse WindowState = FormWindowState.Minimized Then Exit Sub
         Try
             FrameRadio1.Width = ClientSize.Width
-            Dim freqWidth As Integer = If(Freqlbl.Count > 0, Freqlbl(0).Width, _FreqLbl_0.Width + 10)
+            ' The labels' width that FixFrequencyWidths gives them (an AutoSize label keeps its text's
+            ' width whatever width is set, and label 0 has no text yet on the first paint).
+            Dim freqWidth As Integer = Math.Max(_FreqLbl_0.Width + 10, If(Freqlbl.Count > 0, Freqlbl(0).Width, 0))
             Line1X1 = freqWidth + 20
             Line1Y1 = FrameRadio1.Top + FrameRadio1.Height + 10
             Line1.X1 = Line1X1

@@ -560,6 +560,9 @@ Namespace AlleRel.Net
                     mCol.Clear()
                     Me.listener.Stop()
                 End SyncLock
+            Catch ex As ThreadAbortException
+                ' The program is ending while the server thread closes too: Mono aborts background
+                ' threads at the end (Windows ends them without an exception), nothing to report.
             Catch ex As Exception
                 HandleError(ex)
             Finally

@@ -213,7 +213,9 @@ Partial Class TelnetClient
                     b.Text = CStr(NullsOk(r("abbreviation")))
                     b.Tag = CStr(NullsOk(r("key")))
                     b.Dock = DockStyle.Fill
-                    b.Margin = New Padding(1)
+                    ' Under Mono the whole cell: Mono draws no text on a button lower than its font's
+                    ' line and border need (Windows clips the text), and a two-row cell is just enough.
+                    b.Margin = New Padding(If(Type.GetType("Mono.Runtime") Is Nothing, 1, 0))
                     ToolTip1.SetToolTip(b, CStr(b.Tag))
                     AddHandler b.Click, AddressOf TelnetButton_Click
                     BtnCollection.AddExistingBox(b)
