@@ -32,6 +32,7 @@ Public Class StationDialog
     Private Sub OKButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OKButton.Click
         Try
             Dim oldGrid As String = Station.GridSquare
+            Dim oldCall As String = Station.MyCall
             For i As Integer = 0 To Boxes.Count - 1
                 Dim name As String = Fields(i, 0)
                 Dim text As String = Trim(Boxes(i).Text)
@@ -47,6 +48,8 @@ Public Class StationDialog
             End If
             Station.ToRow()
             Station.InitCountry()
+            ' The station's call stays the operator until Ctrl+O names another (a first start has neither).
+            If CurrentOperator = oldCall Then CurrentOperator = Station.MyCall
             DialogResult = DialogResult.OK
             Close()
         Catch ex As Exception
