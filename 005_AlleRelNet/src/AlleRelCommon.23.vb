@@ -83,9 +83,12 @@ Partial Module AlleRelCommon
                     Return True
                 End If
             Case &H85 ' WM_NCPAINT
-                m.Result = System.IntPtr.Zero
-                ' Prevent default window paint
-                Return True
+                ' Prevent default window paint. Mono draws no frame here, and a window whose
+                ' WM_NCPAINT skips its default handling gets no WM_PAINT after its first there.
+                If Type.GetType("Mono.Runtime") Is Nothing Then
+                    m.Result = System.IntPtr.Zero
+                    Return True
+                End If
             ' A nonzero wParam means the window is becoming active. Returning 1 lets the
             ' activation change go ahead without default frame drawing.
             Case &H86 ' WM_NCACTIVATE
