@@ -111,7 +111,7 @@ Partial Module AlleRelCommon
     Public MainEntryWindow As EntryWindow
 
 
-    Public ResetDupesTime As Date
+    Public ResetDupesTime As Date = #1/1/1900#
     Public TourDurationMin As Integer
     Public LastSpotReceived As Long
     Public Const TotalBandIndex As Integer = 31        '27 HF bands + 1 WARC + 3 VHF bands
