@@ -229,6 +229,9 @@ Partial Public Class EntryWindow
             RunBoxClick()
             DeleteCQIfNecessary()
             CallSign.Focus()
+        ElseIf Type.GetType("Mono.Runtime") IsNot Nothing Then
+            ' Mono's click turns a radio button over even with AutoCheck off; the mode stays, so does its button.
+            btnRun.Checked = True
         End If
     End Sub
 
@@ -250,6 +253,8 @@ Partial Public Class EntryWindow
             RunBoxClick()
             DeleteCQIfNecessary()
             CallSign.Focus()
+        ElseIf Type.GetType("Mono.Runtime") IsNot Nothing Then
+            btnSP.Checked = True
         End If
     End Sub
 

@@ -386,6 +386,9 @@ Partial Public Class EntryWindow
             ' ...\app.exe it is the ...\ folder part.
             SharedCode.AppPath = New System.IO.FileInfo(Application.ExecutablePath).DirectoryName
             InitializeComponent()
+            ' Mono can't shrink a control's X window to nothing: the window, sized to its rows, leaves the
+            ' run box no height, and the size Mono reports back re-anchors it, so it grew over the keys.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then RunBox.Anchor = AnchorStyles.Top Or AnchorStyles.Left
         Catch ex As Exception
             ' Any failure before or during InitializeComponent shows the full exception text. End
             ' then stops the application at once, because the rest of the constructor uses
