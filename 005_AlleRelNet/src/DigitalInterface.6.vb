@@ -455,14 +455,7 @@ Partial Public Class DigitalInterface
             ' the setup wizard of its first start).
             sSleep(1000)
 
-            Do
-                Try
-                    Fldigi1.sGetVersion()
-                    Exit Do
-                Catch ex As System.Net.WebException When fldigiProcess IsNot Nothing AndAlso Not fldigiProcess.HasExited
-                    sSleep(250)
-                End Try
-            Loop
+            Fldigi1.sGetVersionOnceUp(fldigiProcess)
 
             'Get window handle of the Fldigi Engine
             While FldigiHwnd = 0 'Get window handle first

@@ -247,16 +247,7 @@ Partial Public Class DigitalMultiRXWindow
             Dim fldigiProcess As Process = Process.Start(psi)
             FldigiLoaded = True
 
-            ' Fldigi serves XML-RPC once it is up (after the setup wizard of its first start): the
-            ' first request is made again while it runs and does not answer yet.
-            Do
-                Try
-                    Fldigi1.sGetVersion()
-                    Exit Do
-                Catch ex As System.Net.WebException When fldigiProcess IsNot Nothing AndAlso Not fldigiProcess.HasExited
-                    CW.sSleep(250)
-                End Try
-            Loop
+            Fldigi1.sGetVersionOnceUp(fldigiProcess)
 
             Dim FldigiWindow As String = ""
             If ReaderMode Then

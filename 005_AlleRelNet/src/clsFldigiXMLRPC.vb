@@ -51,6 +51,20 @@ Public Class clsFldigiXMLRPC
 
     End Function
 
+    ''' <summary>
+    ''' The version, asked again while the Fldigi started as fldigiProcess runs and does not answer
+    ''' yet (it serves XML-RPC once it is up, after the setup wizard of its first start).
+    ''' </summary>
+    Public Function sGetVersionOnceUp(ByVal fldigiProcess As Process) As String
+        Do
+            Try
+                Return sGetVersion()
+            Catch ex As System.Net.WebException When fldigiProcess IsNot Nothing AndAlso Not fldigiProcess.HasExited
+                CW.sSleep(250)
+            End Try
+        Loop
+    End Function
+
     Public Function sGetNameVersion() As String
 
         sGetNameVersion = m_FLDIGI.Fldigi_Name_Version()
