@@ -132,11 +132,14 @@ Partial Public Class EntryWindow
             If UBound(strArr) = -1 Then Exit Function
 
             ctllocobj = CallSign
-            ' Only non-empty tokens advance to the next tab control, so repeated spaces do not
-            ' skip a field.
+            Dim boxNr As Integer = 0
+            ' Only non-empty tokens advance to the next box shown in the exchange frame (ctllocs:
+            ' their indexes in its controls, in the contest's order), so repeated spaces do not
+            ' skip a field; words past the last box stay with it.
             For I As Short = 0 To UBound(strArr)
                 If Len(strArr(I)) > 0 Then
-                    ctllocobj = NextAnyTab(ctllocobj)
+                    If boxNr <= UBound(ctllocs) Then ctllocobj = DXLOGFrame.Controls(ctllocs(boxNr))
+                    boxNr += 1
                     If Not IsNotObject(ctllocobj) Then
                         sReturn = sReturn & AdjustedText(strArr(I), ctllocobj)
                     End If
@@ -151,6 +154,10 @@ Partial Public Class EntryWindow
 
     Private Function AdjustedText(ByRef aString As String, ByRef aCtl As Control)
         AdjustedText = aString
+        ' Spaces after the word fill its box's width and the 4-pixel gap, so the next word of the
+        ' frame's caption starts over the next box.
+        Dim spaceWidth As Integer = Math.Max(1, TextRenderer.MeasureText("a a", DXLOGFrame.Font).Width - TextRenderer.MeasureText("aa", DXLOGFrame.Font).Width)
+        AdjustedText = aString & Space(Math.Max(1, CInt((aCtl.Width + 4 - TextRenderer.MeasureText(aString, DXLOGFrame.Font, Size.Empty, TextFormatFlags.NoPadding).Width) / spaceWidth)))
 
     End Function
 

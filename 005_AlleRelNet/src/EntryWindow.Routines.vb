@@ -1221,8 +1221,9 @@ Partial Public Class EntryWindow
 
     ''' <summary>
     ''' The exchange boxes of the contest (its EntryWindowInfo, in that order) are shown side by
-    ''' side in the exchange frame, each under its label and as wide as the contest asks; the other
-    ''' boxes are hidden. Alt+- adds the grid square box.
+    ''' side in the exchange frame, as wide as the contest asks, under the frame's caption: the
+    ''' contest's words, each over its box (AdjustedFrameText); the other boxes and the exchange
+    ''' labels are hidden. Alt+- adds the grid square box.
     ''' </summary>
     Private Sub ShowEntryControls()
         If Station Is Nothing OrElse Station.CurrentContest Is Nothing Then Exit Sub
@@ -1237,7 +1238,7 @@ Partial Public Class EntryWindow
         Dim charWidth As Integer = Math.Max(6, TextRenderer.MeasureText("0", CallSign.Font).Width)
         Dim labelHeight As Integer = DXLOGFrame.Font.Height
         Dim x As Integer = 6
-        Dim labelIndex As Integer = 0
+        Dim ctllocs As New List(Of Short)
         shownEntryBoxes.Clear()
         For Each box As TextBox In EntryTextBoxes()
             If shown.Any(Function(s) s.Key Is box) Then shownEntryBoxes.Add(box) Else box.Visible = False
@@ -1248,21 +1249,14 @@ Partial Public Class EntryWindow
         For Each s As KeyValuePair(Of TextBox, Integer) In shown
             Dim box As TextBox = s.Key
             Dim boxWidth As Integer = Math.Max(3 * charWidth, CInt(s.Value / 100 * charWidth))
-            box.SetBounds(x, 14 + labelHeight, boxWidth, box.Height)
+            box.SetBounds(x, labelHeight + 2, boxWidth, box.Height)
             box.Visible = True
-            If labelIndex < Exchlabelcoll.Count Then
-                Dim lbl As Label = Exchlabelcoll(labelIndex)
-                lbl.Text = If(String.IsNullOrEmpty(box.AccessibleName), box.Name, box.AccessibleName)
-                lbl.AutoSize = False
-                lbl.SetBounds(x, 12, boxWidth, labelHeight)
-                lbl.Visible = True
-                labelIndex += 1
-            End If
+            ctllocs.Add(CShort(DXLOGFrame.Controls.IndexOf(box)))
             x += boxWidth + 4
         Next
         DXLOGFrame.Width = Math.Max(x + 2, 60)
-        DXLOGFrame.Height = 14 + labelHeight + CallSign.Height + 6
-        CType(DXLOGFrame, GroupBox).Text = Station.CurrentContest.FrameText()
+        DXLOGFrame.Height = labelHeight + 2 + CallSign.Height + 6
+        CType(DXLOGFrame, GroupBox).Text = AdjustedFrameText(ctllocs.ToArray())
         CallSign.Width = Math.Max(12 * charWidth, CallSign.Width)
         CalFrame.Width = CallSign.Width + 8
         CalFrame.Height = CallSign.Height + 10
