@@ -121,4 +121,23 @@ Public Class EntryWindowTests
             RemoveHandler AppStyles.ColorsChanged, counter
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TheExchangeFrameShowsTheContestsWordsOnceEachOverItsBox()
+        logger.OnUi(Sub()
+                        ' The DX log: its words are the frame's one caption line, no exchange label shows.
+                        Dim caption As String = w.DXLOGFrame.Text
+                        Dim words As String() = caption.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+                        Assert.Equal({"Snt", "Rcv", "Name", "Comment"}, words)
+                        Assert.DoesNotContain(w.DXLOGFrame.Controls.OfType(Of Label)(), Function(l) l.Visible)
+                        Dim boxes As TextBox() = {w.SNTText, w.RCVText, w.NameText, w.CommentText}
+                        For i As Integer = 0 To 3
+                            ' Each word starts within a few pixels of its box's left edge, under the caption.
+                            Dim upTo As String = caption.Substring(0, caption.IndexOf(words(i), StringComparison.Ordinal)) & words(i)
+                            Dim at As Integer = 6 + TextRenderer.MeasureText(upTo, w.DXLOGFrame.Font).Width - TextRenderer.MeasureText(words(i), w.DXLOGFrame.Font).Width
+                            Assert.InRange(at, boxes(i).Left - 8, boxes(i).Left + 8)
+                            Assert.True(boxes(i).Top >= w.DXLOGFrame.Font.Height)
+                        Next
+                    End Sub)
+    End Sub
 End Class
