@@ -211,6 +211,9 @@ Partial Friend Class Configurer
             ' The Antennas grid: its rows, and the antenna map the radios read them through.
             WriteAntCRUD()
             AlleRelCommon.AntennaMapper.init()
+            ' Each radio picks its antenna for its current band from the new map, as a band change does.
+            AlleRelCommon.Station.RadioFor(1).setLPTPort(True)
+            AlleRelCommon.Station.RadioFor(2).setLPTPort(True)
 
             SetCheckBoxVar(BroadcastScoreCheckBox, .IsBroadcastScoreUDP, "IsBroadcastScoreUDP")
             SaveCYRETECSetting("BroadcastScoreAddr", BroadcastScoreTextbox.Text.Trim)

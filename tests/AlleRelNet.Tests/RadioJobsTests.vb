@@ -104,6 +104,30 @@ Public Class RadioJobsTests
     End Sub
 
     <Fact>
+    Public Sub AnAntennaRowSavedByTheConfigurersOkIsTheRadiosAntennaWithoutABandChange()
+        ' The Antennas grid's row 40 filled (or emptied again) and the Configurer closed with OK.
+        Dim okWith = Sub(antenna As String, bands As String)
+                         logger.OnUi(Sub()
+                                         Dim cfg As New Configurer
+                                         cfg.Show(w)
+                                         Dim row As DataRow = DirectCast(cfg.AntennaDataGridView.DataSource, DataTable).Select("Code = 40")(0)
+                                         row("Antenna") = antenna
+                                         row("Bands") = bands
+                                         cfg.cmdOk.PerformClick()
+                                     End Sub)
+                     End Sub
+        Dim freq As Double = logger.OnUi(Function() Station.leftRadio.Frequency)
+        Try
+            logger.OnUi(Sub() Station.leftRadio.SetFrequency(14025, False, False, False, True))
+            okWith("Tri", "14 21 28")
+            Assert.Equal(40S, logger.OnUi(Function() Station.leftRadio.AntennaCode))
+        Finally
+            okWith("", "")
+            logger.OnUi(Sub() Station.leftRadio.SetFrequency(freq, False, False, False, True))
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RotorBoxesTickedInTheConfigurerAreReadBackAtTheNextStart()
         ' The rotor program runs (its settings in the test's user folder), so the OK that starts it finds it running.
         Dim start As New ProcessStartInfo(RepoFile("003_MelviLorNet/src/bin/Debug/net48/MelviLor.Net.exe")) With {.UseShellExecute = False}
