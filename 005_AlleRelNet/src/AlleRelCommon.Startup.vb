@@ -192,6 +192,11 @@ Partial Module AlleRelCommon
                 dx.PowerCategory = "HIGH"
                 dx.ModeCategory = "MIXED"
                 dx.OverlayCategory = "N/A"
+                ' The new-contest defaults of the Open Log dialog, which refuses these empty.
+                dx.TransmitterCategory = "ONE"
+                dx.StationCategory = "FIXED"
+                dx.AssistedCategory = "ASSISTED"
+                dx.TimeCategory = "N/A"
                 dx.Operators = Station.MyCall
                 dx.ToRow()
                 contestName = dx.ContestName

@@ -50,6 +50,10 @@ Public Class StationDialog
             Station.InitCountry()
             ' The station's call stays the operator until Ctrl+O names another (a first start has neither).
             If CurrentOperator = oldCall Then CurrentOperator = Station.MyCall
+            ' The log made before the station had a call (the first start's) takes it as its operators.
+            With Station.CurrentContestInstance
+                If Len(.Operators) = 0 Then .Operators = Station.MyCall : .ToRow()
+            End With
             DialogResult = DialogResult.OK
             Close()
         Catch ex As Exception

@@ -79,6 +79,33 @@ Public Class ConfigJobsTests
     End Sub
 
     <Fact>
+    Public Sub StationDialogGivesALogWithoutOperatorsTheStationsCall()
+        ' The first start makes its log before the station dialog asks for the call.
+        Dim ci As ContestInstance = Station.CurrentContestInstance
+        Dim oldOps As String = ci.Operators
+        Try
+            logger.OnUi(Sub()
+                            ci.Operators = ""
+                            ci.ToRow()
+                            Dim dlg As New StationDialog
+                            dlg.Show(w)
+                            dlg.OKButton.PerformClick()
+                        End Sub)
+            Dim ops As String = logger.OnUi(Function()
+                                                Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery("Select Operators from ContestInstance where ContestNR = @NR", New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", CInt(ci.ContestNR))})
+                                                    Return If(rdr.Read(), CStr(rdr(0)), Nothing)
+                                                End Using
+                                            End Function)
+            Assert.Equal(Station.MyCall, ops)
+        Finally
+            logger.OnUi(Sub()
+                            ci.Operators = oldOps
+                            ci.ToRow()
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FunctionKeyEditorSavesTheSetIntoTheContestsMcFile()
         Dim mcFile As String = logger.OnUi(Function() GetAddNameOfFile(0))
         Dim oldText As String = File.ReadAllText(mcFile)
