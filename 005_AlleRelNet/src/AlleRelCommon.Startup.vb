@@ -44,6 +44,7 @@ Partial Module AlleRelCommon
             LogWindowContacts = New LogContactManager
             LogWindowDupes = New DupeContactManager
             DBSupport.Calls = New HashSet(Of String)
+            WorldMapFname = IO.Path.Combine(FilePathMgr.FolderPathUserSupportFiles, "WorldLoRes.png")
             AntennaMapper = New AntennaMap
             AntennaMapper.init()
             RotorFormMgr = New RotorFormManager

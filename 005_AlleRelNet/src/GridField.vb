@@ -551,7 +551,7 @@ Namespace AlleRel.Net
                         ' A file of 300000 bytes or less is taken as a failed download, and the
                         ' user is told to delete it so it downloads again.
                         If f.Length > 300000 Then
-                            .BackgroundImage = Image.FromFile(SharedCode.FilePathMgr.FolderPathUserSupportFiles & "\WorldLoRes.png")
+                            .BackgroundImage = Image.FromFile(WorldMapFname)
                             .BackgroundImageLayout = ImageLayout.Stretch
                         Else
                             ShowMessage(WorldMapFname & " did not download correctly.  Check for working internet connection, delete the file and reopen Mult Field window.")

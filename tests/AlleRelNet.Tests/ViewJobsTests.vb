@@ -459,4 +459,26 @@ Public Class ViewJobsTests
                                End Try
                            End Sub)
     End Sub
+
+    <Fact>
+    Public Sub GridFieldShowsTheWorldMapPutInTheUserFolder()
+        ' A map of over 300000 bytes, as the download writes it (noise, so that its PNG stays that big).
+        Dim map As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserSupportFiles, "WorldLoRes.png")
+        Dim rnd As New Random(1)
+        Using bmp As New Drawing.Bitmap(600, 400)
+            For x As Integer = 0 To 599
+                For y As Integer = 0 To 399
+                    bmp.SetPixel(x, y, Drawing.Color.FromArgb(rnd.Next(256), rnd.Next(256), rnd.Next(256)))
+                Next
+            Next
+            bmp.Save(map, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim field As GridField = Opened(Of GridField)("GridFieldMapMenuItem")
+        Try
+            Assert.True(logger.WaitFor(Function() field.Panels.Length > 0 AndAlso field.Panels(0).BackgroundImage IsNot Nothing), "no world map behind the grid")
+        Finally
+            logger.OnUi(Sub() field.Close())
+            File.Delete(map)
+        End Try
+    End Sub
 End Class
