@@ -44,6 +44,7 @@ Partial Module AlleRelCommon
             LogWindowContacts = New LogContactManager
             LogWindowDupes = New DupeContactManager
             DBSupport.Calls = New HashSet(Of String)
+            WorldMapFname = IO.Path.Combine(FilePathMgr.FolderPathUserSupportFiles, "WorldLoRes.png")
             AntennaMapper = New AntennaMap
             AntennaMapper.init()
             RotorFormMgr = New RotorFormManager
@@ -192,6 +193,11 @@ Partial Module AlleRelCommon
                 dx.PowerCategory = "HIGH"
                 dx.ModeCategory = "MIXED"
                 dx.OverlayCategory = "N/A"
+                ' The new-contest defaults of the Open Log dialog, which refuses these empty.
+                dx.TransmitterCategory = "ONE"
+                dx.StationCategory = "FIXED"
+                dx.AssistedCategory = "ASSISTED"
+                dx.TimeCategory = "N/A"
                 dx.Operators = Station.MyCall
                 dx.ToRow()
                 contestName = dx.ContestName
