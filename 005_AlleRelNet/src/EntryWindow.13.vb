@@ -540,6 +540,11 @@ Partial Public Class EntryWindow
                 NewContest.PowerCategory = "HIGH"
                 NewContest.ModeCategory = "MIXED"
                 NewContest.OverlayCategory = "N/A"
+                ' The new-contest defaults of the Open Log dialog, which refuses these empty.
+                NewContest.TransmitterCategory = "ONE"
+                NewContest.StationCategory = "FIXED"
+                NewContest.AssistedCategory = "ASSISTED"
+                NewContest.TimeCategory = "N/A"
                 NewContest.Operators = Station.MyCall
                 NewContest.ToRow()
 
