@@ -600,7 +600,7 @@ Partial Class DigitalSetupWindow
         'DefaultRTTYInt
         '
         Me.DefaultRTTYInt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.DefaultRTTYInt.Items.AddRange(New Object() {"MMTTY", "MMVARI", "Fldigi", "Other", "Dxp38", "TinyFSK", "Winkey", "nanoIO", "Mortty2R"})
+        Me.DefaultRTTYInt.Items.AddRange(New Object() {"MMTTY", "MMVARI", "FLDIGI", "Other", "Dxp38", "TinyFSK", "Winkey", "nanoIO", "Mortty2R"})
         Me.DefaultRTTYInt.Location = New System.Drawing.Point(8, 18)
         Me.DefaultRTTYInt.Name = "DefaultRTTYInt"
         Me.DefaultRTTYInt.Size = New System.Drawing.Size(200, 21)
@@ -619,7 +619,7 @@ Partial Class DigitalSetupWindow
         'DefaultPSKInt
         '
         Me.DefaultPSKInt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.DefaultPSKInt.Items.AddRange(New Object() {"MMVARI", "Fldigi"})
+        Me.DefaultPSKInt.Items.AddRange(New Object() {"MMVARI", "FLDIGI"})
         Me.DefaultPSKInt.Location = New System.Drawing.Point(8, 18)
         Me.DefaultPSKInt.Name = "DefaultPSKInt"
         Me.DefaultPSKInt.Size = New System.Drawing.Size(200, 21)
