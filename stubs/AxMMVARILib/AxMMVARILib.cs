@@ -14,6 +14,8 @@ namespace AxMMVARILib
     public class Indexed<T>
     {
         readonly T[] values = new T[32];
+        public Indexed() { }
+        public Indexed(params T[] initial) { initial.CopyTo(values, 0); }
         public T this[int index] { get { return values[index]; } set { values[index] = value; } }
     }
 
@@ -34,7 +36,12 @@ namespace AxMMVARILib
         public Indexed<bool> bAFC { get; } = new Indexed<bool>();
         public void set_bAFC(int index, bool value) { bAFC[index] = value; }
         public Indexed<string> strMode { get; } = new Indexed<string>();
-        public Indexed<string> strModeList { get; } = new Indexed<string>();
+        // The mode list, in the order the logger selects it by index: 4 is PSK ("bpsk", PSK31-250
+        // from the entry window), 5 and 6 are RTTY lower and upper sideband (the entry window's
+        // InStatePSKMode, TinyFSK's entries 5 and 6); the names are those PSKEngine's
+        // ModeSelect_Click turns into strMode, in its order.
+        static readonly string[] modeNames = { "GMSK", "FSK", "FSK-W", "BPSK", "bpsk", "rtty-L", "rtty-U", "mfsk-L", "mfsk-U", "qpsk-L", "qpsk-U" };
+        public Indexed<string> strModeList { get; } = new Indexed<string>(modeNames);
         public Indexed<double> dblSpeed { get; } = new Indexed<double>();
         public Indexed<short> wSN { get; } = new Indexed<short>();
         public Indexed<bool> bRxEnabled { get; } = new Indexed<bool>();
@@ -62,7 +69,7 @@ namespace AxMMVARILib
         public int dwHandle { get { return 0; } }
         public bool bReqRX { get; set; }
         public bool bSendSingleTone { get; set; }
-        public short wModeMax { get { return 0; } }
+        public short wModeMax { get { return (short)modeNames.Length; } }
         public short wSoundRxFIFO { get; set; }
         public short wSoundTxFIFO { get; set; }
         public short wSoundCH { get; set; }
