@@ -137,6 +137,7 @@ Partial Public Class DigitalInterface
         LOADING = True
         XMMRStatus.Enabled = False
         XMMR.Visible = False
+        NumberChannels = 1
         TwoTone = False
         SetupInterfaceMenu()
         Select Case MyInterfacenr
@@ -192,13 +193,19 @@ Partial Public Class DigitalInterface
     ''' Switches this window to another engine: Index 0 MMTTY, 1 MMVARI, 2 Fldigi, 3 the serial
     ''' interface (the last one saved, else the configured DigitalType). For the keyers (TinyFSK,
     ''' Winkey, nanoIO, Mortty2R) Reciever 1 with Index 0 to 2 changes only the receive engine and
-    ''' keeps the keyer.
+    ''' keeps the keyer. Fldigi (Index 2) already running here keeps running and takes the mode the
+    ''' caller saved as FldigiLastUsedMode.
     ''' </summary>
     Public Sub PSKRTTYSwap(ByVal Index As Short, Optional ByVal Reciever As Short = 0)
         Try
             If Reciever = 1 AndAlso IsKeyer(InterfaceType) AndAlso Index <= 2 Then
                 UnloadEngines()
                 LoadTinyFSKReciever(Index)
+                Exit Sub
+            End If
+            If Index = 2 AndAlso FldigiLoaded AndAlso InterfaceType = "Fldigi" Then
+                Fldigi1.sSetModembyName(GetCYRETECSetting("FldigiLastUsedMode" & MyInterfacenr, "RTTY"))
+                GetFldigiMode()
                 Exit Sub
             End If
             UnloadEngines()

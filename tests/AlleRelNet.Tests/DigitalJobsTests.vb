@@ -95,4 +95,27 @@ Public Class DigitalJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub APskModeTypedInTheCallBoxSetsThePskModemsModeAndSpeed()
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Dim errors As Integer = logger.LoggedExceptions.Length
+        Try
+            ' A sound card on Digital Interface 1 and the default Preferred PSK Interface: the PSK modem.
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("DigitalType1", "Soundcard")
+                            EnterInCallBox("PSK31")
+                        End Sub)
+            Assert.True(logger.WaitFor(Function() PSKEngine1 IsNot Nothing AndAlso PSKEngine1.ModeSelect0.Text = "bpsk"), "the PSK modem did not come up in bpsk")
+            logger.OnUi(Sub() EnterInCallBox("PSK63"))
+            Assert.Equal(1, logger.OnUi(Function() PSKEngine1.Speed0.SelectedIndex))
+            Assert.Empty(logger.LoggedExceptions.Skip(errors))
+        Finally
+            logger.OnUi(Sub()
+                            DigitalInterface1?.Close()
+                            EnterInCallBox(mode)
+                            SaveCYRETECSetting("DigitalType1", "None")
+                        End Sub)
+        End Try
+    End Sub
+
 End Class
