@@ -230,6 +230,10 @@ Class WaterfallBandmapSpectrumProcessing
         Dim resetsocket As Boolean = False
         Try
             UDPsocket.Send(NorveNix.SharedLib.StrToByteArray(aStr), Len(aStr))
+        Catch ex As System.Net.Sockets.SocketException When ex.SocketErrorCode = SocketError.ConnectionRefused AndAlso Type.GetType("Mono.Runtime") IsNot Nothing
+            ' Linux fails this send with the refusal of an earlier one (the server not yet listening when the window
+            ' opened) and leaves it unsent, so the first source's tune was lost: it goes out once more.
+            UDPsocket.Send(NorveNix.SharedLib.StrToByteArray(aStr), Len(aStr))
         Catch ex As System.Net.Sockets.SocketException
             resetsocket = True
             ShowMessage("CYRETECSocket Exception sending: " & aStr & ". Check your network connection.")

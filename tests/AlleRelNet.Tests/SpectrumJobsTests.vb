@@ -62,4 +62,34 @@ Public Class SpectrumJobsTests
                         End Sub)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TheFirstSourceHeardIsTunedToTheRadio()
+        Dim mi As ToolStripMenuItem = logger.MenuItem("SpectrumWindowDisplayToolStripMenuItem")
+        logger.OnUi(Sub() mi.PerformClick())
+        Dim sw As SpectrumWindow = logger.OnUi(Function() Application.OpenForms.OfType(Of SpectrumWindow).Single)
+        Try
+            ' No source taken yet, as at a first start; the window's tune on opening finds no server listening.
+            logger.OnUi(Sub() sw.SpectrumData.SourceName = "Enter source name")
+            Thread.Sleep(2000)
+            Dim f As Double = logger.OnUi(Function() sw.Radio.Frequency())
+            Dim frame As Byte() = Served("ExtIO_Stub.dll", f - 8, f + 24, Enumerable.Repeat(20, 1024).ToArray)
+            Dim cmd As String = ""
+            Using server As New UdpClient(13065), source As New UdpClient()
+                server.Client.ReceiveTimeout = 500
+                For i As Integer = 1 To 20
+                    source.Send(frame, frame.Length, "127.0.0.1", 13064)
+                    Try
+                        cmd = Encoding.UTF8.GetString(server.Receive(Nothing))
+                        If cmd.Contains("ExtIO_Stub.dll") Then Exit For
+                    Catch ex As SocketException
+                    End Try
+                Next
+            End Using
+            Assert.Contains("<DLLName>ExtIO_Stub.dll</DLLName>", cmd)
+            Assert.Contains("<Frequency>" & CLng(f * 1000) & "</Frequency>", cmd)
+        Finally
+            logger.OnUi(Sub() sw.Close())
+        End Try
+    End Sub
 End Class
