@@ -375,6 +375,9 @@ Partial Public Class EntryWindow
 
                         If AlleRelCommon.IsTwoWindow = True Then
                             AlleRelCommon.SO2RWindow.Show()
+                            ' Showing it selected its first box, which made it the focus window; the start's
+                            ' keyboard stays with this window, which SetFocusMain below gives it to.
+                            AlleRelCommon.Station.FocusWindowNr = RadioNr
                         End If
 
                         mnu_EditWipe_Click(mnu_EditWipe, New System.EventArgs)
@@ -531,6 +534,8 @@ Partial Public Class EntryWindow
                     EnableDXpeditionModeToolStripMenuItem.Visible = False
                     mnu_MoveMultipliers.Visible = True
 
+                    ' The window takes its first keys in the call box, as a wipe leaves it.
+                    ActiveControl = CallSign
                     Call SetFocusMain(True)
                     Call SafeNativeMethods.PreventShutdown() 'Stop Windows 10 automatic shutdown when idle
 
