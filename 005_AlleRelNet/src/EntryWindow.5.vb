@@ -407,6 +407,8 @@ Partial Public Class EntryWindow
                     Else
                         StatsTimer.Enabled = True
                         SetUpSecondEntryWindow()
+                        ' Its rows across the width the first placing gave it, as window 1 places them above.
+                        PlaceWindowControls()
                         LoadRecentContests()
                         AlleRelCommon.Station.SetXmit(False, "")
 
