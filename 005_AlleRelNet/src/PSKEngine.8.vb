@@ -72,7 +72,7 @@ MultiWindow:
 
     End Sub
 
-    Private Sub MMVARI_OnSpeed(ByVal sender As Object, ByVal e As AxMMVARILib._DMMVARIEvents_OnSpeedEvent)
+    Private Sub MMVARI_OnSpeed(ByVal sender As Object, ByVal e As AxMMVARILib._DMMVARIEvents_OnSpeedEvent) Handles MMVARI.OnSpeed
         Try
             ' Events for channels above NumberChannels are ignored. Of the rest, only channel 0
             ' changes the stored mode. Channels 1 to 4 are accepted and do nothing.

@@ -1,8 +1,10 @@
 // Stand-in for AxMMVARILib, the ActiveX wrappers of an outside PSK/RTTY modem program (the modem
 // AxMMVARI, its buttons AxXMMVBtn, spectrum/waterfall views AxXMMVView and level meters
 // AxXMMVLvl). That program does not run here: these are plain controls (not AxHost) that keep
-// the settings the logger gives them; the modem raises no events and draws nothing, the buttons
-// show their caption and toggle on a click. Only the members the logger calls are here.
+// the settings the logger gives them; the modem draws nothing and raises only OnMode (channel and
+// the mode's index in its list) when the logger sets strMode(channel), and OnSpeed (channel) when
+// it sets dblSpeed(channel); the buttons show their caption and toggle on a click. Only the members
+// the logger calls are here.
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -14,9 +16,11 @@ namespace AxMMVARILib
     public class Indexed<T>
     {
         readonly T[] values = new T[32];
+        readonly Action<int> changed;
         public Indexed() { }
+        public Indexed(Action<int> changed) { this.changed = changed; }
         public Indexed(params T[] initial) { initial.CopyTo(values, 0); }
-        public T this[int index] { get { return values[index]; } set { values[index] = value; } }
+        public T this[int index] { get { return values[index]; } set { values[index] = value; changed?.Invoke(index); } }
     }
 
     public abstract class AxStandIn : Control, ISupportInitialize
@@ -35,14 +39,14 @@ namespace AxMMVARILib
         public double get_dblRxShift(int index) { return dblRxShift[index]; }
         public Indexed<bool> bAFC { get; } = new Indexed<bool>();
         public void set_bAFC(int index, bool value) { bAFC[index] = value; }
-        public Indexed<string> strMode { get; } = new Indexed<string>();
+        public Indexed<string> strMode { get; }
         // The mode list, in the order the logger selects it by index: 4 is PSK ("bpsk", PSK31-250
         // from the entry window), 5 and 6 are RTTY lower and upper sideband (the entry window's
         // InStatePSKMode, TinyFSK's entries 5 and 6); the names are those PSKEngine's
         // ModeSelect_Click turns into strMode, in its order.
         static readonly string[] modeNames = { "GMSK", "FSK", "FSK-W", "BPSK", "bpsk", "rtty-L", "rtty-U", "mfsk-L", "mfsk-U", "qpsk-L", "qpsk-U" };
         public Indexed<string> strModeList { get; } = new Indexed<string>(modeNames);
-        public Indexed<double> dblSpeed { get; } = new Indexed<double>();
+        public Indexed<double> dblSpeed { get; }
         public Indexed<short> wSN { get; } = new Indexed<short>();
         public Indexed<bool> bRxEnabled { get; } = new Indexed<bool>();
         public Indexed<short> wRxCenter { get; } = new Indexed<short>();
@@ -50,6 +54,12 @@ namespace AxMMVARILib
         public Indexed<bool> bPTTLines { get; } = new Indexed<bool>();
         public Indexed<bool> bUOS { get; } = new Indexed<bool>();
         public Indexed<short> wSQLevel { get; } = new Indexed<short>();
+
+        public AxMMVARI()
+        {
+            strMode = new Indexed<string>(ch => OnMode?.Invoke(this, new _DMMVARIEvents_OnModeEvent { nIndex = (short)ch, mIndex = (short)Array.IndexOf(modeNames, strMode[ch]) }));
+            dblSpeed = new Indexed<double>(ch => OnSpeed?.Invoke(this, new _DMMVARIEvents_OnSpeedEvent { nIndex = (short)ch }));
+        }
 
         public short wTxCarrier { get; set; }
         public double dblTxShift { get; set; }
