@@ -106,8 +106,11 @@ Public Class DigitalJobsTests
                             EnterInCallBox("PSK31")
                         End Sub)
             Assert.True(logger.WaitFor(Function() PSKEngine1 IsNot Nothing AndAlso PSKEngine1.ModeSelect0.Text = "bpsk"), "the PSK modem did not come up in bpsk")
+            ' The digital mode a contact is logged with: 2 is PSK31, 3 PSK63.
+            Assert.Equal(2S, logger.OnUi(Function() DigitalMMTYIo.DigitalMode))
             logger.OnUi(Sub() EnterInCallBox("PSK63"))
             Assert.Equal(1, logger.OnUi(Function() PSKEngine1.Speed0.SelectedIndex))
+            Assert.Equal(3S, logger.OnUi(Function() DigitalMMTYIo.DigitalMode))
             Assert.Empty(logger.LoggedExceptions.Skip(errors))
         Finally
             logger.OnUi(Sub()
