@@ -47,10 +47,9 @@ Partial Public Class PSKEngine
     End Sub
 
     ''' <summary>
-    ''' Only channels 1 to 3 are wired here, and each combo's Tag must hold its channel index.
-    ''' ModeSelect0 does not go through this handler.
+    ''' Channels 0 to 3 are wired here, and each combo's Tag must hold its channel index.
     ''' </summary>
-    Private Sub ModeSelect_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeSelect1.SelectedIndexChanged, ModeSelect2.SelectedIndexChanged, ModeSelect3.SelectedIndexChanged
+    Private Sub ModeSelect_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModeSelect0.SelectedIndexChanged, ModeSelect1.SelectedIndexChanged, ModeSelect2.SelectedIndexChanged, ModeSelect3.SelectedIndexChanged
 
         Try
 

@@ -97,13 +97,13 @@ MultiWindow:
                                 ' 62.5 Bd matches "62,5" under a comma locale. BPSK codes run 2 to
                                 ' 5 (31.25, 62.5, 125, 250) and the QPSK codes are the same plus
                                 ' 4, for example 62.5 gives 3 or 7. An unmatched speed or mode
-                                ' leaves DigitalMode unchanged. Only "BPSK" is accepted in either
-                                ' case.
+                                ' leaves DigitalMode unchanged. The QPSK names are the mode list's,
+                                ' qpsk-L and qpsk-U.
                                 If Speed0.Text = "62" + SharedCode.DecimalSeparator() + "5" Then DigitalMMTYIo.DigitalMode = 3
                                 If Speed0.Text = "31" + SharedCode.DecimalSeparator() + "25" Then DigitalMMTYIo.DigitalMode = 2
                                 If Speed0.Text = "250" Then DigitalMMTYIo.DigitalMode = 5
                             End If
-                            If ModeSelect0.Text = "QPSK-L" Or ModeSelect0.Text = "QPSK-U" Then
+                            If ModeSelect0.Text = "qpsk-L" Or ModeSelect0.Text = "qpsk-U" Then
                                 If Speed0.Text = "125" Then DigitalMMTYIo.DigitalMode = 8
                                 If Speed0.Text = "62" + SharedCode.DecimalSeparator() + "5" Then DigitalMMTYIo.DigitalMode = 7
                                 If Speed0.Text = "31" + SharedCode.DecimalSeparator() + "25" Then DigitalMMTYIo.DigitalMode = 6
@@ -126,7 +126,7 @@ MultiWindow:
                         If Speed0.Text = "31" + SharedCode.DecimalSeparator() + "25" Then DigitalMMTYIo.DigitalMode2 = 2
                         If Speed0.Text = "250" Then DigitalMMTYIo.DigitalMode2 = 5
                     End If
-                    If ModeSelect0.Text = "QPSK-L" Or ModeSelect0.Text = "QPSK-U" Then
+                    If ModeSelect0.Text = "qpsk-L" Or ModeSelect0.Text = "qpsk-U" Then
                         If Speed0.Text = "125" Then DigitalMMTYIo.DigitalMode2 = 8
                         If Speed0.Text = "62" + SharedCode.DecimalSeparator() + "5" Then DigitalMMTYIo.DigitalMode2 = 7
                         If Speed0.Text = "31" + SharedCode.DecimalSeparator() + "25" Then DigitalMMTYIo.DigitalMode2 = 6

@@ -320,11 +320,10 @@ Partial Public Class PSKEngine
         End Try
     End Sub
 
-    Public Sub Speed_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Speed1.SelectedIndexChanged, Speed2.SelectedIndexChanged, Speed3.SelectedIndexChanged
+    Public Sub Speed_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Speed0.SelectedIndexChanged, Speed1.SelectedIndexChanged, Speed2.SelectedIndexChanged, Speed3.SelectedIndexChanged
         Try
             If TypeOf sender Is ComboBox Then
                 ' Each combo's Tag must hold its channel index as a value convertible to Integer.
-                ' Speed0 is not among the controls handled here.
                 Dim t = CType(CType(sender, ComboBox).Tag, Integer)
                 Speed_Click(t)
             End If
