@@ -1,6 +1,6 @@
 Imports System.Data.SQLite
 
-''' <summary>The start's own rules: the databases of a fresh user folder, settings, the country file.</summary>
+''' <summary>The start's own rules: the databases of a fresh user folder, settings, the country file, where the window takes its first keys.</summary>
 <Collection("Logger")>
 Public Class StartTests
     Private ReadOnly logger As StartedLogger
@@ -59,5 +59,11 @@ Public Class StartTests
         Assert.Equal(("DL", "EU", 14), (c.CountryPrefix, c.Continent, c.CQZone))
         Assert.False(c.FindCountry("QQ1ZZ"))
         Assert.Equal("", c.CountryPrefix)
+    End Sub
+
+    <Fact>
+    Public Sub TheStartedWindowTakesItsFirstKeysInTheCallBox()
+        Dim w As EntryWindow = logger.Window
+        Assert.Same(w.CallSign, logger.OnUi(Function() w.ActiveControl))
     End Sub
 End Class
