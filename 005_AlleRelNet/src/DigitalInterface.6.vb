@@ -405,11 +405,13 @@ Partial Public Class DigitalInterface
         End Try
     End Sub
 
+    ' The Fldigi that LoadFldigi started; UnloadFldigi waits for it to end.
+    Private fldigiProcess As Process
+
     Public Sub LoadFldigi()
         Dim MyFldig As ProcessStartInfo
         Dim fldigipath As String
         Dim arguments As String
-        Dim fldigiProcess As Process = Nothing
         MyFldig = New ProcessStartInfo
         Try
             m_Fldigi = New FLDIGI.FLDIGI
@@ -451,8 +453,7 @@ Partial Public Class DigitalInterface
 
             FldigiLoaded = True
             ' The first XML-RPC request below is made one second after the process is started, and
-            ' again while Fldigi runs and does not answer yet (it serves XML-RPC once it is up, after
-            ' the setup wizard of its first start).
+            ' again while Fldigi runs and does not answer yet (see sGetVersionOnceUp).
             sSleep(1000)
 
             Fldigi1.sGetVersionOnceUp(fldigiProcess)

@@ -199,6 +199,9 @@ Partial Public Class DigitalMultiRXWindow
         End Select
         Application.DoEvents()
     End Sub
+    ' The Fldigi that LoadFldigi started; UnloadFldigi waits for it to end, so a new one can take its port.
+    Private fldigiProcess As Process
+
     Sub LoadFldigi()
 
         Dim psi As New ProcessStartInfo
@@ -244,7 +247,7 @@ Partial Public Class DigitalMultiRXWindow
                 Exit Sub
             End If
 
-            Dim fldigiProcess As Process = Process.Start(psi)
+            fldigiProcess = Process.Start(psi)
             FldigiLoaded = True
 
             Fldigi1.sGetVersionOnceUp(fldigiProcess)

@@ -53,13 +53,17 @@ Public Class clsFldigiXMLRPC
 
     ''' <summary>
     ''' The version, asked again while the Fldigi started as fldigiProcess runs and does not answer
-    ''' yet (it serves XML-RPC once it is up, after the setup wizard of its first start).
+    ''' yet. A Fldigi with no fldigi_def.xml in its config folder (the folder it is started in)
+    ''' shows its setup wizard first and serves XML-RPC after it, so it is asked until it answers;
+    ''' one with its config answers within seconds, so it is asked for 30 seconds at most.
     ''' </summary>
     Public Function sGetVersionOnceUp(ByVal fldigiProcess As Process) As String
+        Dim firstStart As Boolean = fldigiProcess IsNot Nothing AndAlso Not IO.File.Exists(IO.Path.Combine(fldigiProcess.StartInfo.WorkingDirectory, "fldigi_def.xml"))
+        Dim giveUp As Date = Now.AddSeconds(30)
         Do
             Try
                 Return sGetVersion()
-            Catch ex As System.Net.WebException When fldigiProcess IsNot Nothing AndAlso Not fldigiProcess.HasExited
+            Catch ex As System.Net.WebException When fldigiProcess IsNot Nothing AndAlso Not fldigiProcess.HasExited AndAlso (firstStart OrElse Now < giveUp)
                 CW.sSleep(250)
             End Try
         Loop

@@ -121,4 +121,34 @@ Public Class DigitalJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ClosingTheDigitalInterfaceWaitsUntilItsFldigiHasEndedAndFreedItsPort()
+        ' Debian's fldigi as the README sets it up: a link named fldigi.exe in its config folder,
+        ' whose config lets it quit without asking. It ends about two seconds after it is told to.
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(logger.UserRoot, "fldigi")).FullName
+        File.WriteAllText(Path.Combine(folder, "fldigi_def.xml"), "<FLDIGI_DEFS><CONFIRMEXIT>0</CONFIRMEXIT></FLDIGI_DEFS>")
+        Process.Start(New ProcessStartInfo("ln", "-s /usr/bin/fldigi " & Path.Combine(folder, "fldigi.exe")) With {.UseShellExecute = False}).WaitForExit()
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Try
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("FldigiPath1", Path.Combine(folder, "fldigi.exe"))
+                            SaveCYRETECSetting("DigitalType1", "Soundcard")
+                            SaveCYRETECSetting("DILastUsedInterface1", "Fldigi")
+                            logger.MenuItem("mnu_WindowDigitalInterface1").PerformClick()
+                        End Sub)
+            Assert.True(logger.WaitFor(Function() DigitalInterface1 IsNot Nothing AndAlso DigitalInterface1.InterfaceType = "Fldigi"), "the Digital Interface did not start fldigi")
+            Call New Net.Sockets.TcpClient("127.0.0.1", 7362).Close()
+            logger.OnUi(Sub() DigitalInterface1.Close())
+            ' Nothing holds fldigi's XML-RPC port any more, so the next fldigi can take it.
+            Assert.Throws(Of Net.Sockets.SocketException)(Sub() Call New Net.Sockets.TcpClient("127.0.0.1", 7362).Close())
+        Finally
+            logger.OnUi(Sub()
+                            DigitalInterface1?.Close()
+                            EnterInCallBox(mode)
+                            SaveCYRETECSetting("DigitalType1", "None")
+                            SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
+                        End Sub)
+        End Try
+    End Sub
+
 End Class
