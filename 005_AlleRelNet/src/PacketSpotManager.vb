@@ -29,7 +29,8 @@ Public Class PacketSpotManager
 #Region "Adding"
     ''' <summary>
     ''' Stores the spots (a newer spot of the same call, band and mode group replaces the older),
-    ''' saves them to the packet database when spots are saved, and raises StationSpotted.
+    ''' saves them to the packet database when spots are saved, raises StationSpotted and then,
+    ''' on the main window's thread, SpotsRefreshed.
     ''' </summary>
     Public Sub Add(ByVal spots As IEnumerable(Of PacketSpot))
         If spots Is Nothing Then Return
@@ -48,6 +49,8 @@ Public Class PacketSpotManager
             End If
         Next
         If added.Count > 0 AndAlso Station IsNot Nothing Then Station.RaiseStationSpotted(added)
+        ' The windows that redraw on SpotsRefreshed (the bandmap) are told after those handlers.
+        If added.Count > 0 AndAlso MainEntryWindow IsNot Nothing Then MainEntryWindow.SpotsRefreshedInvoke()
     End Sub
 
     Private Sub SaveToPacketDb(ByVal ps As PacketSpot)

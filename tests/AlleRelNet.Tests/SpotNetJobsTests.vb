@@ -138,6 +138,24 @@ Public Class SpotNetJobsTests
     End Sub
 
     <Fact>
+    Public Sub ASpotThatArrivesWhileTheBandmapIsShownIsDrawn()
+        logger.OnUi(Sub() w.mnu_WindowBandmap.PerformClick())
+        Dim bandmap As GraphicalBandmap = logger.OnUi(Function() Application.OpenForms.OfType(Of GraphicalBandmap).First)
+        Dim spotFreq As Double = Math.Round(logger.OnUi(Function() Station.ActiveRadio.Frequency)) + 2
+        Try
+            ' The paint the opening scheduled (100 ms) is over before the spot comes.
+            Threading.Thread.Sleep(1000)
+            logger.OnUi(Sub() Packet.AddRowForImmediateProcessing("ZD7NEW", SharedCode.GMTNow(), spotFreq, "CQ", 0, "K9TST"))
+            Assert.True(logger.WaitFor(Function() bandmap.Controls.OfType(Of Label).Any(Function(l) l.Visible AndAlso l.Text.StartsWith("ZD7NEW"))), "the spot is not on the bandmap")
+        Finally
+            logger.OnUi(Sub()
+                            PacketManager.DeleteExactSpot("ZD7NEW", spotFreq)
+                            bandmap.Close()
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheAvailableWindowSortsItsSpotsBySignalToNoiseFromTheSNHeader()
         logger.OnUi(Sub() w.mnu_WindowAvailableMultsAndQs.PerformClick())
         Dim amq As AvailableMultsAndQs = logger.OnUi(Function() Application.OpenForms.OfType(Of AvailableMultsAndQs).Single)
