@@ -351,7 +351,9 @@ Partial Public Class EntryWindow
 
                 ' SntNrText takes part only outside QSO mode.
                 If TypeOf thisCtrl Is System.Windows.Forms.TextBox And thisCtrl.Name <> "InfoTextBox" AndAlso thisCtrl.Enabled And thisCtrl.Visible And (thisCtrl.Name <> "SntNrText" Or QTCMode <> "QSO") Then
-                    If LowestTab > thisCtrl.TabIndex Then
+                    ' The wrap skips the reports as the step forward does, so Space in the call box
+                    ' (the highest TabIndex) goes to the first box to type.
+                    If LowestTab > thisCtrl.TabIndex And ((thisCtrl.Name <> "SNTText" And thisCtrl.Name <> "RCVText") Or QTCMode = "RQTC") Then
                         LowestTab = thisCtrl.TabIndex
                         LowestTag = cnt
                     End If

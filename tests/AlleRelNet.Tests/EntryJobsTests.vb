@@ -318,6 +318,21 @@ Public Class EntryJobsTests
     End Sub
 
     <Fact>
+    Public Sub SpaceInTheCallBoxSkipsTheFilledReportsToTheFirstBoxToType()
+        Try
+            logger.OnUi(Sub()
+                            w.CallSign.Text = "K4SPC"
+                            w.CallSign_KeyPress(w.CallSign, New KeyPressEventArgs(" "c))
+                        End Sub)
+            ' The DX log's reports are filled in, so the cursor stands in the name box.
+            Assert.Equal("59", logger.OnUi(Function() w.SNTText.Text))
+            Assert.Same(w.NameText, logger.OnUi(Function() w.ActiveControl))
+        Finally
+            Key(Keys.W Or Keys.Alt)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CtrlQBringsBackTheLastContactAndEnterSavesTheCorrection()
         LogCall("K4QEA")
         ' Quick edit looks at contacts before the second ahead of now.
