@@ -320,8 +320,8 @@ Partial Public Class EntryWindow
 
     ''' <summary>
     ''' Returns the enabled, visible text box with the next higher TabIndex among the items that are
-    ''' not skipped. When none is higher, it wraps to the lowest one. With TestVariable set, it only
-    ''' returns the control and moves no focus.
+    ''' not skipped. When none is higher, it wraps to the lowest one, outside RQTC mode not a report.
+    ''' With TestVariable set, it only returns the control and moves no focus.
     ''' </summary>
     Public Function NextTab(ByRef aCtl As System.Windows.Forms.TextBox, Optional ByRef TestVariable As Boolean = False) As Control
         Dim LowestTab As Short = 9999
