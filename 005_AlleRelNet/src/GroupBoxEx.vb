@@ -9,10 +9,10 @@ Public Class GroupBoxEx : Inherits GroupBox
         Try
             If Not Me.DesignMode Then
                 Dim size As Size = TextRenderer.MeasureText(Me.Text, Me.Font)
-                ' The caption strip starts 6 pixels in from the clip rectangle and is as tall as
+                ' The caption strip starts 6 pixels in from the frame's left edge and is as tall as
                 ' the measured text. It is cleared with the back colour before the text is drawn
                 ' over it.
-                Dim rect As Rectangle = e.ClipRectangle
+                Dim rect As Rectangle = Me.ClientRectangle
                 rect.X += 6
                 rect.Width = Me.Width
                 rect.Height = size.Height

@@ -138,6 +138,24 @@ Public Class EntryWindowTests
                             Assert.InRange(at, boxes(i).Left - 8, boxes(i).Left + 8)
                             Assert.True(boxes(i).Top >= w.DXLOGFrame.Font.Height)
                         Next
+                        ' A repaint of part of the frame (a window moved off it) draws the caption where a full one does.
+                        Dim paint As Reflection.MethodInfo = GetType(GroupBoxEx).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        Dim painted = Function(clip As Rectangle) As Bitmap
+                                          Dim bmp As New Bitmap(w.DXLOGFrame.Width, w.DXLOGFrame.Font.Height)
+                                          Using g As Graphics = Graphics.FromImage(bmp)
+                                              g.SetClip(clip)
+                                              paint.Invoke(w.DXLOGFrame, {New PaintEventArgs(g, clip)})
+                                          End Using
+                                          Return bmp
+                                      End Function
+                        Dim from As Integer = boxes(0).Left + boxes(0).Width \ 2
+                        Using full As Bitmap = painted(New Rectangle(0, 0, w.DXLOGFrame.Width, w.DXLOGFrame.Height)), part As Bitmap = painted(New Rectangle(from, 0, w.DXLOGFrame.Width - from, w.DXLOGFrame.Height))
+                            For x As Integer = from To full.Width - 1
+                                For y As Integer = 0 To full.Height - 1
+                                    Assert.Equal(full.GetPixel(x, y), part.GetPixel(x, y))
+                                Next
+                            Next
+                        End Using
                     End Sub)
     End Sub
 End Class
