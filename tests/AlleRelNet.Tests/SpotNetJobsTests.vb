@@ -111,11 +111,13 @@ Public Class SpotNetJobsTests
     End Sub
 
     <Fact>
-    Public Sub TheBandmapsRightClickMenuShowsItsSpotItemsAndRemovesTheSpotClicked()
+    Public Sub ASpotThatArrivesWhileTheBandmapIsShownIsDrawnAndItsRightClickMenuRemovesIt()
         logger.OnUi(Sub() w.mnu_WindowBandmap.PerformClick())
         Dim bandmap As GraphicalBandmap = logger.OnUi(Function() Application.OpenForms.OfType(Of GraphicalBandmap).First)
         Dim spotFreq As Double = Math.Round(logger.OnUi(Function() Station.ActiveRadio.Frequency)) + 2
         Try
+            ' The paint the opening scheduled (100 ms) is over before the spot comes.
+            Threading.Thread.Sleep(1000)
             logger.OnUi(Sub() Packet.AddRowForImmediateProcessing("ZD6MNU", SharedCode.GMTNow(), spotFreq, "CQ", 0, "K9TST"))
             Dim label = Function() bandmap.Controls.OfType(Of Label).FirstOrDefault(Function(l) l.Visible AndAlso l.Text.StartsWith("ZD6MNU"))
             Assert.True(logger.WaitFor(Function() label() IsNot Nothing), "the spot is not on the bandmap")
@@ -132,24 +134,6 @@ Public Class SpotNetJobsTests
             logger.OnUi(Sub()
                             bandmap.ContextMenuStrip.Close()
                             PacketManager.DeleteExactSpot("ZD6MNU", spotFreq)
-                            bandmap.Close()
-                        End Sub)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub ASpotThatArrivesWhileTheBandmapIsShownIsDrawn()
-        logger.OnUi(Sub() w.mnu_WindowBandmap.PerformClick())
-        Dim bandmap As GraphicalBandmap = logger.OnUi(Function() Application.OpenForms.OfType(Of GraphicalBandmap).First)
-        Dim spotFreq As Double = Math.Round(logger.OnUi(Function() Station.ActiveRadio.Frequency)) + 2
-        Try
-            ' The paint the opening scheduled (100 ms) is over before the spot comes.
-            Threading.Thread.Sleep(1000)
-            logger.OnUi(Sub() Packet.AddRowForImmediateProcessing("ZD7NEW", SharedCode.GMTNow(), spotFreq, "CQ", 0, "K9TST"))
-            Assert.True(logger.WaitFor(Function() bandmap.Controls.OfType(Of Label).Any(Function(l) l.Visible AndAlso l.Text.StartsWith("ZD7NEW"))), "the spot is not on the bandmap")
-        Finally
-            logger.OnUi(Sub()
-                            PacketManager.DeleteExactSpot("ZD7NEW", spotFreq)
                             bandmap.Close()
                         End Sub)
         End Try
