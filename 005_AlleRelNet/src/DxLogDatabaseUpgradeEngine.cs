@@ -15,7 +15,7 @@ namespace AlleRel.Net
 		public DxLogDatabaseUpgradeEngine(AnyDatabase db)
 			: base(db)
 		{
-			this.db = null;
+			this.db = db;
 
 			// List order is kept as written, so the soapbox column change follows the version
 			// table, and the index fix follows the info table.
