@@ -45,7 +45,7 @@ Public NotInheritable Class CYRETECSocket
         If _loggingCheck.Invoke() Then
             Dim sb As New StringBuilder
             AppendDetailsString(sb, "CYRETECSocket.Receive")
-            sb.Append(Encoding.ASCII.GetString(buffer, 0, bytesCount))
+            sb.Append(Encoding.ASCII.GetString(buffer, offset, bytesCount))
             _loggingAction.Invoke(sb.ToString)
         End If
         Return bytesCount
@@ -59,7 +59,7 @@ Public NotInheritable Class CYRETECSocket
         If _loggingCheck.Invoke() Then
             Dim sb As New StringBuilder
             AppendDetailsString(sb, "CYRETECSocket.BeginSend")
-            sb.Append(Encoding.ASCII.GetString(buffer, 0, size))
+            sb.Append(Encoding.ASCII.GetString(buffer, offset, size))
             _loggingAction.Invoke(sb.ToString)
         End If
         Return result
