@@ -46,10 +46,10 @@ Public Class CommandButtonCollection
     End Function
 
     Public Sub RemoveBox(ByVal Index As Int32)
+        Dim box As Button = Item(Index)
         List.RemoveAt(Index)
-        ' Assumes position Index in the form's controls holds the same button as position Index in
-        ' this list.
-        HostForm.Controls.RemoveAt(Index)
+        ' Removes this same button from the form's controls, wherever it sits there.
+        HostForm.Controls.Remove(box)
         num_boxes -= 1
     End Sub
 
