@@ -30,6 +30,10 @@ Public NotInheritable Class SafeMutex
     Public Sub Dispose()
         ' A second Dispose does nothing, since the field is cleared.
         If global_mutex IsNot Nothing Then
+            If gotMutex Then
+                global_mutex.ReleaseMutex()
+                gotMutex = False
+            End If
             global_mutex.Dispose()
             global_mutex = Nothing
         End If
