@@ -256,9 +256,9 @@ Public Class AbstractSpectrumProcessing
         Dim newMode = AlleRelCommon.ModeClass.ContactMode(Radio.RadioNr)
         If newMode <> LastMode Then
             Select Case newMode
-                Case "CW" : ZoomByModeDictionary.TryGetValue("CW", mvarZoomIndex)
-                Case "USB", "LSB" : ZoomByModeDictionary.TryGetValue("SSB", mvarZoomIndex)
-                Case Else : ZoomByModeDictionary.TryGetValue("DIGI", mvarZoomIndex)
+                Case "CW" : If ZoomByModeDictionary.ContainsKey("CW") Then mvarZoomIndex = ZoomByModeDictionary("CW")
+                Case "USB", "LSB" : If ZoomByModeDictionary.ContainsKey("SSB") Then mvarZoomIndex = ZoomByModeDictionary("SSB")
+                Case Else : If ZoomByModeDictionary.ContainsKey("DIGI") Then mvarZoomIndex = ZoomByModeDictionary("DIGI")
             End Select
             LastMode = newMode
             SendSpectrumCmd()
@@ -414,9 +414,13 @@ Public Class AbstractSpectrumProcessing
                     DecayVal(j) = DecayVal(i)
                     j += 1
                 Else
-                    SpectrumLevels(Ubound() - i) = 0
-                    DecayVal(Ubound() - i) = 0
+                    SpectrumLevels(i) = 0
+                    DecayVal(i) = 0
                 End If
+            Next
+            For k As Integer = j To Ubound()
+                SpectrumLevels(k) = 0
+                DecayVal(k) = 0
             Next
         ElseIf LowScopeFrequency < LastLowScopeFrequency Then
             ' Tuning downwards. Need to shift spectrum up.
@@ -425,9 +429,9 @@ Public Class AbstractSpectrumProcessing
             ' destination.
             Dim PixelsShifted As Integer = (LastLowScopeFrequency - LowScopeFrequency) / khzPerPixel()
             Dim j As Integer = Ubound() - PixelsShifted
-            CQCumulativeLevels(i) = 0
             For i = Ubound() To 0 Step -1
-                If i > PixelsShifted Then
+                CQCumulativeLevels(i) = 0
+                If i >= PixelsShifted Then
                     SpectrumLevels(i) = SpectrumLevels(j)
                     DecayVal(i) = DecayVal(j)
                     j -= 1
@@ -1338,7 +1342,7 @@ Public Class AbstractSpectrumProcessing
                     End If
                     ' Identify the next signal
                     CQFrequency = Me.FindSignalAbove(CQFrequency, CurrentSignalBandwidth).Frequency
-                    If CQFrequency >= HighScopeFrequency Then
+                    If CQFrequency >= HighScopeFrequency OrElse CQFrequency <= 0 Then
                         Exit For
                     End If
 
@@ -1425,7 +1429,7 @@ Public Class AbstractSpectrumProcessing
             thisSignal.SignalPower = windowPower
 
             ' Running off the top reports HighScopeFrequency, which ends the caller's upward loop.
-            If i >= Ubound() Then
+            If i >= Ubound() OrElse i > CInt(Ubound() - windowSize / 2) Then
                 thisSignal.Frequency = HighScopeFrequency
             Else
                 If RoundSigsToNearest05kHz Then
