@@ -488,6 +488,7 @@ Namespace AlleRel.Net
               FoundColumn = True
             End If
           End While
+          rdr.Close()
           If Not FoundColumn Then
             Using cmd2 As New SQLiteCommand(conn)
               cmd2.CommandText = "Alter table FileNames Add Column Goals VARCHAR(255)"
@@ -505,6 +506,7 @@ Namespace AlleRel.Net
               FoundColumn = True
             End If
           End While
+          rdr.Close()
           If Not FoundColumn Then
             Using cmd2 As New SQLiteCommand(conn)
               cmd2.CommandText = "Alter table CallHist Add Column Power VARCHAR(8)"
@@ -522,6 +524,7 @@ Namespace AlleRel.Net
               FoundColumn = True
             End If
           End While
+          rdr.Close()
           If Not FoundColumn Then
             Using cmd2 As New SQLiteCommand(conn)
               cmd2.CommandText = "Alter table CallHist Add Column CqZone INT"
@@ -539,6 +542,7 @@ Namespace AlleRel.Net
               FoundColumn = True
             End If
           End While
+          rdr.Close()
           If Not FoundColumn Then
             Using cmd2 As New SQLiteCommand(conn)
               cmd2.CommandText = "Alter table CallHist Add Column ITUZone INT"
@@ -555,8 +559,8 @@ Namespace AlleRel.Net
         If conn IsNot Nothing Then
           If conn.State <> System.Data.ConnectionState.Closed Then
             conn.Close()
-            conn.Dispose()
           End If
+          conn.Dispose()
           conn = Nothing
         End If
 
