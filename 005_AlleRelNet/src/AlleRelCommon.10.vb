@@ -138,8 +138,9 @@ Partial Module AlleRelCommon
                         Exit Function
                     End If
                     If InStr(UCase(aStr), "SUBTYPE=") > 0 Then subType = GetSubType(aStr)
-                    ' The header section's DeleteSection and DeleteByType run before
-                    ' BeginTransaction, so a later rollback does not undo them.
+                    ' The header section's DeleteSection and DeleteByType run after
+                    ' BeginTransaction, so a later rollback undoes them.
+                    AdminDb.BeginTransaction()
                     If Delete Then
                         DeleteSection(BinName, subType)
                     End If
@@ -148,7 +149,6 @@ Partial Module AlleRelCommon
                     ' before rows are added.
                     If InStr(UCase(FileName), "STATESAND") > 0 Then AdminDb.LookupTable.DeleteByType(BinName)
 
-                    AdminDb.BeginTransaction()
                     Do While sr.Peek <> -1
                         aStr = sr.ReadLine 'Get an entire line from the file
                         aStr = ReplaceAll(aStr, vbTab, " ")
@@ -167,7 +167,7 @@ Partial Module AlleRelCommon
                                     AdminDb.CommitTransaction()
                                     Exit Function
                                 End If
-                                subType = GetSubType(aStr)
+                                If InStr(UCase(aStr), "SUBTYPE=") > 0 Then subType = GetSubType(aStr) Else subType = ""
                                 If Delete Then
                                     DeleteSection(BinName, subType)
                                 End If
@@ -249,14 +249,14 @@ Partial Module AlleRelCommon
                     If Len(LookupType) > 0 And UCase(BinName) <> UCase(LookupType) Then
                         Exit Function
                     End If
-                    subType = GetSubType(line)
+                    If InStr(UCase(line), "SUBTYPE=") > 0 Then subType = GetSubType(line)
+                    AdminDb.BeginTransaction()
                     If Delete Then
                         DeleteSection(BinName, subType)
                     End If
 
 
                     If InStr(UCase(ResourcesName), "STATESAND") > 0 Then AdminDb.LookupTable.DeleteByType(BinName)
-                    AdminDb.BeginTransaction()
                     DataStartToggle = True
                 Else
                     line = ReplaceAll(line, vbTab, " ").Trim()
@@ -269,7 +269,7 @@ Partial Module AlleRelCommon
                                 AdminDb.CommitTransaction()
                                 Exit Function
                             End If
-                            subType = GetSubType(line)
+                            If InStr(UCase(line), "SUBTYPE=") > 0 Then subType = GetSubType(line) Else subType = ""
 
                             If Delete Then
                                 DeleteSection(BinName, subType)
