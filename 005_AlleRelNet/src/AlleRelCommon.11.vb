@@ -50,7 +50,9 @@ Partial Module AlleRelCommon
         If (AdminForm.dataUpdated = True) Then
             IsResetRadios = True
         End If
-        Return AdminForm.dataUpdated
+        Dim updated As Boolean = AdminForm.dataUpdated
+        AdminForm.Dispose()
+        Return updated
 
     End Function
 
@@ -274,9 +276,9 @@ Partial Module AlleRelCommon
 
         CWBands(12, 1) = 70100
         CWBands(13, 1) = 144100
-        CWBands(14, 1) = 221000
+        CWBands(14, 1) = 222100
 
-        CWBands(15, 1) = 451000
+        CWBands(15, 1) = 420100
         CWBands(16, 1) = 902100
         CWBands(17, 1) = 1240000
         CWBands(18, 1) = 2300000
@@ -506,7 +508,7 @@ Partial Module AlleRelCommon
                 ARetVal = 222000
                 ' 1.25 meters
             Case 222000 To 419999.99
-                ARetVal = 450000
+                ARetVal = 420000
                 ' 70 CM
             Case 420000 To 901999.99
                 ARetVal = 902000
