@@ -240,7 +240,7 @@ Partial Module AlleRelCommon
 
             ' The built-in overwrite prompt is off; the MsgBox below asks instead, with No as the
             ' default.
-            Using objDlg = If(CheckFileOverWrite, New SaveFileDialog With {.OverwritePrompt = False}, New OpenFileDialog)
+            Using objDlg = If(CheckFileOverWrite, DirectCast(New SaveFileDialog With {.OverwritePrompt = False}, FileDialog), New OpenFileDialog)
                 With objDlg
                     .Title = TitleStr
                     .CheckFileExists = CheckFile
@@ -339,9 +339,9 @@ Partial Module AlleRelCommon
         bFreq = BandFor(Freq)
 
         Select Case bFreq
-            Case 0.136
+            Case 0.136F
                 ADIFBand = "2190M"
-            Case 1.8
+            Case 1.8F
                 ADIFBand = "160M"
             Case 3.5
                 ADIFBand = "80M"
@@ -717,12 +717,11 @@ Partial Module AlleRelCommon
             l1 = l1 - Int(l1)
             l1 = l1 * 24
 
-            ' Negative longitudes use 64 rather than 65, and both cases round with CInt. Latitude
-            ' uses Int and 65.
+            ' Both cases truncate with Int and add 65, as latitude does.
             If Longitude < 0 Then
-                l_longitude = Chr(CInt(l1) + 64)
+                l_longitude = Chr(Int(l1) + 65)
             Else
-                l_longitude = Chr(CInt(l1) + 65)
+                l_longitude = Chr(Int(l1) + 65)
             End If
 
         Else
