@@ -101,7 +101,7 @@ Namespace AlleRel.Net
                             Or Station.CurrentContest.Name = "ARRLRTTY" _
                             Or Station.CurrentContest.Name = "FTROUNDUP" Then
                         SpotOrContact.Sect = VEProvinceFromCallsign(SpotOrContact.CallSign)
-                    ElseIf Right(MyMultSheet, 1) = "P" And IsNumeric(Right(MyMultSheet, 2)) Or InStr(MyMultSheet, "SEC") > 0 Or InStr(MyMultSheet, "13P") > 0 Then
+                    ElseIf Right(MyMultSheet, 1) = "P" And IsNumeric(Left(Right(MyMultSheet, 3), 2)) Or InStr(MyMultSheet, "SEC") > 0 Or InStr(MyMultSheet, "13P") > 0 Then
                         SpotOrContact.Sect = VEProvinceFromCallsign(SpotOrContact.CallSign)
                         If Station.CurrentContest.Name = "ARRL160" Then
                             If SpotOrContact.Sect = "ON" Then SpotOrContact.Sect = ""
