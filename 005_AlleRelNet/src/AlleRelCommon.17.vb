@@ -207,9 +207,9 @@ Partial Module AlleRelCommon
 
     Function RemoveTrailingWhitespace(ByVal aString As String)
 
-        ' Bare line feeds become CR LF first, so an existing CR LF ends up as CR CR LF; interior
+        ' Bare line feeds become CR LF first, and an existing CR LF stays as it is; interior
         ' breaks stay, and only trailing ones are stripped below.
-        Dim cleaned As String = aString.Replace(Chr(10), vbCrLf)
+        Dim cleaned As String = aString.Replace(vbCrLf, Chr(10)).Replace(Chr(10), vbCrLf)
         ' RTrim removes only spaces, so the loop alternates it with removing one tab, CR or LF
         ' until neither is left. Example: "A, " & vbTab & vbCrLf gives "A," and then "A, ".
         Do
