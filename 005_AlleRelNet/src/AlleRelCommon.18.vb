@@ -265,17 +265,17 @@ Partial Module AlleRelCommon
 
             ' Val always treats "." as the decimal point and stops at the first character it
             ' cannot use. "0.5" gives 0.5, while "0,5" gives 0 and silences the output.
-            NAudioPlayer.LeftVolumeScaler = Val(GetCYRETECSetting("Left Output Volume", 0.5))
+            NAudioPlayer.LeftVolumeScaler = Val(GetCYRETECSetting("Left Output Volume", "0.5"))
             ' Options 0 and 1 have a single output channel, so the right scaler copies the left
             ' one. Options 2 and 3 read their own right level.
             If SO2RNaudioOption < 2 Then
                 NAudioPlayer.RightVolumeScaler = NAudioPlayer.LeftVolumeScaler
             Else
-                NAudioPlayer.RightVolumeScaler = Val(GetCYRETECSetting("Right Output Volume", 0.5))
+                NAudioPlayer.RightVolumeScaler = Val(GetCYRETECSetting("Right Output Volume", "0.5"))
             End If
 
-            NAudioPlayer.MicVolumeScaler1 = Val(GetCYRETECSetting("Recording Mic1 Level", 0.5))
-            NAudioPlayer.MicVolumeScaler2 = Val(GetCYRETECSetting("Recording Mic2 Level", 0.5))
+            NAudioPlayer.MicVolumeScaler1 = Val(GetCYRETECSetting("Recording Mic1 Level", "0.5"))
+            NAudioPlayer.MicVolumeScaler2 = Val(GetCYRETECSetting("Recording Mic2 Level", "0.5"))
             NAudioPlayer.IsRadio1MicMute = GetCYRETECSetting("Radio1 MuteMic", "False")
             NAudioPlayer.IsRadio2MicMute = GetCYRETECSetting("Radio2 MuteMic", "False")
             NAudioPlayer.IsConcatenateWavFiles = GetCYRETECSetting("Concatenate WaveFiles", "False")
@@ -475,7 +475,7 @@ Partial Module AlleRelCommon
 
             End If
 
-            ScoreReportInterval = CInt(GetCYRETECSetting("Score Reporting Interval", ""))
+            ScoreReportInterval = CInt(Val(GetCYRETECSetting("Score Reporting Interval", "")))
 
             RunningScoreLocation = SetRunningScoreURL(ScoreReportServer, ScoreReportUserName)
 
