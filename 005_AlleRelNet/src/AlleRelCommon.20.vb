@@ -220,10 +220,13 @@ Partial Module AlleRelCommon
         DeleteOldFiles()
     End Sub
 
+    Private ReadOnly PiperFilesLock As New Object
+
     Private Sub DeleteOldFiles()
         ' Runs on the thread pool. A file's age counts from when it was registered, and serving a
         ' cached file does not refresh LastUsed.
         Task.Run(Sub()
+                     SyncLock PiperFilesLock
                      ' The reversed copy allows Remove during the loop.
                      For Each PiperFile As PiperFile In PiperFiles.AsEnumerable.Reverse
                          If PiperFile.Filename IsNot Nothing Then
@@ -235,6 +238,7 @@ Partial Module AlleRelCommon
                              End If
                          End If
                      Next
+                     End SyncLock
                  End Sub)
 
     End Sub
@@ -242,6 +246,7 @@ Partial Module AlleRelCommon
 
 
     Private Function FindPiperMessage(msg As String, speed As Single) As PiperFile
+        SyncLock PiperFilesLock
         For Each PiperMessage As PiperFile In PiperFiles
             With PiperMessage
                 If .Message = msg AndAlso .Speed = speed AndAlso .Model = PiperModelName AndAlso
@@ -262,6 +267,7 @@ Partial Module AlleRelCommon
         PiperFiles.Add(pFile)
 
         Return pFile
+        End SyncLock
     End Function
     ''' <summary>
     ''' Loads the operator call-specified keymap.  If not found
@@ -547,6 +553,7 @@ Partial Module AlleRelCommon
                                     rowX += 1
                                 Else
                                     ShowStatus("Skipping bad row #" & rowX, False, False, 1, False)
+                                    Contact = New Contact  ' start with a new contact
                                 End If
                                 If rowX Mod 1000 = 0 Then ' Update status every 1000 QSOs
                                     ShowStatus("Reading contact # " & rowX, False, False, 1, False)
@@ -583,6 +590,7 @@ Partial Module AlleRelCommon
                                     Exit Sub
                                 Catch ex As Exception
                                     HandleError(ex)
+                                    ADIFValueEnd = ADFIStartIdx + 1
                                 End Try
 
                                 Try
@@ -629,6 +637,7 @@ Partial Module AlleRelCommon
                     Try
                         ShowStatus("Writing contact # " & rowX, False, False, 1, False)
                         DXLogDb.BeginTransaction()
+                        duplicates = 0
                         For Each Contact2 In commitList
                             ' The duplicate key is timestamp plus callsign. Single quotes are
                             ' doubled to keep the SQL literal intact.
@@ -653,8 +662,6 @@ Partial Module AlleRelCommon
                                 rej += 1
                             End If
                         Next
-                        ' duplicates is never reset between batches, so once any are found, every
-                        ' later batch asks the question again.
                         If duplicates > 0 Then
                             If (MsgBox(duplicates & " duplicates (Timestamp & Callsign) were found and adjusted to allow insertion" & vbCrLf & "These can be legitimate if the same station was worked at the same time by two stations of a Multi- Multi operation." & vbCrLf & "Usually they indicate a duplicate file has been imported  Removing these duplicates will be very tedious." & vbCrLf & vbCrLf & "Do you want to keep these duplicates?", MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, "Duplicates Found!") = MsgBoxResult.Ok) Then
                                 DXLogDb.CommitTransaction()
@@ -667,9 +674,13 @@ Partial Module AlleRelCommon
                         End If
                         System.Windows.Forms.Application.DoEvents()
                     Catch ex As Exception
-                        ' An exception rolls back this batch only. rowX still advances and the
-                        ' next batch is attempted.
+                        ' An exception rolls back this batch and ends the import; batches already
+                        ' committed stay.
                         DXLogDb.RollbackTransaction()
+                        HandleError(ex)
+                        ShowStatus("Import failed.", False, False, 1, False)
+                        Station.RaiseContestChanged(Station.CurrentContest.Name, Station.CurrentContestInstance.ContestNR)
+                        Exit Sub
                     End Try
 
                     rowX += commitList.Count
