@@ -61,6 +61,15 @@ Partial Module AlleRelCommon
                 ' Lines starting with # are skipped and never counted.
                 If Not Left(lineIn, 1) = "#" Then
                     lineType = UCase(Left(lineIn, 3)).ToUpperInvariant.Trim
+                    ' This check runs before the line is applied. A line from another contest
+                    ' stops the import without being imported.
+                    If InStr(lineIn, Station.CurrentContest.Name) = 0 Then
+                        If lineIn.Trim.Length > 0 Then
+                            MsgBox("Importing into wrong type of contest: " & lineIn & vbCrLf &
+                                      "Aborting import")
+                            Exit Sub
+                        End If
+                    End If
                     Select Case lineType
                         Case "QSO"
                             NewLogQSO(Mid(lineIn, 5), CStr(-1), False, True, False)
@@ -86,18 +95,9 @@ Partial Module AlleRelCommon
                                       "Aborting import")
                             Exit Sub
                     End Select
-                    ' This check runs after the line has been applied. A line from another contest
-                    ' is imported before the import stops.
-                    If InStr(lineIn, Station.CurrentContest.Name) = 0 Then
-                        If lineIn.Trim.Length > 0 Then
-                            MsgBox("Importing into wrong type of contest: " & lineIn & vbCrLf &
-                                      "Aborting import")
-                            Exit Sub
-                        End If
-                    End If
                     rowcount += 1
-                    ' The status updates every 25 rows: 50 \ 25 * 25 = 50.
-                    If ((rowcount \ 25 * 25) = rowcount) Then
+                    ' The status updates every 25 rows: (50 \ 25) * 25 = 50.
+                    If (((rowcount \ 25) * 25) = rowcount) Then
                         ShowStatus("Importing contact # " & rowcount, False, False, 1, False)
                     End If
                 End If
