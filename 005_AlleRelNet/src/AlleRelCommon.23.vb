@@ -346,7 +346,7 @@ Partial Module AlleRelCommon
             End If
             SaveCYRETECSetting("RecentContest 9", "None")
 
-            Station.EntryWindowFor(1).LoadRecentContests()
+            If Station.EntryWindowFor(1) IsNot Nothing Then Station.EntryWindowFor(1).LoadRecentContests()
             If Not IsNotObject(SO2RWindow) Then SO2RWindow.LoadRecentContests()
 
         Catch ex As Exception
