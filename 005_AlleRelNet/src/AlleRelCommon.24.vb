@@ -118,7 +118,7 @@ Partial Friend Module AlleRelCommon
             If StringPos1 > 0 Then
                 BufferStringPart = Microsoft.VisualBasic.Left(InitialString, StringPos1 - 1)
 
-                InitialString = Replace(InitialString, BufferStringPart, "")
+                InitialString = Mid(InitialString, StringPos1)
 
                 ' look for a {ID which can be nested}
                 For cnt1 = 1 To Len(InitialString)
@@ -138,7 +138,7 @@ Partial Friend Module AlleRelCommon
                 ' the suffix that is put back later.
                 MacroStringPart = Mid(InitialString, cnt1 + 1, Len(InitialString) - cnt1 + 1)
 
-                InitialString = Replace(InitialString, MacroStringPart, "")
+                InitialString = Microsoft.VisualBasic.Left(InitialString, cnt1)
                 InitialString = Replace(InitialString, "{FKEY(", "", 1, -1, vbBinaryCompare)
                 ' Drops the trailing ")}" that closed the FKEY argument list.
                 InitialString = Microsoft.VisualBasic.Left(InitialString, Len(InitialString) - 2)
@@ -347,9 +347,9 @@ Partial Friend Module AlleRelCommon
                             InitialString = Replace(InitialString, "{COUNTYLINE}", SharedCode.ReplaceAll(CountyGridLineStr, ",", "/"), 1, -1, vbTextCompare)
                         Else
                             Dim ttsq As String
-                            ttsq = Replace(InitialString, "{COUNTYLINE}", Station.RoverQTH, 1, -1, vbTextCompare)
+                            ttsq = Replace(InitialString, "{COUNTYLINE}", SharedCode.ReplaceAll(CountyGridLineStr, ",", "/"), 1, -1, vbTextCompare)
                             If IsFilePathValid(SharedCode.FilePathMgr.FolderPathUserWav & "\" & ttsq) Then
-                                InitialString = Replace(InitialString, "{COUNTYLINE}", Station.RoverQTH, 1, -1, vbTextCompare)
+                                InitialString = Replace(InitialString, "{COUNTYLINE}", SharedCode.ReplaceAll(CountyGridLineStr, ",", "/"), 1, -1, vbTextCompare)
                             Else
                                 Dim str2 As String
                                 str2 = ParseUpSSB(Chr(29), Chr(29), SharedCode.ReplaceAll(CountyGridLineStr, ",", "/"), -1)
