@@ -48,6 +48,7 @@ Partial Module AlleRelCommon
                 s2 = LineInput(TnrTelnet)
                 If Not s2 = "" Then
                     Code = Split(s2, ",")(0)
+                    Text = ""
                     If Len(s2) > Len(Code) Then
                         ' Everything after the first comma is the text, so the text may itself
                         ' hold commas. For "F1,CQ,TEST", Len 10 - Len 2 - 1 = 7 gives "CQ,TEST".
@@ -132,6 +133,7 @@ Partial Module AlleRelCommon
                 s2 = LineInput(Tnr)
                 If Not s2 = "" Then
                     Code = Split(s2, ",")(0)
+                    Text = ""
                     If Len(s2) > Len(Code) Then
                         ' Everything after the first comma is the text. For "B1,CQ TEST", Len 10 -
                         ' Len 2 - 1 = 7 gives "CQ TEST".
@@ -218,7 +220,7 @@ Partial Module AlleRelCommon
             ShowStatus(Counter & " blacklist calls exported", False, False, 1, False)
 
         Catch ex As Exception
-
+            HandleError(ex, "", "", "")
         Finally
 
             FileClose(tnr)
