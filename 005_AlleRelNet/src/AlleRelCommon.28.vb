@@ -60,6 +60,8 @@ Partial Module AlleRelCommon
                         ' "Delete", so it removes exactly the rows the check found. The reader has
                         ' only served as that check, so it is closed first.
                         DXLogDb.ExecuteNonQuery(Replace(select_cmd, "Select *", "Delete"))
+                    Else
+                        DBSupport.CloseSQLiteDataReader(dbReader)
                     End If
                 End If
 
@@ -437,11 +439,11 @@ Partial Module AlleRelCommon
                     ' Keys are compared as strings, so "10" sorts before "9".
                     If DArray(element, base_value) > DArray(element, base_value + stride) Then
                         ' - Swap isn't ordered. Swap them.
-                        For k = 0 To UBound(Temp, 2) - 1
+                        For k = 0 To UBound(Temp, 2)
                             Temp(0, k, base_value) = DArray(k, base_value)
                             Temp(1, k, base_value) = DArray(k, base_value + stride)
                         Next k
-                        For k = 0 To UBound(Temp, 2) - 1
+                        For k = 0 To UBound(Temp, 2)
                             DArray(k, base_value) = Temp(1, k, base_value)
                             DArray(k, base_value + stride) = Temp(0, k, base_value)
                         Next k
