@@ -290,7 +290,7 @@ Partial Module AlleRelCommon
                         Dim IsHit As Boolean = True
                         ' IsHit is True, so each comparison is the same as testing the condition
                         ' directly.
-                        If IsHit = InStr(MultType, "IARU") > 0 Then
+                        If IsHit = (InStr(MultType, "IARU") > 0) Then
                             SpotOrContact.Sect = LookupContact.CallHist.Sect
                         ElseIf IsHit = (UserDefContest.CName <> "" And Len(Station.CurrentContest.contestobj.MultWindowType) > 0) Then
                             SpotOrContact.Sect = LookupContact.CallHist.Sect
