@@ -249,9 +249,10 @@ do_recalc:
         ' error.
         keymaps.Clear()
         LoadKeyMappings = False
+        Dim mySQLReader As SQLiteDataReader = Nothing
         Try
 
-            Dim mySQLReader As SQLiteDataReader = AdminDb.ExecuteQuery("Select Key, Abbreviation from lookup where type = 'KEYMAPS'")
+            mySQLReader = AdminDb.ExecuteQuery("Select Key, Abbreviation from lookup where type = 'KEYMAPS'")
             If mySQLReader.HasRows Then
                 ShowMessage("Key mappings in effect for: " & OpOrStationCall(False))
             End If
@@ -268,6 +269,8 @@ do_recalc:
             End While
         Catch ex As Exception
             HandleError(ex, "", "", "")
+        Finally
+            CloseSQLiteDataReader(mySQLReader)
         End Try
     End Function
 
