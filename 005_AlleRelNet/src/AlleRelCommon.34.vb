@@ -144,6 +144,7 @@ Partial Module AlleRelCommon
                     Try
                         ShowStatus("Writing contact # " & Start, False, False, 1, False)
                         DXLogDb.BeginTransaction()
+                        DupCount = 0
                         For Each m In grp
                             Dim SelStr As String = "Select count(*) as cnt from DXLog where TS = '" & uTS(m.Timestamp) & "' and Call = '" & Replace(m.CallSign, "'", "''") & "'"
                             Using reader As SQLiteDataReader = DXLogDb.ExecuteQuery(SelStr)
@@ -179,6 +180,7 @@ Partial Module AlleRelCommon
                         System.Windows.Forms.Application.DoEvents()
                     Catch e As Exception
                         DXLogDb.RollbackTransaction()
+                        Throw
                     End Try
                     Start += grp.Count
                 End While
@@ -344,7 +346,7 @@ Partial Module AlleRelCommon
             T_freq = Math.Abs(Val(freqstring(0)))
 
             'Odd command exists: 13 CW. Added test to protect. Only "U" or "D" is allowed without "."
-            If Len(freqstring(0)) > 4 And InStr(freqstring(0), ".") > 0 And Right(freqstring(0), 2) <> ".5" And MeterBandFor(ans * 1000) > 0 Then
+            If Len(freqstring(0)) > 4 And InStr(freqstring(0), ".") > 0 And Right(freqstring(0), 2) <> ".5" And MeterBandFor(T_freq * 1000) > 0 Then
                 ans = T_freq * 1000
             Else
                 ans = T_freq
@@ -482,6 +484,9 @@ out:    ans = 0.0
                                              Windows.Forms.MessageBoxButtons.OK,
                                              Windows.Forms.MessageBoxIcon.Asterisk)
         sSleep(5000)
+        Do While aWeb.IsBusy
+            sSleep(1000)
+        Loop
 
     End Sub
 
@@ -534,6 +539,7 @@ out:    ans = 0.0
                 HtmlFileURL = Buffer.Substring(InStr(Buffer, "FileURL:") + 7)
                 C_n = InStr(HtmlFileURL, "<br>") - 1
                 Dim Address = New System.UriBuilder(Microsoft.VisualBasic.Left(HtmlFileURL, C_n))
+                AddHandler aWeb.DownloadFileCompleted, AddressOf Download_map_completed
                 aWeb.DownloadFileAsync(Address.Uri, FilePathMgr.FolderPathUserSupportFiles & "\" & worldmap_filename)
 
                 System.Windows.Forms.MessageBox.Show("CYRETEC+ is downloading a new Gray Line world map. This a large file and may take as long as one minute to complete. " & vbCrLf & vbCrLf &
