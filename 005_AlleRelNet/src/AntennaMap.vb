@@ -68,6 +68,7 @@ Namespace AlleRel.Net
                     Bidirectional(CInt(rdr("code"))) = CBool(NullsOk(rdr("Bidirectional")))
                     abands = Split(Antstring, " ")
                     For z = 0 To UBound(abands)
+                        ThisBandIndex = BandIndexFor(0)
                         If IsNumeric(abands(z)) Then
                             ' MHz becomes kHz, so "14" gives 14000. For 10, 18 and 24 the round
                             ' value lies below the band's lower edge, so a frequency inside the
@@ -81,10 +82,10 @@ Namespace AlleRel.Net
                             ' mark.
                             abands(z) = ReplaceAll(abands(z), ".", ",")
                             If IsNumeric(abands(z)) Then
-                                ThisBandIndex = BandIndexFor(Val(abands(z)) * 1000)
-                                If Val(abands(z)) = 10 Then ThisBandIndex = BandIndexFor(10101)
-                                If Val(abands(z)) = 18 Then ThisBandIndex = BandIndexFor(18068)
-                                If Val(abands(z)) = 24 Then ThisBandIndex = BandIndexFor(24890)
+                                ThisBandIndex = BandIndexFor(CDbl(abands(z)) * 1000)
+                                If CDbl(abands(z)) = 10 Then ThisBandIndex = BandIndexFor(10101)
+                                If CDbl(abands(z)) = 18 Then ThisBandIndex = BandIndexFor(18068)
+                                If CDbl(abands(z)) = 24 Then ThisBandIndex = BandIndexFor(24890)
                             End If
                         End If
 
@@ -262,6 +263,8 @@ Namespace AlleRel.Net
             If BearingWithinSector Then Return BearingWithinSector
             ' A bidirectional antenna also covers the opposite sector, so 300-60 is retested as
             ' 120-240.
+            Dim SavedDeg1 As Int16 = SectorDeg1(AntNr)
+            Dim SavedDeg2 As Int16 = SectorDeg2(AntNr)
             SectorDeg1(AntNr) += 180
             If SectorDeg1(AntNr) > 360 Then SectorDeg1(AntNr) -= 360
             SectorDeg2(AntNr) += 180
@@ -277,6 +280,8 @@ Namespace AlleRel.Net
                                            Bearing <= SectorDeg2(AntNr))
 
             End Select
+            SectorDeg1(AntNr) = SavedDeg1
+            SectorDeg2(AntNr) = SavedDeg2
         End Function
 
     End Class
