@@ -163,14 +163,14 @@ Namespace AlleRel.Net
                         handler.Close()
                         handler = Nothing
                         CW.sSleep(100)
-                        handler = New Socket(remoteEP.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
-                        handler = so.workSocket
                     End If
                 Catch ex As System.ObjectDisposedException
                     CYRETECTracer.Warning("AsyncTcpListener.ReceiveCallback() Exception" & ex.Message)
                 Catch ex As System.Net.Sockets.SocketException
                     ' 10054 is the Winsock code for a connection reset by the peer.
                     If ex.ErrorCode = 10054 Then
+                        handler.Close()
+                        handler = Nothing
                         MsgBox("Something caused WSJT to close the Radio TCP port unexpectedly." & vbCr &
                                "Please try starting WSJT again. If that does not work restart CYRETEC.",
                                MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Radio TCP error")
