@@ -105,6 +105,8 @@ Class AsynchronousClient
                 Dim errorMsg As String = String.Format("Connection to {0} failed.", TelnetHostSelection)
                 LogError(errorMsg)
                 CallingForm.TheNewMessage(TabNumber, errorMsg, PacketMessageExtraInfo.PacketNewSpot)
+                client.Close()
+                client = Nothing
                 Exit Sub
             End If
             CYRETECTracer.Information("AsynchronousClient.Main: Connected to {0}.", client.RemoteEndPoint)
@@ -275,7 +277,7 @@ Class AsynchronousClient
                 End If
 
                 'bring in the new data
-                buff = state.buffer
+                buff = state.buffer.Take(Bytesread).ToArray
 
                 'convert the byte stream to a string and add the previous fragment of string if any
                 msg = whatsleft & System.Text.ASCIIEncoding.ASCII.GetString(buff, 0, Bytesread)
@@ -370,6 +372,7 @@ Class AsynchronousClient
             End If
         Catch ex As Exception
             LogError("ReceiveCallback() Exception" & ex.Message)
+            Close()
         End Try
 
     End Sub 'ReceiveCallback
@@ -392,10 +395,12 @@ Class AsynchronousClient
             client.BeginSend(byteData, 0, byteData.Length, 0, New AsyncCallback(AddressOf SendCallback), client)
 
         Catch exa As SocketException
-
+            ' No callback follows a failed start, so the waiting Senddata is released here.
+            sendDone.Set()
             ShowTopmostMessageBox(exa.Message, "Telnet Connection Closed")
 
         Catch ex As Exception
+            sendDone.Set()
             HandleError(ex, "")
         End Try
     End Sub 'Send
@@ -409,10 +414,11 @@ Class AsynchronousClient
 
             ' Complete sending the data to the remote device.
             client.EndSend(ar)
-            ' Signal that all bytes have been sent.
-            sendDone.Set()
         Catch ex As Exception
             HandleError(ex, "")
+        Finally
+            ' Signal that the send has finished, whether or not it succeeded.
+            sendDone.Set()
         End Try
     End Sub 'SendCallback
 
@@ -424,6 +430,7 @@ Class AsynchronousClient
         Try
 
             If Not IsConnected() Then Return
+            sendDone.Reset()
             Send(client, aMsg)
             sendDone.WaitOne()
 
