@@ -161,6 +161,7 @@ Partial Class Audio
         Catch ex As Exception
 
             HandleError(ex, "", "", "")
+            DownloadButton.Text = "Download Model Files"
 
         Finally
             AudioTabControl.Enabled = True
@@ -173,7 +174,7 @@ Partial Class Audio
     Private Sub DownloadPiperFiles(baseUrl As String, Optional Exe As Boolean = False)
 
         Try
-            Dim webClient As New WebClient()
+            Using webClient As New WebClient()
 
             Dim filename As String = Path.GetFileName(baseUrl)
             Dim filepath As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserPiperModelFiles, filename)
@@ -184,6 +185,7 @@ Partial Class Audio
             ShowStatus("Downloading: " & filename, False, False, 1, False)
             Application.DoEvents()
             webClient.DownloadFile(New Uri(baseUrl), filepath)
+            End Using
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me("ModelFile Download Error"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
