@@ -86,7 +86,10 @@ Partial Public Class AvailableMultsAndQs
                     Dim kvp() As String = DefaultForKey(setting)
                     Dim bandoption As String = kvp(1)
                     Dim st As String = GetPrivateSetting("Available", setting, bandoption)
-                    WriteIni(INIFileName, "AvailableMultsAndQs 1", setting, st)
+                    Dim key As String = setting
+                    If setting.EndsWith("SortColumn") Then key = setting & "Name"
+                    Dim section As String = If(setting = "AdvSO2V Option" OrElse setting = "IsSO2RFollowSpot Option", "AvailableMultsAndQs", "AvailableMultsAndQs 1")
+                    WriteIni(INIFileName, section, key, st)
                     If setting = "Show Bands Option" Then
                         If userfname <> "" Then
                             WritePrivateProfileString("Settings", "Show Bands Option 1", st, userfname)
@@ -454,14 +457,18 @@ Partial Public Class AvailableMultsAndQs
 
     End Sub
 
+    ' The last key sent is kept until a key is released, so the auto-repeat of a held key is
+    ' dropped.
+    Private _lastKey As Keys
+
+    Private Sub ResetLastKeyOnKeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
+        _lastKey = Keys.None
+    End Sub
+
     ''' <summary>
     ''' Send the ESM/CQ Repeat key commands to the Focused Radio 
     ''' </summary>
     Private Sub AvailableMultsAndQs_KeyDown(eventSender As Object, eventArgs As KeyEventArgs)
-
-        ' Static keeps the last key between presses. Only B and C get past the test above, so once
-        ' one is sent, the same key is dropped until the other one is sent.
-        Static _lastKey As Keys
 
         ''test for ESM [alt C] or CQ Repeat [ctrl B]
         If (eventArgs.Control AndAlso eventArgs.KeyCode = Keys.B) OrElse (eventArgs.Alt AndAlso eventArgs.KeyCode = Keys.C) Then
