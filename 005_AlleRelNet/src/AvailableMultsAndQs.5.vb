@@ -486,6 +486,7 @@ Partial Public Class AvailableMultsAndQs
         Catch ex As Exception
             SharedCode.HandleError(ex, "", "", "")
         End Try
+        Me.ResumeLayout()
 
     End Sub
 
@@ -615,6 +616,7 @@ Partial Public Class AvailableMultsAndQs
 
             ' This Return sits inside SyncLock, so the lock is released on exit.
             If IsMultListCountZero() Then
+                Me.ResumeLayout()
                 Return Ps
             End If
 
@@ -694,6 +696,8 @@ Partial Public Class AvailableMultsAndQs
 
                     Me.ResumeLayout()
                     DoEnsureVisibilityDelayed()
+                Else
+                    Me.ResumeLayout()
                 End If
             End Try
 
@@ -757,6 +761,8 @@ Partial Public Class AvailableMultsAndQs
 
         Catch ex As Exception
             SharedCode.HandleError(ex, "", "", "")
+        Finally
+            Me.ResumeLayout()
         End Try
 
 
