@@ -145,6 +145,7 @@ Partial Public Class AvailableMultsAndQs
             Finally
                 ' Runs even when the update throws.
                 EnsureVisibility()
+                ResumeLayout()
             End Try
         End SyncLock
     End Sub
@@ -246,6 +247,7 @@ Partial Public Class AvailableMultsAndQs
                     End If
                 End If
             Next
+            ResumeLayout()
         End SyncLock
         SortPacketSpots()
     End Sub
@@ -528,6 +530,10 @@ Partial Public Class AvailableMultsAndQs
             SumTbl.SuspendLayout()
             SumTbl.Visible = False
 
+            For Each c As Control In SumTbl.Controls.Cast(Of Control)().ToArray()
+                RemoveHandler c.MouseDown, AddressOf SumTbl_LabelMouseDown
+                c.Dispose()
+            Next
             SumTbl.Controls.Clear()
             SumTbl.RowStyles.Clear()
             SumTbl.ColumnStyles.Clear()
