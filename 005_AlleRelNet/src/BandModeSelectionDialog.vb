@@ -46,14 +46,14 @@ Friend Class BandModeSelectionDialog
             ShowRTTY.Checked = False
             ShowDigi.Checked = False
             ShowContestMode.Checked = False
-            BandPanelWindowSetting = AllModes
+            ModePanelWindowSetting = AllModes
         Else
             ShowCW.Checked = True
             ShowPhone.Checked = True
             ShowRTTY.Checked = True
             ShowDigi.Checked = True
             ShowContestMode.Checked = False
-            BandPanelWindowSetting = AllModes
+            ModePanelWindowSetting = AllModes
         End If
 
         SaveModeSettingRedisplay()
