@@ -81,11 +81,11 @@ Friend Class CAGCW
         If DBSupport.IsDuplicate((c)) Then Exit Function
         Dim msect As String = ""
 
-        ' With call history lookup on, the history section takes priority and the typed exchange
-        ' is only a fallback. Without it, only a numeric exchange is used.
+        ' With call history lookup on, the history section is looked up but the typed exchange
+        ' is what counts. Without it, only a numeric exchange is used.
         If IsCallHistoryLookup Then
             msect = SectFromCallHist(c)
-            If msect = "" Then
+            If msect <> c.Exchange1 Then
                 msect = c.Exchange1
             End If
         Else
@@ -98,9 +98,9 @@ Friend Class CAGCW
         End If
 
         ' Only a numeric section becomes a mult, so "NM" or any other text returns an empty
-        ' string.
+        ' string. It is matched against the logged exchanges, which the typed exchange is.
         If IsNumeric(msect) Then
-            m = "Sect = '" & msect & "'"
+            m = "Exchange1 = '" & msect & "'"
         End If
         Return m
 
