@@ -59,9 +59,9 @@ Class CArrlRtty
     Friend Overrides Sub SetRcvdExch(ByRef aStr As String, ByRef c As Object)
         c.Exchange1 = aStr
         If (c.IsUSVE) Then
-            c.NR = Val(aStr)
-        Else
             c.Sect = aStr
+        Else
+            c.NR = Val(aStr)
         End If
 
     End Sub
