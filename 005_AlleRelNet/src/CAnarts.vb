@@ -385,7 +385,7 @@ Friend Class CAnarts
     End Function
     Friend Overrides Function ScoreSqlString() As String
         If IsDRCGWWRTTY() <> True Then
-            ScoreSqlString = "(sum(IsMultiplier1) + sum(IsMultiplier2))  * sum(points) as TotalScore"
+            ScoreSqlString = "(sum(IsMultiplier1) + sum(IsMultiplier2)) * sum(IsMultiplier3) * sum(points) as TotalScore"
         Else
             ScoreSqlString = "(sum(IsMultiplier1) + sum(IsMultiplier2))  * sum(points) as TotalScore"
         End If
