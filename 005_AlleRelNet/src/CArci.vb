@@ -136,7 +136,7 @@ Friend Class CArci
                 End If
         End Select
 
-        If Len(c.Exchange1) = 0 Then Return "Missing/Invalid S/P/C"
+        If Len(RcvdExch(c)) = 0 Then Return "Missing/Invalid S/P/C"
 
     End Function
 
@@ -325,7 +325,7 @@ Friend Class CArci
             api.StrPad(api.ContestSentExch(), 8) &
             api.StrPad(c.Callsign, 13) &
             api.StrPad(c.RCV, 4) &
-            api.StrPad(c.Exchange1, 4) &
+            api.StrPad(RcvdExch(c), 4) &
             api.StrPad(c.Power, 6)
 
     End Function
