@@ -447,15 +447,14 @@ Friend Class CArrl160
     End Function
 #Region "CustomRoutines"
     ''' <summary>
-    ''' This list lacks KH0, which IsMeARRL has, so a KH0 contact takes the DX branches everywhere
-    ''' this is called.
+    ''' This list matches IsMeARRL, so a KH0 contact counts as ARRL-area everywhere this is called.
     ''' </summary>
     Friend Function IsARRL(ByRef c As Object) As Boolean
         With c
             Select Case .CountryPrefix
                 Case "K", "VE", "KL", "KC6", "KG4"
                     Return True
-                Case "KH1", "KH2", "KH3", "KH4", "KH5", "KH6", "KH8", "KH9"
+                Case "KH0", "KH1", "KH2", "KH3", "KH4", "KH5", "KH6", "KH8", "KH9"
                     Return True
                 Case "KP2", "KP4"
                     Return True
@@ -468,7 +467,7 @@ Friend Class CArrl160
     End Function
 
     ''' <summary>
-    ''' KH0 operators count as ARRL-area here, although IsARRL does not list KH0.
+    ''' KH0 operators count as ARRL-area here, as IsARRL also lists KH0.
     ''' </summary>
     Friend Function IsMeARRL() As Boolean
         Select Case api.MyCountryPrefix
