@@ -593,9 +593,9 @@ Class CArrlRR
     Private Function IsRookie(ByRef cc As Object) As Boolean
         IsRookie = False
         On Error GoTo L0
-        ' The other station counts as rookie when year minus 2000 minus its check is 0 to 3. Any
+        ' The other station counts as rookie when year minus 2000 minus its check is 0 to 2. Any
         ' late-bound failure on cc.CK jumps to L0 and leaves the result False.
-        If (CInt(Year(Station.CurrentContestInstance.StartDate)) - 2000) - cc.CK <= 3 And (CInt(Year(Station.CurrentContestInstance.StartDate)) - 2000 - cc.CK) > -1 Then
+        If (CInt(Year(Station.CurrentContestInstance.StartDate)) - 2000) - cc.CK < 3 And (CInt(Year(Station.CurrentContestInstance.StartDate)) - 2000 - cc.CK) > -1 Then
             IsRookie = True
         End If
 
