@@ -362,8 +362,11 @@ Friend Class CArrlSs
 
                 Case Len(token) > 1
                     If Not bGotSection Then
-                        secstr = api.ValidateViaLookup("SECTION", token)
-                        bGotSection = True
+                        lookupStr = api.ValidateViaLookup("SECTION", token)
+                        If lookupStr.Length > 0 Then
+                            secstr = lookupStr
+                            bGotSection = True
+                        End If
                     End If
 
                 Case Else
