@@ -73,6 +73,7 @@ Namespace AlleRel.Net
 
         'uses sent from contact object -  for parsing qsos
         Friend Overrides Function SentExch(ByRef c As Object) As String
+            If c.misctext.trim = "" Then Return Microsoft.VisualBasic.Format(c.SentNR, "0000") & " " & Microsoft.VisualBasic.Format(c.timestamp, "HHmm")
             Return Microsoft.VisualBasic.Format(c.SentNR, "0000") & " " & Microsoft.VisualBasic.Format(CInt(c.MiscText), "0000")
         End Function
 
