@@ -297,10 +297,10 @@ Class CBFRRChamp
         Dim TimeString As String
 
         temp = ""
-        temp = temp & Format(c.Timestamp, "yyyyMMdd")
+        temp = temp & Format(DateAdd(DateInterval.Hour, 3, CDate(c.Timestamp)), "yyyyMMdd")
         TimeString = Format(c.Timestamp, "HHmm")
         ' Shifts the UTC hour forward by 3 and wraps past midnight. For example, 2230 prints as
-        ' 0130, while the date part keeps the Timestamp date.
+        ' 0130, and the date part moves to the next day with it.
         Dim hours As Integer = CInt(Left(TimeString, 2)) + 3
         If hours >= 24 Then hours -= 24
         TimeString = Format(hours, "00") + Right(TimeString, 2)
