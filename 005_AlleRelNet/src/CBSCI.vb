@@ -103,14 +103,14 @@ Class CBSCI
         With c
             If TypeName(c) = "Contact" Then
                 If IsNumeric(.Sect) = True Then
-                    SQLString = "Sect = '" & (String.Format(.Sect, "00")) & "'"
+                    SQLString = "Sect = '" & Format(Val(.Sect), "00") & "'"
                 Else
                     SQLString = "Sect = '" & Replace(.Sect, "'", "''") & "'"
                 End If
             Else
                 ' A contact that is not a Contact has its zone derived from the call. An empty
                 ' Sect is filled in with that derived zone.
-                SQLString = "Sect = '" & (String.Format(ConvertZone(c), "00")) & "'"
+                SQLString = "Sect = '" & (ConvertZone(c).ToString("00")) & "'"
                 If Len(.Sect) = 0 Then
                     .Sect = ConvertZone(c)
                 End If
@@ -309,7 +309,7 @@ Class CBSCI
 
         stringToSend = stringToSend & api.StrPad(c.SNT, 3)
         If IsNumeric(AlleRelCommon.LastToken(api.ContestSentExch, " ")) = True Then
-            stringToSend = stringToSend & api.StrPad(String.Format(AlleRelCommon.LastToken(api.ContestSentExch, " "), "00"), 5)
+            stringToSend = stringToSend & api.StrPad(Format(Val(AlleRelCommon.LastToken(api.ContestSentExch, " ")), "00"), 5)
         Else
             ' A non-numeric sent token is upper-cased and trimmed.
             stringToSend = stringToSend & api.StrPad(Trim$(SharedCode.UCase(AlleRelCommon.LastToken(api.ContestSentExch, " "))), 5)
