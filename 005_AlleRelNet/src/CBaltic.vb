@@ -106,7 +106,7 @@ Friend Class CBaltic
     Friend Overrides Function QsoErrorString(ByRef c As Object) As String
         QsoErrorString = ""
         ' The serial number must be non-zero, numeric and at most four characters long.
-        If c.NR = 0 Or Len(c.NR) > 4 Or Not IsNumeric(c.NR) Then
+        If Not IsNumeric(c.NR) OrElse c.NR = 0 OrElse Len(c.NR) > 4 Then
             QsoErrorString = "Missing/Invalid Serial Number"
         End If
     End Function
