@@ -124,7 +124,7 @@ Friend Class CCME
         Dim LogInfoName As LogItem.LogItemNameType
         Dim LogInfoWidth As Short
         ' EA operators send the fixed exchange instead of a serial, so their layout has no SentNR
-        ' or Section column.
+        ' column.
         If IsMeEA() Then
             LogInfoName = LogItem.LogItemNameType.Timestamp
             LogInfoWidth = 1500
@@ -151,6 +151,10 @@ Friend Class CCME
             LogInfo.Add(LogInfoName, LogInfoWidth)
 
             LogInfoName = LogItem.LogItemNameType.Exchange1
+            LogInfoWidth = 600
+            LogInfo.Add(LogInfoName, LogInfoWidth)
+
+            LogInfoName = LogItem.LogItemNameType.Section
             LogInfoWidth = 600
             LogInfo.Add(LogInfoName, LogInfoWidth)
 
