@@ -271,9 +271,9 @@ Friend Class CCNCW
     Friend Function District(ByRef Province As String) As String
         ' Matching is exact and case-sensitive; anything not listed gives an empty district.
         Select Case Province
-            Case "O", "AV", "BU", "S", "C", "LE", "LU", "OU", "P", "PO", "LO", "SA", "SG", "SO", "VA", "ZA"
+            Case "O", "AV", "BU", "S", "C", "LE", "LU", "OU", "P", "PO", "SA", "SG", "SO", "VA", "ZA"
                 District = "EA1"
-            Case "VI", "SS", "HU", "NA", "TE", "BI", "Z"
+            Case "VI", "SS", "HU", "NA", "TE", "BI", "Z", "LO"
                 District = "EA2"
             Case "B", "GI", "L", "T"
                 District = "EA3"
