@@ -92,7 +92,7 @@ Inherits IContest
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
         Select Case c.CountryPrefix
             Case "K", "VE"
-                RcvdExch = CStr(c.Exchange1)
+                RcvdExch = CStr(c.Sect)
             Case Else
                 RcvdExch = CStr(c.Exchange1)
         End Select
@@ -154,14 +154,14 @@ Inherits IContest
         Dim strFld As String
         Select Case c.CountryPrefix
             Case "K"
-                If Len(c.Exchange1) = 0 Then
+                If Len(c.Exchange1) = 0 And Len(c.Sect) = 0 Then
                     QsoErrorString = "Missing State"
                 Else
                     strFld = api.ValidateViaLookup("48SDC14P", c.Sect)
                     If Len(strFld) = 0 Then QsoErrorString = "Invalid State!"
                 End If
             Case "VE"
-                If Len(c.Exchange1) = 0 Then
+                If Len(c.Exchange1) = 0 And Len(c.Sect) = 0 Then
                     QsoErrorString = "Missing Province"
                 Else
                     strFld = api.ValidateViaLookup("48SDC14P", c.Sect)
