@@ -97,7 +97,7 @@ Friend Class CCQM
             ' Single quotes are doubled so a prefix containing one cannot break the SQL literal.
             MultSqlString = "CountryPrefix = '" & Replace(CStr(c.CountryPrefix), "'", "''") & "'"
         End If
-        MultSqlString = MultSqlString & " and Ltrim(Call,Length(Call-2)) <> '/MM' "
+        MultSqlString = MultSqlString & " and Call NOT LIKE '%/MM' "
 
     End Function
 
