@@ -108,7 +108,7 @@ Class CCQMMDX
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
 
-        Return c.Sect
+        Return Trim(api.ContestSentExch)
 
     End Function
 
