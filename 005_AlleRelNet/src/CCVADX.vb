@@ -506,7 +506,7 @@ Friend Class CCVADX
                     Case Left(c.WPXPrefix, 3) = "PU2" And Asc(Mid(c.CallSign, 4, 1)) >= Asc("F") And Asc(Mid(c.CallSign, 4, 1)) <= Asc("H")
                         GetPYStateFromCall = "GO"
 
-                    Case Left(c.WPXPrefix, 3) = "PU2" And Asc(Mid(c.CallSign, 4, 1)) >= Asc("G") And Asc(Mid(c.CallSign, 4, 1)) <= Asc("I")
+                    Case Left(c.WPXPrefix, 3) = "PU2" And Asc(Mid(c.CallSign, 4, 1)) >= Asc("I") And Asc(Mid(c.CallSign, 4, 1)) <= Asc("J")
                         GetPYStateFromCall = "TO"
 
                     Case Left(c.WPXPrefix, 3) = "PU2" And Asc(Mid(c.CallSign, 4, 1)) >= Asc("K") And Asc(Mid(c.CallSign, 4, 1)) <= Asc("Y")
