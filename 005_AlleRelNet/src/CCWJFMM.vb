@@ -170,7 +170,7 @@ Class CCWJFMM
         'Check for / : M, YL, QRP or Empty
 
         Dim BB As Boolean
-        BB = (Left(c.Sect, 3) = "/")
+        BB = (Mid(c.Sect, 3, 1) = "/")
         If BB <> (Right(c.Sect, 2) = "/M") Then
             If BB <> (Right(c.Sect, 4) = "/QRP") Then
                 If BB <> (Right(c.Sect, 3) = "/YL") Then
