@@ -295,8 +295,8 @@ Namespace AlleRel.Net
 
             QsoErrorString = ""
             sect = ""
-            ' Zone 0 passes this range check.
-            If c.ZN < 0 Or c.ZN > 40 Then
+            ' Zone 0 fails this range check.
+            If c.ZN < 1 Or c.ZN > 40 Then
                 QsoErrorString = "Missing/Invalid Zone"
             ElseIf IsRTTY() Then
                 ' A station outside the US and Canada must leave the section empty; any text there
@@ -583,10 +583,10 @@ Namespace AlleRel.Net
                 s = s & "  " & c.CallSign & Space(15 - Len(c.CallSign))
                 s = s & Space(5 - Len(Left(c.RCV, 3))) & Left(c.RCV, 3)
                 'Zone
-                s = s & " " & c.Country.CQZone & Space(7 - Len(Left(c.Country.CQZone.ToString, 6)))
+                s = s & " " & c.ZN & Space(7 - Len(Left(c.ZN.ToString, 6)))
                 'M1 M2 M3 Pts
                 If c.IsMultiplier1 Then
-                    s = s & Space(3 - Len(c.Country.CQZone.ToString)) & c.Country.CQZone
+                    s = s & Space(3 - Len(c.ZN.ToString)) & c.ZN
                 Else
                     s = s & Space(3)
                 End If
