@@ -342,13 +342,13 @@ Namespace AlleRel.Net
             tempStr = tempStr & Space(4 - Len(Left(c.RCV, 3))) & Left(c.RCV, 3)
             tempStr = tempStr & "  " & Format(c.nr, "000")
             If api.ContestName = "DARC10M" Then
-                tempStr = tempStr & Right(Space(6) & Format(Val(c.Sect), "000"), 6)
+                tempStr = tempStr & Right(Space(6) & Left(c.Sect, 6), 6)
             Else
                 tempStr = tempStr & Space(6)
             End If
             If c.IsMultiplier1 Then
-                If api.ContestName = "DARC10MDIG" Then
-                    tempStr = tempStr & "   " & c.Callarea & Space(6 - Len(Left(c.Sect, 6)))
+                If api.ContestName = "DARC10MDIG" AndAlso (c.CountryPrefix = "K" OrElse c.CountryPrefix = "VE" OrElse c.CountryPrefix = "JA") Then
+                    tempStr = tempStr & "   " & c.Callarea & Space(6 - Len(Left(c.Callarea, 6)))
                 Else
                     tempStr = tempStr & "   " & c.CountryPrefix & Space(6 - Len(Left(c.CountryPrefix, 6)))
                 End If
