@@ -232,7 +232,7 @@ Friend Class CDDFM50 : Inherits IContest
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String
-        Return "Dpt,Grd"
+        Return "Grd,Dpt"
     End Function
 
     Friend Overrides Function CabrilloString(ByRef c As Object) As String
