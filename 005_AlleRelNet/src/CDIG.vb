@@ -303,7 +303,7 @@ Class CDIG
 
     Friend Overrides Function ScoreSummaryMultNames() As String
 
-        ScoreSummaryMultNames = "DXC,DIG"
+        ScoreSummaryMultNames = "DIG,DXC"
 
     End Function
 
