@@ -339,15 +339,15 @@ Class CDZCUP
             If IsRus(c) Then
                 ' A section derived from the call overrides what was typed, when one is found.
                 If OblastFor(c) <> "" Then c.Sect = OblastFor(c)
-                c.GridSquare = Val(ExchTextBox.Text)
+                c.GridSquare = ExchTextBox.Text
             Else
-                c.Sect = Val(ExchTextBox.Text)
+                c.Sect = ExchTextBox.Text
             End If
         Else
             If IsSPLO(c) Then
                 c.Sect = ExchTextBox.Text
             Else
-                c.GridSquare = Val(ExchTextBox.Text)
+                c.GridSquare = ExchTextBox.Text
             End If
 
         End If
@@ -606,7 +606,7 @@ Class CDZCUP
         If IsMeSPLO() Then
             Return "(Sum(IsMultiplier1) + Sum(IsMultiplier2)) * Sum(Points) as TotalScore"
         Else
-            Return "Sum(IsMultiplier2) * 50 + Sum(IsMultiplier3) * 300 + Sum(Points) as TotalScore"
+            Return "Sum(Points) as TotalScore"
         End If
     End Function
 
