@@ -544,7 +544,7 @@ Friend Class CDruzhba
 
         'It is sum of above calculations for allowable bands for multiplier count purposes
 
-        MultiplierBands = 1000
+        MultiplierBands = 12
 
     End Function
 
