@@ -438,7 +438,7 @@ Class CDx
     End Sub
 
     Friend Overrides Sub UpdateContactInfoFromContact(ByRef c As Object, ByRef ExchTextBox As System.Windows.Forms.TextBox)
-        If IsDXSerial() And c.NR = 0 Then ExchTextBox.Text = CStr(c.NR)
+        If IsDXSerial() And c.NR <> 0 Then ExchTextBox.Text = CStr(c.NR)
     End Sub
 
     Friend Overrides Function CabrilloFormat() As Short
@@ -534,7 +534,7 @@ Class CDx
             Case IsVHFSerial()
                 CabrilloString = CabrilloString & api.StrPad(c.SNT, 4)
                 CabrilloString = CabrilloString & api.StrPad(Format(c.SentNR, "000"), 4)
-                If AlleRelCommon.LastToken(api.ContestSentExch(), " ") <> "001" Or AlleRelCommon.LastToken(api.ContestSentExch(), " ") <> "#" Then CabrilloString = CabrilloString & api.StrPad(Right(api.ContestSentExch(), Len(AlleRelCommon.FirstToken(api.ContestSentExch(), " ")) + 1), 8)
+                If AlleRelCommon.LastToken(api.ContestSentExch(), " ") <> "001" And AlleRelCommon.LastToken(api.ContestSentExch(), " ") <> "#" Then CabrilloString = CabrilloString & api.StrPad(Right(api.ContestSentExch(), Len(AlleRelCommon.FirstToken(api.ContestSentExch(), " ")) + 1), 8)
                 CabrilloString = CabrilloString & api.StrPad(c.CallSign, 13)
                 CabrilloString = CabrilloString & api.StrPad(c.RCV, 4)
                 CabrilloString = CabrilloString & api.StrPad(Format(c.NR, "000"), 4)
@@ -653,12 +653,12 @@ Class CDx
                     printstring = printstring & Space(4 - Len(Left(c.RCV, 3))) & Left(c.RCV, 3)
                     printstring = printstring & "  " & Format(c.NR, "000")
                     Select Case c.Exchange1
-                        Case "C"
+                        Case "H"
                             printstring = printstring & "  CLUB   "
-                            printstring = printstring & c.Comment & Space(30 - Len(Left(c.MiscText, 30)))
-                        Case "M"
+                            printstring = printstring & c.MiscText & Space(30 - Len(Left(c.MiscText, 30)))
+                        Case "C"
                             printstring = printstring & "  MEMBER "
-                            printstring = printstring & c.Comment & Space(30 - Len(Left(c.MiscText, 30)))
+                            printstring = printstring & c.MiscText & Space(30 - Len(Left(c.MiscText, 30)))
                         Case "N"
                             printstring = printstring & "  NONE   "
                             printstring = printstring & "--------------------------"
