@@ -267,7 +267,7 @@ Friend Class CEPCPSK63
     If a = "#" Then a = "001"
     ' Right$ needs at least three characters here. Whatever follows the first three is read as a
     ' number and padded to five digits, so "EPC12" becomes "EPC00012".
-    If (a.Length) < 8 Then
+    If (a.Length) >= 3 AndAlso (a.Length) < 8 Then
       b = Format$(Val(Right$(a, a.Length - 3)), "00000")
       z = Left$(a, 3) & Trim$(b)
     Else
