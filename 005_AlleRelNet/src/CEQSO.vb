@@ -403,7 +403,7 @@ Friend Class CEQSO
         TempString &= Space(3 - Len(Left(c.Points, 2))) & Left(c.Points, 2)
 
         If api.IsRoverMode() Then
-            TempString &= Space(7 - Len(c.RoverLocation)) & Left(c.RoverLocation, 6)
+            TempString &= Space(7 - Len(Left(c.RoverLocation, 6))) & Left(c.RoverLocation, 6)
         End If
 
         Return TempString
