@@ -44,10 +44,10 @@ Friend Class CEUDXC
         ' 74–79.
         c.Callsign = Trim(Mid(aStr, 56, 13))
         '' Set the exchange1 which might be EU region or ITU Zone depending upon whether the other op is mm or not
-        ' I'll use the Exchange1 value to set either or depending upon if I'm mm or not
-        If IsMeEUDX() Then
+        ' I'll use the Exchange1 value to set either or depending upon if they are mm or not
+        If IsEUDX(c) Then
             c.Exchange1 = Trim(Mid(aStr, 74, 6))
-            ' When this station is EUDX, the received exchange is kept in Sect for scp lookups.
+            ' When the worked station is EUDX, the received exchange is kept in Sect for scp lookups.
             c.Sect = c.Exchange1   ' Section unused in this contest. - use to put Exchange1 for scp
         Else
             c.Exchange1 = Trim(Mid(aStr, 74, 6))
