@@ -61,7 +61,7 @@ Friend Class CEUPSKDX
 
         TempReturn = 0
         ' Each Select Case True takes the first case that holds. If the own station is a special
-        ' case and the contact matches none of these cases, the contact scores 0.
+        ' case and the contact matches none of the earlier cases, it scores as inter-continent.
         If IsMeSpecialCase() = True Then
             With Station.MyCountry
                 Select Case True
@@ -79,6 +79,8 @@ Friend Class CEUPSKDX
                         Else
                             TempReturn = 2
                         End If
+                    Case Else
+                        TempReturn = 3
                 End Select
             End With
         Else
@@ -415,7 +417,7 @@ Friend Class CEUPSKDX
         TempReturn = api.StrPad(api.MyCall, 13)
         TempReturn += api.StrPad(c.SNT, 3)
 
-        If api.MyContinent = "EU" Then
+        If api.MyContinent = "EU" Or IsMeSpecialCase() = True Then
             ' The own area code is the last space-separated token of the sent exchange,
             ' upper-cased and padded to 7. A serial number is padded to 5.
             TempReturn += api.StrPad(Trim(SharedCode.UCase(AlleRelCommon.LastToken(api.ContestSentExch(), " "))), 7)
@@ -425,8 +427,9 @@ Friend Class CEUPSKDX
         TempReturn += " "
         TempReturn += api.StrPad(c.Callsign, 13)
         TempReturn += api.StrPad(c.RCV, 3)
-        ' The received field depends on the contact's continent, not on the own one.
-        If c.Country.Continent = "EU" Then
+        ' The received field depends on the contact's continent, not on the own one; a special
+        ' case sends its area code like EU.
+        If c.Country.Continent = "EU" Or IsSpecialCase(c) = True Then
             TempReturn += api.StrPad(c.Sect, 7)
         Else
             TempReturn += api.StrPad(Format(Val(c.NR), "000"), 5)
