@@ -77,19 +77,19 @@ Class CFMHPOC
             BaseMiles = CShort(c.KMDistance(api.MyGridSquare))
         End If
 
-        Dim pointTotal As Short
+        Dim pointTotal As Integer
         pointTotal = CShort(Int(BaseMiles))
 
         ' CW counts three times, phone four times, and any other mode, such as digital, twice.
         Select Case IsCWMode(c.mode)
             Case True
-                pointTotal = CShort(pointTotal * 3)
+                pointTotal = CInt(pointTotal * 3)
             Case Else
                 Select Case IsPhoneMode(c.mode)
                     Case True
-                        pointTotal = CShort(pointTotal * 4)
+                        pointTotal = CInt(pointTotal * 4)
                     Case Else
-                        pointTotal = CShort(pointTotal * 2)
+                        pointTotal = CInt(pointTotal * 2)
                 End Select
         End Select
 
@@ -111,9 +111,9 @@ Class CFMHPOC
             ItemTotal = 3
         End If
 
-        ' This check comes before the power is copied to the contact. Non-numeric power leaves
+        ' This check comes before the power is copied to the contact. Non-numeric or zero power leaves
         ' both the contact and the score at 0.
-        If IsNumeric(Station.SPowe) = False Then
+        If IsNumeric(Station.SPowe) = False OrElse CDbl(Station.SPowe) = 0 Then
             MsgBox("Station power not set or invalid in Config...Change your station data.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
             Exit Function
         End If
@@ -123,7 +123,7 @@ Class CFMHPOC
         ' Points are distance times mode factor, divided by power, times the pairing value and the
         ' category factor. For example, 500 on phone gives 2000; at power 100 with both stations
         ' portable in category ONE, that is 2000 / 100 * 4 * 1 = 80.
-        ComputePoints = CInt(pointTotal / CInt(c.Power) * ItemTotal * PowerFactor)
+        ComputePoints = CInt(pointTotal / CDbl(c.Power) * ItemTotal * PowerFactor)
 
     End Function
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
