@@ -293,9 +293,9 @@ Friend Class CFdReg1
                     ' An empty result leaves the slot at "EXIT", so the contact gives no district
                     ' multiplier.
                     NumLtr = NumLtrFor(c)
-                    If NumLtr <> "" Then
+                    If NumLtr <> "" AndAlso FedDistrForNumLtr(NumLtr) <> 0 Then
                         ' This writes into the contact as a side effect. A combination missing
-                        ' from the table stores "0", so all such contacts share one value. The
+                        ' from the table gives no district multiplier. The
                         ' stored text is a number, so it needs no quote doubling.
                         c.MiscText = CStr(FedDistrForNumLtr(NumLtr))
                         MultSqlString2 = "MiscText = '" & c.MiscText & "'"
