@@ -295,11 +295,11 @@ Class CHOLYLAND
     End Function
 
     Friend Overrides Function StartOfContest(ByRef dte As DateTime) As DateTime
-        ' Weekday with Saturday as first day gives 1 for Saturday and 7 for Friday, and the time
+        ' Weekday with Friday as first day gives 1 for Friday and 2 for Saturday, and the time
         ' of day is dropped first. A Saturday date therefore gives the Friday before at 21:00
-        ' (0.875 of a day), and a Friday date gives the Friday a week earlier.
+        ' (0.875 of a day), and a Friday date gives that same Friday at 21:00.
         Dim dteStart As DateTime = DateTime.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate _
-                                                       - Weekday(dte, FirstDayOfWeek.Saturday) + 0.875)
+                                                       - (Weekday(dte, FirstDayOfWeek.Friday) - 1) + 0.875)
         Return dteStart
     End Function
 
