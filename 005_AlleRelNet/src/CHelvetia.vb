@@ -63,7 +63,7 @@ Friend Class CHelvetia
             ' their canton.
             SentExch = Format$(c.SentNR, "0000") & " " & Right$(api.ContestSentExch(), 2)
         Else
-            SentExch = Format$(c.SentNR, "000")
+            SentExch = Format$(c.SentNR, "0000")
         End If
 
     End Function
