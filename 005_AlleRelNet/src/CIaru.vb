@@ -128,7 +128,7 @@ Friend Class CIaru
                     ' Rows other than Contact with no Sect get the computed zone written back
                     ' before the query is built.
                     If Len(c.Sect) = 0 Then c.Sect = Format$(ConvertZone(c), "00")
-                    MultSqlString = "Sect = '" & Format$(ConvertZone(c), "00") & "'"
+                    MultSqlString = "Sect = '" & Format$(CInt(c.Sect), "00") & "'"
             End Select
         End If
 
