@@ -84,7 +84,11 @@ Class CJARTSWW
     End Sub
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
         ' The age pads to two digits, so 5 gives "05" and 100 keeps all three digits.
-        RcvdExch = Format(CInt(c.Exchange1), "00")
+        If IsNumeric(c.Exchange1) Then
+            RcvdExch = Format(CInt(c.Exchange1), "00")
+        Else
+            RcvdExch = "" & c.Exchange1
+        End If
     End Function
     Friend Overrides Function SentExch(ByRef c As Object) As String
         SentExch = api.ContestSentExch
