@@ -480,7 +480,7 @@ Class CJIDX
 
         If IsMeJA() Then
             If c.IsMultiplier1 Then
-                tbuf = tbuf & "  " & c.CountryPrefix & Space(4 - Len(c.CountryPrefix))
+                tbuf = tbuf & "  " & c.CountryPrefix & Space(Math.Max(0, 4 - Len(CStr(c.CountryPrefix))))
             Else
                 tbuf = tbuf & "  " & Space(4)
             End If
