@@ -153,8 +153,8 @@ Friend Class CLZDX
             ' ZN is written only on Contact objects; any other object is queried with the ZN it
             ' already holds.
             If TypeName(c) = "Contact" Then
-                If IsNumeric(.Sect) AndAlso CStr(.ZN) <> .Sect Then
-                    .ZN = CInt(.Sect)
+                If IsNumeric(.Sect) Then
+                    If CStr(.ZN) <> .Sect Then .ZN = CInt(.Sect)
                 Else
                     .ZN = ConvertZone(c)
                 End If
