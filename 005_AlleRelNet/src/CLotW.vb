@@ -193,9 +193,10 @@ Class CLotW
         Select Case c.CountryPrefix
             Case "K", "VE"
                 ' Sect takes the lookup result, not the raw text; the code elsewhere treats an
-                ' empty result as not found. Exchange1 is left unchanged here.
+                ' empty result as not found. Exchange1 keeps the raw text.
                 strval = ValidateInLookup("48SDC14P", ExchTextBox.Text, "", False)
                 c.Sect = strval
+                c.Exchange1 = ExchTextBox.Text
             Case Else
                 c.Exchange1 = ExchTextBox.Text
         End Select
