@@ -126,7 +126,7 @@ Friend Class CMAKRORTTY
                 Return 0
             End If
 
-            points = CInt(points + 0.5)
+            points = CInt(Math.Floor(points + 0.5))
         End If
 
         Return points
