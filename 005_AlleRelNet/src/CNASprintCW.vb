@@ -116,12 +116,14 @@ Friend Class CNASprintCW
                     Sect = api.ValidateViaLookup("50SDC8P", c.Sect)
                     If Len(Sect) = 0 And c.Sect <> "DX" Then
                         RetStr = "Missing/Invalid Section"
+                        Return RetStr
                     End If
                 Else
                     ' Outside the US, VE and KL (plus KH6 here), the section must be the station's
                     ' own country prefix.
                     If c.CountryPrefix <> c.Sect Then
                         RetStr = "Invalid country prefix as section"
+                        Return RetStr
                     Else
                         Sect = c.Sect
                     End If
@@ -145,9 +147,8 @@ Friend Class CNASprintCW
                     End If
                 End If
             End If
-            ' This overwrites the caller's section with the normalised value. In the Sprint
-            ' NS/Ladder branch it also runs after a failed lookup, leaving the section empty. A
-            ' "DX" entry that the lookup rejects passes without error but is cleared here too.
+            ' This overwrites the caller's section with the normalised value. A "DX" entry that
+            ' the lookup rejects passes without error but is cleared here.
             c.Sect = Sect
         End If
         Return RetStr
