@@ -66,9 +66,9 @@ Friend Class CNASprintCWRTTY
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
         Dim Result As String = "EXIT"
-        If Len(c.Sect) >= 2 Then
+        If Len(c.Sect) >= 2 AndAlso c.Sect <> "DX" Then
             ' Passes only when the continent is NA or the prefix is KH6; anything else, like a
-            ' section shorter than two characters, returns "EXIT".
+            ' section shorter than two characters or "DX", returns "EXIT".
             If Not (c.Country.Continent <> "NA" And c.CountryPrefix <> "KH6") Then
                 ' HI yields two separate multipliers, told apart by country prefix.
                 If c.Sect = "HI" Then
@@ -115,6 +115,7 @@ Friend Class CNASprintCWRTTY
                             result = "Missing/Invalid Section"
                             Exit Select
                         End If
+                        If Len(tmp) = 0 Then tmp = c.Sect
                     Else
                         ' Stations outside the US/VE group must send their own country prefix as
                         ' the section.
