@@ -51,9 +51,9 @@ Friend Class CNRAU
 				If c.GridSquare = api.MyGridSquare() Then
 					ComputePoints = 1
 				Else
-					' Any other grid scores its distance in km. Adding 0.5 before CInt rounds it,
-					' so 123.6 km becomes 124.1 and then 124 points.
-					ComputePoints = CInt(c.KMDistance(api.MyGridSquare) + 0.5)
+					' Any other grid scores its distance in km. CInt rounds it to the nearest km,
+					' so 123.6 km becomes 124 points.
+					ComputePoints = CInt(c.KMDistance(api.MyGridSquare))
 					If api.ContestName = "NRAUVHF" Then
 						' On VHF, bands whose BandFor value falls in these ranges multiply the
 						' distance by 2 to 7. Any other band keeps the plain distance.
@@ -86,9 +86,9 @@ Friend Class CNRAU
 	End Function
 
 	Friend Overrides Function SentExch(ByRef c As Object) As String
-		' Only the first three characters of the trimmed sent exchange are kept, followed by the
+		' Only the last token (the section) of the trimmed sent exchange is kept, followed by the
 		' serial zero-padded to three digits.
-		Return Left(Trim(AlleRelCommon.Station.CurrentContestInstance.SentExchange), 3) & Format(c.SentNR, "000")
+		Return LastToken(Trim(AlleRelCommon.Station.CurrentContestInstance.SentExchange), " ") & Format(c.SentNR, "000")
 	End Function
 
 	Friend Overrides Function SectionADIFName() As String
@@ -120,7 +120,7 @@ Friend Class CNRAU
 					' For a contact at 14:37 this adds TS bounds of "... 14:00:00" and "...
 					' 14:59:59", built by uTS_Hour and uTS_Hour_Plus.
 					MultSqlString = MultSqlString & " and TS >= '" & uTS_Hour(c.Timestamp) & "'"
-					MultSqlString = MultSqlString & " and TS < '" & uTS_Hour_Plus(c.Timestamp) & "'"
+					MultSqlString = MultSqlString & " and TS <= '" & uTS_Hour_Plus(c.Timestamp) & "'"
 				End If
 			End If
 		End If
@@ -161,9 +161,9 @@ Friend Class CNRAU
 				QsoErrorString = "Only NRAU-Baltic stations workable!!"
 			End If
 		Else
-			' On 10 m and VHF, any frequency at or below 28000.0 is rejected before the grid is
+			' On 10 m and VHF, any frequency below 28000.0 is rejected before the grid is
 			' checked.
-			If c.Freq <= 28000.0 Then
+			If c.Freq < 28000.0 Then
 				QsoErrorString = "QSO on wrong band!"
 				Exit Function
 			End If
@@ -409,7 +409,7 @@ Friend Class CNRAU
 		GenericPrintString &= Space(4 - Len(Left(c.RCV, 3))) & Left(c.RCV, 3)
 
 		If Not IsNRAU10M_OR_VHF() Then
-			If c.SentNR < 1000 Then
+			If c.NR < 1000 Then
 				GenericPrintString &= "  " & Format(c.NR, "000")
 			Else
 				GenericPrintString &= " " & Format(c.NR, "0000")
