@@ -85,7 +85,7 @@ Namespace AlleRel.Net
             ' needs more than three, so the result stays "EXIT".
             If IsNRRLFYLKE() And Len(c.MiscText) >= 3 Then
                 c.Sect = FylkeFromMisc(c)
-                If c.Sect = api.ContestSentExch Then
+                If c.Sect = api.ContestSentExch Or c.Sect = FylkeFromSentExch(api.ContestSentExch) Then
                     c.Sect = ""
                 Else
                     If c.Sect <> "" Then
@@ -411,12 +411,12 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function StartOfContest(ByRef dte As Date) As Date ' 13:00z
-            ' The time of day is dropped, and Weekday counted from Saturday is taken off, which
-            ' gives the last Friday strictly before the given date. A Sunday gives 2 and a
-            ' Saturday gives 1, both landing on the Friday, while a Friday gives 7 and so lands on
-            ' the Friday a week earlier. Adding 0.5416666666666666 of a day, which is 13/24, sets
+            ' The time of day is dropped, and Weekday counted from Saturday, taken Mod 7, is taken
+            ' off, which gives the last Friday on or before the given date. A Sunday gives 2 and a
+            ' Saturday gives 1, both landing on the Friday, while a Friday gives 0 and so stays on
+            ' the same Friday. Adding 0.5416666666666666 of a day, which is 13/24, sets
             ' 13:00.
-            StartOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 0.5416666666666666)
+            StartOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + 0.5416666666666666)
         End Function
 
         Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
