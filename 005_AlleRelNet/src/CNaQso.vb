@@ -239,7 +239,7 @@ Friend Class CNaQso
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
         'Code to determine default contest exchange goes here
         Dim e As String
-        e = Trim(FirstToken(Station.Name, " ")) & " " & Trim(Station.State)
+        e = Trim(Trim(FirstToken(Station.Name, " ")) & " " & Trim(Station.State))
         If Len(e) = 0 Then e = "NoName NoState"
         Return e
     End Function
