@@ -35,9 +35,9 @@ Friend Class CNaval
     Friend Overrides Sub SetRcvdExch(ByRef aStr As String, ByRef c As Object)
         c.Callsign = Trim(Mid(aStr, 56, 13))
 
-        ' The branch follows our own membership, not the received text. Val turns a non-numeric
+        ' The branch follows the received text, as in Exchange1Changed. Val turns a non-numeric
         ' exchange into 0.
-        If IsMeClubMember() = True Then
+        If IsNumeric(Left(Trim(Mid(aStr, 74, 6)), 2)) = False Then
             c.Exchange1 = Trim(Mid(aStr, 74, 6))
             c.Sect = c.Exchange1
         Else
