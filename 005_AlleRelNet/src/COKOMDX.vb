@@ -279,9 +279,9 @@ Friend Class COKOMDX
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
-        ' 1.75 days after the start is 42 hours, so the window runs from Saturday 12:00 to Sunday
+        ' 1.25 days after the start is 30 hours, so the window runs from Saturday 12:00 to Sunday
         ' 18:00.
-        EndOfContest = DateTime.FromOADate(StartOfContest(dte).ToOADate + 1.75)
+        EndOfContest = DateTime.FromOADate(StartOfContest(dte).ToOADate + 1.25)
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As MultPer
