@@ -54,7 +54,7 @@ Namespace AlleRel.Net
 
         Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
             'Region "ComputePoints"
-            If api.MyContinent() = "OC" Or c.Country.Continent = "OC" Then
+            If IsMeOceania() Or c.Country.Continent = "OC" Or IsOceania(c) Then
                 ' Freq is in kHz. Each band's limits are inclusive, and a frequency outside every
                 ' band scores 0.
                 Dim myfreq As Object = c.Freq
@@ -99,7 +99,7 @@ Namespace AlleRel.Net
 
         Friend Overrides Function MultSqlString(ByRef c As Object) As String
             'Region "MultSqlString"
-            If api.MyContinent() = "OC" Or c.Country.Continent = "OC" Then
+            If IsMeOceania() Or c.Country.Continent = "OC" Or IsOceania(c) Then
                 ' Quotes are doubled so the prefix stays inside the SQL literal. Appending ""
                 ' turns a null prefix into an empty string.
                 Return "WPXPrefix = '" & Replace(CStr(c.WPXPrefix & ""), "'", "''") & "'"
