@@ -614,7 +614,7 @@ Class CPacc
         returnstr = returnstr & Space(4 - Len(Left(c.RCV, 3))) & Left(c.RCV, 3)
         If AlleRelCommon.Station.MyCountry.CountryPrefix = "PA" Then
             ' The received number is right-aligned in six characters.
-            returnstr = returnstr + Right(Space(6) & Format(CInt(c.Exchange1), "000"), 6)
+            returnstr = returnstr + Right(Space(6) & RcvdExch(c), 6)
         Else
             returnstr = returnstr & Space(5) & c.Sect
         End If
