@@ -333,7 +333,7 @@ Partial Friend Class CPortugal
     End Function
 
     Friend Overrides Function ScoreSqlString() As String
-        Return "(Sum(IsMultiplier1) + Sum(IsMultiplier2)) * Sum(Points) as TotalScore"
+        Return "(Sum(IsMultiplier1) + (Sum(IsMultiplier2) * 5)) * Sum(Points) as TotalScore"
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String
