@@ -337,13 +337,13 @@ Friend Class CQCWAQSO
         x = x & "  " & Left(Station.MyCall, 15) & Space(16 - Len(Left(Station.MyCall, 15)))
         x = x & Space(10 - Len(Left(api.ContestSentExch, 9))) & Left(api.ContestSentExch, 9)
         x = x & "    " & Left(c.Callsign, 15) & Space(16 - Len(Left(c.Callsign, 15)))
-        x = x & Space(3 - Len(Left(c.MiscText, 2))) & Left(c.MiscText, 2)
+        x = x & Space(5 - Len(Left(c.MiscText, 4))) & Left(c.MiscText, 4)
         x = x & Space(16 - Len(Left(c.name, 15))) & Left(c.name, 15)
         x = x & Space(9 - Len(Left(c.Exchange1, 8))) & Left(c.Exchange1, 8)
         x = x & Space(5 - Len(Left(c.Points, 2))) & Left(c.Points, 2)
 
         If api.IsRoverMode Then
-            x = x & Space(7 - Len(c.RoverLocation)) & Left(c.RoverLocation, 6)
+            x = x & Space(7 - Len(Left(c.RoverLocation, 6))) & Left(c.RoverLocation, 6)
         End If
 
         GenericPrintString = x
