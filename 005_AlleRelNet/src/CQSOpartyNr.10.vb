@@ -33,7 +33,7 @@ Partial Friend Class CQSOpartyNr
                         End If
                 End Select
                 If Trim(c.Exchange1).Length > 0 Then
-                    sb.AppendFormat(" and exchange1 = '" + Replace(Trim(c.Exchange1), "'", "''") + "' ")
+                    sb.AppendFormat(" and exchange1 = '{0}' ", Replace(Trim(c.Exchange1), "'", "''"))
                 End If
                 SqlString = sb.ToString
                 Return SqlString
