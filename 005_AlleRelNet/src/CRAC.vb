@@ -84,9 +84,9 @@ Friend Class CRAC
         ' Exchange1 always keeps the raw text, which RcvdExch returns unchanged.
         c.Exchange1 = aStr
         If c.IsVE Then
-            c.NR = Val(aStr)
-        Else
             c.Sect = aStr
+        Else
+            c.NR = Val(aStr)
         End If
     End Sub
 
