@@ -155,6 +155,10 @@ Friend Class CRAEM
                 NorthSouthChIdx = 4
                 NorthSouth = Mid(SentCoordinates, 4, 1)
             End If
+            If NorthSouthChIdx = 0 OrElse Not IsNumeric(Microsoft.VisualBasic.Left(SentCoordinates, NorthSouthChIdx - 1)) Then
+                ComputePoints = 2
+                Exit Function
+            End If
             latitude = CShort(Microsoft.VisualBasic.Left(SentCoordinates, NorthSouthChIdx - 1))
             If latitude > 90 Then
                 ComputePoints = 2
