@@ -113,7 +113,7 @@ Friend Class CRCC
                 If Len(c.Sect) = 0 Then
                     c.Sect = Format(ConvertZone(c), "00")
                 End If
-                MultSqlString = "Sect = '" & Format(ConvertZone(c), "00") & "'"
+                MultSqlString = "Sect = '" & Format(CInt(c.Sect), "00") & "'"
             End If
         End If
     End Function
