@@ -44,9 +44,9 @@ Namespace AlleRel.Net
             ' The call is in columns 56 to 68 and the exchange in columns 74 to 79.
             c.Callsign = Trim$(Mid$(aStr, 56, 13))
 
-            ' This branch follows the logger's own country, not the worked station's. A
+            ' This branch follows the worked station's country, not the logger's own. A
             ' non-numeric number becomes 0 through Val.
-            If IsMeRD() Then
+            If IsRD(c) Then
                 c.Exchange1 = Trim$(Mid$(aStr, 74, 6))
                 c.Sect = c.Exchange1
             Else
