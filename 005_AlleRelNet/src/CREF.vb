@@ -374,11 +374,10 @@ Friend Class CREF
 
         Dim ReturnDate As Date
 
-        ' Strips the time, then steps back by the Sunday-based weekday number (Sunday is 1,
-        ' Saturday is 7) and adds a quarter day. A Wednesday gives 4, so the start is the previous
-        ' Saturday at 06:00. A Saturday gives 7 and lands on the Saturday a week earlier, not the
-        ' same day.
-        ReturnDate = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Sunday) + 0.25)
+        ' Strips the time, then steps back by the Sunday-based weekday number modulo 7 (Sunday is 1,
+        ' Saturday is 0) and adds a quarter day. A Wednesday gives 4, so the start is the previous
+        ' Saturday at 06:00. A Saturday gives 0 and stays on the same day.
+        ReturnDate = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Sunday) Mod 7) + 0.25)
         Return ReturnDate
 
     End Function
@@ -471,7 +470,7 @@ Friend Class CREF
     End Function
 
     Friend Overrides Function ScoreSqlString() As String
-        Return "Sum(IsMultiplier1) * Sum(Points) as TotalScore"
+        Return "(Sum(IsMultiplier1) + Sum(IsMultiplier2)) * Sum(Points) as TotalScore"
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String
@@ -502,7 +501,7 @@ Friend Class CREF
             ' A sent exchange longer than two characters is shown as "??" so the following columns
             ' stay aligned.
             If Len(api.ContestSentExch) > 2 Then
-                PrintString = PrintString & "  ??"
+                PrintString = PrintString & "  ??  "
             Else
                 PrintString = PrintString & "  " & Trim(api.ContestSentExch) & Space(4 - Len(Trim(api.ContestSentExch)))
             End If
