@@ -304,7 +304,7 @@ Friend Class CREGIOVHF
             s = s & Space(8)
         End If
         If c.IsMultiplier2 Then
-            s = s & "  " & c.CountryPrefix & Space(4 - Len(Left(c.CountryPrefix, 6)))
+            s = s & "  " & c.CountryPrefix & Space(4 - Len(Left(c.CountryPrefix, 4)))
         Else
             s = s & Space(6)
         End If
