@@ -133,9 +133,7 @@ Class CRFC
                             ' gives 469.2 + 0.5, which rounds to 470, for a total of 2816.
                             R = R + Math.Round((Int(R / 1000) * 0.1 * R) + 0.5)
                         End If
-                    Case 7                  'PGB rule for 7,14,21,28
-                    Case 14
-                    Case 21
+                    Case 7, 14, 21          'PGB rule for 7,14,21,28
                         ' Only distances strictly between 100 and 800 km are scaled. 800 km stays
                         ' as it is.
                         If R > 100 And R < 800 Then
