@@ -521,9 +521,9 @@ Friend Class CROPOCO
                 Dim LZTime As String
                 LZTime = InputBox("Input the QSO reset time period (5 to 250)", "LZ Domestic Time Period", CStr(30))
                 If LZTime <> "" AndAlso IsNumeric(LZTime) Then
-                    ' Over 18 characters, last three digits zero, or last three digits above 250
-                    ' all become 250. For example, "1000" gives 250 and "300" gives 250.
-                    If LZTime.Length > 18 OrElse CLng(Right(LZTime, 3)) = 0 OrElse CInt(Right(LZTime, 3)) > 250 Then
+                    ' Over 18 characters, above the Short range, last three digits zero, or last
+                    ' three digits above 250 all become 250. For example, "1000" gives 250 and "300" gives 250.
+                    If LZTime.Length > 18 OrElse CDbl(LZTime) > Short.MaxValue OrElse CLng(Right(LZTime, 3)) = 0 OrElse CInt(Right(LZTime, 3)) > 250 Then
                         CurrentTime = 250
                     Else
                         CurrentTime = CShort(LZTime)
