@@ -396,15 +396,15 @@ Friend Class CRRTC
         If AlleRelCommon.Station.CurrentContest.Name = "RRTCT" Then
             If AlleRelCommon.Station.CurrentContestInstance.IsMultiOne = False Then
                 ' Messages accumulate, so every unmet RRTCT category rule is listed.
-                SpecialInstructions = "CATEGORY-Operator: MULTI-Op is requred!" + vbLf + vbCr
+                SpecialInstructions = "CATEGORY-Operator: MULTI-Op is requred!" + vbCrLf
             End If
 
             If AlleRelCommon.Station.CurrentContestInstance.TransmitterCategory <> "ONE" Then
-                SpecialInstructions += "CATEGORY-TRANSMITTER: ONE is requred!" + vbLf + vbCr
+                SpecialInstructions += "CATEGORY-TRANSMITTER: ONE is requred!" + vbCrLf
             End If
 
             If AlleRelCommon.Station.CurrentContestInstance.StationCategory <> "PORTABLE" Then
-                SpecialInstructions += "CATEGORY-Station: PORTABLE is requred!" + vbLf + vbCr
+                SpecialInstructions += "CATEGORY-Station: PORTABLE is requred!" + vbCrLf
             End If
 
         End If
