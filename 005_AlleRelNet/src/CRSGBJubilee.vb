@@ -489,9 +489,9 @@ Friend Class CRSGBJubilee
             Return False
         End If
 
-        ' An HQ station may work any callsign, even a non-Commonwealth one.
+        ' An HQ station may work any Commonwealth callsign, even within its own CCA.
         If IsMeHqStation() Then
-            Return True
+            Return IsHimCommonwealth(c)
         End If
 
         ' Within one's own CCA, only an HQ station counts as workable.
