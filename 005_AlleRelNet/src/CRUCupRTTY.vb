@@ -213,7 +213,7 @@ Class CRUCupRTTY
         If IsRus(c) Then
             ' A missing zone is filled from the worked station's own call before the query is
             ' built.
-            If c.MiscText = 0 Or c.MiscText = "" Then c.MiscText = GetZoneFromCall(c.Callsign)
+            If CStr(c.MiscText) = "" OrElse CStr(c.MiscText) = "0" Then c.MiscText = GetZoneFromCall(c.Callsign)
             Return "MiscText = '" & Replace(CStr(c.MiscText), "'", "''") & "'"
         Else
             Return "EXIT"
@@ -387,7 +387,7 @@ Class CRUCupRTTY
         Return PointTotal + (((Mult1Count * 50) + (mult2Count * 50)))
     End Function
     Friend Overrides Function ScoreSqlString() As String
-        Return "((Sum(IsMultiplier1)+50) + (Sum(IsMultiplier2)+50)) * Sum(Points) as TotalScore"
+        Return "Sum(Points) + (Sum(IsMultiplier1) * 50) + (Sum(IsMultiplier2) * 50) as TotalScore"
     End Function
     Friend Overrides Function ScoreSummaryMultNames() As String
         Return "Obl,DXC"
@@ -424,7 +424,7 @@ Class CRUCupRTTY
         ' digit-and-letter pairs below override it with zones 3 to 7. Anything else stays 0.
         ' Example: "UA9AA" gives "9A", so zone 3; "RA3AB" gives "3A", so zone 2.
         Dim zone As String = Left(letter, 1)
-        Select Case zone
+        Select Case Val(zone)
             Case 1 : GetZoneFromCall = 1
             Case 2 : GetZoneFromCall = 1
             Case 3 : GetZoneFromCall = 2
