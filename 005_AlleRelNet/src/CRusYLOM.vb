@@ -441,7 +441,8 @@ Friend Class CRusYLOM
     End Function
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
         ' Points are multiplied by the sum of all three multiplier counts. For example, 40 points
-        ' with 3, 0 and 0 gives 120.
+        ' with 3, 0 and 0 gives 120. Contests without multipliers score points alone.
+        If Nummults() = 0 Then Return CDec(PointTotal)
         Return CDec(PointTotal * (Mult1Count + mult2Count + Mult3Count))
     End Function
 
