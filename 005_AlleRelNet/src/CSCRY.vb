@@ -145,9 +145,11 @@ Class CSCRY
     Friend Overrides Function QsoErrorString(ByRef c As Object) As String
         QsoErrorString = ""
 
-        ' Copies the typed exchange into Sect first, so the numeric check sees the latest entry
-        ' and not a stale value.
-        If c.exchange1 <> c.sect Then c.sect = c.exchange1
+        ' Runs the typed exchange through the "Years" lookup into Sect first, so the numeric check
+        ' sees the latest entry and not a stale value. No Years list is bundled: until one is
+        ' imported, the typed exchange stands.
+        If c.exchange1 <> c.sect Then c.sect = ValidateInLookup("Years", c.exchange1, "", False)
+        If c.sect = "" AndAlso LookupItem("YEARS", "") = "" Then c.sect = c.exchange1
         If Not IsNumeric(c.Sect) Then
             QsoErrorString = "Missing/Invalid Exchange"
         End If
@@ -211,8 +213,8 @@ Class CSCRY
 
     Friend Overrides Sub Exchange1Changed(ByRef c As Object, ByRef ExchTextBox As Object)
 
-        ' Sect takes the result of the "Years" lookup, and QsoErrorString later copies Exchange1
-        ' over it when the two differ.
+        ' Sect takes the result of the "Years" lookup, and QsoErrorString later repeats the lookup
+        ' on Exchange1 when the two differ.
         c.Sect = ValidateInLookup("Years", c.Exchange1, "", False)
 
     End Sub
