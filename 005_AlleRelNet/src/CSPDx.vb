@@ -302,9 +302,9 @@ Friend Class CSPDx : Inherits IContest
         ' The box only fills the call's parameter list; Exchange1Changed in this class never reads
         ' it.
         Dim t As New TextBox
-        ' The province is copied back into Exchange1 and rerun through the current contest, which
-        ' sets NR and Sect again. An SP operator in mixed mode skips this.
-        c.Exchange1 = c.Sect
+        ' A province, when there is one, is copied back into Exchange1 and rerun through the
+        ' current contest, which sets NR and Sect again. An SP operator in mixed mode skips this.
+        If c.Sect <> "" Then c.Exchange1 = c.Sect
         t.Text = c.Exchange1
         AlleRelCommon.Station.CurrentContest.Exchange1Changed(c, t)
     End Sub
