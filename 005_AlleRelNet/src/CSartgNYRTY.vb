@@ -63,7 +63,7 @@ Namespace AlleRel.Net
         End Sub
 
         Friend Overrides Function RcvdExch(ByRef c As Object) As String
-            RcvdExch = Format(Str(c.NR), "0000")
+            RcvdExch = Format(c.NR, "0000")
         End Function
 
         ''' <summary>
