@@ -374,9 +374,9 @@ Friend Class CStewPerry
                 ' steps back 3 days. The 0.625 day offset is 15:00.
                 StartOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbSaturday) + 1 + 0.625)
             Case Else
-                ' Without the +1 this lands on the Friday before that Saturday. The 0.7083 day
-                ' offset is 17:00.
-                StartOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbSaturday) + 0.7083333333333334)
+                ' Weekday with vbFriday gives 1 for Friday, so this lands on the Friday on or
+                ' before dte. The 0.7083 day offset is 17:00.
+                StartOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbFriday) + 1 + 0.7083333333333334)
         End Select
 
     End Function
@@ -389,7 +389,7 @@ Friend Class CStewPerry
                 EndOfContest = Date.FromOADate(StartOfContest(dte).ToOADate + 1)
             Case Else
                 ' This ends at 23:00 on the same Friday, six hours after the start.
-                EndOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbSaturday) + 0.9583333333333334)
+                EndOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbFriday) + 1 + 0.9583333333333334)
         End Select
 
     End Function
