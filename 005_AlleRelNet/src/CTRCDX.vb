@@ -83,7 +83,8 @@ Friend Class CTRCDX
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        Return Format(CInt(Api.ContestSentExch()), "00")
+        If IsNumeric(Api.ContestSentExch()) Then Return Format(CInt(Api.ContestSentExch()), "00")
+        Return Api.ContestSentExch()
     End Function
 
     Friend Overrides Function SectionADIFName() As String
