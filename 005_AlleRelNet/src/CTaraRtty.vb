@@ -48,11 +48,11 @@ Friend Class CTaraRtty
     Friend Overrides Sub SetRcvdExch(ByRef aStr As String, ByRef c As Object)
         c.Exchange1 = aStr
         If c.IsUSVE Then
+            c.Sect = aStr
+        Else
             ' Val returns 0 for text with no leading digits, and 0 later reads as a region
             ' exchange.
             c.NR = Val(aStr)
-        Else
-            c.Sect = aStr
         End If
     End Sub
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
