@@ -39,12 +39,12 @@ Class CUA2QP
 
     ''' <summary>
     ''' Fields are cut by fixed 1-based positions: the call is 13 characters from column 56 and the
-    ''' exchange is 6 characters from column 74. The branch depends on the operator, not on the
-    ''' contact. Val turns a non-numeric exchange into 0.
+    ''' exchange is 6 characters from column 74. The branch depends on the contact, as in RcvdExch.
+    ''' Val turns a non-numeric exchange into 0.
     ''' </summary>
     Friend Overrides Sub SetRcvdExch(ByRef aStr As String, ByRef c As Object)
         c.CallSign = Trim(Mid(aStr, 56, 13))
-        If IsMeUA2() = True Then
+        If IsUA2(c) = True Then
             c.Exchange1 = Trim(Mid(aStr, 74, 6))
             c.Sect = c.Exchange1
         Else
@@ -75,8 +75,7 @@ Class CUA2QP
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
         Dim result As String
-        ' This branch depends on the contact being UA2, while SetRcvdExch branches on the
-        ' operator.
+        ' This branch depends on the contact being UA2, as in SetRcvdExch.
         If IsUA2(c) = True Then
             result = c.Sect
         Else
@@ -175,9 +174,11 @@ Class CUA2QP
             Return (result)
         End If
 
-        ' CShort throws OverflowException for values outside the Short range. A serial of 0 is
+        ' Values outside the Short range are rejected before CShort is reached. A serial of 0 is
         ' treated as missing.
-        If CShort(c.Exchange1) = 0 Then
+        If CDbl(c.Exchange1) > Short.MaxValue Or CDbl(c.Exchange1) < Short.MinValue Then
+            result = "Missing/Invalid NR"
+        ElseIf CShort(c.Exchange1) = 0 Then
             result = "Missing/Invalid NR"
         End If
         Return (result)
@@ -278,7 +279,7 @@ Class CUA2QP
 
     Friend Overrides Sub Exchange1Changed(ByRef c As Object, ByRef ExchTextBox As Object)
         If IsMeUA2() = True Then
-            c.Sect = Val(ExchTextBox.Text)
+            c.Sect = ExchTextBox.Text
         Else
             If IsUA2(c) = True Then
                 c.Sect = ExchTextBox.Text
