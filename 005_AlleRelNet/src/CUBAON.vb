@@ -264,9 +264,9 @@ Class CUBAON
         Dim Cont As Boolean = True
 
         ' A foreign station's winter exchange is a number, so Val keeps only the leading digits
-        ' (an empty box gives 0).
+        ' (an empty box stays empty).
         If IsUBAWINTER() And IsMeON() And Not IsON(c) Then
-            c.Sect = Val(SectionTextBox.Text)
+            c.Sect = If(Len(SectionTextBox.Text) = 0, "", CStr(Val(SectionTextBox.Text)))
             Exit Sub
         End If
 
@@ -541,12 +541,16 @@ Class CUBAON
             ' Right-aligns the received number in six columns, e.g. 5 gives "   005".
             Res &= Right(Space(6) & Format(c.NR, "000"), 6)
         End If
-        Res &= "  " & Space(5 - Len(Right(Format(Val(c.Sect), "000"), 5))) & Format(Val(c.Sect), "000")
+        If IsON(c) Then
+            Res &= "  " & Space(5 - Len(Right(CStr(c.Sect), 5))) & Right(CStr(c.Sect), 5)
+        Else
+            Res &= "  " & Space(5 - Len(Right(Format(Val(c.Sect), "000"), 5))) & Format(Val(c.Sect), "000")
+        End If
         ' The multiplier column shows the section for a section multiplier, otherwise the country
         ' prefix, which is a multiplier only outside UBAON.
         If c.IsMultiplier1 Or c.IsMultiplier2 Then
             If c.IsMultiplier1 Then
-                Res &= "  " & Space(5 - Len(Right(Format(Val(c.Sect), "000"), 5))) & Format(Val(c.Sect), "000")
+                Res &= "  " & Space(5 - Len(Right(CStr(c.Sect), 5))) & Right(CStr(c.Sect), 5)
             Else
                 If Not IsUBAON() Then
                     Res &= "  " & Space(5 - Len(c.CountryPrefix)) & c.CountryPrefix
