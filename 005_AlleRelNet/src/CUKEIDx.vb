@@ -41,12 +41,11 @@ Class CUKEIDx
 
     ''' <summary>
     ''' Parses a fixed-column line. The call is in columns 56 to 68 and the exchange in columns 74
-    ''' to 79. Which field gets the exchange depends on the operator's own country, not on the other
-    ''' station's.
+    ''' to 79. Which field gets the exchange depends on the other station's country.
     ''' </summary>
     Friend Overrides Sub SetRcvdExch(ByRef aStr As String, ByRef c As Object)
         c.Callsign = Trim$(Mid$(aStr, 56, 13))
-        If IsMeUKEI() = True Then
+        If IsUKEI(c) = True Then
             c.Exchange1 = Trim$(Mid$(aStr, 74, 6))
             c.Sect = c.Exchange1
         ElseIf IsRTTY() = True Then
