@@ -48,8 +48,8 @@ Friend Class CUNDXC
 
         c.Callsign = Trim(Mid$(aStr, 56, 13))
         ' Fixed-width record: callsign in columns 56-68, exchange in 74-79. Which field is filled
-        ' depends on the own station, not on the contacted one.
-        If IsMeKaz() Then
+        ' depends on the contacted station, not on the own one.
+        If IsKaz(c) Then
             c.Exchange1 = Trim(Mid$(aStr, 74, 6))
             c.Sect = c.Exchange1
         Else
