@@ -124,9 +124,9 @@ Class CUkrChamp
                         Return "Missing/Invalid District!"
                     End If
                 End If
-                ' For Ukrainian stations, the value returned by the lookup is written back into
-                ' Sect.
-                c.Sect = retstring
+                ' For Ukrainian stations, a non-empty value returned by the lookup is written back
+                ' into Sect.
+                If Len(retstring) > 0 Then c.Sect = retstring
             End If
             ' The Cup LP runs only on 80 and 40 m. A frequency that maps to no band (0) is not
             ' checked.
@@ -404,7 +404,7 @@ Class CUkrChamp
             Space(9 - Len(Format(c.Freq, "0.0"))) & Format(c.Freq, "0.0") & " " &
             Left(c.Mode & Space(4), 4) & "  " &
             Station.MyCall & Space(12 - Len(Station.MyCall)) &
-            Space(6 - Len(Trim(FirstToken(api.ContestSentExch, " ")))) & Trim(LastToken(api.ContestSentExch, " ")) & "  " &
+            Space(6 - Len(Trim(FirstToken(api.ContestSentExch, " ")))) & Trim(FirstToken(api.ContestSentExch, " ")) & "  " &
             Format(c.SentNR, "000") & "  " &
             c.Callsign & Space(15 - Len(c.Callsign)) &
             Space(4 - Len(Trim(Format(c.Power, "000")))) &
