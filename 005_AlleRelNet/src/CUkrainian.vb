@@ -395,7 +395,7 @@ Friend Class CUkrainian
         Return CType(PointTotal * (Mult1Count + mult2Count + Mult3Count), Decimal)
     End Function
     Friend Overrides Function ScoreSqlString() As String
-        Return "Sum(IsMultiplier1) * Sum(Points) as TotalScore"
+        Return "(Sum(IsMultiplier1) + Sum(IsMultiplier2)) * Sum(Points) as TotalScore"
     End Function
     Friend Overrides Function ScoreSummaryMultNames() As String
         Return "WAE,Obl"
