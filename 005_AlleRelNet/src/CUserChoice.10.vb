@@ -222,10 +222,10 @@ Partial Friend Class CUserChoice
         ' neither. Non-numeric text raises a conversion error.
         Select Case Left(Trim(BonusValue), 1)
             Case "+"
-                AddBonusPoints = CType(Right(BonusValue, Len(Trim(BonusValue)) - 1), Single)
+                AddBonusPoints = CType(Right(Trim(BonusValue), Len(Trim(BonusValue)) - 1), Single)
                 AddBonus = True
             Case "*"
-                AddBonusPoints = CType(Right(BonusValue, Len(Trim(BonusValue)) - 1), Single)
+                AddBonusPoints = CType(Right(Trim(BonusValue), Len(Trim(BonusValue)) - 1), Single)
                 MultBonus = True
             Case Else
                 AddBonusPoints = CSng(BonusValue)
