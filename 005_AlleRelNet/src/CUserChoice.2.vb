@@ -169,8 +169,11 @@ Partial Friend Class CUserChoice
                                 End If
                                 Continue For
                             Case UCase(Trim(BonusList(i))) = "EXCHIS_EMPTY"
-                                iBonus = AddBonusPoints(BonusList(i + 1))
-                                Return iBonus
+                                If Trim(c.Exchange1) = "" Then
+                                    iBonus = AddBonusPoints(BonusList(i + 1))
+                                    Return iBonus
+                                End If
+                                Continue For
                             ' Must stay before the plain EXCHIS case, since every EXCHIS* key also
                             ' starts with EXCHIS. The text after the 7th character is searched for
                             ' in Exchange1, e.g. EXCHIS*DL matches an exchange containing DL.
