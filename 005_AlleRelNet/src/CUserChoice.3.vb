@@ -95,7 +95,7 @@ Partial Friend Class CUserChoice
                     Case c.Callsign = "N0CALL"
                         crtPoints = (crtPoints * myMult)
                     Case Else
-
+                        crtPoints = (crtPoints * myMult)
                 End Select
 
             End If
