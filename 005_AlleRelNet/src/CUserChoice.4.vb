@@ -231,7 +231,7 @@ Partial Friend Class CUserChoice
                 End If
         End Select
 
-        If InStr(CMultSqlString, "Band") > 0 And ResultMultSqlString <> "EXIT" Then
+        If InStr(CMultSqlString, "BAND") > 0 And ResultMultSqlString <> "EXIT" Then
             ResultMultSqlString = ResultMultSqlString & " and band = " & AlleRelCommon.uNum(AlleRelCommon.BandFor(c.Freq))
         End If
 
