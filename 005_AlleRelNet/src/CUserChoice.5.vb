@@ -95,8 +95,8 @@ Partial Class CUserChoice
 
                 Case InStr(CMultSqlString3, "FIELD") > 0
                     If c.GridSquare <> "" Then
-                        If (CDoNotCountMeAsMult And Left$(c.GridSquare, 2) = Left$(Trim$(LastToken(api.ContestSentExch, " ")), 2)) Or
-                           (CDoNotCountMeAsMult And Left$(c.GridSquare, 2) = Left$(Trim$(FirstToken(api.ContestSentExch, " ")), 2)) Then Exit Function
+                        If (CDoNotCountMeAsMult3 And Left$(c.GridSquare, 2) = Left$(Trim$(LastToken(api.ContestSentExch, " ")), 2)) Or
+                           (CDoNotCountMeAsMult3 And Left$(c.GridSquare, 2) = Left$(Trim$(FirstToken(api.ContestSentExch, " ")), 2)) Then Exit Function
                         ' Matches on the two-letter field only, so FN31 gives "FN%".
                         MultSqlString3 = "GridSquare like '" & Replace(Left(c.GridSquare, 2), "'", "''") & "%'"
                     End If
@@ -141,7 +141,7 @@ Partial Class CUserChoice
                 Case InStr(CMultSqlString3, "LASTLETTER") > 0
                     If c.WPXPrefix <> "" Then
                         'Do not count this QSO as a mult if &_msendtokens(exch(comp-term-mycont-top-?mycall))= c.WPXPrefix.
-                        If (CDoNotCountMeAsMult And c.WPXPrefix = Left(api.MyCall, Len(c.WPXPrefix))) Then Exit Function
+                        If (CDoNotCountMeAsMult3 And c.WPXPrefix = Left(api.MyCall, Len(c.WPXPrefix))) Then Exit Function
                         ' The last letter of the call is saved on the contact so that later
                         ' queries on MiscText find it.
                         c.MiscText = Right$(c.CallSign, 1)
@@ -176,7 +176,7 @@ Partial Class CUserChoice
             End Select
 
             'Include Band if appropriate
-            If InStr(CMultSqlString3, "Band") > 0 And MultSqlString3 <> "EXIT" Then MultSqlString3 &= " and band = " & uNum(BandFor(c.Freq))
+            If InStr(CMultSqlString3, "BAND") > 0 And MultSqlString3 <> "EXIT" Then MultSqlString3 &= " and band = " & uNum(BandFor(c.Freq))
 
             'Include multonlyfor if appropriate
             If Len(CCountMultOnlyFor3) > 0 And MultSqlString3 <> "EXIT" Then MultSqlString3 &= MultForSql(CCountMultOnlyFor3)
