@@ -106,6 +106,7 @@ Partial Class CUserChoice : Inherits IContest
                         Case "RcvNrText"
                             myLogItems.Add(LogItem.LogItemNameType.RcvNrText, CShort(Info(i + 1)))
                             LastEntryWindowinfo(j) = Trim(Info(i))
+                            j += 1
                         Case "GridSquareText"
                             myLogItems.Add(LogItem.LogItemNameType.GridSquareText, CShort(Info(i + 1)))
                         Case "Exchange1Text"
@@ -181,6 +182,7 @@ Partial Class CUserChoice : Inherits IContest
                 Else
                     AlleRelCommon.ShowStatus("Wrong parameter for PointsMultAtTimeLocal begin - " & Info(0), True, False, 1, False)
                     PointsMultAtTimeLocalBegin = #1/1/1900#
+                    PointsMultAtTimeGMTBegin = #1/1/1900#
                 End If
                 If IsNumeric(Trim(Info(1))) Then
                     If CShort(Info(1)) >= 2400 Then
@@ -195,7 +197,7 @@ Partial Class CUserChoice : Inherits IContest
                 End If
             Else
                 PointsMultAtTimeGMTBegin = #1/1/1900#
-                PointsMultAtTimeGMTEnd = PointsMultAtTimeLocalBegin
+                PointsMultAtTimeGMTEnd = PointsMultAtTimeGMTBegin
             End If
         End If
 
@@ -237,7 +239,7 @@ Partial Class CUserChoice : Inherits IContest
         ' c and ExchTextBox are late bound, so Text, Sect, NR and CountryPrefix are resolved at
         ' run time. And binds tighter than OrElse, so the last line forms a single term.
         If IsNumeric(ExchTextBox.Text) = False OrElse _
-           UserDefContest.CDefaultcontestexchange <> "001" OrElse _
+           UserDefContest.CDefaultcontestexchange <> "001" AndAlso _
            UserDefContest.CDefaultcontestexchange <> "#" OrElse _
            UserDefContest.CName = "EPCFDXRTTY" And c.CountryPrefix = "F" Then
             ' Contests whose name starts with PVRC never store the typed text as a section.
