@@ -18,7 +18,7 @@ Partial Class CUserChoice
 
             ' The setting needs exactly two numeric fields, or the CShort and CDbl conversions
             ' below could fail.
-            If UBound(Temparray) = 1 And IsNumeric(Temparray(0)) And IsNumeric(Temparray(1)) Then
+            If UBound(Temparray) = 1 AndAlso IsNumeric(Temparray(0)) AndAlso IsNumeric(Temparray(1)) Then
                 ' Formatting to yyyy-MM-dd drops the time of day, and Weekday with vbSaturday
                 ' gives Saturday=1 through Friday=7.
                 StartOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbSaturday) +
@@ -39,7 +39,7 @@ Partial Class CUserChoice
 
             Temparray = Split(CEndOfContest, ",")
 
-            If UBound(Temparray) = 1 And IsNumeric(Temparray(0)) And IsNumeric(Temparray(1)) Then
+            If UBound(Temparray) = 1 AndAlso IsNumeric(Temparray(0)) AndAlso IsNumeric(Temparray(1)) Then
 
                 EndOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbSaturday) +
                     CShort(Temparray(0)) + (CDbl(Trim(Temparray(1))) / 24))
@@ -140,9 +140,8 @@ Partial Class CUserChoice
             Dim dt As String
             dt = Format(GMTNow, "HHmm")
             Dim cs As String = c.CallSign
-            TimeOfDay = Format(GMTNow, "HHmm")
-            LastTimeLogged(Station.FocusWindowNr) = CInt(TimeOfDay.ToOADate)
-            Return CStr(TimeOfDay)
+            LastTimeLogged(Station.FocusWindowNr) = CInt(dt)
+            Return dt
         Else
             ' When the setting is off, the sent time is left empty.
             Return ""
