@@ -34,8 +34,8 @@ Partial Friend Class CUserChoice
         ' The layout is a comma list of name,width pairs, e.g. "SNT,4,CallSign,10".
         tmpArray = Split(UserDefContest.CGenericPrintString, ",")
 
-        ' A list with only one pair has UBound 1 and prints no fields at all.
-        If UserDefContest.CGenericPrintString <> "" And UBound(tmpArray) > 1 Then
+        ' A list with only one pair has UBound 1, which is enough to print its field.
+        If UserDefContest.CGenericPrintString <> "" And UBound(tmpArray) >= 1 Then
 
             For x As Int16 = 0 To UBound(tmpArray) - 1
 
