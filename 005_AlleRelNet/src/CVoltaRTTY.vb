@@ -344,7 +344,7 @@ Friend Class CVoltaRTTY
         ' Sect is filled here only if ComputePoints has not already set it.
         If Len(c.Sect) = 0 Then
             If IsVolta(c) Then
-                check2 = ValidateInLookup("BARTG", c.WPXPrefix, "", False)
+                check2 = ValidateInLookup("Volta", c.WPXPrefix, "", False)
                 c.Sect = check2
             Else
                 c.Sect = ""
@@ -527,6 +527,8 @@ Friend Class CVoltaRTTY
                 Do While ICMReader.Read
                     continent = CStr(ICMReader.Item("Continent"))
                 Loop
+                CloseSQLiteDataReader(ICMReader)
+                ICMReader = Nothing
 
                 sqlstring2 = "select DISTINCT Band from DXLOG where Countryprefix='" & Replace(thisCall, "'", "''") & "' and ClaimedQSO = 1 and ContestNR = " & Station.CurrentContestInstance.ContestNR
                 BandReader = DXLogDb.ExecuteQuery(sqlstring2)
@@ -534,6 +536,8 @@ Friend Class CVoltaRTTY
                     Bands(bcount) = BandReader.Item("Band")
                     bcount = bcount + 1
                 Loop
+                CloseSQLiteDataReader(BandReader)
+                BandReader = Nothing
                 If bcount >= 4 Then
                     If Station.MyCountry.Continent <> continent Then
                         VoltaICM = VoltaICM + 1
