@@ -56,7 +56,7 @@ Namespace AlleRel.Net
             ' This follows the same continent and RTTY rule as IsWorkable, so our own country is
             ' shown exactly when stations in it can be worked.
             If api.MyContinent = "EU" Then 'Call Europe
-                att = True
+                att = False
             End If
             If IsRTTY() Then
                 att = True
