@@ -72,8 +72,8 @@ Friend Class CWAG
 
         tmpStr = ""
 
-        If IsNumeric(tmpStr) Then
-            tmpStr = Format(c.NR, "000")
+        If IsNumeric(c.Exchange1) Then
+            tmpStr = Format(Val(c.Exchange1), "000")
         Else
             tmpStr = c.Sect
         End If
@@ -174,7 +174,7 @@ Friend Class CWAG
                     ShowStatus("Minimum length DOK = 2", False, False, 1, False)
                     tmpstr = "Minimum length DOK = 2"
                 Else
-                    If Len(DBSupport.ValidateInLookup("DOK", c.Sect, "", False)) = 0 Then
+                    If Len(DBSupport.ValidateInLookup("DOK", c.Exchange1, "", False)) = 0 Then
                         ShowStatus("Missing/Invalid DOK", False, False, 1, False)
                         tmpstr = "Missing/Invalid DOK "
                     End If
