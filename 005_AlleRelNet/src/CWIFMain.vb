@@ -26,6 +26,7 @@ Module CWIFMain
             If SharedCode.IsRunning("CWIF") Then
                 MsgBox("CWIF is already running.  This copy will exit.", MsgBoxStyle.Exclamation, "Program is already running")
                 Shutdown()
+                Exit Sub
             End If
             CWIFStartup()
         Catch ex As Exception
@@ -138,6 +139,7 @@ Module CWIFMain
                     .cwprt.PortMgr = PortMgr(LastComNumber + LptNumber)
                 End With
                 Threadtask(LastComNumber + LptNumber) = New System.Threading.Thread(AddressOf PortMgr(LastComNumber + LptNumber).WaitLoop)
+                Threadtask(LastComNumber + LptNumber).IsBackground = True
                 Threadtask(LastComNumber + LptNumber).Name = "LPT" & LptNumber
                 Threadtask(LastComNumber + LptNumber).Start()
 
