@@ -71,8 +71,12 @@ Friend Class CWRTC2010
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        ' CInt raises an error when the sent exchange is not numeric.
-        SentExch = Format(CInt(Api.ContestSentExch()), "00")
+        ' A numeric last token is written as two digits, and a text exchange in upper case.
+        If IsNumeric(LastToken(Api.ContestSentExch, " ")) Then
+            SentExch = Format(CInt(LastToken(Api.ContestSentExch, " ")), "00")
+        Else
+            SentExch = Trim(UCase(LastToken(Api.ContestSentExch, " ")))
+        End If
     End Function
 
     Friend Overrides Function SectionADIFName() As String
