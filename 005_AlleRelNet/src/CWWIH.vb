@@ -336,7 +336,7 @@ Friend Class CWWIH
 
         Temp = Temp & "  " & c.CallSign & Space(15 - Len(c.CallSign))
         Temp = Temp & Space(5 - Len(Left(c.RCV, 3))) & Left(c.RCV, 3)
-        Temp = Temp & " " & c.Country.CQZone & Space(7 - Len(Left(c.Country.CQZone, 6)))
+        Temp = Temp & " " & c.ZN & Space(7 - Len(Left(c.ZN, 6)))
 
         If c.IsMultiplier1 Then
             Temp = Temp & Space(4 - Len(c.CountryPrefix)) & c.CountryPrefix
@@ -344,7 +344,7 @@ Friend Class CWWIH
             Temp = Temp & Space(4)
         End If
 
-        If c.IsMultiplier2 Then Temp = Temp & Space(3 - Len(c.Country.CQZone)) & c.Country.CQZone Else Temp = Temp & Space(3)
+        If c.IsMultiplier2 Then Temp = Temp & Space(3 - Len(CStr(c.ZN))) & c.ZN Else Temp = Temp & Space(3)
 
         Temp = Temp & Space(4 - Len((CStr(c.Points)))) & c.Points
         ' A contact with zero points is printed as a dupe.
