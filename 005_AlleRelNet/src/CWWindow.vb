@@ -112,10 +112,11 @@ Friend Class CWWindow
 
             End Select
 
-            ' A rejected key leaves through Exit Sub, skipping doneKP. The character still shows
-            ' in the box but is never sent.
+            ' A rejected key is zeroed and goes to doneKP, so it is neither shown in the box nor
+            ' sent.
             If Not GoodKeys(keycode) Then
-                Exit Sub
+                keycode = 0
+                GoTo doneKP
             End If
             CW.CWPort.CWWindowOpen(True)
 
@@ -194,7 +195,7 @@ Friend Class CWWindow
 
 
 doneKP:
-        ' Exceptions also fall through to here. Escape and rejected keys do not.
+        ' Exceptions also fall through to here. Escape does not.
         CWSound.CWToSend = SendString
         eventArgs.KeyChar = Chr(keycode)
         ' Marking the key handled keeps a suppressed keystroke out of the text box.
