@@ -66,7 +66,7 @@ Friend Class CXMAS
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
         If IsendDOK() Then
-            SentExch = c.Sect
+            SentExch = api.ContestSentExch
         Else
             SentExch = Format(c.SentNR, "000")
         End If
