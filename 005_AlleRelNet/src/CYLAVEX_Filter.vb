@@ -65,14 +65,14 @@ Public Class CYLAVEX_Filter
                 ' Looks back 25 minutes. Example: a spot at 12:30 matches rows stamped after
                 ' 12:05.
                 sql = sql & "' and TS > '" & uTS(DateAdd(DateInterval.Minute, -25, ts)) & "'"
-                sql = sql & " and band = " & BandFor(freq)
+                sql = sql & " and band = " & BandFor(freq).ToString(System.Globalization.CultureInfo.InvariantCulture)
             Else
                 sql = sql & "' and TS > " & (t - 25)
                 sql = sql & " and nr < " & nr
             End If
             ' Example: freq 14025.0 matches 14024.7 to 14025.3.
-            sql = sql & " and freq >= " & freq - 0.3
-            sql = sql & " and freq <= " & freq + 0.3
+            sql = sql & " and freq >= " & (freq - 0.3).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            sql = sql & " and freq <= " & (freq + 0.3).ToString(System.Globalization.CultureInfo.InvariantCulture)
             rdr = PacketDb.ExecuteQuery(sql)
 
             While rdr.Read
@@ -83,6 +83,7 @@ Public Class CYLAVEX_Filter
                     spots = 0
                 End If
             End While
+            rdr.Close()
             Return spots > 0
 
         Catch ex As Exception
@@ -103,15 +104,15 @@ Public Class CYLAVEX_Filter
             sql = "Select count(*) from  " & TableName & "  where Call = '" & Replace(callsign, "'", "''")
             If t = 0 Then
                 sql = sql & "' and TS > '" & uTS(DateAdd(DateInterval.Minute, -25, ts)) & "'"
-                sql = sql & " and band = " & BandFor(freq)
+                sql = sql & " and band = " & BandFor(freq).ToString(System.Globalization.CultureInfo.InvariantCulture)
             Else
                 sql = sql & "' and TS > " & (t - 25)
                 sql = sql & " and nr < " & nr
             End If
             ' Frequencies more than 0.3 but less than 0.4 away match neither this check nor
             ' IsGoodSpot. The OR group opened here is closed by the ")" each branch adds below.
-            sql = sql & " and (freq >= " & freq + 0.4
-            sql = sql & " Or freq <= " & freq - 0.4
+            sql = sql & " and (freq >= " & (freq + 0.4).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            sql = sql & " Or freq <= " & (freq - 0.4).ToString(System.Globalization.CultureInfo.InvariantCulture)
             If t = 0 Then
                 ' Live rows store the quality as a number, where 0 is GoodSpot. Test rows store a
                 ' text tag.
@@ -123,9 +124,9 @@ Public Class CYLAVEX_Filter
             Dim rdr As SQLiteDataReader
             rdr = PacketDb.ExecuteQuery(sql)
             rdr.Read()
-
-
-            Return rdr.Item(0) > 0
+            Dim found As Boolean = rdr.Item(0) > 0
+            rdr.Close()
+            Return found
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try
@@ -157,8 +158,8 @@ Public Class CYLAVEX_Filter
             End If
             ' Half-width 0.1005 gives the 0.2 range. The extra 0.0005 lets in rows exactly 0.1
             ' away despite floating-point rounding.
-            sql = sql & " and freq >= " & freq - 0.1005
-            sql = sql & " and freq <= " & freq + 0.1005
+            sql = sql & " and freq >= " & (freq - 0.1005).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            sql = sql & " and freq <= " & (freq + 0.1005).ToString(System.Globalization.CultureInfo.InvariantCulture)
             If t = 0 Then
                 sql = sql & " and SpotQuality = 0"
             Else
@@ -172,9 +173,11 @@ Public Class CYLAVEX_Filter
                 End If
                 ' Stops at the second similar call, without reading further rows.
                 If spots >= 2 Then
+                    rdr.Close()
                     Return True
                 End If
             End While
+            rdr.Close()
             Return False
 
         Catch ex As Exception
@@ -301,6 +304,7 @@ Public Class CYLAVEX_Filter
             ElseIf success = (sq = PacketSpotQuality.BustedSpot And OldSQ = "Busted") Then
             End If
         End While
+        rdr.Close()
 
     End Sub
 
