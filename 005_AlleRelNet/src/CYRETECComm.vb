@@ -56,16 +56,16 @@ Friend Class CYRETECComm
                 Case 1
                     ' With nothing buffered, this read returns an empty array and leaves the
                     ' buffer unchanged.
-                    If InBufferCount > 0 Then
+                    If mvarInpByte.Length > 0 Then
                         ReDim TempBuff(0)
                         TempBuff(0) = mvarInpByte(0)
                         ReDim Holder(mvarInpByte.Length - 2)
-                        Array.Copy(mvarInpByte, 1, Holder, 0, InBufferCount - 1)
+                        Array.Copy(mvarInpByte, 1, Holder, 0, mvarInpByte.Length - 1)
                         mvarInpByte = Holder
-                        InBufferCount = InBufferCount - 1
+                        InBufferCount = CShort(Math.Min(mvarInpByte.Length, Short.MaxValue))
                     End If
                 Case Else
-                    If InBufferCount < InputLen Then
+                    If mvarInpByte.Length < InputLen Then
                         TempBuff = TempBuff
                     Else
                         ' When the buffer holds exactly InputLen bytes, the whole array is handed
@@ -79,9 +79,9 @@ Friend Class CYRETECComm
                             ReDim TempBuff(InputLen - 1)
                             Array.Copy(mvarInpByte, TempBuff, InputLen)
                             ReDim Holder(mvarInpByte.Length - InputLen - 1)
-                            Array.Copy(mvarInpByte, InputLen, Holder, 0, CShort(InBufferCount - InputLen))
+                            Array.Copy(mvarInpByte, InputLen, Holder, 0, mvarInpByte.Length - InputLen)
                             mvarInpByte = Holder
-                            InBufferCount = InBufferCount - InputLen
+                            InBufferCount = CShort(Math.Min(mvarInpByte.Length, Short.MaxValue))
                         End If
                     End If
             End Select
@@ -121,7 +121,8 @@ Friend Class CYRETECComm
             CWIFInt = CW.CWPort
         End Get
         Set(value As CWIFInterfaceClass)
-            ' The assigned value is ignored. The getter always returns CW.CWPort.
+            ' The assigned value is kept for receiving pulse events. The getter always returns CW.CWPort.
+            mvarCWIFInt = value
             Exit Property
         End Set
     End Property
