@@ -335,7 +335,7 @@ Namespace AlleRel.Net
                                                     MsgBox("BroadcastSpotsAddr must be in the format IP_Address:PortNumber, such as 192.168.1.2:12040", MsgBoxStyle.Critical, "FilePathMgr.Logger_Ini.FileName Error")
                                                 End If
                                                 ErrorCount += 1
-                                                Return
+                                                Continue For
                                             Else
                                                 ConnectAndSendData(ipaddrstring(0), CInt(ipaddrstring(1)), msg)
                                             End If
@@ -482,8 +482,8 @@ Namespace AlleRel.Net
 
         Public Function VpnAdapterName(ni As NetworkInterface) As String
             Try
-                If ni Is Nothing Then Return False
-                If ni.NetworkInterfaceType = NetworkInterfaceType.Ppp Then Return True
+                If ni Is Nothing Then Return ""
+                If ni.NetworkInterfaceType = NetworkInterfaceType.Ppp Then Return "ppp"
 
                 Dim nm As String = ni.Description
                 Dim hay As String = (ni.Name & " " & nm).ToLowerInvariant()
@@ -975,7 +975,7 @@ Namespace AlleRel.Net
                 Else
                     AppName = FilePathMgr.ScoreReporting_Ini.FilePath
                     If Len(Dir(".\realtimescorereporting.exe")) > 0 Then
-                        Shell(".\realtimescorereporting.exe " & AppName, AppWinStyle.NormalFocus)
+                        Shell(".\realtimescorereporting.exe " & Chr(34) & AppName & Chr(34), AppWinStyle.NormalFocus)
 
                     Else
                         MsgBox("Realtime score reporting program is not installed", MsgBoxStyle.Information, "CYRETEC Logger")
