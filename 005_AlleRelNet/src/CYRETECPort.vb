@@ -440,7 +440,7 @@ Class CYRETECPort
     Public Function copy() As CYRETECPort
         Return New CYRETECPort With {.AssociatedRadioNr = AssociatedRadioNr, .CYRETECCommPort = CYRETECCommPort, .CWSpeed = CWSpeed, .ComPortNum = ComPortNum,
             .DTRFunction = DTRFunction, .FSFunction = FSFunction, .IcomCode = IcomCode, .PortAddress = PortAddress, .IsDigitalPort = IsDigitalPort,
-            .IsOtherPort = IsOtherPort, .IsPTTviaRadioDigital = IsPTTviaRadioDigital, .IsPTTviaRadioSsb = IsPTTviaRadioSsb, .IsPTTviaRadioCw = IsPTTviaRadioCw,
+            .IsOtherPort = IsOtherPort, .IsPTTviaRadio = IsPTTviaRadio, .IsPTTviaRadioDigital = IsPTTviaRadioDigital, .IsPTTviaRadioSsb = IsPTTviaRadioSsb, .IsPTTviaRadioCw = IsPTTviaRadioCw,
             .IsDigitalAccPtt = IsDigitalAccPtt, .IsHdwAndSoftPtt = IsHdwAndSoftPtt, .IsRadioCodecDigiDisable = IsRadioCodecDigiDisable, .IsWinKey = IsWinKey,
             .IsMK2RPort = IsMK2RPort, .TwoRadioProtocol = TwoRadioProtocol, .IsAllowExtInterrupts = IsAllowExtInterrupts, .IsDVK = IsDVK,
             .PortDataBits = PortDataBits, .PortNumber = PortNumber, .PortParity = PortParity, .PortSpeed = PortSpeed, .PortStopBits = PortStopBits,
@@ -460,7 +460,7 @@ Class CYRETECPort
         '#####################
 
         AssociatedRadioNr = Val(CommonWithPost.GetCYRETECSetting("AssociatedRadioNr" & PortNumber, "1"))
-        CWSpeed = CommonWithPost.GetCYRETECSetting("CWSpeed" & PortNumber, 30)
+        CWSpeed = CommonWithPost.GetCYRETECSetting("CWSpeed" & If(AssociatedRadioNr = 2, 2, 1), 30)
         DTRFunction = CommonWithPost.GetCYRETECSetting("DTRFunction" & PortNumber, "Always Off")
         FSFunction = CommonWithPost.GetCYRETECSetting("FSFunction" & PortNumber, "None")
         IcomCode = Val(CommonWithPost.GetCYRETECSetting("IcomCode" & PortNumber, "0"))
@@ -477,11 +477,12 @@ Class CYRETECPort
         IsPTTviaRadio = CommonWithPost.GetCYRETECSetting("IsPTTviaRadio" & PortNumber, "False")
         IsWinKey = CommonWithPost.GetCYRETECSetting("IsWinKey" & PortNumber, "False")
         IsMK2RPort = CommonWithPost.GetCYRETECSetting("IsMK2RPort" & PortNumber, "False")        ' default to false
+        Dim StoredIsMK2RPort As Boolean = IsMK2RPort
 
         ' Assigning TwoRadioProtocol recomputes IsMK2RPort from the protocol text. That replaces
         ' the flag read on the line above, and an empty stored value counts as not "None".
         TwoRadioProtocol = CommonWithPost.GetCYRETECSetting("TwoRadioProtocol" & PortNumber, "None")
-        If IsMK2RPort And (TwoRadioProtocol = "None") Then TwoRadioProtocol = "MK2R"  'changing user from old version.  MK2RPort setting meant only one option, previously.  Don't break old setups
+        If (StoredIsMK2RPort Or IsMK2RPort) And (TwoRadioProtocol = "None") Then TwoRadioProtocol = "MK2R"  'changing user from old version.  MK2RPort setting meant only one option, previously.  Don't break old setups
         IsAllowExtInterrupts = CommonWithPost.GetCYRETECSetting("IsAllowExtInterrupts" & PortNumber, "False")
         IsDVK = CommonWithPost.GetCYRETECSetting("IsDVK" & PortNumber, "False")
         ' These four are read after TwoRadioProtocol. The OTRSP setter overwrites speed, parity,
@@ -536,7 +537,7 @@ Class CYRETECPort
 
         ' CW speed is stored per radio, not per port. 0 (both) writes both radio keys, 1 or 2
         ' writes one, and any other value writes none. GetSettings reads it back under the
-        ' port-number key.
+        ' key of the associated radio.
         Select Case AssociatedRadioNr
             Case 0
                 SaveCYRETECSetting("CWSpeed" & 1, CWSpeed)
@@ -564,6 +565,7 @@ Class CYRETECPort
         SaveCYRETECSetting("IsDigitalAccPtt" & PortNumber, IsDigitalAccPtt)
         SaveCYRETECSetting("IsHdwAndSoftPtt" & PortNumber, IsHdwAndSoftPtt)
         SaveCYRETECSetting("IsRadioCodecDigiDisable" & PortNumber, IsRadioCodecDigiDisable)
+        SaveCYRETECSetting("IsPTTviaRadio" & PortNumber, IsPTTviaRadio)
         SaveCYRETECSetting("IsWinKey" & PortNumber, IsWinKey)
         SaveCYRETECSetting("IsMK2RPort" & PortNumber, IsMK2RPort)
         SaveCYRETECSetting("TwoRadioProtocol" & PortNumber, TwoRadioProtocol)
