@@ -373,7 +373,7 @@ Friend Class CYUDX
         PrintString = PrintString & " " & Left(c.Mode & Space(4), 4)
         PrintString = PrintString & " " & AlleRelCommon.Station.MyCall & Space(12 - Len(AlleRelCommon.Station.MyCall))
         PrintString = PrintString & Space(4 - Len(Left(c.SNT, 3))) & Left(c.SNT, 3)
-        PrintString = PrintString & " " & Format(Val(Trim(api.ContestSentExch)), "00") & Space(4 - Len(Trim(api.ContestSentExch)))
+        PrintString = PrintString & " " & Format(Val(Trim(api.ContestSentExch)), "00") & Space(Math.Max(0, 4 - Len(Trim(api.ContestSentExch))))
         PrintString = PrintString & "  " & c.Callsign & Space(15 - Len(c.Callsign))
         PrintString = PrintString & Space(4 - Len(Left(c.RCV, 3))) & Left(c.RCV, 3)
         PrintString = PrintString & Space(1) & Format(c.NR, "0000")
