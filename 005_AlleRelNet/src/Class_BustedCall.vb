@@ -173,11 +173,14 @@ Class BustedCallChecker
                     ' An explanation with no pattern line after it ends the load here.
                     If EOF(src) Then
                         ConfigError("Odd number of lines in " & SharedCode.FilePathMgr.CallsignPat.FileName & " file.")
+                        npat = npat - 1
+                        FileClose(src)
                         Exit Sub
                     End If
                     pch = LineInput(src)
+                    pch = UCase(Trim(pch))
                     For i = 1 To Len(pch)
-                        ' Runs on the raw line, before Trim and UCase. A flagged character is
+                        ' Runs on the trimmed, uppercased line. A flagged character is
                         ' replaced by "?", which then compiles as a literal "?".
                         If InStr("ABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789!*+-=:[]", Mid(pch, i, 1)) = 0 Then
                             Mid(pch, i, 1) = "?"
@@ -195,6 +198,7 @@ Class BustedCallChecker
             FileClose(src)
             'some sort of failure in the try portion has happened if we get here. Give a nice, detailed message maybe?
         Catch ex As Exception
+            If src <> 0 Then FileClose(src)
             SharedCode.HandleError(ex, "", "", "")
 
         End Try
@@ -694,10 +698,11 @@ Public Class CheckBoxCollection
     ' collection                                               *
     '*********************************************************
     Public Sub RemoveBox(ByVal Index As Integer)
+        Dim box As System.Windows.Forms.CheckBox = CType(List(Index), System.Windows.Forms.CheckBox)
         ' Remove an object from the inner object.
         List.RemoveAt(Index)
         ' Also get rid of the checkbox from the form.
-        HostForm.Controls.RemoveAt(Index)
+        HostForm.Controls.Remove(box)
         ' Reduce the checkbox counter.
         num_boxes = num_boxes - 1
     End Sub
