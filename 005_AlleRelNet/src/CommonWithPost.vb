@@ -17,6 +17,7 @@ Public Function GetCYRETECSetting(ByVal item As String, ByVal Defaultvar As Stri
         Dim VarIni As String
 
         s = DefaultForKey(item)
+        If s Is Nothing Then s = New String() {"", ""}
         ' Keys without a database default are read from the "Configurer" section.
         If s(1).Length = 0 Then
             VarIni = GetPrivateProfString(INIFileName, "Configurer", item)
@@ -98,7 +99,7 @@ Public Function GetCYRETECSetting(ByVal item As String, ByVal Defaultvar As Stri
         aString = Replace(aString, ",", ".")
         Dim Version() As String
 
-        Version = Split(aString, ".")
+        Version = Split(aString & ".0.0.0", ".")
 
         VersionAsNumber = Version(0) * 1000000000 + Version(1) * 10000000 + Version(2) * 100 + Version(3)
 
@@ -115,7 +116,7 @@ Public Function GetCYRETECSetting(ByVal item As String, ByVal Defaultvar As Stri
         GetScoreReportingSetting = Space(255)
         GetScoreReportingSetting = SharedCode.GetPrivateProfileString("ExternalBroadcast", item, CStr(def), SharedCode.FilePathMgr.ScoreReporting_Ini.FilePath)
 
-        If Asc(GetScoreReportingSetting) = 0 Then
+        If String.IsNullOrEmpty(GetScoreReportingSetting) OrElse Asc(GetScoreReportingSetting) = 0 Then
             Return CStr(def)
         End If
 
