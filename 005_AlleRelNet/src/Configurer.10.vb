@@ -225,14 +225,14 @@ Partial Friend Class Configurer
     End Sub
 
     Private Sub ComboBoxAddChangeIncr(ByRef index As Integer, clist As ComboBox, name As String, data As Integer)
-        ' index advances only on an append, so a caller filling the list in order stays at the
-        ' next free slot.
+        ' index advances on an append or a replace, so a caller filling the list in order stays at
+        ' the next slot.
         If clist.Items.Count <= index Then
             clist.Items.Add(New ItemName_Data(name, data))
-            index += 1
         Else
             clist.Items(index) = New ItemName_Data(name, data)
         End If
+        index += 1
     End Sub
 
     Private Sub RadioCombo_SelectedIndexChanged(sender As Object, e As EventArgs)
@@ -340,6 +340,7 @@ Partial Friend Class Configurer
             IsSo2rTemp = _so2r_1.Checked
             CfgDlg = New ConfigurerDialog With {.port = selectedPort, .Ports = newCYRETECPorts}
             CfgDlg.ShowDialog()
+            CfgDlg.Dispose()
             ' CleanUp runs whatever the dialog returns.
             newCYRETECPorts.CleanUp(selectedPort)
             EnableControls()
