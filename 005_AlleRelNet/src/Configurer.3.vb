@@ -57,7 +57,7 @@ Partial Friend Class Configurer
                 MsgBox(Me("CWSPEEDINC"), MsgBoxStyle.Critical, Me("CONFIGERR"))
             ElseIf Len(Trim(Ahk_file.Text)) > 0 AndAlso Len(Trim(Ahk_file.Text)) < 3 Then
                 MsgBox(Me("AUTHOT3CHAR"), MsgBoxStyle.Exclamation)
-            ElseIf Microsoft.VisualBasic.Right(Trim(Ahk_file.Text), 4) = ".exe" Then
+            ElseIf LCase(Microsoft.VisualBasic.Right(Trim(Ahk_file.Text), 4)) = ".exe" Then
                 MsgBox(Me("AUTOHORNOEXE"), MsgBoxStyle.Exclamation)
             Else
                 ValidateConfigControlsRet = True
