@@ -317,7 +317,7 @@ Namespace AlleRel.Net
                 DetailsLabel.Top = PortLabel.Top
                 DetailsLabel.Left = Frame1.Left + DialogCommandButton(1).Left + 2
                 TCPAddrLabel.Top = PortLabel.Top
-                TCPAddrLabel.Left = Frame1.Left + DetailsLabel.Left + 70
+                TCPAddrLabel.Left = DetailsLabel.Left + 70
 
                 For i = 1 To numradioboxes
 
