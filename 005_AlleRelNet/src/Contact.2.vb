@@ -235,9 +235,9 @@ Partial Public Class Contact
 
     Public Function LPHeading() As Single
         If Len(GridSquare) > 0 Then
-            ' Long path is the reverse bearing plus 180, e.g. a bearing of 90 from the contact
+            ' Long path is the short-path bearing plus 180, e.g. a bearing of 90 to the contact
             ' gives (180 + 90) Mod 360 = 270.
-            Return Math.Abs((180.0 + GridBearing(GridSquare, Station.GridSquare)) Mod 360.0)
+            Return Math.Abs((180.0 + GridBearing(Station.GridSquare, GridSquare)) Mod 360.0)
         End If
         Return Country.LPHeading
     End Function
