@@ -56,7 +56,7 @@ Partial Public Class Contact
             If fmt = 3 Then
                 If UBound(chunk, 1) > 1 Then CabrilloStruct.SentExch1 = Left$(chunk(1), 10)
             Else
-                If UBound(chunk, 1) > 0 Then CabrilloStruct.SentExch1 = Left$(chunk(0), 10)
+                If Len(chunk(0)) > 0 Then CabrilloStruct.SentExch1 = Left$(chunk(0), 10)
             End If
             chunk = Split(Trim(AlleRelCommon.Station.CurrentContest.RcvdExch(Me)), " ")
             CabrilloStruct.RcvdExch2 = "    "
@@ -68,7 +68,7 @@ Partial Public Class Contact
             If fmt = 3 Then
                 If UBound(chunk, 1) > 1 Then CabrilloStruct.RcvdExch1 = Left$(chunk(1), 10)
             Else
-                If UBound(chunk, 1) > 0 Then CabrilloStruct.RcvdExch1 = Left$(chunk(0), 10)
+                If UBound(chunk, 1) >= 0 Then CabrilloStruct.RcvdExch1 = Left$(chunk(0), 10)
             End If
 
             ' A missing received exchange only warns the operator; the line is still written.
