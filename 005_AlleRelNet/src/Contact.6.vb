@@ -177,11 +177,12 @@ Partial Public Class Contact
 
     Sub EditData(Optional ByRef Save As Boolean = True)
 
-        Dim editcontact As New EditContact
+        Using editcontact As New EditContact
         editcontact.ctact = Me
         editcontact.SaveContact = Save
         ' The dialog is modal, so this call returns only after the dialog closes.
         editcontact.ShowDialog()
+        End Using
 
     End Sub
 
