@@ -57,7 +57,7 @@ Partial Public Class Contact
                     ' broadcast later use it to find the old QSO.
                     DeleteTs = rdr("ts")
                     contactTs = DeleteTs
-                    DXLogDb.ExecuteNonQuery("Delete from DxLog where TS='" & uTS(rdr("ts")) & "' and call='" & Replace(rdr("Call").ToString(), "'", "''") & "'")
+                    db.ExecuteNonQuery("Delete from DxLog where TS='" & uTS(rdr("ts")) & "' and call='" & Replace(rdr("Call").ToString(), "'", "''") & "'")
                 End If
 
                 ' A contact stamped more than one second away from now clears the multiplier and
@@ -284,7 +284,13 @@ Partial Public Class Contact
                     If ReEditRadioNr <> Station.FocusWindowNr Then
                         If IsNotObject(Score) Then
                             Score = New ScoreClass
-                            Score.init(ScoreRecordset(False))
+                            Dim sr As SQLiteDataReader = Nothing
+                            Try
+                                sr = ScoreRecordset(False)
+                                Score.init(sr)
+                            Finally
+                                CloseSQLiteDataReader(sr)
+                            End Try
                             Station.RaiseContactLogged(Me)
                         ElseIf ContactType = "D" Then
                             'we handled deleting the db entry elsewhere.  We want to delete
@@ -538,6 +544,7 @@ Partial Public Class Contact
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try
+        CloseSQLiteDataReader(rdr)
         Return Nothing
     End Function
 
