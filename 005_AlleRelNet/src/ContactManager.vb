@@ -368,18 +368,18 @@ VARYING:
                     '  _currentlog cannot handle alternate contest mult rules. Only check for rule on this.
                     Select Case Station.CurrentContest.IsMultPer(1)
                         Case IContest.MultPer.Onceperband
-                            If (.Band <> band) Then
+                            If (ctx.Band <> band) Then
                                 Continue For
                             End If
 
                         Case IContest.MultPer.OncePerBandAndMode
-                            If (.Band <> band) Then Continue For
+                            If (ctx.Band <> band) Then Continue For
                             ' Only the last two characters of the mode are compared, so "USB" and
                             ' "LSB" both become "SB" and count as the same mode.
-                            If (Right(.Mode, 2) <> Right(mode, 2)) Then Continue For
+                            If (Right(ctx.Mode, 2) <> Right(mode, 2)) Then Continue For
 
                         Case IContest.MultPer.Oncepermode
-                            If (Right(.Mode, 2) <> Right(mode, 2)) Then Continue For
+                            If (Right(ctx.Mode, 2) <> Right(mode, 2)) Then Continue For
 
                         Case IContest.MultPer.OncePerContest
                     End Select
