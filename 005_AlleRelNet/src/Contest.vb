@@ -23,13 +23,13 @@ Friend Class Contest
     End Property
     Public Property contestobj() As IContest
         Get
-            ' The first read with no rules object set creates a CCqWw default with a fresh
-            ' ContestPlugInAPI, replacing any API object already held. Initialize runs inside a
+            ' The first read with no rules object set creates a CCqWw default, reusing the
+            ' ContestPlugInAPI already held or creating one if none. Initialize runs inside a
             ' database transaction; if it throws, CommitTransaction is not reached.
             If IsNothing(mvarContestObj) Then
                 mvarContestObj = New CCqWw
                 DXLogDb.BeginTransaction()
-                ContestPlugInAPI = New ContestPlugInAPI
+                If IsNothing(ContestPlugInAPI) Then ContestPlugInAPI = New ContestPlugInAPI
                 mvarContestObj.Initialize(ContestPlugInAPI)
                 DXLogDb.CommitTransaction()
             End If
@@ -583,8 +583,9 @@ Friend Class Contest
         x = SharedCode.UCase(Multiplier3Name)
         If x <> "N/A" Then
             n(i) = SharedCode.UCase(Multiplier3Name)
+            i += 1
         End If
-        ReDim Preserve n(i)
+        ReDim Preserve n(i - 1)
         Return n
     End Function
 
@@ -620,9 +621,9 @@ Friend Class Contest
                     ContestPlugInAPI = New ContestPlugInAPI
                 End If
                 contestobj = SetupContests.CObj_Renamed(Name, False)
-                ' Reading contestobj goes through the getter, which substitutes the CCqWw default
-                ' when the lookup returned Nothing.
-                If Not IsNothing(contestobj) Then
+                ' The field is tested directly; a later read of contestobj goes through the getter,
+                ' which substitutes the CCqWw default when the lookup returned Nothing.
+                If Not IsNothing(mvarContestObj) Then
                     contestobj.Initialize(ContestPlugInAPI)
                 End If
 
