@@ -262,7 +262,7 @@ Public Class ContestInstance
                 Else
                     StartDate = CDate(rdr("StartDate"))
                 End If
-            Catch ex As FormatException
+            Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is InvalidCastException
                 LogError("ContestInstance FromRow bad StartTime read from DB = " & TestTime, "", False)
                 StartDate = #1/1/1900#
             End Try
@@ -464,13 +464,7 @@ Public Class ContestInstance
         SQL = Nothing
     End Sub
     Private Function SpaceOrValue(ByVal aStr As String)
-        If IsNothing(OperatorCategory) Then
-            SpaceOrValue = "'" & Replace(aStr, "'", "''") & "',"
-        ElseIf OperatorCategory.Length = 0 Then
-            SpaceOrValue = "' ',"
-        Else
-            SpaceOrValue = "'" & Replace(aStr, "'", "''") & "',"
-        End If
+        SpaceOrValue = "'" & Replace(aStr, "'", "''") & "',"
     End Function
 
     Function CabrilloString() As String
