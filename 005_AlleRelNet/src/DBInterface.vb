@@ -259,9 +259,9 @@ Public MustInherit Class DBInterface
             'read the database for the current number of pages
             reader = ExecuteQuery("Pragma Page_Count")
             reader.Read()
-            ' The cache is sized to the page count, but never below 5000 pages. For example, 1200
-            ' pages gives 5000, and 8000 pages gives 8000.
-            Npages = Max(CInt(Val(reader.Item("Page_Count"))), 5000)
+            ' The cache is sized to the page count, but never below MinimumPages. For example, with
+            ' MinimumPages 5000, 1200 pages gives 5000, and 8000 pages gives 8000.
+            Npages = Max(CInt(Val(reader.Item("Page_Count"))), MinimumPages)
             ExecuteNonQuery("Pragma Cache_Size=" & Npages)
         Catch ex As Exception
             SharedCode.HandleError(ex, "", "", "")
@@ -652,6 +652,8 @@ Public MustInherit Class DBInterface
         Catch ex As Exception
             SharedCode.HandleError(ex, "", "", "")
             CommaDelimitedColumnNames = ""
+        Finally
+            DBSupport.CloseSQLiteDataReader(rdr)
         End Try
     End Function
 
@@ -707,6 +709,7 @@ Public MustInherit Class DBInterface
             End Using
             CommitTransaction()
         Catch ex As SQLiteException
+            RollbackTransaction()
             SharedCode.HandleSqliteException(cnn, ex, SQLString, "")
         Finally
             DBSupport.DisposeSqliteCommandBuilder(builder)
