@@ -22,6 +22,7 @@ Partial Module DBSupport
         TraceStart("IsQTCSntRcvd", TraceOption.TracePerformance)
 
         If c.CallSign = "" Then
+            TraceEnd("IsQTCSntRcvd", TraceOption.TracePerformance)
             Exit Function
         End If
 
@@ -34,6 +35,7 @@ Partial Module DBSupport
         If Left(Station.CurrentContest.Name, 7) = "WAERTTY" Then
             If Station.MyCountry.Continent = c.Country.Continent Then
                 IsQTCSntRcvd = True
+                TraceEnd("IsQTCSntRcvd", TraceOption.TracePerformance)
                 Exit Function
             End If
         End If
@@ -61,6 +63,7 @@ Partial Module DBSupport
             dr = DXLogDb.ExecuteQuery(sSql)
 
             If dr.HasRows = False Then
+                TraceEnd("IsQTCSntRcvd", TraceOption.TracePerformance)
                 Exit Function
             End If
 
