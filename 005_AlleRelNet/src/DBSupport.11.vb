@@ -556,7 +556,7 @@ Partial Module DBSupport
                     ' The * becomes the SQL % wildcard, and single quotes are doubled because the
                     ' value is embedded as a string literal.
                     If InStr(aString, "?") > 0 Or InStr(aString, "*") > 0 Then
-                        aBuild = String.Format("select * From DXLog WHERE {0} and call like '{1}'", whereCritTot, Replace(Replace(aString, "*", "%"), "'", "''"))
+                        aBuild = String.Format("select * From DXLog WHERE {0} and call like '{1}'", whereCritTot, Replace(Replace(Replace(aString, "*", "%"), "?", "_"), "'", "''"))
 
                     Else
                         ' aCallString goes verbatim inside IN (...), so FindCalls has to return a
