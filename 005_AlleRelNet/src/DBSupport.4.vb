@@ -562,7 +562,7 @@ Partial Module DBSupport
 
         ' ContestNR = -99999 means look up by name and start date; any other number selects by
         ' ContestNr alone and ignores the name and date.
-        If ContestNR = -99999 Then SQLstring = "Select * from ContestInstance where ContestName = '" & ContestName & "' and StartDate = #" & uDate(CDate(ContestDate)) & "#" Else SQLstring = "Select * from ContestInstance where ContestNr = " & ContestNR
+        If ContestNR = -99999 Then SQLstring = "Select * from ContestInstance where ContestName = '" & ContestName & "' and date(StartDate) = '" & uDate(CDate(ContestDate)) & "'" Else SQLstring = "Select * from ContestInstance where ContestNr = " & ContestNR
 
         Try
             SQLDataReader = DXLogDb.ExecuteQuery(SQLstring)
