@@ -13,12 +13,12 @@ Partial Module DBSupport
         ' Prints out a quick score summary for the current station.
         ' This is stored in a file called ScoreSummary.txt
         ' It also prints out a bunch of things for a contest entry or 2 sheet.
+        Dim File As Integer = 0
         Try
 
 
             Dim Count As Integer = 1
             Dim FileName As String
-            Dim File As Integer
             Dim message As String
 
             ' If no q's have been made, do nothing.
@@ -29,7 +29,7 @@ Partial Module DBSupport
                 End If
             End Using
 
-            FileName = ChooseFilteredFile("Summary Files (*.txt)|.txt|All Files(*.*)|*.*", Station.MyCallAsFileName & "ScoreSummary.txt", False, FilePathMgr.FolderPathUserAdifCabrilloFiles, "Score Summary Export", False, True, False)
+            FileName = ChooseFilteredFile("Summary Files (*.txt)|*.txt|All Files(*.*)|*.*", Station.MyCallAsFileName & "ScoreSummary.txt", False, FilePathMgr.FolderPathUserAdifCabrilloFiles, "Score Summary Export", False, True, False)
             If Len(FileName) = 0 Then Exit Sub
 
             File = FreeFile()
@@ -135,10 +135,12 @@ Partial Module DBSupport
             PrintLine(File, "")
 
             FileClose(File)
+            File = 0
             MsgBox(FileName & " created.", MsgBoxStyle.Information, "Print Score Summary")
             ShowSpecialInstructions()
 
         Catch ex As Exception
+            If File <> 0 Then FileClose(File)
             HandleError(ex, "", "", "")
         End Try
 
