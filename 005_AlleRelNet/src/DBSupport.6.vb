@@ -221,9 +221,9 @@ Partial Module DBSupport
                 AllQSOsString &= Station.MyCall & " - " & "Off Times >= " & CStr(MinOffTime) & " Minutes" & vbCrLf & vbCrLf
 
                 ' totalTimeHours holds minutes here and seconds further down.
-                totalTimeHours = DateDiff("n", Station.CurrentContest.StartOfContest(FirstContactTS()), Station.CurrentContest.EndOfContest(LastContactTS), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
-                StartTS = Station.CurrentContest.StartOfContest(FirstContactTS())
-                EndTS = Station.CurrentContest.EndOfContest(LastContactTS())
+                totalTimeHours = DateDiff("n", Station.CurrentContest.StartOfContest(FirstContactTS()), Station.CurrentContest.EndOfContest(FirstContactTS()), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                StartTS = FirstContactTS()
+                EndTS = LastContactTS()
 
                 If DateDiff("n", StartTS, EndTS, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) > totalTimeHours Then
                     AllQSOsString &= "Warning The computed contest start date shown above does not match the log. This will cause the calculations below to be incorrect." & vbCrLf
@@ -407,7 +407,7 @@ Partial Module DBSupport
                     ' Operators is not emptied between runs, and only its first OpIndex slots
                     ' belong to the current run. The OpIndex = 0 test stores the run's first
                     ' operator even if the same name is still in a later slot.
-                    If OpIndex = 0 OrElse Not Operators.Contains(OPString) Then
+                    If OpIndex = 0 OrElse Array.IndexOf(Operators, OPString, 0, OpIndex) < 0 Then
                         Operators(OpIndex) = OPString
                         OpIndex = OpIndex + 1
                     End If
