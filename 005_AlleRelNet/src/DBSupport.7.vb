@@ -32,7 +32,7 @@ Partial Module DBSupport
         AdminDb.Execute(CmdString)
         CmdString = "Update lookup set subtype = '0' where type in " & TypeList() & " and key in ('CO', 'IA', 'KS', 'MN', 'MO', 'NE', 'ND', 'SD' ) and (subtype is null or subtype = '' or subtype = 'UNK')"
         AdminDb.Execute(CmdString)
-        CmdString = "Update lookup set subtype = 'VE' where type in " & TypeList() & " and key in ('NWT','MAR','YUK','MR','NL','PQ','ON','ONE','ONN','ONS','GTA','GH','MB','SK','AB','BC','YT','LB','NB','NF','NS','NT','TER','NU','PE','QC','PEI','SAB', 'VE0', 'VE1', 'VE2', 'VE3', 'VE4', 'VE5', 'VE6', 'VE7', 'VE8', 'VE9', 'VO1', 'V02') and (subtype is null or subtype = '' or subtype = 'UNK')"
+        CmdString = "Update lookup set subtype = 'VE' where type in " & TypeList() & " and key in ('NWT','MAR','YUK','MR','NL','PQ','ON','ONE','ONN','ONS','GTA','GH','MB','SK','AB','BC','YT','LB','NB','NF','NS','NT','TER','NU','PE','QC','PEI','SAB', 'VE0', 'VE1', 'VE2', 'VE3', 'VE4', 'VE5', 'VE6', 'VE7', 'VE8', 'VE9', 'VO1', 'VO2') and (subtype is null or subtype = '' or subtype = 'UNK')"
         AdminDb.Execute(CmdString)
         ' The Mexican updates also overwrite a generic 'XE' subtype, so these keys get the more
         ' specific XE1, XE2 or XE3.
@@ -149,13 +149,13 @@ Partial Module DBSupport
             temp1 = 0
             While thisRead.Read
                 temp1 += 1
+                If temp1 = 1 And aType <> "GridSquares" And aType <> "Countries" Then temp2 = thisRead.Item("X")
             End While
             Select Case aType
                 Case "GridSquares", "Countries"
                     temp2 = temp1
                     Return temp2
             End Select
-            temp2 = thisRead.Item("X")
         End Using
 
         Return temp2
@@ -190,14 +190,14 @@ Partial Module DBSupport
         Else
             temp = "Select Distinct Top 100 call, GridSquare as ExchData from DXLOG where "
             temp &= Station.CurrentContest.SQLWhereString
-            temp &= " and call like '%" & CallSign & "%' and GridSquare like '*" & grid & "%'"
+            temp &= " and call like '%" & CallSign & "%' and GridSquare like '%" & grid & "%'"
             If IsCallHistoryLookup Then
                 temp &= " Union"
                 temp &= " Select Top 100 call, Locator1 as ExchData from CallHist where "
-                temp &= " call like '%" & CallSign & "%' and Locator1 like '*" & grid & "%'"
+                temp &= " call like '%" & CallSign & "%' and Locator1 like '%" & grid & "%'"
                 temp &= " Union"
                 temp &= " Select Top 100 call, Locator2 as ExchData from CallHist where "
-                temp &= " call like '%" & CallSign & "%' and Locator2 like '*" & grid & "%'"
+                temp &= " call like '%" & CallSign & "%' and Locator2 like '%" & grid & "%'"
             End If
         End If
 
@@ -224,11 +224,11 @@ Partial Module DBSupport
         Else
             temp2 = "Select Distinct Top 100 Call, Exchange1 as ExchData from DXLOG where "
             temp2 = temp2 & Station.CurrentContest.SQLWhereString
-            temp2 = temp2 & " and Call like '*" & CallSign & "%' and Exchange1 like '*" & temp & "%'"
+            temp2 = temp2 & " and Call like '%" & CallSign & "%' and Exchange1 like '%" & temp & "%'"
             If IsCallHistoryLookup Then
                 temp2 &= " Union"
                 temp2 &= " Select Top 100 Call, Exchange1 as ExchData from CallHist where "
-                temp2 = temp2 & " Call like '*" & CallSign & "%' and Exchange1 like '*" & temp & "%'"
+                temp2 = temp2 & " Call like '%" & CallSign & "%' and Exchange1 like '%" & temp & "%'"
             End If
         End If
 
@@ -246,20 +246,20 @@ Partial Module DBSupport
         If IsWildCard Then
             temp2 = "Select Distinct Top 100 Call, Sect as ExchData from DXLOG where "
             temp2 = temp2 & Station.CurrentContest.SQLWhereString
-            temp2 = temp2 & " and Call like '" & CallSign & "*' and Sect like '" & temp & "%'"
+            temp2 = temp2 & " and Call like '" & CallSign & "%' and Sect like '" & temp & "%'"
             If IsCallHistoryLookup Then
                 temp2 &= " Union"
                 temp2 &= " Select Top 100 Call, Sect as ExchData from CallHist where "
-                temp2 = temp2 & " Call like '" & CallSign & "*' and Sect like '" & temp & "%'"
+                temp2 = temp2 & " Call like '" & CallSign & "%' and Sect like '" & temp & "%'"
             End If
         Else
             temp2 = "Select Distinct Top 100 Call, Sect as ExchData from DXLOG where "
             temp2 = temp2 & Station.CurrentContest.SQLWhereString
-            temp2 = temp2 & " and Call like '*" & CallSign & "*' and Sect like '*" & temp & "%'"
+            temp2 = temp2 & " and Call like '%" & CallSign & "%' and Sect like '%" & temp & "%'"
             If IsCallHistoryLookup Then
                 temp2 &= " Union"
                 temp2 &= " Select Top 100 Call, Sect as ExchData from CallHist where "
-                temp2 = temp2 & " Call like '%" & CallSign & "*' and Sect like '*" & temp & "%'"
+                temp2 = temp2 & " Call like '%" & CallSign & "%' and Sect like '%" & temp & "%'"
             End If
         End If
 
@@ -287,11 +287,11 @@ Partial Module DBSupport
         Else
             tempString = "Select Distinct Top 100 Call, MiscText as ExchData from DXLOG where "
             tempString = tempString & Station.CurrentContest.SQLWhereString
-            tempString = tempString & " and Call like '*" & CallSign & "%' and MiscText like '*" & temp & "%'"
+            tempString = tempString & " and Call like '%" & CallSign & "%' and MiscText like '%" & temp & "%'"
             If IsCallHistoryLookup Then
                 tempString &= " Union"
                 tempString &= " Select Top 100 Call, MiscText as ExchData from CallHist where "
-                tempString = tempString & " Call like '%" & CallSign & "%' and MiscText like '*" & temp & "%'"
+                tempString = tempString & " Call like '%" & CallSign & "%' and MiscText like '%" & temp & "%'"
             End If
         End If
 
@@ -318,11 +318,11 @@ Partial Module DBSupport
         Else
             tempString = "Select Distinct Top 100 Call, Name as ExchData from DXLOG where "
             tempString = tempString & Station.CurrentContest.SQLWhereString
-            tempString = tempString & " and Call like '%" & CallSign & "%' and Name like '*" & temp & "%'"
+            tempString = tempString & " and Call like '%" & CallSign & "%' and Name like '%" & temp & "%'"
             If IsCallHistoryLookup Then
                 tempString &= " Union"
                 tempString &= " Select Top 100 Call, Name as ExchData from CallHist where "
-                tempString = tempString & " Call like '%" & CallSign & "%' and Name like '*" & temp & "%'"
+                tempString = tempString & " Call like '%" & CallSign & "%' and Name like '%" & temp & "%'"
             End If
         End If
 
