@@ -54,9 +54,9 @@ Partial Module DBSupport
                         CYRONEXDb = New CYRONEXDatabase
                     End If
 
-                    ' Compares file names, not full paths, so opening a log with the same file
-                    ' name in another folder skips the upgrade and station-loading steps below.
-                    If strLogDBNameDefault = strLogDBName Then
+                    ' Compares full paths, so the upgrade and station-loading steps below are
+                    ' skipped only for the log that was already initialized.
+                    If strLogDBNameDefault = FilePathMgr.DxLogDb.FilePath Then
                         Exit Sub
                     End If
 
@@ -107,7 +107,7 @@ Partial Module DBSupport
                 ' Set only after the steps above succeed; on failure the inner Catch exits first,
                 ' and strLogDBNameCurrent already holds the path, so a later call with the same
                 ' path does not retry.
-                strLogDBNameDefault = strLogDBName
+                strLogDBNameDefault = FilePathMgr.DxLogDb.FilePath
                 ' The warning is suppressed while a new log database is being created.
                 If AdminDb.RowCountForTable("CtyPrefix") = 0 AndAlso (CreateNewDXLogDB = False) Then
                     MsgBox("It is necessary to reload the " & FilePathMgr.Wl_cty_Dat.FileName & " file into the current database." _
@@ -141,8 +141,9 @@ Partial Module DBSupport
         End Select
 
         ' No file is written when the query returns no rows.
+        Try
         If dr.HasRows Then
-            Dim xtw As XmlTextWriter = New XmlTextWriter(fname, System.Text.Encoding.UTF8)
+            Using xtw As XmlTextWriter = New XmlTextWriter(fname, System.Text.Encoding.UTF8)
             'WriteStartDocument writes the xml version statement, encoding="utf-8" is actually the default
             xtw.WriteStartDocument(True)
             xtw.Formatting = Formatting.Indented
@@ -170,8 +171,11 @@ Partial Module DBSupport
             xtw.WriteEndElement()
             xtw.WriteEndDocument()
             xtw.Close()
+            End Using
         End If
+        Finally
         dr.Close()
+        End Try
     End Sub
 
     Private Sub UpgradeIndexes()
@@ -228,7 +232,11 @@ Partial Module DBSupport
                 Case "System.String", "System.DateTime"
                     strQuery.Append("'" & Replace("" & dt.Rows(RowNumber).Item(doColumn.ColumnName), "'", "''") & "',")
                 Case "System.Int32", "System.Double", "System.Byte", "System.Int64"
-                    strQuery.Append(dt.Rows(RowNumber).Item(doColumn.ColumnName) & ",")
+                    If IsDBNull(dt.Rows(RowNumber).Item(doColumn.ColumnName)) Then
+                        strQuery.Append("Null,")
+                    Else
+                        strQuery.Append(dt.Rows(RowNumber).Item(doColumn.ColumnName) & ",")
+                    End If
             End Select
         Next doColumn
         ' Removes the trailing comma left by the last column.
