@@ -214,6 +214,7 @@ Namespace AlleRel.Net
                         ' only if no row matches.
                         If reader.Item(1) = "NetBiosName" Then gotNewInSchema = True
                     Loop
+                    reader.Close()
                     If gotNewInSchema = False Then
                         Using command2 As New SQLiteCommand(dxDataConnection)
                             command2.CommandText = "ALTER TABLE DXLog ADD COLUMN NetBiosName varchar (255)"
@@ -229,6 +230,7 @@ Namespace AlleRel.Net
                     Do While reader.Read
                         If reader.Item(1) = "IsOriginal" Then gotNewInSchema = True
                     Loop
+                    reader.Close()
                     If gotNewInSchema = False Then
                         Using command2 As New SQLiteCommand(dxDataConnection)
                             command2.CommandText = "ALTER TABLE DXLog ADD COLUMN IsOriginal Boolean"
@@ -246,8 +248,8 @@ Namespace AlleRel.Net
                 If dxDataConnection IsNot Nothing Then
                     If dxDataConnection.State <> ConnectionState.Closed Then
                         dxDataConnection.Close()
-                        dxDataConnection.Dispose()
                     End If
+                    dxDataConnection.Dispose()
                     dxDataConnection = Nothing
                 End If
 
