@@ -132,9 +132,10 @@ Public NotInheritable Class DatabaseUpgradeEngine
             Application.DoEvents()
 
         Catch sqlEx As SQLiteException
-            ' Index {3} is the newline. Both handlers swallow the error, so the loop goes on to
-            ' the next file.
+            ' Index {3} is the newline. A database error is reported and rethrown, so no later
+            ' file is applied.
             HandleSqliteException(Nothing, sqlEx, "", String.Format("raw sql: {3}{0}{3}log String: {3}{1}{3} sql string: {3}{2}{3}", rawSql, logString, bindableSql, Environment.NewLine))
+            Throw
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try
