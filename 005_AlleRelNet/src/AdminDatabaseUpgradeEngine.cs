@@ -15,7 +15,7 @@ namespace AlleRel.Net
 		public AdminDatabaseUpgradeEngine(AnyDatabase db)
 			: base(db)
 		{
-			this.db = null;
+			this.db = db;
 
 			// Collection initializer calls Add, so a repeated version key throws when the engine
 			// is constructed.
