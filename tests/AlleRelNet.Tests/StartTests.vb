@@ -66,4 +66,46 @@ Public Class StartTests
         Dim w As EntryWindow = logger.Window
         Assert.Same(w.CallSign, logger.OnUi(Function() w.ActiveControl))
     End Sub
+
+    <Fact>
+    Public Sub AFailingUpgradeScriptStopsTheUpgradeBeforeTheNextScript()
+        ' Script 1 adds a column its table already has; script 2 is sound.
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(logger.UserRoot, "ScriptedDb")).FullName
+        File.WriteAllText(Path.Combine(folder, "0001_a.sql"), "BEGIN TRANSACTION; CREATE TABLE T(a); ALTER TABLE T ADD COLUMN a; PRAGMA user_version = 1; COMMIT;")
+        File.WriteAllText(Path.Combine(folder, "0002_b.sql"), "BEGIN TRANSACTION; CREATE TABLE U(b); PRAGMA user_version = 2; COMMIT;")
+        Dim db As New ScriptedDb(folder)
+        SQLiteConnection.CreateFile(db.DBFileDetails.FilePath)
+        Dim engine As New DatabaseUpgradeEngine(db)
+        logger.OnUi(Sub() Assert.Throws(Of SQLiteException)(Sub() engine.UpgradeIfNeeded(False)))
+        ' Script 2 has not run over the missing step 1, so the next start tries script 1 again.
+        Assert.Equal(0, engine.GetCurrentDBVersion())
+    End Sub
+
+    ''' <summary>A database file beside the upgrade scripts of its folder.</summary>
+    Private NotInheritable Class ScriptedDb
+        Inherits DBInterface
+        Private ReadOnly folder As String
+
+        Public Sub New(ByVal folder As String)
+            Me.folder = folder
+        End Sub
+
+        Public Overrides ReadOnly Property LogicalDbName As String
+            Get
+                Return "Scripted"
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property FolderPathUserDatabaseDDL As String
+            Get
+                Return folder
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property DBFileDetails As NorveNix.FilePathManagerBase.FileDetails
+            Get
+                Return New NorveNix.FilePathManagerBase.FileDetails(folder, "Scripted.s3db")
+            End Get
+        End Property
+    End Class
 End Class
