@@ -240,4 +240,19 @@ Public Class RadioJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub APortSavedAsTwoRadioPortByAnOldVersionIsReadBackAsAnMK2RPort()
+        ' An old version's settings: the port flagged as the two-radio port, no protocol chosen.
+        Dim port As New CYRETECPort With {.PortNumber = 7, .CYRETECCommPort = New CYRETECComm}
+        Try
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("IsMK2RPort7", True)
+                            SaveCYRETECSetting("TwoRadioProtocol7", "None")
+                            port.GetSettings()
+                        End Sub)
+            Assert.Equal(("MK2R", True), (port.TwoRadioProtocol, port.IsMK2RPort))
+        Finally
+            logger.OnUi(Sub() SaveCYRETECSetting("IsMK2RPort7", False))
+        End Try
+    End Sub
 End Class
