@@ -66,6 +66,7 @@ Class AsyncTcpClient
                 Return True
             Else
                 NorveNix.CYRETECTracer.Warning("Connection to {0} failed.", hostname)
+                client.Close()
                 Return False
             End If
         Catch ex As Exception
@@ -210,11 +211,11 @@ Class AsyncTcpClient
             If Not IsConnected Then Return
 
             client.EndSend(ar)
-
-            ' sendDone is set only after EndSend succeeds. Senddata waits on it with no timeout.
-            sendDone.Set()
         Catch ex As Exception
             HandleError(ex, "", "", "")
+        Finally
+            ' Set whether or not the send succeeded, so Senddata's wait without timeout ends.
+            sendDone.Set()
         End Try
     End Sub
 
@@ -234,6 +235,7 @@ Class AsyncTcpClient
             End If
 
             If Not IsConnected Then Return False
+            sendDone.Reset()
             client.BeginSend(byteMsg, 0, byteMsg.Length, SocketFlags.None, New AsyncCallback(AddressOf SendCallback), client)
         Catch e As SocketException
             LogError("AsyncTcpClient Senddata " & e.Message, "", False)
