@@ -134,7 +134,7 @@ Friend Class CRusDx
 
             ' The low bands double the points, so a DX contact on 3.5 gives 10.
             Select Case c.Band
-                Case 1.8, 3.5, 7
+                Case 1.8F, 3.5, 7
                     NumPts *= 2
             End Select
             Return NumPts
