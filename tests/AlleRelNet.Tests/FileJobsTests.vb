@@ -356,4 +356,20 @@ Public Class FileJobsTests
             BackToContest(orig)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AdifImportStartsTheRecordAfterASkippedOneAfresh()
+        Dim f As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, "import-skip-test.adi")
+        ' The first record has no date, so it is skipped; the second has no report of its own.
+        File.WriteAllText(f, "made by hand" & vbCrLf & "<EOH>" & vbCrLf &
+                          "<CALL:6>ZD8XFK <TIME_ON:4>0100 <RST_RCVD:3>339 <EOR>" & vbCrLf &
+                          "<CALL:6>ZD8XFM <QSO_DATE:8>20240301 <TIME_ON:4>1236 <BAND:3>40M <FREQ:5>7.014 <MODE:2>CW <RST_SENT:3>599 <EOR>" & vbCrLf)
+        logger.OnUi(Sub() ImportADIF(f))
+        Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@Call", "ZD8XFM"), New SQLiteParameter("@NR", Station.CurrentContestInstance.ContestNR)}
+        Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery("Select * from DXLOG where Call = @Call and ContestNr = @NR", p)
+            Assert.True(rdr.Read())
+            Assert.Equal("2024-03-01 12:36:00", uTS(CDate(rdr("TS"))))
+            Assert.NotEqual("339", CStr(rdr("RCV")))
+        End Using
+    End Sub
 End Class
