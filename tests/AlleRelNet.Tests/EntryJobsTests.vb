@@ -443,4 +443,10 @@ Public Class EntryJobsTests
                         End Sub)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AnFKeyMacroKeepsTheTextAroundItAndTheHalfOfItsRadio()
+        ' The text before the macro comes again inside its first half.
+        Assert.Equal("CQ CQ TEST K", logger.OnUi(Function() StringSubstitutions("CQ {FKEY(CQ TEST%QRZ)} K", "", "", "", "", "", "", "", "", RadioNr:=1)))
+    End Sub
 End Class
