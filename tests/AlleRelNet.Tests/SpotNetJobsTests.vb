@@ -417,4 +417,30 @@ Public Class SpotNetJobsTests
             listener.Stop()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub CtrlBPressedTwiceInTheAvailableWindowTogglesDuelingCQsTwice()
+        logger.OnUi(Sub() w.mnu_WindowAvailableMultsAndQs.PerformClick())
+        Dim amq As AvailableMultsAndQs = logger.OnUi(Function() Application.OpenForms.OfType(Of AvailableMultsAndQs).Single)
+        Dim wasDueling As Boolean = IsDuelingCQs
+        Dim wasRepeat As Boolean = IsCQRepeat
+        ' A separate press each time: the key goes down and comes up again.
+        Dim press = Sub()
+                        logger.OnUi(Sub()
+                                        Dim ctrlB As New KeyEventArgs(Keys.B Or Keys.Control)
+                                        GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(amq, {ctrlB})
+                                        GetType(Control).GetMethod("OnKeyUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(amq, {ctrlB})
+                                    End Sub)
+                    End Sub
+        Try
+            press()
+            Assert.True(logger.WaitFor(Function() IsDuelingCQs <> wasDueling), "the first Ctrl+B")
+            press()
+            Assert.True(logger.WaitFor(Function() IsDuelingCQs = wasDueling), "the second Ctrl+B")
+        Finally
+            If IsDuelingCQs <> wasDueling Then logger.OnUi(Sub() w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.B Or Keys.Control)))
+            If IsCQRepeat <> wasRepeat Then logger.OnUi(Sub() w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.R Or Keys.Alt)))
+            logger.OnUi(Sub() amq.Close())
+        End Try
+    End Sub
 End Class
