@@ -443,4 +443,26 @@ Public Class SpotNetJobsTests
             logger.OnUi(Sub() amq.Close())
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ASpotSavedToThePacketDatabaseUnderACommaDecimalCultureIsRatedWithoutAnError()
+        Dim wasSave As Boolean = IsSaveSpotsToDatabase
+        Dim errorsBefore As Integer = logger.LoggedExceptions().Length
+        Try
+            IsSaveSpotsToDatabase = True
+            logger.OnUi(Sub()
+                            Dim culture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+                            System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("de-DE")
+                            Try
+                                Packet.AddRowForImmediateProcessing("ZD5SPT", SharedCode.GMTNow(), 14025, "CW", 0, "K9TST")
+                            Finally
+                                System.Threading.Thread.CurrentThread.CurrentCulture = culture
+                            End Try
+                        End Sub)
+            Assert.Empty(logger.LoggedExceptions().Skip(errorsBefore))
+        Finally
+            IsSaveSpotsToDatabase = wasSave
+            logger.OnUi(Sub() PacketManager.DeleteExactSpot("ZD5SPT", 14025))
+        End Try
+    End Sub
 End Class
