@@ -372,4 +372,24 @@ Public Class FileJobsTests
             Assert.NotEqual("339", CStr(rdr("RCV")))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ALogSavedWithoutAnOperatorCategoryKeepsItsSentExchangeAndItsEmptyOperators()
+        ' The contest dialog saves a log whose operator category was left empty.
+        Dim ci As New ContestInstance With {.ContestName = "ARRLDXCW", .StartDate = #2/21/2026#, .ContestNR = CShort(NextContestNR()),
+            .OperatorCategory = "", .SentExchange = "KW", .Operators = ""}
+        Dim p = Function() New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", CInt(ci.ContestNR))}
+        Try
+            logger.OnUi(Sub() ci.ToRow())
+            Dim back As New ContestInstance
+            logger.OnUi(Sub()
+                            Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery("Select * from ContestInstance where ContestNR = @NR", p())
+                                back.FromRow(rdr)
+                            End Using
+                        End Sub)
+            Assert.Equal(("KW", ""), (back.SentExchange, back.Operators))
+        Finally
+            logger.OnUi(Sub() DXLogDb.ExecuteNonQuery("Delete from ContestInstance where ContestNR = @NR", p()))
+        End Try
+    End Sub
 End Class
