@@ -449,4 +449,19 @@ Public Class EntryJobsTests
         ' The text before the macro comes again inside its first half.
         Assert.Equal("CQ CQ TEST K", logger.OnUi(Function() StringSubstitutions("CQ {FKEY(CQ TEST%QRZ)} K", "", "", "", "", "", "", "", "", RadioNr:=1)))
     End Sub
+
+    <Fact>
+    Public Sub AQuestionMarkInTheDupeCheckStandsForOneCharacterOfTheCall()
+        LogCall("K4WLD")
+        Dim calls As List(Of String) = logger.OnUi(Function()
+                                                      Dim found As New List(Of String)
+                                                      Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery(DBSupport.DupeSQL("K4?LD", True))
+                                                          While rdr.Read()
+                                                              found.Add(CStr(rdr("Call")))
+                                                          End While
+                                                      End Using
+                                                      Return found
+                                                  End Function)
+        Assert.Contains("K4WLD", calls)
+    End Sub
 End Class
