@@ -72,4 +72,23 @@ Public Class RulesTests
             Thread.CurrentThread.CurrentCulture = saved
         End Try
     End Sub
+
+    <Fact>
+    Public Sub CqWwContactWithoutZoneIsReportedMissing()
+        Dim c As New Contact
+        Assert.Equal("Missing/Invalid Zone", New CCqWw().QsoErrorString(c))
+        c.ZN = 14
+        Assert.Equal("", New CCqWw().QsoErrorString(c))
+    End Sub
+
+    <Fact>
+    Public Sub RookieRoundupCountsChecksOfTheLastThreeYearsOnly()
+        ' The station (N1TST, the default check) is no rookie; a rookie contact scores 2, any other 0.
+        Dim rr As New CArrlRR With {.api = New ContestPlugInAPI}
+        Dim y As Integer = Year(Station.CurrentContestInstance.StartDate) - 2000
+        Dim c As New Contact With {.CK = y - 2}
+        Assert.Equal(2, rr.ComputePoints(c))
+        c.CK = y - 3
+        Assert.Equal(0, rr.ComputePoints(c))
+    End Sub
 End Class
