@@ -218,11 +218,11 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
-        ' Time of day is stripped, then Weekday (Saturday = 1 ... Friday = 7) is subtracted and
-        ' half a day is added. The result is 12:00 on the Friday strictly before dte's date. A
+        ' Time of day is stripped, then Weekday (Saturday = 1 ... Friday = 7) Mod 7 is subtracted
+        ' and half a day is added. The result is 12:00 on the Friday on or before dte's date. A
         ' Saturday or Sunday gives the day before or two days before, and a Friday gives the
-        ' Friday one week earlier.
-        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate() - Weekday(dte, FirstDayOfWeek.Saturday) + 0.5)
+        ' same Friday.
+        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate() - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + 0.5)
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
