@@ -237,10 +237,9 @@ Friend Class CTaraGrid
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
 
-        ' Without the +1 used in SYLRA, this lands one day before the Saturday on or before dte,
-        ' which is a Friday, at 19:00. For example, a Saturday or Sunday dte gives the Friday just
-        ' before it.
-        StartOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 19 / 24)
+        ' Without the +1 used in SYLRA, this lands on the Friday on or before dte, at 19:00. For
+        ' example, a Saturday or Sunday dte gives the Friday just before it, a Friday the same day.
+        StartOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + 19 / 24)
 
     End Function
 
