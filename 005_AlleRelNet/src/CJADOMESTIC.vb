@@ -211,10 +211,10 @@ Class CJADOMESTIC : Inherits IContest
 	Friend Overrides Function StartOfContest(ByRef dte As DateTime) As DateTime
 
 		' Truncates the date to midnight, then steps back by the weekday counted from Saturday
-		' (Saturday 1, Sunday 2, Friday 7). A Saturday or a Sunday lands on the Friday just
-		' before, and a Friday lands on the Friday a week earlier, so the result is always a
-		' Friday at 00:00 strictly before the given day.
-		StartOfContest = DateTime.FromOADate((CDate(Format(dte, "yyyy-MM-dd")).ToOADate) - Weekday(dte, FirstDayOfWeek.Saturday))
+		' (Saturday 1, Sunday 2, Friday 7) Mod 7. A Saturday or a Sunday lands on the Friday just
+		' before, and a Friday stays on the same day, so the result is always a Friday at 00:00
+		' on or before the given day.
+		StartOfContest = DateTime.FromOADate((CDate(Format(dte, "yyyy-MM-dd")).ToOADate) - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7))
 
 	End Function
 
