@@ -157,7 +157,7 @@ Friend Class CGCUP
                 If Len(c.Sect) = 0 Then
                     c.Sect = Format$(ConvertZone(c), "00")
                 End If
-                MultSqlString = "Sect = '" & Format$(ConvertZone(c), "00") & "'"
+                MultSqlString = "Sect = '" & Format$(CInt(c.Sect), "00") & "'"
             End If
         End If
     End Function
