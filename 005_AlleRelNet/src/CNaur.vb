@@ -105,7 +105,7 @@ Class CNaur
                 ' Side effect: an empty Sect on a non-Contact object is filled with the derived
                 ' zone.
                 If Len(c.Sect) = 0 Then c.Sect = Format(ConvertZone(c), "00")
-                MultSqlString = "Sect = '" & Format(ConvertZone(c), "00") & "'"
+                MultSqlString = "Sect = '" & Format(CInt(c.Sect), "00") & "'"
             End If
         End If
     End Function
