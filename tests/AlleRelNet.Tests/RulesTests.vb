@@ -91,4 +91,16 @@ Public Class RulesTests
         c.CK = y - 3
         Assert.Equal(0, rr.ComputePoints(c))
     End Sub
+
+    <Fact>
+    Public Sub AContactOnTheFirstDayOfAContestFallsInThatWeekendsContest()
+        ' Friday 2024-03-08 and Saturday 2024-03-09: the contest runs that weekend, not the one before.
+        Assert.Equal(#2024-03-08 21:00:00#, New CHOLYLAND().StartOfContest(#2024-03-08 22:00:00#))
+        Assert.Equal(#2024-03-08 13:00:00#, New CNRRL().StartOfContest(#2024-03-08 14:00:00#))
+        Assert.Equal(#2024-03-09 06:00:00#, New CREF().StartOfContest(#2024-03-09 07:00:00#))
+        ' The other days of the weekend keep their start.
+        Assert.Equal(#2024-03-08 21:00:00#, New CHOLYLAND().StartOfContest(#2024-03-09 10:00:00#))
+        Assert.Equal(#2024-03-09 06:00:00#, New CREF().StartOfContest(#2024-03-10 10:00:00#))
+    End Sub
+
 End Class
