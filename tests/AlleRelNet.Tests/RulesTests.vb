@@ -103,4 +103,9 @@ Public Class RulesTests
         Assert.Equal(#2024-03-09 06:00:00#, New CREF().StartOfContest(#2024-03-10 10:00:00#))
     End Sub
 
+    <Fact>
+    Public Sub ARussianContactWithoutAZoneTakesTheZoneOfItsCall()
+        Dim c As New Contact With {.CallSign = "R1ANA"}
+        Assert.Equal("MiscText = '1'", New CRUCupRTTY().MultSqlString2(c))
+    End Sub
 End Class
