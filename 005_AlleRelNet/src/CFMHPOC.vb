@@ -244,7 +244,7 @@ Class CFMHPOC
     Friend Overrides Function IsWorkable(ByRef c As Object) As Boolean
         ' Only the six non-WARC HF bands, 1.8 to 28, are workable, which matches IsShowWARCBands
         ' returning False.
-        Return c.Band = 1.8 Or c.Band = 3.5 Or c.Band = 7 Or c.Band = 14 Or
+        Return c.Band = 1.8F Or c.Band = 3.5 Or c.Band = 7 Or c.Band = 14 Or
             c.Band = 21 Or c.Band = 28
     End Function
 
