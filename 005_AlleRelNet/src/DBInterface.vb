@@ -287,8 +287,8 @@ Public MustInherit Class DBInterface
                 If Not _cnn.State = ConnectionState.Closed Then
                     OptimizeDatabaseNowAsNeeded()
                     _cnn.Close()
-                    _cnn.Dispose()
                 End If
+                _cnn.Dispose()
                 ' The reference is dropped even if the connection was already closed, so cnn
                 ' returns Nothing afterwards until it is reopened.
                 _cnn = Nothing
@@ -409,8 +409,8 @@ Public MustInherit Class DBInterface
             If useNewSqlConnection AndAlso newConnection IsNot Nothing Then
                 If Not newConnection.State = ConnectionState.Closed Then
                     newConnection.Close()
-                    newConnection.Dispose()
                 End If
+                newConnection.Dispose()
 
                 newConnection = Nothing
             End If
@@ -616,8 +616,8 @@ Public MustInherit Class DBInterface
             If useNewSqlConnection AndAlso newConnection IsNot Nothing Then
                 If Not newConnection.State = ConnectionState.Closed Then
                     newConnection.Close()
-                    newConnection.Dispose()
                 End If
+                newConnection.Dispose()
 
                 newConnection = Nothing
             End If
