@@ -169,11 +169,11 @@ Friend Class CDDFM50 : Inherits IContest
     End Function
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
-        ' Start is 22:00 (0.91666 of a day) on the Friday before the latest Saturday on or before
-        ' dte. Format and CDate drop the time of day first. Weekday with Saturday first gives
-        ' Saturday 1 through Friday 7. For Sunday that is 2, so the date minus 2 is Friday 22:00.
-        ' For a Friday it is 7, so the start is the Friday a week earlier.
-        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 0.9166666666666666)
+        ' Start is 22:00 (0.91666 of a day) on the Friday on or before dte.
+        ' Format and CDate drop the time of day first. Weekday with Saturday first gives
+        ' Saturday 1 through Friday 7, taken Mod 7. For Sunday that is 2, so the date minus 2 is
+        ' Friday 22:00. For a Friday it is 0, so the start is that Friday.
+        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + 0.9166666666666666)
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
