@@ -222,7 +222,7 @@ Namespace AlleRel.Net
                 ' date minus weekday is the Friday on or before the date, and the time of day is
                 ' already dropped by the yyyy-MM-dd round trip. 0.4583333 is 11/24 of a day, so a
                 ' Sunday date gives the preceding Friday at 11:00.
-                Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 0.4583333333333333)
+                Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + 0.4583333333333333)
             End If
             ' Adding one whole day lands on the Saturday at 00:00. A Friday date goes back to the
             ' Saturday six days earlier.
@@ -232,7 +232,7 @@ Namespace AlleRel.Net
             If api.ContestName = "DARC10MDIG" Then
                 ' 0.7083333 is 17/24 of a day, so the digital window ends the same Friday at
                 ' 17:00.
-                Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 0.7083333333333334)
+                Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + 0.7083333333333334)
             End If
             ' The mixed contest ends 48 hours after its start, on Monday at 00:00.
             Return Date.FromOADate(StartOfContest(dte).ToOADate() + 2)
