@@ -105,11 +105,11 @@ Friend Class CSccRTTY
         Dim ErrMsg As String
         ErrMsg = ""
         Select Case True
-            ' Copies the typed exchange into Sect before checking. The check and the stored
-            ' multiplier then both use what was typed, replacing any value Exchange1Changed looked
-            ' up.
+            ' Runs the typed exchange through the "Years" lookup into Sect before checking. No
+            ' Years list is bundled: until one is imported, the typed exchange stands.
             Case c.exchange1 <> c.sect
-                c.sect = c.exchange1
+                c.sect = DBSupport.ValidateInLookup("Years", CStr(c.exchange1), "", False)
+                If c.sect = "" AndAlso DBSupport.LookupItem("YEARS", "") = "" Then c.sect = c.exchange1
         End Select
         ' An empty exchange fails IsNumeric and is reported too.
         If Not IsNumeric(c.Sect) Then
@@ -150,7 +150,7 @@ Friend Class CSccRTTY
 
     Friend Overrides Sub Exchange1Changed(ByRef c As Object, ByRef ExchTextBox As Object)
         ' Sect follows the "Years" lookup while the exchange is typed. QsoErrorString later
-        ' overwrites it with the raw text if they differ.
+        ' repeats the lookup if they differ.
         c.Sect = DBSupport.ValidateInLookup("Years", CStr(c.Exchange1), "", False)
     End Sub
 
