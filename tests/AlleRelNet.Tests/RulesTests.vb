@@ -108,4 +108,31 @@ Public Class RulesTests
         Dim c As New Contact With {.CallSign = "R1ANA"}
         Assert.Equal("MiscText = '1'", New CRUCupRTTY().MultSqlString2(c))
     End Sub
+
+    <Fact>
+    Public Sub AContestWithoutMultipliersScoresItsPoints()
+        ' Outside RUSYLOM this class runs contests with no multiplier: the score is the point total.
+        Assert.NotEqual("RUSYLOM", Station.CurrentContest.Name)
+        Dim rules As New CRusYLOM With {.api = New ContestPlugInAPI}
+        Assert.Equal(0S, rules.Nummults())
+        Assert.Equal(40D, rules.ComputeScore(40, 0, 0, 0))
+    End Sub
+
+    <Fact>
+    Public Sub AUserDefinedSerialContestTakesATypedNumberAsTheSerial()
+        Dim savedExchange As String = UserDefContest.CDefaultcontestexchange
+        Dim savedName As String = UserDefContest.CName
+        UserDefContest.CDefaultcontestexchange = "001"
+        UserDefContest.CName = "MYSERIAL"
+        Try
+            Dim c As Object = New Contact
+            Dim box As Object = New TextBox With {.Text = "15"}
+            Call New CUserChoice().Exchange1Changed(c, box)
+            Assert.Equal(15, CInt(c.NR))
+            Assert.NotEqual("15", c.Sect)
+        Finally
+            UserDefContest.CDefaultcontestexchange = savedExchange
+            UserDefContest.CName = savedName
+        End Try
+    End Sub
 End Class
