@@ -347,7 +347,7 @@ Class CVHFCFO
         ' Return the UTC date & time of the start of the contest 
         ' which contains dte.  
         '*******************************************************
-        Dim r As Date = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 22.0 / 24)
+        Dim r As Date = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + 22.0 / 24)
         Return r
     End Function
     '
