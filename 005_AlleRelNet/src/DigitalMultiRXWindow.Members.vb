@@ -199,6 +199,8 @@ Partial Public Class DigitalMultiRXWindow
                                                                Loop
                                                            Catch ex As InvalidOperationException
                                                                ' the port was closed
+                                                           Catch ex As IO.IOException
+                                                               ' its device went away
                                                            End Try
                                                        End Sub) With {.IsBackground = True, .Name = "TNC reader"}
                 portReader.Start()
