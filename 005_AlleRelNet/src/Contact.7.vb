@@ -283,42 +283,21 @@ Partial Public Class Contact
                     ' returns nothing, the whole score is rebuilt.
                     If ReEditRadioNr <> Station.FocusWindowNr Then
                         If IsNotObject(Score) Then
-                            Score = New ScoreClass
-                            Dim sr As SQLiteDataReader = Nothing
-                            Try
-                                sr = ScoreRecordset(False)
-                                Score.init(sr)
-                            Finally
-                                CloseSQLiteDataReader(sr)
-                            End Try
+                            RebuildScore()
                             Station.RaiseContactLogged(Me)
                         ElseIf ContactType = "D" Then
                             'we handled deleting the db entry elsewhere.  We want to delete
                             'a whole subset of things for dupes. (e.g. mults, ---QSO ready to go switch to turn off)
                         Else
                             If IsNotObject(Score.AddContact(Me)) Then
-                                Score = New ScoreClass
-                                Dim sr As SQLiteDataReader = Nothing
-                                Try
-                                    sr = ScoreRecordset(False)
-                                    Score.init(sr)
-                                Finally
-                                    CloseSQLiteDataReader(sr)
-                                End Try
+                                RebuildScore()
                             End If
                             Station.RaiseContactLogged(Me)
                         End If
                     Else
                         'In reEditQSO mode need to recalculate the entire score to adjust for obsolete mults
                         'due to callsign change.
-                        Score = New ScoreClass
-                        Dim sr As SQLiteDataReader = Nothing
-                        Try
-                            sr = ScoreRecordset(False)
-                            Score.init(sr)
-                        Finally
-                            CloseSQLiteDataReader(sr)
-                        End Try
+                        RebuildScore()
 
                     End If
                     CYRETECTracer.Information("Contact_ToRow Before CommitTransaction")
@@ -368,6 +347,18 @@ Partial Public Class Contact
             End Try
         End Using
     End Function
+
+    ''' <summary>A new score, built from the whole log in the database.</summary>
+    Private Sub RebuildScore()
+        Score = New ScoreClass
+        Dim sr As SQLiteDataReader = Nothing
+        Try
+            sr = ScoreRecordset(False)
+            Score.init(sr)
+        Finally
+            CloseSQLiteDataReader(sr)
+        End Try
+    End Sub
 
     Public Sub RaiseContactLogged()
         Station.RaiseContactLogged(Me)
