@@ -191,7 +191,7 @@ Partial Public Class DigitalInterface
                 Dim I As String = sr.ReadLine()
 
 
-                While (Not I Is Nothing) OrElse EscapePressed
+                While Not I Is Nothing
 
                     SendingFile = True
                     ' Trimming means blank or whitespace-only lines skip everything below, so they
