@@ -83,10 +83,6 @@ Partial Public Class DigitalInterface
                                     MainEntryWindow.SwapFocus(True)
                                 End If
                             End If
-                            ' This swap runs whether or not both calls are blank.
-                            If SendingRadioNr <> RadioNr Then
-                                MainEntryWindow.SwapFocus(True)
-                            End If
                         End If
                     End If
                 Else
@@ -218,9 +214,6 @@ Partial Public Class DigitalInterface
                                 If SendingRadioNr <> RadioNr Then
                                     SO2RWindow.SwapFocus(True)
                                 End If
-                            End If
-                            If SendingRadioNr <> RadioNr Then
-                                SO2RWindow.SwapFocus(True)
                             End If
                         End If
                     End If
