@@ -221,7 +221,7 @@ Partial Public Class DigitalInterface
                             DigitalPort2.CYRETECCommPort.Output = macrostr(25)
                         End If
 
-                        CommandPrompt1 = False
+                        CommandPrompt2 = False
                         Macro(24).Font = fNormal8
                         Macro(25).Font = fBold8
                         Station.SetXmit(False)
@@ -538,9 +538,6 @@ Partial Public Class DigitalInterface
                                     MainEntryWindow.SwapFocus(True)
                                 End If
                             End If
-                            If SendingRadioNr <> RadioNr Then
-                                MainEntryWindow.SwapFocus(True)
-                            End If
                         End If
 
                     End If
@@ -671,9 +668,6 @@ Partial Public Class DigitalInterface
                                 If SendingRadioNr <> RadioNr Then
                                     SO2RWindow.SwapFocus(True)
                                 End If
-                            End If
-                            If SendingRadioNr <> RadioNr Then
-                                SO2RWindow.SwapFocus(True)
                             End If
                         End If
 
