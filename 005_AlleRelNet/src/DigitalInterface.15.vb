@@ -332,7 +332,7 @@ Partial Public Class DigitalInterface
                         If Winkey2RTTYPort = "KEY2" Then
                             CW.CWPort.IsWinkeyFSKToPTT = False
                         ElseIf Winkey2RTTYPort = "PTT2" Then
-                            CW.CWPort.IsWinkeyFSKToPTT = False
+                            CW.CWPort.IsWinkeyFSKToPTT = True
                         End If
 
                         CommandPrompt2 = False
@@ -420,7 +420,7 @@ Partial Public Class DigitalInterface
                     MMTTY1hWnd = CInt(FindWindowContaining(tWnd, False))
                 End If
             Case 2
-                Me.Text = Str(MyRadio.Frequency() + MarkFreq / 1000) & "  DI2 RTTY Mode - " & sType(1)
+                Me.Text = Str(MyRadio.Frequency() + MarkFreq / 1000) & "  DI2 RTTY Mode - " & sType(2)
                 If TwoTone Then
                     MMTTY2hWnd = CInt(FindWindowContaining("DI2 XX0XX 2Tone", False))
                 Else
