@@ -275,7 +275,7 @@ Handles MMTTYHamDefault.Click
                                      If MyInterfacenr = 1 And wnd = 0 Then rtfRX(Index).Focus()
                                      If MyInterfacenr = 2 And wnd = 1 Then rtfRX(Index).Focus()
 
-                                     If Not DigitalMMTYIo.DI1Pause(Index) Then
+                                     If Not If(MyInterfacenr = 2, DigitalMMTYIo.DI2Pause(Index), DigitalMMTYIo.DI1Pause(Index)) Then
                                          ' Keeps only the newest text when the channel is not
                                          ' paused. With TextLength 1201, textlength is 1200 and
                                          ' the first 700 characters are removed, leaving 501
@@ -291,7 +291,7 @@ Handles MMTTYHamDefault.Click
                                      rtfRX(Index).AppendText(smsg)
                                      ' The caret moves to the end only when not paused, so a
                                      ' paused pane keeps its scroll position.
-                                     If Not DigitalMMTYIo.DI1Pause(Index) Then
+                                     If Not If(MyInterfacenr = 2, DigitalMMTYIo.DI2Pause(Index), DigitalMMTYIo.DI1Pause(Index)) Then
                                          rtfRX(Index).SelectionStart = rtfRX(Index).TextLength()
                                      End If
                                  End Sub)
