@@ -298,7 +298,7 @@ Partial Public Class DigitalInterface
                     Mortty2RRadioNr = 1
                 End If
             Case 2
-                If MyInterfacenr = 2 And sType(1) = "Mortty2R" Then
+                If MyInterfacenr = 1 And sType(1) = "Mortty2R" Then
                     sCmd = "~3" & vbCr
                     If TypeName(DigitalPort) <> "Nothing" Then
                         If DigitalPort IsNot Nothing Then
