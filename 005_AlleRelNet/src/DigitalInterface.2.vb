@@ -215,9 +215,9 @@ Partial Public Class DigitalInterface
 
                                 Select Case MyInterfacenr
                                     Case 1
-                                        MainEntryWindow.SpotLocalCallFreq = Foffset + (delta / 1000.0)
+                                        MainEntryWindow.SpotLocalCallFreq = Foffset - (delta / 1000.0)
                                     Case 2
-                                        SO2RWindow.SpotLocalCallFreq = Foffset + (delta / 1000.0)
+                                        SO2RWindow.SpotLocalCallFreq = Foffset - (delta / 1000.0)
                                 End Select
 
                         End Select
@@ -311,33 +311,33 @@ Partial Public Class DigitalInterface
                                         If AutoTXOffset = True Then
                                             If ReverseOn1 = True Then
                                                 MyRadio.DigiOffset = ((AF + ShiftFreq) / 1000.0)
-                                                Foffset = Foffset + (delta / 1000.0)
+                                                Foffset = Foffset - (delta / 1000.0)
                                             Else
                                                 MyRadio.DigiOffset = (AF / 1000.0)
-                                                Foffset = Foffset + (delta / 1000.0)
+                                                Foffset = Foffset - (delta / 1000.0)
                                             End If
                                         End If
                                     Case 2
                                         If AutoTXOffset2 = True Then
                                             If ReverseOn2 = True Then
                                                 MyRadio.DigiOffset = ((AF + ShiftFreq) / 1000.0)
-                                                Foffset = Foffset + (delta / 1000.0)
+                                                Foffset = Foffset - (delta / 1000.0)
                                             Else
                                                 MyRadio.DigiOffset = (AF / 1000.0)
-                                                Foffset = Foffset + (delta / 1000.0)
+                                                Foffset = Foffset - (delta / 1000.0)
                                             End If
                                         End If
                                 End Select
 
                                 Select Case MyInterfacenr
                                     Case 1
-                                        MainEntryWindow.SpotLocalCallFreq = Foffset - (delta / 1000.0)
+                                        MainEntryWindow.SpotLocalCallFreq = Foffset + (delta / 1000.0)
                                     Case 2
-                                        SO2RWindow.SpotLocalCallFreq = Foffset - (delta / 1000.0)
+                                        SO2RWindow.SpotLocalCallFreq = Foffset + (delta / 1000.0)
                                 End Select
 
 
-                                MyRadio.SetFrequency(Foffset - (delta / 1000.0), True, False, False, True)
+                                MyRadio.SetFrequency(Foffset + (delta / 1000.0), True, False, False, True)
 
 
                             Case "Fldigi"
@@ -429,9 +429,9 @@ Partial Public Class DigitalInterface
 
                                 Select Case MyInterfacenr
                                     Case 1
-                                        MainEntryWindow.SpotLocalCallFreq = Foffset + (delta / 1000.0)
+                                        MainEntryWindow.SpotLocalCallFreq = Foffset - (delta / 1000.0)
                                     Case 2
-                                        SO2RWindow.SpotLocalCallFreq = Foffset + (delta / 1000.0)
+                                        SO2RWindow.SpotLocalCallFreq = Foffset - (delta / 1000.0)
                                 End Select
 
                         End Select
