@@ -52,15 +52,16 @@ Partial Public Class DigitalInterface
                     ' Example: first = 10 and a next line starting at 25 give second = 24 and a
                     ' length of 14, selecting characters 10 to 23.
                     Dim second = rtb.GetFirstCharIndexFromLine(line + 1) - 1 'grab end position of that line.
+                    ' The last line has no next line, so its end is the end of the text.
+                    If second < 0 Then second = rtb.TextLength
 
                     rtb.SelectionStart = first
-                    ' For an empty line second equals first, so the length is not set and whatever
-                    ' length the box already had stays.
-                    If second > first Then rtb.SelectionLength = second - first
+                    ' For an empty line second equals first, so the length is set to zero.
+                    rtb.SelectionLength = Math.Max(0, second - first)
 
                     ' Blank lines are not passed to the QTC window, and the channel is not
                     ' resumed.
-                    If Not (rtb.SelectedText = vbCr Or rtb.SelectedText = vbCrLf Or rtb.SelectedText = vbLf) Then
+                    If Not (rtb.SelectedText = "" Or rtb.SelectedText = vbCr Or rtb.SelectedText = vbCrLf Or rtb.SelectedText = vbLf) Then
                         DigitalMMTYIo.QTCWindow1.AddRXQTC(rtb.SelectedText)
 
                         DigitalMMTYIo.QTCWindow1.Focus()
