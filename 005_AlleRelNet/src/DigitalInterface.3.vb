@@ -346,12 +346,13 @@ Partial Public Class DigitalInterface
             PresentTime = TimeGetTime
             ' The timer is off while GetFldigiRXText runs, so ticks do not pile up during a slow
             ' poll. Restarting it afterwards makes the interval count from the end of each poll.
-            ' If the poll throws, the Catch leaves the timer off and text polling stops.
+            ' If the poll throws, the Catch restarts the timer so text polling continues.
             FldigiRXTextTimer.Enabled = False
             Call GetFldigiRXText()
             FldigiRXTextTimer.Enabled = True
         Catch ex As Exception
             HandleError(ex, "", "", "")
+            FldigiRXTextTimer.Enabled = True
         End Try
 
     End Sub
@@ -375,12 +376,13 @@ Partial Public Class DigitalInterface
             Call FldigiUpdateFreq()
             Call GetFldigiMode()
             ' The timer is restarted before SaveFldigiWindowInformation, so a failure while saving
-            ' still leaves status polling running. A failure in the frequency or mode read does
-            ' not.
+            ' still leaves status polling running. A failure in the frequency or mode read
+            ' restarts it in the Catch.
             FldigiStatusTimer.Enabled = True
             Call SaveFldigiWindowInformation()
         Catch ex As Exception
             HandleError(ex, "", "", "")
+            If FldigiHwnd <> 0 Then FldigiStatusTimer.Enabled = True
         End Try
     End Sub
 
@@ -388,12 +390,13 @@ Partial Public Class DigitalInterface
 
         Try
             ' This follows the same pattern as the text timer: off during the call and on after
-            ' it. A thrown exception leaves TRX polling stopped.
+            ' it. After a thrown exception the Catch restarts TRX polling.
             FldigiTRXStatus.Enabled = False
             Call GetFldigiTRXStatus()
             FldigiTRXStatus.Enabled = True
         Catch ex As Exception
             HandleError(ex, "", "", "")
+            FldigiTRXStatus.Enabled = True
         End Try
     End Sub
 
