@@ -118,7 +118,7 @@ ModeOK:
                                 End If
                             Case "LSB", "PSK-R", "AFSK", "CW"
                                 If (Fldigi1.sGetModemName = "RTTY") Then
-                                    MyRadio().DigiOffset = Fldigi1.iGetModemCarrier / 1000
+                                    MyRadio().DigiOffset = -(Fldigi1.iGetModemCarrier / 1000)
                                 Else
                                     MyRadio().DigiOffset = Fldigi1.iGetModemCarrier / 1000
                                 End If
@@ -181,6 +181,9 @@ ModeOK:
                     NewDigFreq = Replace(NewDigFreq, ".", "")
                 Case 7 And DigFreq > 10000
                     NewDigFreq = Str(DisplayFreq) + "00"
+                    NewDigFreq = Replace(NewDigFreq, ".", "")
+                Case 8 And DigFreq < 10000
+                    NewDigFreq = Str(DisplayFreq)
                     NewDigFreq = Replace(NewDigFreq, ".", "")
                 Case 8
                     NewDigFreq = Str(DisplayFreq) + "0"
