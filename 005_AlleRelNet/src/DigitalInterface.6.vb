@@ -281,7 +281,7 @@ Partial Public Class DigitalInterface
                 FldigiRXTextTimer.Enabled = True
                 FldigiStatusTimer.Enabled = True
 
-                Fldigi1.sSetModembyName("RTTY")
+                If Fldigi1 IsNot Nothing Then Fldigi1.sSetModembyName("RTTY")
                 TinyFSKReciever = "Fldigi"
                 SaveCYRETECSetting("TinyFSKReciever", TinyFSKReciever)
 
@@ -459,8 +459,14 @@ Partial Public Class DigitalInterface
             Fldigi1.sGetVersionOnceUp(fldigiProcess)
 
             'Get window handle of the Fldigi Engine
-            While FldigiHwnd = 0 'Get window handle first
+            Dim hwndWaitCount As Integer = 0
+            While FldigiHwnd = 0 AndAlso hwndWaitCount < 300 'Get window handle first, for up to about 30 seconds
                 FldigiHwnd = FindWindowContaining("Fldigi Engine " & MyInterfacenr, False)
+                If FldigiHwnd = 0 Then
+                    Application.DoEvents()
+                    sSleep(100)
+                    hwndWaitCount += 1
+                End If
             End While
             'Any faster and PTT doesn't toggle.
             FldigiRXTextTimer.Interval = 200
