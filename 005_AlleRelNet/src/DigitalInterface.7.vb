@@ -150,7 +150,7 @@ Partial Public Class DigitalInterface
             ColorTranslator.FromWin32(Val(GetCYRETECSetting("MasterDtaHighlightColor ", 65535)))
 
             SFCEnabled1 = GetCYRETECSetting("DigitalSFCEnabled" & MyInterfacenr, False)
-            SFCFrequency = Val(GetCYRETECSetting("DigitalSFCFrequency" & MyInterfacenr, "0"))
+            SFCFrequency = CStr(GetCYRETECSetting("DigitalSFCFrequency" & MyInterfacenr, "0"))
 
             ' These menu items are checked for Nothing before use, so a missing item does not
             ' raise an error.
