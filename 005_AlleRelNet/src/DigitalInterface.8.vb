@@ -224,6 +224,7 @@ Partial Public Class DigitalInterface
       
             End If ' end if to type test for Winkey
 
+            If Not (InterfaceType = "Other" Or InterfaceType = "TinyFSK" Or InterfaceType = "Winkey" Or InterfaceType = "nanoIO" Or InterfaceType = "Mortty2R") Then
             rtfRX(4).Font = AppStyler.AdjustedFont(Me.Name & MyInterfacenr, AppStyler.FixedFont)
             rtfRX(4).BackColor = AppStyler.DiRxBackColor
             rtfRX(4).MaxLength = 2000
@@ -236,6 +237,7 @@ Partial Public Class DigitalInterface
             rtfRX(4).Left = Channelpause(4).Left + Channelpause(4).Width + 1
             Channelpause(4).Left = 2
             Channelpause(4).Top = RXWindowHolder.Top
+            End If
 
 
             rtfRX(6).Font = AppStyler.AdjustedFont(Me.Name & MyInterfacenr, AppStyler.FixedFont)
