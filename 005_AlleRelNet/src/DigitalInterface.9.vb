@@ -616,13 +616,19 @@ Partial Public Class DigitalInterface
             mnuDigCallStackDisabled.Checked = False
             mnuDigCallStackEnableFIFOMults.Checked = False
 
-            ' Stacking mode is shared, so the second window's menu is kept in step with this one.
+            ' Stacking mode is shared, so the other window's menu is kept in step with this one.
             If DigitalInterface2 IsNot Nothing Then
                 DigitalInterface2.mnuDigCallStackEnableFIFO.Checked = False
                 DigitalInterface2.mnuDigCallStackEnableLIFO.Checked = False
                 DigitalInterface2.mnuDigCallStackDisabled.Checked = False
                 DigitalInterface2.mnuDigCallStackEnableFIFOMults.Checked = False
 
+            End If
+            If DigitalInterface1 IsNot Nothing Then
+                DigitalInterface1.mnuDigCallStackEnableFIFO.Checked = False
+                DigitalInterface1.mnuDigCallStackEnableLIFO.Checked = False
+                DigitalInterface1.mnuDigCallStackDisabled.Checked = False
+                DigitalInterface1.mnuDigCallStackEnableFIFOMults.Checked = False
             End If
 
             ' Index codes are 0 FIFO, 1 LIFO, 2 FIFO with mults first and 3 disabled. A value
@@ -632,24 +638,28 @@ Partial Public Class DigitalInterface
                     mnuDigCallStackEnableLIFO.Checked = True
                     DigitalCallStacking = True
                     If DigitalInterface2 IsNot Nothing Then DigitalInterface2.mnuDigCallStackEnableLIFO.Checked = True
+                    If DigitalInterface1 IsNot Nothing Then DigitalInterface1.mnuDigCallStackEnableLIFO.Checked = True
 
                     DigitalCallStackMode = CallStackMode.LIFO
                 Case 0
                     mnuDigCallStackEnableFIFO.Checked = True
                     DigitalCallStacking = True
                     If DigitalInterface2 IsNot Nothing Then DigitalInterface2.mnuDigCallStackEnableFIFO.Checked = True
+                    If DigitalInterface1 IsNot Nothing Then DigitalInterface1.mnuDigCallStackEnableFIFO.Checked = True
 
                     DigitalCallStackMode = CallStackMode.FIFO
                 Case 3
                     mnuDigCallStackDisabled.Checked = True
                     DigitalCallStacking = False
                     If DigitalInterface2 IsNot Nothing Then DigitalInterface2.mnuDigCallStackDisabled.Checked = True
+                    If DigitalInterface1 IsNot Nothing Then DigitalInterface1.mnuDigCallStackDisabled.Checked = True
 
                     DigitalCallStackMode = CallStackMode.Disabled
                 Case 2
                     mnuDigCallStackEnableFIFOMults.Checked = True
                     DigitalCallStacking = True
                     If DigitalInterface2 IsNot Nothing Then DigitalInterface2.mnuDigCallStackEnableFIFOMults.Checked = True
+                    If DigitalInterface1 IsNot Nothing Then DigitalInterface1.mnuDigCallStackEnableFIFOMults.Checked = True
                     DigitalCallStackMode = CallStackMode.FIFOWithMultsFirst
             End Select
             SaveCYRETECSetting("EnableDigCallstack", DigitalCallStacking)
@@ -676,6 +686,7 @@ Partial Public Class DigitalInterface
             End If
             SaveCYRETECSetting("EnableRXWinCallPause", EnableRXWinCallPause)
             If DigitalInterface2 IsNot Nothing Then DigitalInterface2.mnuEnableRXWinCallPause.Checked = EnableRXWinCallPause
+            If DigitalInterface1 IsNot Nothing Then DigitalInterface1.mnuEnableRXWinCallPause.Checked = EnableRXWinCallPause
             mnuEnableRXWinCallPause.Checked = EnableRXWinCallPause
 
             SetFocusMain(True)
