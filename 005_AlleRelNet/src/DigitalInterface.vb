@@ -130,7 +130,7 @@ Partial Public Class DigitalInterface
                             xmit = False
 
                             RTTYIsSending = False
-                            RTTY2isSending = False
+                            RTTY1isSending = False
                             IsSending = False
                             rtfTX.Text = ""
                             If Len(EndSubstitutions) > 0 Then
