@@ -768,6 +768,7 @@ L0:
                             If Not MMTTYAFCOn1 Then Exit Sub
                             MTYSwitch1 = MTYSwitch1 And Not 4
                             host.XMMR.PostMmttyMessage(RXM_SETSWITCH, MTYSwitch1)
+                            MMTTYAFCOn1 = False
                     End Select
                 Case 2
                     Select Case i
@@ -779,6 +780,7 @@ L0:
                             If Not MMTTYAFCOn2 Then Exit Sub
                             Mtyswitch2 = Mtyswitch2 And Not 4
                             host.XMMR.PostMmttyMessage(RXM_SETSWITCH, Mtyswitch2)
+                            MMTTYAFCOn2 = False
                     End Select
             End Select
         Catch ex As Exception
@@ -1287,6 +1289,8 @@ L0:
     ''' </summary>
     Public Sub ResetDigitalWindows()
         Try
+            DI1IsOpen = False
+            DI2Isopen = False
             If DigitalInterface1 IsNot Nothing Then
                 DI1IsOpen = True
                 DigitalInterface1.Close()
