@@ -194,7 +194,7 @@ Namespace AlleRel.Net
         ''' <summary>
         ''' Calls through SetWindowPos1 go to the user32 SetWindowPos export named in Alias.
         ''' </summary>
-        Declare Function SetWindowPos1 Lib "user32" Alias "SetWindowPos" (ByVal hwnd As Long, ByVal hWndInsertAfter As Long, ByVal x As Long, ByVal y As Long, ByVal cx As Long, ByVal cy As Long, ByVal wFlags As Long) As Long
+        Declare Function SetWindowPos1 Lib "user32" Alias "SetWindowPos" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
 
         Private Declare Function GetWindowRect Lib "user32" Alias "GetWindowRect" (ByVal hwnd As Integer, ByVal lpRect As SafeNativeMethods.RECT) As Integer
 
