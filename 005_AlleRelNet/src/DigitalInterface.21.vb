@@ -27,8 +27,8 @@ Partial Public Class DigitalInterface
         If Txt IsNot Nothing AndAlso Not (Txt = "" Or Txt = vbCr Or Txt = vbLf Or Txt = vbCrLf Or Txt = vbNewLine) _
             Then
 
-            ' Only txt1 is upper-cased. The Shift and plain-click exchange paths below read Me.Txt
-            ' directly and keep its original case.
+            ' Txt comes from GetWordUnderMouse already upper-cased, so the Shift and plain-click
+            ' exchange paths below, which read Me.Txt directly, see the same case as txt1.
             txt1 = SharedCode.UCase(Txt)
             ' Modifier state is read once into locals, so every branch sees the keys held when the
             ' button went down.

@@ -165,7 +165,7 @@ Partial Public Class DigitalProcessing
                     Exit Sub
                 Else
 
-                    If Index = 0 Or Index = 4 And DigitalMMTYIo.sType(MyInterfaceNr) = "Winkey" Then
+                    If (Index = 0 Or Index = 4) And DigitalMMTYIo.sType(MyInterfaceNr) = "Winkey" Then
                         If sChar(Index) = "]" Or InStr(sChar(Index), "]") > 0 Then
                             Select Case MyInterfaceNr
                                 Case 1
@@ -271,7 +271,7 @@ Partial Public Class DigitalProcessing
                 Exit Sub
             End If
 
-            If InStr(Station.MyCall, SCall) > 0 Then
+            If InStr(SCall, Station.MyCall) > 0 Then
                 Exit Sub 'Don't collect a call that contains our call.  Skip, for example, CALL going to CALL/QRP
             End If
 
@@ -805,7 +805,7 @@ Partial Public Class DigitalProcessing
                         Hostform.rtfRX(6).Selectionbackcolor = AppStyles.DiRxBackColor
                         Hostform.rtfRX(6).SelectionLength = 1
                         Hostform.rtfRX(6).HideSelection = False
-                        Hostform.rtfRX(6).SelectionStart = Hostform.rtfRX(Index).Text.Length
+                        Hostform.rtfRX(6).SelectionStart = Hostform.rtfRX(6).Text.Length
                         Hostform.rtfRX(6).AppendText(sMsg)
 
                         Hostform.rtfRX(Index).Selectionbackcolor = AppStyles.DiRxBackColor
@@ -871,7 +871,7 @@ acquire:
             aList = .Text ' Assign the RichTextBox.Text to the list
             ClickPos = Rtf.GetCharIndexFromPosition(pointToClick)
             If ClickPos > 0 Then
-                If Asc(Mid(.Text, ClickPos, 1)) = 10 Or Asc(Mid(.Text, ClickPos, 1)) = 13 Then 'if char is lf or cr, return none
+                If Mid(.Text, ClickPos + 1, 1) = vbLf Or Mid(.Text, ClickPos + 1, 1) = vbCr Then 'if char is lf or cr, return none
                     GetWordUnderMouse = ""
                     Exit Function
                 End If
@@ -954,12 +954,12 @@ acquire:
             End If
 
         End With
-        ScrubSelectedData(GetWordUnderMouse)
+        GetWordUnderMouse = ScrubSelectedData(GetWordUnderMouse)
 
 
         If Verify = True Then
             Verify = False
-            ScrubSelectedData(GetWordUnderMouse)
+            GetWordUnderMouse = ScrubSelectedData(GetWordUnderMouse)
             Exit Function
         End If
 
@@ -968,7 +968,7 @@ acquire:
         ' more often.
         If IsValidCall(GetWordUnderMouse) = True Then
             Verify = False
-            ScrubSelectedData(GetWordUnderMouse)
+            GetWordUnderMouse = ScrubSelectedData(GetWordUnderMouse)
             Exit Function
         Else
             Verify = True
@@ -1061,6 +1061,7 @@ acquire:
                 bcnt = 0
                 If ValidChars(Callsign) = False Then
                     Callsign = ""
+                    AlreadyColored = False
                     Exit Sub
                 End If
 
@@ -1161,13 +1162,14 @@ acquire:
 
         Dim i As Integer
 
+        Trimcall = SCall
         For i = 1 To Len(SCall)
             If IsNumeric(Mid$(SCall, i, 1)) Then
                 Trimcall = Left(SCall, i + 3)
             End If
         Next
 
-        Return SCall
+        Return Trimcall
 
     End Function
 
