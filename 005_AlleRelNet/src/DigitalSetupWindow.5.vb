@@ -29,7 +29,7 @@ Partial Public Class DigitalSetupWindow
             Slider1.Value = Val(CommonWithPost.GetCYRETECSetting("PSKDigitalOutput", "100"))
 
             Text3.Text = Slider1.Value
-            Dim SerialSnd As String = CommonWithPost.GetCYRETECSetting("PSKCWIDString", "")
+            Dim SerialSnd As String = CommonWithPost.GetCYRETECSetting("PSKCWIDString", "None")
             ' The stored value "None" means no CW identification. Any other stored value is shown
             ' and ticks Check1.
             If SerialSnd <> "None" Then
