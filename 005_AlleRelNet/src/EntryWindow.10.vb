@@ -467,7 +467,10 @@ Partial Public Class EntryWindow
         End If
 
         Dim VisibleDupesheet = If(RadioNr = 1, LeftVisibleDupesheet, RightVisibleDupesheet)
-        If VisibleDupesheet Is Nothing Then VisibleDupesheet = New VisibleDupesheet()
+        If VisibleDupesheet Is Nothing Then
+            VisibleDupesheet = New VisibleDupesheet()
+            If RadioNr = 1 Then LeftVisibleDupesheet = VisibleDupesheet Else RightVisibleDupesheet = VisibleDupesheet
+        End If
 
         VisibleDupesheet.InitRadio(Station.RadioFor(RadioNr))
         CheckForFindWindow(VisibleDupesheet)
@@ -578,15 +581,15 @@ Partial Public Class EntryWindow
     End Sub
 
     ''' <summary>
-    ''' Min caps the value before CShort so that long input cannot overflow. For example, "99999"
-    ''' becomes 32767. Empty text gives 0. The contact and multiplier colours are refreshed only
-    ''' when the zone actually changes.
+    ''' Min and Max cap the value before CShort so that long input cannot overflow. For example,
+    ''' "99999" becomes 32767 and "-99999" becomes -32768. Empty text gives 0. The contact and
+    ''' multiplier colours are refreshed only when the zone actually changes.
     ''' </summary>
     Private Sub CQZoneText_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CQZoneText.TextChanged
         DoWhileSuspendLayout(Me, Sub()
                                      If IsFormloadComplete Then
                                          Dim Zone As Short
-                                         Zone = CShort(Min(32767, Val(CQZoneText.Text)))
+                                         Zone = CShort(Max(-32768, Min(32767, Val(CQZoneText.Text))))
                                          If Val(Zone) <= 40 Then HighlightNextButton()
                                          If Zone <> ct.ZN Then
                                              ct.ZN = Zone
