@@ -552,7 +552,7 @@ leave3:
 
                             ' The number is padded to 3 digits, so 7 shows as "007" and 42 as
                             ' "042". The padding is applied only for numbers from 1 to 999.
-                            ShowStatus(Me("SENTEXCHWILLB") & Strings.Right("00" & SntNrText.Text, 3) & LastQSOExchange(), False, False, 1, False)
+                            ShowStatus(Me("SENTEXCHWILLB") & Strings.Right("00" & SntNrText.Text, 3) & LastQSOExchange(), False, False, RadioNr, False)
 
                         End If
                     Case "SAMOVAR", "RFCHAMPCW"
