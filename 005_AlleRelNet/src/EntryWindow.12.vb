@@ -489,16 +489,17 @@ Partial Public Class EntryWindow
             Dim dt As DateTime
 
             dt = Station.CurrentContestInstance.StartDate
-            Dim DateTimePicker = New DateTimePickerForm
-            DateTimePicker.SetInitialTS(dt)
-            DateTimePicker.SetLabel(Me("RESYNCENTER"))
-            DateTimePicker.SetPositionFrom(Me)
-            DateTimePicker.ShowDialog()
-            If DateTimePicker.DialogResult = DialogResult.Cancel Then
-                Exit Sub
-            End If
+            Using DateTimePicker = New DateTimePickerForm
+                DateTimePicker.SetInitialTS(dt)
+                DateTimePicker.SetLabel(Me("RESYNCENTER"))
+                DateTimePicker.SetPositionFrom(Me)
+                DateTimePicker.ShowDialog()
+                If DateTimePicker.DialogResult = DialogResult.Cancel Then
+                    Exit Sub
+                End If
 
-            ss = uTS(DateTimePicker.SelectedTS)
+                ss = uTS(DateTimePicker.SelectedTS)
+            End Using
             ' An empty formatted timestamp cancels the resync.
             If Len(ss) = 0 Then
                 Exit Sub
