@@ -264,7 +264,7 @@ Partial Public Class EntryWindow
 
     Public Sub QuickEdit(Optional ByVal IsForward As Boolean = False)
         Dim SQL As String
-        Dim RS As SQLiteDataReader
+        Dim RS As SQLiteDataReader = Nothing
         Try
             ' Only the radio already quick-editing, or any radio when none is, may step through
             ' the log.
@@ -300,6 +300,7 @@ Partial Public Class EntryWindow
             ' When there is no earlier or later QSO, nothing changes and the current edit stays on
             ' screen.
             If RS.HasRows = False Then
+                CloseSQLiteDataReader(RS)
                 Exit Sub
             End If
 
@@ -308,6 +309,9 @@ Partial Public Class EntryWindow
             If ReEditRadioNr <= 0 Then
                 HoldCurrentContact = Station.CurrentContact(RadioNr)
                 ct = HoldCurrentContact
+            Else
+                ' The reader of the QSO the previous step loaded is closed before ct moves on.
+                DBSupport.CloseSQLiteDataReader(ct.RS)
             End If
 
             ShowStatus(ResString("ESCQWIKEDIT"))
@@ -354,6 +358,8 @@ Partial Public Class EntryWindow
             Station.RaiseClearSelectedContacts()
 
         Catch ex As Exception
+            ' A reader already handed to ct stays open for the save that closes it.
+            If ct Is Nothing OrElse ct.RS IsNot RS Then CloseSQLiteDataReader(RS)
             HandleError(ex)
 
         End Try
