@@ -402,7 +402,7 @@ Label100:
                 For pos = 0 To UBound(s)
                     ' The message box appears only for the first missing file. Every missing file
                     ' is still logged and shown in the audio monitor.
-                    If IsFilePathValid(s(pos)) = False Then
+                    If s(pos).Trim <> "!" AndAlso IsFilePathValid(s(pos)) = False Then
                         If IsRecHasError = False Then
                             InvalidError("File not found: " & s(pos) & vbCr & vbCr & "Correct Configurer, Letters File Path, " &
                            "add a comma between wav files, or remove the unexpected macro from the function key." & vbCr &
@@ -562,9 +562,9 @@ Label100:
         If Val(RcvNrText.Text) > 32767 Then
             ShowStatus(Item("INVNUMBER"), False, False, RadioNr, False)
         End If
-        ' The value is clamped to 32767, so "40000" is stored as 32767. A number too large for
-        ' Integer makes CInt throw.
-        NewValue = AlleRelCommon.Min(32767, CInt(Val(RcvNrText.Text)))
+        ' The value is clamped to 32767, so "40000" is stored as 32767. The clamp is done
+        ' before CInt, so a number too large for Integer is capped too.
+        NewValue = CInt(Math.Min(32767, Val(RcvNrText.Text)))
         ct.NR = NewValue
 
         ct.EnteredSerialNrText = RcvNrText.Text
