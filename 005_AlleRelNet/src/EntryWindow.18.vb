@@ -179,8 +179,8 @@ Partial Public Class EntryWindow
                                 OtherRadio.QsyMainReceiver(SearchSpot, False)
                             Else
                                 If IsSO2R Then
-                                    If (Station.CurrentContest.Mode = "SSB") And (BandFor(MyRadio.Frequency) = 3.5 Or BandFor(MyRadio.Frequency) = 7.0) Then
-                                        MyRadio.SetFrequency(BandBottom(MyRadio.Frequency, "CW"), True, False, False, True)
+                                    If (Station.CurrentContest.Mode = "SSB") And (BandFor(OtherRadio.Frequency) = 3.5 Or BandFor(OtherRadio.Frequency) = 7.0) Then
+                                        OtherRadio.SetFrequency(BandBottom(OtherRadio.Frequency, "CW"), True, False, False, True)
                                     Else
                                         OtherRadio.SetFrequency(BandBottom(OtherRadio.Frequency, Station.CurrentContest.Mode), True, False, False, True)
                                     End If
@@ -295,8 +295,12 @@ Partial Public Class EntryWindow
                                 If SearchSpot.CallSign = CallStr Then 'We want the next logical spot in a multi/qso so remove this spot if the reference call hasn't changed
                                     SearchSpot = PacketManager.MultAbove(SearchSpot.Freq, CallStr)
                                 End If
-                                SetCallFrame(SearchSpot.CallSign, SearchSpot, True, False)
-                                MyRadio.QsyMainReceiver(SearchSpot, True)
+                                If SearchSpot IsNot Nothing Then
+                                    SetCallFrame(SearchSpot.CallSign, SearchSpot, True, False)
+                                    MyRadio.QsyMainReceiver(SearchSpot, True)
+                                Else
+                                    Call ShowStatus("No more spots.", True, False, RadioNr, False)
+                                End If
                             Else
                                 ' No spot left above: the radio goes to the top of the band for
                                 ' the contest mode.
@@ -314,8 +318,12 @@ Partial Public Class EntryWindow
                                 If SearchSpot.CallSign = CallStr Then 'We want the next logical spot in a multi/qso so remove this spot if the reference call hasn't changed
                                     SearchSpot = PacketManager.MultBelow(SearchSpot.Freq, CallStr)
                                 End If
-                                SetCallFrame(SearchSpot.CallSign, SearchSpot, True, False)
-                                MyRadio.QsyMainReceiver(SearchSpot, True)
+                                If SearchSpot IsNot Nothing Then
+                                    SetCallFrame(SearchSpot.CallSign, SearchSpot, True, False)
+                                    MyRadio.QsyMainReceiver(SearchSpot, True)
+                                Else
+                                    Call ShowStatus("No more spots.", True, False, RadioNr, False)
+                                End If
                             Else
                                 ' For SSB on 3.5 and 7.0, the band bottom is taken from the CW
                                 ' segment rather than the SSB one.
@@ -407,7 +415,7 @@ Partial Public Class EntryWindow
                                 SetCallFrame(SearchSpot.CallSign, SearchSpot, True, False)
                                 MyRadio.QsyMainReceiver(SearchSpot, True)
                             Else
-                                MyRadio.SetFrequency(BandTop(MyRadio.Frequency, Station.CurrentContest.Mode), False, False, False, True)
+                                MyRadio.SetFrequency(BandBottom(MyRadio.Frequency, Station.CurrentContest.Mode), False, False, False, True)
                                 Call ShowStatus("No more spots.", True, False, RadioNr, False)
                             End If
 
@@ -1414,11 +1422,11 @@ Partial Public Class EntryWindow
 
                 Case Else
                     Select Case KeyCode
-                        Case (IsRecordingMessage > 0 And KeyCode = Keys.Escape)
+                        Case Keys.Escape And (IsRecordingMessage > 0)
                             RecordMessage(IsRecordingMessage)
                             Exit Sub
 
-                        Case (DvkRecording And KeyCode = Keys.Escape)
+                        Case Keys.Escape And CBool(DvkRecording)
                             RecDVKPulse(1)
                             Exit Sub
 
