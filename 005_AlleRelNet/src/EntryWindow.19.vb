@@ -261,10 +261,12 @@ Partial Public Class EntryWindow
                 Current_Keyboard = Keyboard_Source(1)
             End If
             If RadioCodes.IsSo2VRadio Then
-                If Station.ActiveRadio.RadioNr = 1 Then
-                    ActiveRadio.RxRightOff()
-                Else
-                    ActiveRadio.RxLeftOn()
+                If allow_radio_command Then
+                    If Station.ActiveRadio.RadioNr = 1 Then
+                        ActiveRadio.RxRightOff()
+                    Else
+                        ActiveRadio.RxLeftOn()
+                    End If
                 End If
             End If
             Station.RaiseCheckForSpotAtFrequency(Station.leftRadio.Frequency, 1)
