@@ -283,6 +283,7 @@ Partial Public Class EntryWindow : Inherits CYRETECBaseForm
         timebuffer = DateAdd(DateInterval.Second, -timebuffer.Second + 59, timebuffer)
 
         dr = DXLogDb.ExecuteQuery("SELECT rowid,* FROM Skeds WHERE Deleted=0 and TIME <= '" & uTS(timebuffer) & "'")
+        Try
         While dr.Read
 
             If BandFor(Station.leftRadio.Frequency()) = BandFor(dr("Frequency")) Then flagMyBand = True
@@ -322,6 +323,9 @@ Partial Public Class EntryWindow : Inherits CYRETECBaseForm
             End If
 
         End While
+        Finally
+            dr.Close()
+        End Try
 
     End Sub
 
