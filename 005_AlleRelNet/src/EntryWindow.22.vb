@@ -314,6 +314,7 @@ Partial Public Class EntryWindow
             If Len(LTrim(StackedCW)) > 0 Then
                 SendCW(StackedCW, 0, StackedCW)
                 RepeatTimer.Enabled = False
+                RepeatTimer.Tag = "-1"
                 StackedCW = ""
             Else
                 If Not IsLoaded("CWWindow") Then
