@@ -488,7 +488,7 @@ aLRG:
                     Select Case True
                         Case LastControl.name = CallSign.Name And Len(CallSign.Text) = 0
                             NextButtonToSend = CQButton
-                        Case InStr(CallSign.Text, "?")
+                        Case InStr(CallSign.Text, "?") > 0
                             NextButtonToSend = HisCallButton + (ExchangeButton + 1) * 10
                         Case Len(CallSign.Text) > 0 And IsExchangeAlreadySent = False _
                             And (lbl_Dupe.Visible = False Or IsWorkDupes = True) _
