@@ -182,12 +182,10 @@ Partial Public Class EntryWindow
                                             PSKEngine1.Speed0.SelectedIndex = PSKSpeed
                                         Else
                                             SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
-                                            ' Order matters: the saved value is the current
-                                            ' DigitalMode plus PSKSpeed, taken before DigitalMode
-                                            ' is reassigned below. The field then becomes PSKSpeed
-                                            ' + 2, e.g. PSK125 gives 2 + 2 = 4, and PSK31 gives 0
-                                            ' + 2 = 2.
-                                            SaveCYRETECSetting("DigitalMode1", CShort(DigitalMode + PSKSpeed))
+                                            ' The saved value is PSKSpeed + 2, the same value
+                                            ' DigitalMode is given below, e.g. PSK125 gives
+                                            ' 2 + 2 = 4, and PSK31 gives 0 + 2 = 2.
+                                            SaveCYRETECSetting("DigitalMode1", CShort(PSKSpeed + 2))
                                             SaveCYRETECSetting("PSKMODE11", 4)
                                             SaveCYRETECSetting("PSKSpeed11", PSKSpeed)
                                             DigitalMode = CShort(PSKSpeed + 2)
@@ -198,7 +196,7 @@ Partial Public Class EntryWindow
 
                                     Case "FLDIGI"
                                         SaveCYRETECSetting("DILastUsedInterface1", "Fldigi")
-                                        SaveCYRETECSetting("DigitalMode1", CShort(DigitalMode + PSKSpeed))
+                                        SaveCYRETECSetting("DigitalMode1", CShort(PSKSpeed + 2))
                                         DigitalMode = CShort(PSKSpeed + 2)
                                         ' Fldigi's mode name is stored as "B" plus the mode, e.g.
                                         ' "BPSK63".
@@ -287,9 +285,9 @@ Partial Public Class EntryWindow
 
                                     Case "MMVARI"
                                         SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
-                                        ' As above: the saved value is the old DigitalMode plus
-                                        ' PSKSpeed, while the field becomes PSKSpeed + 2.
-                                        SaveCYRETECSetting("DigitalMode1", CShort(DigitalMode + PSKSpeed))
+                                        ' As above: the saved value is PSKSpeed + 2, the same
+                                        ' value the field becomes.
+                                        SaveCYRETECSetting("DigitalMode1", CShort(PSKSpeed + 2))
                                         SaveCYRETECSetting("PSKMODE11", 4)
                                         SaveCYRETECSetting("PSKSpeed11", PSKSpeed)
                                         DigitalMode = CShort(PSKSpeed + 2)
@@ -297,7 +295,7 @@ Partial Public Class EntryWindow
                                         LoadButtons(False, True, False)
                                     Case "FLDIGI"
                                         SaveCYRETECSetting("DILastUsedInterface1", "Fldigi")
-                                        SaveCYRETECSetting("DigitalMode1", CShort(DigitalMode + PSKSpeed))
+                                        SaveCYRETECSetting("DigitalMode1", CShort(PSKSpeed + 2))
                                         SaveCYRETECSetting("FldigiLastUsedMode1", "B" & Mode)
                                         DigitalMode = CShort(PSKSpeed + 2)
                                         If DigitalType <> "None" Then mnu_WindowDigitalInterface1_Click(mnu_WindowDigitalInterface1, New System.EventArgs)
@@ -306,7 +304,7 @@ Partial Public Class EntryWindow
                             Case "JTTY"
                                 SaveCYRETECSetting("DILastUsedInterface1", "WSJTX-JTTY")
                                 SaveCYRETECSetting("DigitalMode1", 26)
-                                DigitalMode = 1
+                                DigitalMode = 26
                                 If DigitalType <> "None" Then mnu_WindowDigitalInterface1_Click(mnu_WindowDigitalInterface1, New System.EventArgs)
                                 LoadButtons(False, True, False)
                         End Select
@@ -403,9 +401,9 @@ Partial Public Class EntryWindow
                                             PSKEngine2.Speed0.SelectedIndex = PSKSpeed
                                         Else
                                             SaveCYRETECSetting("DILastUsedInterface2", "MMVARI")
-                                            ' Saved before DigitalMode2 is reassigned, so the
-                                            ' stored value is the old DigitalMode2 plus PSKSpeed.
-                                            SaveCYRETECSetting("DigitalMode2", CShort(DigitalMode2 + PSKSpeed))
+                                            ' The stored value is PSKSpeed + 2, the same value
+                                            ' DigitalMode2 is given below.
+                                            SaveCYRETECSetting("DigitalMode2", CShort(PSKSpeed + 2))
                                             SaveCYRETECSetting("PSKMODE21", 4)
                                             SaveCYRETECSetting("PSKSpeed21", PSKSpeed)
                                             DigitalMode2 = CShort(PSKSpeed + 2)
@@ -417,7 +415,7 @@ Partial Public Class EntryWindow
 
                                     Case "FLDIGI"
                                         SaveCYRETECSetting("DILastUsedInterface2", "Fldigi")
-                                        SaveCYRETECSetting("DigitalMode2", CShort(DigitalMode2 + PSKSpeed))
+                                        SaveCYRETECSetting("DigitalMode2", CShort(PSKSpeed + 2))
                                         DigitalMode2 = CShort(PSKSpeed + 2)
                                         SaveCYRETECSetting("FldigiLastUsedMode2", "B" & Mode)
                                         DigitalInterface2.PSKRTTYSwap(2, 1)
@@ -462,7 +460,7 @@ Partial Public Class EntryWindow
                                         SaveCYRETECSetting("DILastUsedInterface2", "Fldigi")
                                         SaveCYRETECSetting("DigitalMode2", 1)
                                         DigitalMode2 = 1
-                                        SaveCYRETECSetting("Fldigi2LastUsedMode", "RTTY")
+                                        SaveCYRETECSetting("FldigiLastUsedMode2", "RTTY")
                                         DigitalType = GetCYRETECSetting("DigitalType2", "None")
                                         If DigitalType <> "None" Then mnu_WindowDigitalInterface1_Click(mnu_WindowDigitalInterface1, New System.EventArgs)
                                         LoadButtons(False, True, False)
@@ -514,7 +512,7 @@ Partial Public Class EntryWindow
 
                                     Case "MMVARI"
                                         SaveCYRETECSetting("DILastUsedInterface2", "MMVARI")
-                                        SaveCYRETECSetting("DigitalMode2", CShort(DigitalMode2 + PSKSpeed))
+                                        SaveCYRETECSetting("DigitalMode2", CShort(PSKSpeed + 2))
                                         SaveCYRETECSetting("PSKMODE21", 4)
                                         SaveCYRETECSetting("PSKSpeed21", PSKSpeed)
                                         DigitalMode2 = CShort(PSKSpeed + 2)
@@ -522,7 +520,7 @@ Partial Public Class EntryWindow
                                         LoadButtons(False, True, False)
                                     Case "FLDIGI"
                                         SaveCYRETECSetting("DILastUsedInterface2", "Fldigi")
-                                        SaveCYRETECSetting("DigitalMode2", CShort(DigitalMode2 + PSKSpeed))
+                                        SaveCYRETECSetting("DigitalMode2", CShort(PSKSpeed + 2))
                                         SaveCYRETECSetting("FldigiLastUsedMode2", "B" & Mode)
                                         DigitalMode2 = CShort(PSKSpeed + 2)
                                         If DigitalType <> "None" Then mnu_WindowDigitalInterface1_Click(mnu_WindowDigitalInterface1, New System.EventArgs)
