@@ -126,7 +126,7 @@ Partial Public Class EntryWindow
         ' In a digital mode on the active radio, the interface's timer is stopped and AltTRoutine
         ' runs instead of the CW window.
         If DigitalInterface1 IsNot Nothing And DigitalMode > 0 And RadioNr = 1 Then
-            DigitalInterface.Timer2.Enabled = False 'Added 4.30.0
+            DigitalInterface1.Timer2.Enabled = False 'Added 4.30.0
             AltTRoutine()
             Exit Sub
         End If
