@@ -90,7 +90,7 @@ Partial Public Class EntryWindow
                 ' Each non-empty status text is added to a rolling history shown as the status
                 ' strip tooltip. The static builder keeps that history for this form across calls.
                 ' Empty text adds no line but still refreshes the tooltip.
-                sb.Append(Format(GMTNow(), "HH: mm:ss") + " " + ToolStripStatusLabel1.Text + ControlChars.NewLine)
+                sb.Append(Format(GMTNow(), "HH:mm:ss") + " " + ToolStripStatusLabel1.Text + ControlChars.NewLine)
             End If
 
             ToolTip1.SetToolTip(StatusStrip1, sb.ToString)
