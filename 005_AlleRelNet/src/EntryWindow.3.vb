@@ -288,7 +288,7 @@ Partial Public Class EntryWindow
     {"NOCWPORT", "No CW port defined"},
     {"NOCWPORT2", "Unable to send this CW because there is no CW port set in Config:"},
     {"NODIGIMODES", "The selected contest or the User selectable contest 'Mode Category' does not include Digital Modes!" & vbCrLf & "Switching to digital mode has been disabled with the current program configuration."},
-    {"NODISABLENCM", "Networked-computer mode should not be disabled during a contest." & Chr(13) & "Contacts made while in single-user mode may be deleted & vbCr &" & " during a Networked-computer sync. & vbCr & vbCr & To disable a non-working computer," & " right click its 'cue-ball'  & v"},
+    {"NODISABLENCM", "Networked-computer mode should not be disabled during a contest." & Chr(13) & "Contacts made while in single-user mode may be deleted" & vbCr & "during a Networked-computer sync." & vbCr & vbCr & "To disable a non-working computer," & " right click its 'cue-ball'"},
     {"NODXCONTEST", "No DX Contest in Taget Database!"},
     {"NOINTERNET", "No internet connection detected"},
     {"NOQTC", "No QTC to Send!"},
