@@ -158,7 +158,7 @@ Partial Public Class EntryWindow
                 Select Case ModeStr
                     Case "CW", "CW-R"
                         .SetFrequency(CWBands(BandIndexFor(BandFreq), 0), True, False, False, True)
-                    Case "LSB", "USB"
+                    Case "LSB", "USB", "SSB"
                         .SetFrequency(SSBBands(BandIndexFor(BandFreq), 0), True, False, False, True)
                     Case Else
                         If DigiBands(BandIndexFor(BandFreq), 0) = 0 Then
@@ -239,7 +239,7 @@ Partial Public Class EntryWindow
                     Select Case ModeClass.ContactMode(Station.FocusWindowNr)
                         Case "CW", "CW-R"
                             .SetFrequency(CWBands(BandIndexFor(BandFreq), 0), True, False, False, True)
-                        Case "LSB", "USB"
+                        Case "LSB", "USB", "SSB"
                             .SetFrequency(SSBBands(BandIndexFor(BandFreq), 0), True, False, False, True)
                         Case Else
                             If DigiBands(BandIndexFor(BandFreq), 0) = 0 Then
@@ -324,7 +324,7 @@ Partial Public Class EntryWindow
                 Select Case ModeClass.ContactMode(Station.FocusWindowNr)
                     Case "CW", "CW-R"
                         freqToReturn = CWBands(BandIndexFor(BandFreq), 0)
-                    Case "LSB", "USB"
+                    Case "LSB", "USB", "SSB"
                         freqToReturn = SSBBands(BandIndexFor(BandFreq), 0)
                     Case Else
                         If DigiBands(BandIndexFor(BandFreq), 0) = 0 Then
