@@ -246,7 +246,7 @@ Partial Public Class EntryWindow
                         BIdx = UBound(ButtonBands)
                         If IsSO2R Then
                             If ButtonTags(BIdx) = BandFor(OtherRadio.Frequency) Then
-                                BIdx = 0
+                                BIdx = BIdx - 1
                             End If
                         End If
                     Else
@@ -319,7 +319,7 @@ Partial Public Class EntryWindow
                     Select Case FModeString
                         Case "CW", "CW-R"
                             .SetFrequency(CWBands(BandIndexFor(FFrequency), 0), True, False, False, True)
-                        Case "LSB", "USB"
+                        Case "LSB", "USB", "SSB"
                             .SetFrequency(SSBBands(BandIndexFor(FFrequency), 0), True, False, False, True)
                         Case Else
                             ' A zero in DigiBands falls back to the CW entry for that band.
@@ -403,9 +403,9 @@ Partial Public Class EntryWindow
                     End If
                 Case DualWinradioAudio.RADIO1_RIGHT_RADIO2_LEFT
                     If RadioNr = 2 Then
-                        NAudioPlayer.PlayCenter()
+                        NAudioPlayer.PlayLeft()
                     Else
-                        NAudioPlayer.PlayCenter()
+                        NAudioPlayer.PlayRight()
                     End If
             End Select
         Catch ex As Exception
