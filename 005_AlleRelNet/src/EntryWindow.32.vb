@@ -91,13 +91,13 @@ Partial Public Class EntryWindow
             NIMBAppendTextInvoke("Downloading " & vString & " Please wait...", ForeColor, True)
 
             File.Delete(FilePathMgr.FolderPathUserSupportFiles & "\latest.xxx")
-            client.DownloadFileAsync(uri.Uri, FilePathMgr.FolderPathUserSupportFiles & "\latest.xxx")
             Dim web_request As New System.Net.WebClient
             Try
                 System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
             Catch ex As Exception
                 HandleError(ex, "", "", "")
             End Try
+            client.DownloadFileAsync(uri.Uri, FilePathMgr.FolderPathUserSupportFiles & "\latest.xxx")
             If My.Computer.Network.IsAvailable Then
                 Task.Run(Sub()
                              Download_Progress_Check()
@@ -137,7 +137,7 @@ Partial Public Class EntryWindow
             End Try
             If Not Utility.LatestVersion(aVer, Uri) Then Return
 
-            If IsOkToUpdate OrElse aVer & ".0" <> AppVersion() Then
+            If IsOkToUpdate OrElse VersionAsNumber(aVer & ".0") > VersionAsNumber(AppVersion()) Then
                 If MsgBoxResult.Ok = MsgBox(Me("NEWVERP1") & aVer & Me("NEWVERP2"), vbOKCancel, "Install new version") Then
                     Download_Version(Utility.LatestVersionOnWebsiteURL, Utility.LatestVersionOnWebsitePostID, "latest version.")
 
@@ -252,7 +252,7 @@ Partial Public Class EntryWindow
                 End Try
             End While
 
-            startInfo.WorkingDirectory = AppPath & "\)"
+            startInfo.WorkingDirectory = AppPath
             startInfo.FileName = FilePathMgr.FolderPathUserSupportFiles & "\latest.exe"
             Dim sb As New StringBuilder
 
@@ -278,7 +278,10 @@ Partial Public Class EntryWindow
                 End Try
                 Dim ret As String = CYRETECLibPrefix & "_incrementcount.php/?postid=" &
                                     AlleRelCommon.Utility.LatestVersionOnWebsitePostID
-                ws.DownloadString(ret)
+                Try
+                    ws.DownloadString(ret)
+                Catch ex As WebException
+                End Try
             Catch ex As System.ComponentModel.Win32Exception
                 MsgBox(Me("INSTALLERNORUN"), MsgBoxStyle.Exclamation, "An error occurred")
                 Exit Sub
