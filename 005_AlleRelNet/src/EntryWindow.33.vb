@@ -234,7 +234,8 @@ Partial Public Class EntryWindow
                 DR.Read()
                 ' Existing rows for this exact call are deleted first, so the call maps to a
                 ' single master prefix.
-                AdminDb.ExecuteQuery("Delete from prefixes where prefix = '" & CallSign.Text.Replace("'", "''") & "'")
+                Using DelDR As SQLiteDataReader = AdminDb.ExecuteQuery("Delete from prefixes where prefix = '" & CallSign.Text.Replace("'", "''") & "'")
+                End Using
                 Query = "Replace into prefixes (MasterPrefix, IsStarred, IARUZone, CQZone, Prefix, IsCall) values ("
                 Query = Query & "'" & NewCQMaster.Replace("'", "''") & "',"
                 ' IsStarred, IARUZone and CQZone are copied from the chosen country row while the
@@ -246,7 +247,8 @@ Partial Public Class EntryWindow
             Query = Query & "'" & CallSign.Text.Replace("'", "''") & "',"
             Query = Query & 1
             Query = Query & ")"
-            AdminDb.ExecuteQuery(Query)
+            Using RepDR As SQLiteDataReader = AdminDb.ExecuteQuery(Query)
+            End Using
             ' Cached data is reloaded so that lookups see the new prefix row.
             AdminDb.InitializeCachedData()
 
@@ -435,7 +437,7 @@ Partial Public Class EntryWindow
                     CallSelStart -= 1
                 End If
             Case Keys.Right And Not e.Control And Not e.Alt And Not e.Shift
-                If CallSelStart <= CallSign.TextLength Then
+                If CallSelStart < CallSign.TextLength Then
                     CallSelStart += 1
                 End If
         End Select
