@@ -23,18 +23,20 @@ Partial Public Class EntryWindow
 
         GetDXContestNr = -1
         Try
-            Dim cnSQLite1 As New SQLiteConnection("Data Source=" & dbname, True)
+            Using cnSQLite1 As New SQLiteConnection("Data Source=" & dbname, True)
             cnSQLite1.Open()
             Dim cm As New SQLiteCommand("SELECT ContestNR FROM ContestInstance " _
                                         & "WHERE ContestName='DX';", cnSQLite1)
 
-            Dim dr As SQLiteDataReader = cm.ExecuteReader()
+            Using dr As SQLiteDataReader = cm.ExecuteReader()
             dr.Read()
             If dr.HasRows Then
                 GetDXContestNr = dr.Item("ContestNR")
             End If
             dr.Close()
+            End Using
             cnSQLite1.Close()
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
