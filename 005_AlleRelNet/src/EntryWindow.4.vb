@@ -364,7 +364,7 @@ Partial Public Class EntryWindow
                         End If
                     End If
                 End If
-                CW.CWPort.term()
+                If Not IsNothing(CW.CWPort) Then CW.CWPort.term()
                 ' The listeners of the application info hear that the program ends.
                 N1MMIF.BroadcastAppInfoIfEnabled()
             End If
