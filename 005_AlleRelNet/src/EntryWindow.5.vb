@@ -471,12 +471,13 @@ Partial Public Class EntryWindow
                     btnSP.Checked = Not btnRun.Checked
                     btnSP.TabStop = False
 
-                    Dim errTriggered As Boolean = False
+                    Dim errTriggered As Boolean = True
                     ' Only an ApplicationException is absorbed here, and any other error goes to
                     ' the outer handler. The key handler is attached only when the constructor
                     ' succeeded, and the warning appears only when two keyboards are configured.
                     Try
                         _rawinput = New RawInput_dll.RawInput(Me.Handle, False)
+                        errTriggered = False
                     Catch ex As ApplicationException
                         errTriggered = True
                         If AlleRelCommon.IsTwoKeyboardsConfiged Then
