@@ -99,9 +99,9 @@ Partial Public Class EntryWindow
                 If i > 23 Then Exit Do
             Loop
 
-            ' i holds the number of rows read, so this loop only runs when fewer than eleven rows
+            ' i holds the number of rows read, so this loop only runs when fewer than twelve rows
             ' came back. With 24 rows, i is 24 and the body is skipped.
-            For i = i + 1 To 11
+            For i = i To 11
                 SendBtn(i).Text = ""
                 SendBtn(i).Tag = ""
 
