@@ -122,7 +122,7 @@ Partial Public Class EntryWindow
             ' sending goes on. Every other blank case leaves without sending.
             If Len(Trim(MessageBase)) = 0 Then
                 If ModeClass.IsPhone(RadioNr, -1) AndAlso Not IsNotObject(CYRETECPorts.LPTPortFor(RadioNr)) Then
-                    If CYRETECPorts.LPTPortFor(ActiveRadio.RadioNr).IsDVK Then
+                    If CYRETECPorts.LPTPortFor(RadioNr).IsDVK Then
                         MessageBase = "Empty.Wav"
                     End If
                 Else
@@ -415,7 +415,7 @@ Partial Public Class EntryWindow
                     ' On a DVK, Empty.Wav keys the pin for this Index. With repeat on, the timer
                     ' is started here, because the phone path has no later repeat check.
                     If Not IsNotObject(CYRETECPorts.LPTPortFor(RadioNr)) Then
-                        If CYRETECPorts.LPTPortFor(ActiveRadio.RadioNr).IsDVK Then
+                        If CYRETECPorts.LPTPortFor(RadioNr).IsDVK Then
                             If InStr(1, MessageBase, "Empty.Wav", CompareMethod.Text) > 0 Then
                                 SetDVKPin(Index, True)
                                 If LocalDontRepeatCQ Then RepeatTimer.Enabled = True
