@@ -222,7 +222,7 @@ Partial Public Class EntryWindow
                 End If
 
                 CW.CWPort.SetCWControlString(Station.MyCall, LastContactLogged(Station.ActiveRadio.RadioNr).CallSign,
-                                             Station.ActiveRadio.CWSpeed, LastContactLogged(RadioNr).SentNR, False, Nothing)
+                                             Station.ActiveRadio.CWSpeed, LastContactLogged(Station.ActiveRadio.RadioNr).SentNR, False, Nothing)
             End If
 
             ' Nothing to key, so transmit is not set. With SO2R repeat toggling, StoppedSending is
