@@ -2347,7 +2347,7 @@ Partial Class EntryWindow
         Me.mnu_EditLastContact.ShowShortcutKeys = False
         Me.mnu_EditLastContact.Size = New System.Drawing.Size(317, 22)
         Me.mnu_EditLastContact.Text = "Edit Last Contact   Ctl+Y"
-        Me.mnu_EditLastContact.TextDirection = System.Windows.Forms.ToolStripTextDirection.Vertical90
+        Me.mnu_EditLastContact.TextDirection = System.Windows.Forms.ToolStripTextDirection.Horizontal
         Me.mnu_EditLastContact.ToolTipText = "Edit the last contact logged."
         '
         'mnu_EditNote
