@@ -135,11 +135,11 @@ Partial Public Class EntryWindow
                     If n > 1 Then
                         ' Drops each "and"-separated clause that mentions Mode. Rows then come
                         ' back for all modes, and each row's mode is matched against the labels
-                        ' below. For example, "(call='X' and Mode='CW')" becomes "(call='X' " and
+                        ' below. For example, "(call='X' and Mode='CW')" becomes "(call='X'" and
                         ' then has ")" appended.
                         If InStr(1, MultSqlString, "Mode", CompareMethod.Text) > 0 Then
                             MaskingString = MultSqlString
-                            MS = Split(MultSqlString, "and", , CompareMethod.Text)
+                            MS = Split(MultSqlString, " and ", , CompareMethod.Text)
                             Dim FirstHit As Boolean = False
                             For j As Int16 = 0 To UBound(MS)
                                 If InStr(1, MS(j), "Mode", CompareMethod.Text) = 0 Then
