@@ -585,7 +585,7 @@ Friend Class ExtIOSpectrumProcessing
         Dim order As Integer = 100
         Dim FIRCoeffs(order + 1) As Double
         Dim fc As Double = 0.14
-        Dim SumCoeff As Integer = 0
+        Dim SumCoeff As Double = 0
 
         'Calculate impulse response
         For i = 0 To order
