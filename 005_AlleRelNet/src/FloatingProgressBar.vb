@@ -46,6 +46,10 @@ Partial Public Class FloatingProgressBar
     Private Shared Function CreateRoundRectRgn(nLeftRect As Integer, nTopRect As Integer, nRightRect As Integer, nBottomRect As Integer, nWidthEllipse As Integer, nHeightEllipse As Integer) As IntPtr
     End Function
 
+    <DllImport("Gdi32.dll")>
+    Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
+    End Function
+
     Private Sub InitializeComponents(message As String)
         Me.FormBorderStyle = FormBorderStyle.None
         Me.ShowInTaskbar = False
@@ -56,7 +60,9 @@ Partial Public Class FloatingProgressBar
         Me.TopMost = True
 
         ' Create rounded corners
-        Me.Region = System.Drawing.Region.FromHrgn(CreateRoundRectRgn(0, 0, Me.Width, Me.Height, 12, 12))
+        Dim hRgn As IntPtr = CreateRoundRectRgn(0, 0, Me.Width, Me.Height, 12, 12)
+        Me.Region = System.Drawing.Region.FromHrgn(hRgn)
+        DeleteObject(hRgn)
 
         ' Add a label for the message
         _label = New Label With {
