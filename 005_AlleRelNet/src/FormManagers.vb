@@ -99,6 +99,13 @@ EndRotor:
                 LogError("HandleRotorUDPMessage aStr = " + aStr, "", False)
                 HandleError(ex, "", "", "")
             End If
+            If CWIFMain.IsShuttingDown = True Then Exit Sub
+            If RotorUdpClient Is Nothing OrElse RotorUdpClient.Client Is Nothing Then Exit Sub
+            Try
+                RotorUdpClient.BeginReceive(AddressOf HandleRotorUDPMessage, RotorUdpClient)
+            Catch ex2 As Exception
+                HandleError(ex2, "", "", "")
+            End Try
         End Try
     End Sub
 End Class
