@@ -126,9 +126,8 @@ Friend Class FrequencyManager
         Dim tmode As String
 
         tmode = Mode
-        ' Only CW-R is folded here; other aliases are translated inside BandModeFrequencyFor when
-        ' matching.
-        If tmode = "CW-R" Then tmode = "CW"
+        ' Radio mode aliases are translated here, before the mode filter below.
+        tmode = TranslateRadioModeToFreqMgrMode(Mode)
 
         If Right(Mode, 2) = "SB" Then
             If Frequency < 8000 Then
@@ -182,13 +181,12 @@ Friend Class FrequencyManager
 
     Friend Sub SaveBMFs()
 
-        ' The delete runs before the transaction begins, so it is not rolled back with the
-        ' inserts.
-        DeleteOldRows()
-
         Dim sSQL As String = "select * from BandModeFrequency where RadioNr = " & CInt(RadioNr) & " order by Frequency "
 
         AdminDb.BeginTransaction()
+
+        ' The delete runs inside the transaction, together with the inserts.
+        DeleteOldRows()
 
         Dim bmf As BandModeFrequency
 
