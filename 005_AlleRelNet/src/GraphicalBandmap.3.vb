@@ -406,7 +406,7 @@ Partial Public Class GraphicalBandmap
                         If .Visible = False Then
                             .Visible = True
                         End If
-                        Dim tip As String = String.Format("Computer: {0}({1}), Operator: {2}{3}Tuned to: {4} Hz, Running mode: {5}", ps.CallSign, ps.name, ps.Comment, vbCrLf, Format$(ps.Freq, "0.00"), ps.MiscText.Replace("&&", "&"))
+                        Dim tip As String = String.Format("Computer: {0}({1}), Operator: {2}{3}Tuned to: {4} kHz, Running mode: {5}", ps.CallSign, ps.name, ps.Comment, vbCrLf, Format$(ps.Freq, "0.00"), ps.MiscText.Replace("&&", "&"))
                         If ToolTip1.Active Then
                             If ToolTip1.GetToolTip(Callsign(Index)) <> tip Then
                                 ToolTip1.SetToolTip(Callsign(Index), tip)
