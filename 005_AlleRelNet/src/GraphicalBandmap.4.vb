@@ -120,7 +120,7 @@ Partial Public Class GraphicalBandmap
                         ' Example: StepSize 10, spot 5.5 above baseFreq gives 55 px. The 17 px
                         ' label is then raised by 8.5 to centre it.
                         Dim yDouble As Double = StepSize * (ps.Freq - baseFreq)
-                        .Top = Line1Y1 + yDouble - .Height / 2
+                        .Top = Line1.Y2 - yDouble - .Height / 2
                         .ForeColor = Color.Black
                         .Visible = True
                         .BringToFront()
