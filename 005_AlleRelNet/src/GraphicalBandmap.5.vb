@@ -194,7 +194,7 @@ Partial Public Class GraphicalBandmap
         Dim w As Double
         Dim v As Double
 
-        v = CenterFreq
+        v = BandmapRadio.Frequency()
         w = BandwidthLength()
 
         If ToolTip1.Active Then
@@ -576,7 +576,7 @@ Partial Public Class GraphicalBandmap
 
         ' The controls are restyled only when the colour actually changes.
         If FrameRadio1.BackColor <> mycolor Then
-            Arrow2.Visible = True
+            SetArrowColors()
 
             FrameRadio1.BackColor = mycolor
 
