@@ -64,9 +64,9 @@ Friend Class GridSquareMap
             mult = Microsoft.VisualBasic.Left(mult, 4)
             If mult.Length <> 0 Then
                 If Mults.Keys.Contains(mult) Then
-                    ' The square is marked straight away without a log query. Only squares on the
-                    ' map are touched.
-                    Mults(mult)(0) = 1
+                    ' The square is marked straight away without a log query, but only for a mode
+                    ' the log query (ModeSQL) counts. Only squares on the map are touched.
+                    If IndexforMode(c.Mode) >= 0 Then Mults(mult)(0) = 1
                     SetGridColors()
                 End If
             End If
@@ -127,8 +127,8 @@ Friend Class GridSquareMap
                     If cp Is Nothing Then
                         Dim msgBox = New CustomMessageBox("Mult Not Found", "Couldn't find mult " & normalized & " on this band ", "Ok", "", "", Me)
                         msgBox.AutoCloseMsec = 2000
-                        msgBox.x = CInt(Me.Top + Me.Height / 2)
-                        msgBox.y = CInt(Me.Left + Me.Width / 2)
+                        msgBox.x = CInt(Me.Left + Me.Width / 2)
+                        msgBox.y = CInt(Me.Top + Me.Height / 2)
                         msgBox.Show()
                         AlleRelCommon.ShowStatus("Couldn't find mult on this band", False, False, 1, False)
                         Exit Sub
