@@ -36,7 +36,7 @@ Friend Class GridSquareMults
 
     Friend Overrides Sub FormLoad()
         Name = "GridSquareMults"
-        If Strings.Left(AlleRelCommon.Station.CurrentContest.Name, 7) = "HAMSPIRIT" Then
+        If Strings.Left(AlleRelCommon.Station.CurrentContest.Name, 7) = "HAMSPIR" Then
             WindowName = "Sectors"
             MultType = "MiscText"
         Else
