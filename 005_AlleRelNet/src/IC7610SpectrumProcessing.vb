@@ -277,6 +277,7 @@ Namespace AlleRel.Net
                 IsOpen = False
                 With anFTDIIF
                     RemoveHandler .SamplesAvailable, AddressOf anExtIO_SamplesAvailable
+                    RemoveHandler .SamplesAvailable, AddressOf anFTDIIF_SamplesAvailable
                     ' About 400 ms of message pumping happens here before the radio's stream is
                     ' closed.
                     For i As Integer = 1 To 4
