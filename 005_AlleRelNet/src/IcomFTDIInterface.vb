@@ -146,6 +146,7 @@ Public Class IcomFTDIInterface
         If Not IsOpen() Then
             StartStopIQ(0)
             ftStatus = anFTDI.Close()
+            LastRadioNR = 0
         End If
         Return ftStatus
     End Function
@@ -190,6 +191,9 @@ Public Class IcomFTDIInterface
                 If FailureCount > 50 Then
                     Close(RadioNr)
                     FailureCount = 0
+                End If
+                If ftStatus <> FT_STATUS.FT_OK OrElse bytesRead < buffsize * 4 Then
+                    Return
                 End If
 
                 ConvertSamples(buffsize)
