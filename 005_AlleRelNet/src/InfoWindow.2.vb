@@ -159,14 +159,14 @@ Partial Class InfoWindow
                         Exit For
                     End If
                     dontattempt = EarlierDateTime
+                Else
+                    Exit For
                 End If
 
             Next
             ' A full pass leaves QsoCount at n+1, and an early exit at pass k leaves k, so one is
-            ' taken off. A result of 1 is left as is.
-            If QsoCount > 1 Then
-                QsoCount = QsoCount - 1
-            End If
+            ' taken off.
+            QsoCount = QsoCount - 1
             ' With fewer than 10 contacts the elapsed time is floored at 60 seconds. For example,
             ' 3 contacts in the last 20 s give 3/(60/3600) = 180 per hour instead of 540.
             If QsoCount < WindowWidthBufferVal Then
