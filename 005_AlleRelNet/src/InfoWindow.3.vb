@@ -126,7 +126,7 @@ Partial Friend Class InfoWindow
                     ' This leaves headroom and rounds up to a multiple of 10. A tallest bar of 240
                     ' gives CInt(26.4) = 26, so the maximum is 270.
                     Dim val = CInt(GraphHighestValue * 0.11)
-                    val = (val + 1) * WindowWidthBufferVal
+                    val = (val + 1) * 10
                     .ChartAreas(0).AxisY.Maximum = val
                 Else
                     .ChartAreas(0).AxisY.Maximum = 100
