@@ -312,6 +312,7 @@ Partial Friend Class InfoWindow
             If Len(.Text) > BufferSize Then
                 .SelectionStart = 0
                 .SelectionLength = 3000
+                .SelectedText = ""
             End If
             .SelectionStart = Len(.Text)
         End With
