@@ -317,8 +317,12 @@ Module Localization
                     'Do nothing
             End Select
 
-            ' Grid columns are matched by name and their HeaderText is set.
-            objLV.Columns.Item(ColName).HeaderText = Setstr
+            ' Grid columns are matched by name and their HeaderText or ToolTipText is set.
+            If Prop = "ToolTipText" Then
+                objLV.Columns.Item(ColName).ToolTipText = Setstr
+            Else
+                objLV.Columns.Item(ColName).HeaderText = Setstr
+            End If
 
             Return 0
         Catch ex As Exception
@@ -342,8 +346,12 @@ Module Localization
                 Case 5
                     ActBtn = xForm.Controls(xParents(4)).Controls(xParents(3)).Controls(xParents(2)).Controls(xParents(1)).Controls(Control)
             End Select
-            ' The button's caption is set whatever the row's PropertyType is.
-            ActBtn.Caption = Setstr
+            ' ToolTipText rows go through the form's ToolTipText property; other rows set the caption.
+            If Prop = "ToolTipText" Then
+                CallByName(xForm, "ToolTipText", CallType.Set, ActBtn, Setstr)
+            Else
+                ActBtn.Caption = Setstr
+            End If
             Return 0
         Catch ex As Exception
             Return (-1)
