@@ -241,6 +241,7 @@ Partial Public Class Log
                     Case 6
                         entry.IsClaimedQso = CInt(aStr)
                 End Select
+                CloseSQLiteDataReader(areader)
                 areader = entry.GetContactReader
                 entry.ToRow(areader, False, False, False, Nothing, True, False)
             Next
