@@ -173,8 +173,8 @@ Partial Public Class Log
 
     Private Sub AppStyler_ColorsChanged()
         Try
-            mnu_Tools.Renderer = New FormColorMenuRenderer(BackColor, ForeColor)
             BackColor = AlleRelCommon.AppStyles.FormBackColor
+            mnu_Tools.Renderer = New FormColorMenuRenderer(BackColor, ForeColor)
             FontSizer.Visible = IsShowFontSizers
             With grd_log
                 .BackColor = AlleRelCommon.AppStyles.GridMainColor
