@@ -62,6 +62,7 @@ Partial Public Class Log
             End If
             ShowStatus("", False, False, 1, False)
             LastTimeStampForCallFound = CDate(rs("TS"))
+            CloseSQLiteDataReader(rs)
 
             ' Counting contacts of this contest stamped before the found one gives its row index,
             ' assuming the grid lists contacts in timestamp order. For example, 57 earlier
@@ -216,7 +217,7 @@ Partial Public Class Log
                 ' Highlighted when DupeManager reports this field as varying for the contact's
                 ' country prefix.
                 If DupeManager.IsVarying(myColumn, aContact.CountryPrefix) Then
-                    e.Item.GetSubItem(e.ColumnIndex).BackColor = AppStyler.MultColor
+                    e.Item.GetSubItem(e.ColumnIndex).BackColor = AppStyler.MultBackColor
                     e.Item.GetSubItem(e.ColumnIndex).ForeColor = ForeColorFor(AppStyler.MultBackColor)
                 End If
             End If
