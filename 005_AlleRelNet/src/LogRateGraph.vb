@@ -22,11 +22,11 @@ Friend Class LogRateGraph
         starttime = GraphUpdateGraph(pb, Nothing, endingdate)
 
         starttfront = Format$(starttime, "short date") & " "
-        starttfront = starttfront & Format$(starttime, "hh:MM:ss") & "Z"
+        starttfront = starttfront & Format$(starttime, "HH:mm:ss") & "Z"
         PeriodStartDate.Text = starttfront
 
         endtfront = Format$(endingdate, "short date") & " "
-        endtfront = endtfront & Format$(endingdate, "hh:MM:ss") & "Z"
+        endtfront = endtfront & Format$(endingdate, "HH:mm:ss") & "Z"
         PeriodEndDate.Text = endtfront
 
         Me.Visible = True
