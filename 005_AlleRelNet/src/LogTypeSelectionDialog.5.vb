@@ -210,7 +210,6 @@ Partial Friend Class LogTypeSelectionDialog
                 End If
 
                 .OverlayCategory = OverlayCategory.Text
-                .TransmitterCategory = TransmitterCategory.Text
                 If DBSupport.CabrilloVersionFor(WorkingContestName, WorkingSubTypeName) = "2.0" Then
                     If OperatorCategory.Text = "SINGLE-OP" Then AssistedCategory.Text = "NON-ASSISTED"
                     If OperatorCategory.Text = "SINGLE-OP-ASSISTED" Then AssistedCategory.Text = "ASSISTED"
@@ -225,6 +224,7 @@ Partial Friend Class LogTypeSelectionDialog
                             TransmitterCategory.Text = "ONE"
                     End Select
                 End If
+                .TransmitterCategory = TransmitterCategory.Text
                 .AssistedCategory = AssistedCategory.Text
                 .StationCategory = StationCategory.Text
                 .TimeCategory = TimeCategory.Text
