@@ -67,6 +67,7 @@ Partial Friend Class LogTypeSelectionDialog
         If Not NewContestFlag Then Exit Sub
 
         If ci.ContestName <> "WFD" Then Exit Sub
+        If StationCategory.SelectedIndex < 0 Then Exit Sub
         ' Store the new station category in ci before the default WFD exchange is requested.
         ci.StationCategory = CType(StationCategory.Items(StationCategory.SelectedIndex), String)
         SentExchange.Text = DefaultContestExchange(ci.ContestName)
