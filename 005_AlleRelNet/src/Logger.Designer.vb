@@ -397,7 +397,7 @@ Partial Class Log
         Me.grd_log.Sorting = System.Windows.Forms.SortOrder.Ascending
         Me.grd_log.TabIndex = 0
         Me.grd_log.UnfocusedHighlightBackgroundColor = System.Drawing.Color.White
-        Me.grd_log.UnfocusedHighlightForegroundColor = System.Drawing.Color.White
+        Me.grd_log.UnfocusedHighlightForegroundColor = System.Drawing.Color.Black
         Me.grd_log.UseCellFormatEvents = True
         Me.grd_log.UseCompatibleStateImageBehavior = False
         Me.grd_log.UseHotItem = True
