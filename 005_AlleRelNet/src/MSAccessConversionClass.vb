@@ -100,6 +100,8 @@ Public Class MSAccessConversionClass
                     Dim sbRowValues As StringBuilder = New StringBuilder
 
                     For Each row As DataRow In TableData.GetErrors()
+                        sbError.Clear()
+                        sbRowValues.Clear()
                         For Each PrimaryKeyColumnName As String In primaryKeyColumnNames
                             ' Key names that are not columns of this table are skipped rather than
                             ' throwing.
@@ -115,8 +117,8 @@ Public Class MSAccessConversionClass
                                                      row.ItemArray(TableData.Columns.Item(column.ColumnName).Ordinal))
                         Next
 
-                        errorConversionLog.AppendToStatusStrings($"Row error: '{row.RowError}'{Environment.NewLine}{sbError}",
-                                                                 $"Row error: '{row.RowError}'{Environment.NewLine}{sbRowValues}")
+                        errorConversionLog.AppendToStatusStrings($"Row error: '{row.RowError}'{Environment.NewLine}{sbError}{Environment.NewLine}",
+                                                                 $"Row error: '{row.RowError}'{Environment.NewLine}{sbRowValues}{Environment.NewLine}")
                     Next
                 End If
 
@@ -258,7 +260,7 @@ Public Class MSAccessConversionClass
         DXLogDb.ExecuteNonQuery("DROP TABLE Contest;")
         Dim MySQL As String = "CREATE TABLE Contest (Name NVARCHAR(10)  NOT NULL PRIMARY KEY,DisplayName NVARCHAR(50)  NULL,CabrilloName NVARCHAR(15)  NOT NULL,Mode NVARCHAR(6)  NOT NULL,DupeType SMALLINT DEFAULT '''''''0''''''' NULL,Multiplier1Name NVARCHAR(15) DEFAULT '''''''''''''''N/A''''''''''''''' NULL,Multiplier2Name NVARCHAR(15) DEFAULT '''''''''''''''N/A''''''''''''''' NULL,Period INT DEFAULT '''''''2''''''' NOT NULL,PointsPerContact INT DEFAULT '''''''0''''''' NULL,Multiplier3Name NVARCHAR(15)  NULL,CabrilloVersion NVARCHAR(20)  NULL);"
         DXLogDb.ExecuteNonQuery(MySQL)
-        DXLogDb.ExecuteNonQuery("INSERT INTO Contest SELECT Name, DisplayName, CabrilloName, Mode, DupeType,Multiplier1Name,Multiplier2Name,Multiplier3Name,Period,PointsPerContact, CabrilloVersion FROM Tbackup;")
+        DXLogDb.ExecuteNonQuery("INSERT INTO Contest (Name, DisplayName, CabrilloName, Mode, DupeType,Multiplier1Name,Multiplier2Name,Multiplier3Name,Period,PointsPerContact, CabrilloVersion) SELECT Name, DisplayName, CabrilloName, Mode, DupeType,Multiplier1Name,Multiplier2Name,Multiplier3Name,Period,PointsPerContact, CabrilloVersion FROM Tbackup;")
         DXLogDb.ExecuteNonQuery("DROP TABLE Tbackup;")
 
         DXLogDb.ExecuteNonQuery("COMMIT;")
