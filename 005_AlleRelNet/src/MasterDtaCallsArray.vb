@@ -10,6 +10,7 @@ Namespace AlleRel.Net
 ''' </summary>
 Public Class MasterDtaCallsArray
   Private Shared _instance As MasterDtaCallsArray = Nothing
+  Private Shared ReadOnly _instanceLock As Object = New Object()
   Private _masterDtaCallsArray As String() = Nothing
   Private ReadOnly [lock] As ReaderWriterLockSlim = New ReaderWriterLockSlim
 
@@ -31,10 +32,12 @@ Public Class MasterDtaCallsArray
   End Property
 
   Public Shared Function GetInstance() As MasterDtaCallsArray
-    If _instance Is Nothing Then
-      _instance = New MasterDtaCallsArray()
-    End If
-    Return _instance
+    SyncLock _instanceLock
+      If _instance Is Nothing Then
+        _instance = New MasterDtaCallsArray()
+      End If
+      Return _instance
+    End SyncLock
   End Function
 
   Public Sub InitializeData()
