@@ -282,6 +282,7 @@ Namespace AlleRel.Net
                 lstArray = Split(receiveString, "%")
                 If receiveString.Contains("xml version") Then
                     ShowMessage("Bad data received on networking udp port 12070: " & receiveString)
+                    ReceivingUdpClient.BeginReceive(New AsyncCallback(AddressOf HandleUDPMessage), ReceivingUdpClient)
                     Exit Sub
                 End If
 
@@ -599,16 +600,20 @@ Namespace AlleRel.Net
             Dim aComment As String = NextToken(astr)
 
             Try
-                If DXLogDb.ExecuteQuery("SELECT * FROM Skeds where GUID='" & SqlText(aGuid) & "'").HasRows Then
-                    DXLogDb.ExecuteQuery("UPDATE Skeds SET ContestName='" & SqlText(aContestName) & "', Deleted=" & aIsDeleted & ", 
+                Dim isExistingSked As Boolean
+                Using existsReader As SQLiteDataReader = DXLogDb.ExecuteQuery("SELECT * FROM Skeds where GUID='" & SqlText(aGuid) & "'")
+                    isExistingSked = existsReader.HasRows
+                End Using
+                If isExistingSked Then
+                    DXLogDb.ExecuteNonQuery("UPDATE Skeds SET ContestName='" & SqlText(aContestName) & "', Deleted=" & aIsDeleted & ", 
                                         Time='" & uTS(aTimeOfQso) & "', Call='" & SqlText(aCall) & "', Frequency='" & SqlText(aFrequency) & "', Mode='" & SqlText(aMode) & "', OriginStation='" & SqlText(AOriginStation) & "', Comment='" & SqlText(aComment) & "' WHERE GUID='" & SqlText(aGuid) & "'")
 
                 Else
-                    DXLogDb.ExecuteQuery("INSERT INTO Skeds(GUID, ContestName, Deleted, Time, Call, Frequency, Mode, OriginStation, Comment) 
+                    DXLogDb.ExecuteNonQuery("INSERT INTO Skeds(GUID, ContestName, Deleted, Time, Call, Frequency, Mode, OriginStation, Comment) 
                                           VALUES('" & SqlText(aGuid) & "', '" & SqlText(aContestName) & "', " & aIsDeleted & ",'" & uTS(aTimeOfQso) & "', '" & SqlText(aCall) & "', '" & SqlText(aFrequency) & "', '" & SqlText(aMode) & "', '" & SqlText(AOriginStation) & "', '" & SqlText(aComment) & "')")
                 End If
             Catch ex As Exception
-
+                HandleError(ex)
             End Try
 
             If Application.OpenForms.OfType(Of Skeds).Any Then
@@ -618,7 +623,7 @@ Namespace AlleRel.Net
         End Sub
 
         Public Sub SendAllSkeds()
-            Dim localSkedReader As SQLiteDataReader
+            Dim localSkedReader As SQLiteDataReader = Nothing
             Dim skedStringValue As String
             Dim skedGuid As Guid
             Try
@@ -632,6 +637,9 @@ Namespace AlleRel.Net
                     SendSked(skedStringValue)
                 End While
             Catch ex As Exception
+                HandleError(ex)
+            Finally
+                If localSkedReader IsNot Nothing Then localSkedReader.Dispose()
             End Try
         End Sub
 
@@ -639,9 +647,9 @@ Namespace AlleRel.Net
             'lets delete the skeds locally first.  
 
             Try
-                DXLogDb.ExecuteQuery("Delete FROM Skeds where ContestName='" & SqlText(Station.CurrentContestInstance.ContestName) & "'")
+                DXLogDb.ExecuteNonQuery("Delete FROM Skeds where ContestName='" & SqlText(Station.CurrentContestInstance.ContestName) & "'")
             Catch ex As Exception
-
+                HandleError(ex)
             End Try
 
             If Application.OpenForms.OfType(Of Skeds).Any Then
