@@ -833,7 +833,7 @@ Public Class MultiStation
             'Otherwise, if we have a tilde in the string, we then take out the message up to the tilde.
             datatype = Mid$(mvarOldStr, 3, itemp - 2)
 
-            If mvarOldStr.Length > itemp + 1 Then
+            If mvarOldStr.Length > itemp Then
                 mvarOldStr = Mid$(mvarOldStr, itemp + 1)
             Else
                 mvarOldStr = ""
@@ -1102,8 +1102,8 @@ Public Class MultiStation
                 Case "FILE"
                     str = NextToken(datastr)
                     txtmsg = NextToken(datastr)
-                    If Not txtmsg.Contains("\") Then
-                        txtmsg = FilePathMgr.FolderPathUser & "\" & txtmsg
+                    If Not str.Contains("\") Then
+                        str = FilePathMgr.FolderPathUser & "\" & str
                     End If
                     ProcessFileCommand(str, txtmsg)
 
