@@ -427,7 +427,6 @@ Partial Public Class NetworkStatus
                 End If
             Loop
         End Using
-        ShowMessage(IP)
     End Sub
     ''' <summary>
     ''' MultiUserFileNumber 0 means no trace file is open. LockWrite keeps others from writing to
