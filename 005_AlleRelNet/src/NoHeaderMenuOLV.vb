@@ -20,8 +20,8 @@ Public Class NoHeaderMenuOLV
             Dim x, y As Int32
             ' WM_CONTEXTMENU carries screen coordinates in lParam, converted to client coordinates
             ' below.
-            x = m.LParam.ToInt32 And &HFFFF  'LoWord  
-            y = (m.LParam.ToInt32 >> 16) And &HFFFF  'HiWord  
+            x = CInt((m.LParam.ToInt64 << 48) >> 48)  'LoWord  
+            y = CInt((m.LParam.ToInt64 << 32) >> 48)  'HiWord  
 
             Dim p As New Point(x, y)
             Dim clientp As Point = PointToClient(p)
