@@ -186,6 +186,7 @@ Public Class NonIntrusiveMsgBox
             NIMBTableLayoutPanel.AutoScroll = False
         End If
 
+        Dim OldImage As Image = PictureBox1.Image
         Select Case NIMBIconType
             Case NIMBIcon.Information
                 PictureBox1.Image = ScaleBitmap(SystemIcons.Information.ToBitmap)
@@ -196,12 +197,13 @@ Public Class NonIntrusiveMsgBox
             Case Else
                 PictureBox1.Image = ScaleBitmap(SystemIcons.Asterisk.ToBitmap)
         End Select
+        If OldImage IsNot Nothing Then OldImage.Dispose()
         With RichTextBoxEx1
             ' Set color and append text
-            .SelectionColor = aColor
             ' Seek end of text
             .SelectionStart = .TextLength
             .SelectionLength = 0
+            .SelectionColor = aColor
             ' Append text
             .Height = 0
             If Not Clear Then
@@ -231,6 +233,7 @@ Public Class NonIntrusiveMsgBox
         Using g = Graphics.FromImage(result)
             g.DrawImage(img, 0, 0, result.Width + 1, result.Height + 1)
         End Using
+        img.Dispose()
         Return result
     End Function
 
