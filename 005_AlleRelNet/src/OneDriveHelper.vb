@@ -140,6 +140,8 @@ Public Module OneDriveHelper
                 .RedirectStandardError = True
             }
             Using proc As Process = Process.Start(psi)
+                proc.BeginOutputReadLine()
+                proc.BeginErrorReadLine()
                 ' If attrib is still running after the timeout, reading ExitCode throws, and the
                 ' Catch turns that into False.
                 proc.WaitForExit(10000) ' 10 second timeout
