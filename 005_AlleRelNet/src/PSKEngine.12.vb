@@ -61,29 +61,29 @@ Partial Public Class PSKEngine
                     OutputStr2 = Replace(OutputStr2, ".", "")
                 Case 6    '14.7535
                     ' Texts of the same length can have a four-digit or a five-digit integer part,
-                    ' and the 9000 test tells them apart. So 7070.1 gets two zeros and 14070 gets
-                    ' three. Exactly 9000 matches neither branch and ends as 0.
-                    If fRadioFrequency < 9000 Then
+                    ' and the 10000 test tells them apart. So 7070.1 gets two zeros and 14070 gets
+                    ' three. Exactly 10000 matches neither branch and ends as 0.
+                    If fRadioFrequency < 10000 Then
                         OutputStr2 = Str(OutputStr) + "00"
                         OutputStr2 = Replace(OutputStr2, ".", "")
-                    ElseIf fRadioFrequency > 9000 Then
+                    ElseIf fRadioFrequency > 10000 Then
                         OutputStr2 = Str(OutputStr) + "000"
                         OutputStr2 = Replace(OutputStr2, ".", "")
                     End If
 
                 Case 7    '14.06555
-                    If fRadioFrequency < 9000 Then
+                    If fRadioFrequency < 10000 Then
                         OutputStr2 = Str(OutputStr) + "0"
                         OutputStr2 = Replace(OutputStr2, ".", "")
-                    ElseIf fRadioFrequency > 9000 Then
+                    ElseIf fRadioFrequency > 10000 Then
                         OutputStr2 = Str(OutputStr) + "00"
                         OutputStr2 = Replace(OutputStr2, ".", "")
                     End If
                 Case 8    '14.123456
-                    If fRadioFrequency < 9000 Then
+                    If fRadioFrequency < 10000 Then
                         OutputStr2 = Str(OutputStr)
                         OutputStr2 = Replace(OutputStr2, ".", "")
-                    ElseIf fRadioFrequency > 9000 Then
+                    ElseIf fRadioFrequency > 10000 Then
                         OutputStr2 = Str(OutputStr) + "0"
                         OutputStr2 = Replace(OutputStr2, ".", "")
                     End If
@@ -229,6 +229,7 @@ Partial Public Class PSKEngine
                         SaveCYRETECSetting("BPFEndFreq" & MyInterfaceNr, XmviewEndragFreq)
                         Exit Sub
                     End If
+                    XmviewMouseDown = False
                 End If
             End If
 
