@@ -32,7 +32,7 @@ Partial Public Class PSKEngine
             Dim newRXfrequency As Double
 
             ' Local spotting is switched off while the dial and carriers change and switched back
-            ' on at ExitLine.
+            ' on at ExitLine, or at the early exit when the carrier is already on the target.
             IsSpotAllCallsLocally = False
 
             Dim Freq As Double
@@ -57,6 +57,7 @@ Partial Public Class PSKEngine
             ' are equal, nothing is moved and the button is released.
             If Shiftfreq = Me.Alignfreq Then
                 Alignbtn.CtlState = False
+                IsSpotAllCallsLocally = True
                 Exit Sub
             End If
 
