@@ -53,7 +53,7 @@ Partial Public Class PSKEngine
                 Case 1
                     PSKEngine1.Name = "PSKEngine1"
                     DigitalLoggerIf.DIO_InterfaceVariable(1)
-                    If DigitalInterface1.InterfaceType <> "TinyFSK" Or DigitalInterface1.InterfaceType <> "Winkey" Then
+                    If DigitalInterface1.InterfaceType <> "TinyFSK" AndAlso DigitalInterface1.InterfaceType <> "Winkey" Then
                         TmpPort = CYRETECPorts.DigitalPortForDigitalInterface(1)
 
                         If TypeName(TmpPort) <> ("Nothing") Then
@@ -113,7 +113,7 @@ Partial Public Class PSKEngine
                 Case 2
                     PSKEngine2.Name = "PSKEngine2"
                     DigitalLoggerIf.DIO_InterfaceVariable(2)
-                    If DigitalInterface2.InterfaceType <> "TinyFSK" Or DigitalInterface2.InterfaceType <> "Winkey" Then
+                    If DigitalInterface2.InterfaceType <> "TinyFSK" AndAlso DigitalInterface2.InterfaceType <> "Winkey" Then
                         TmpPort = CYRETECPorts.DigitalPortForDigitalInterface(2)
                         If TypeName(TmpPort) <> ("Nothing") Then
                             DigitalPort2 = TmpPort
@@ -300,16 +300,16 @@ Partial Public Class PSKEngine
             IsFormLoaded = True
 
         Catch ex As System.Runtime.InteropServices.SEHException
-            ' &H80004005 is E_FAIL. SEH errors with any other code are caught here and dropped
-            ' without a message or a call to HandleError.
+            ' &H80004005 is E_FAIL. SEH errors with any other code are passed to HandleError
+            ' without a message.
             If ex.ErrorCode = &H80004005 Then
                 MsgBox("This error is caused by Windows blocking connection to the MMVARI .dll file. " &
                   "The simpleist fix for this is to run CYRETEC Logger using the Run as Administrator setting. " &
                   "Right click on the AlleRel.net.exe file and select Properties. " &
                   "Next Click on the Compatibility tab. In the middle of that tab there is a checkbox that says Run as Administrator. " &
                   "Place a checkmark in that box and then save.", 0 + 16)
-                HandleError(ex, "", "", "")
             End If
+            HandleError(ex, "", "", "")
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try
