@@ -53,7 +53,7 @@ Partial Public Class PSKEngine
                         If X2 = -1 Then X2 = 0
                         If X2 = 5 Then X2 = 0
                         If X2 = 6 Then X2 = 1
-                        If X2 <> 5 Or X2 <> 6 Then X2 = 0
+                        If X2 <> 0 And X2 <> 1 Then X2 = 0
                         ModeSelect0.SelectedIndex = X2
                         ModeSelect_Click(0)
 
@@ -363,13 +363,14 @@ Partial Public Class PSKEngine
                     End If
 
                     ' A device number the check rejects is reported to the user and replaced by 0,
-                    ' so initialisation carries on with the first device.
-                    If devicesAvailable < WaveoutNum Then
+                    ' so initialisation carries on with the first device. Device 0, the default
+                    ' that Digital Setup offers, is taken without a check.
+                    If WaveoutNum > 0 AndAlso totalWaveOutDevices <= WaveoutNum Then
                         MsgBox("Soundcard number " & CStr(WaveoutNum) & " is not available on this computer." & vbCrLf & " Please check your settings in Digital Setup.", MsgBoxStyle.Critical, "Soundcard Error")
                         WaveoutNum = 0
                     End If
 
-                    If devicesAvailable < WaveIntNum Then
+                    If WaveIntNum > 0 AndAlso devicesAvailable <= WaveIntNum Then
                         MsgBox("Soundcard number " & CStr(WaveIntNum) & " is not available on this computer." & vbCrLf & " Please check your settings in Digital Setup.", MsgBoxStyle.Critical, "Soundcard Error")
                         WaveIntNum = 0
                     End If
@@ -396,12 +397,12 @@ Partial Public Class PSKEngine
                         Wavein2 = 0
                     End If
 
-                    If devicesAvailable2 < waveout2 Then
+                    If waveout2 > 0 AndAlso totalWaveOutDevices2 <= waveout2 Then
                         MsgBox("Soundcard number " & CStr(waveout2) & " is not available on this computer." & vbCrLf & " Please check your settings in Digital Setup.", MsgBoxStyle.Critical, "Soundcard Error")
                         waveout2 = 0
                     End If
 
-                    If devicesAvailable2 < Wavein2 Then
+                    If Wavein2 > 0 AndAlso devicesAvailable2 <= Wavein2 Then
                         MsgBox("Soundcard number " & CStr(Wavein2) & " is not available on this computer." & vbCrLf & " Please check your settings in Digital Setup.", MsgBoxStyle.Critical, "Soundcard Error")
                         Wavein2 = 0
                     End If
