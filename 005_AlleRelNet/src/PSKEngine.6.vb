@@ -104,17 +104,17 @@ Partial Public Class PSKEngine
                 MyRadio.UpdateNoRadioFrequency()
             End If
 
-            ' Either flag being off clears a positive offset, whatever radio this window serves. A
-            ' negative (LSB-side) offset is left as it is. This clearing must come before the
+            ' A flag being off clears the offset, positive or negative, unless this window serves
+            ' the other radio. This clearing must come before the
             ' per-radio block, which may set the offset again when its own flag is on.
-            If Not DigitalMMTYIo.AutoTXOffset Then
-                If Val(digitaloffset) > 0.0 Then
+            If Not DigitalMMTYIo.AutoTXOffset AndAlso MyRadio.RadioNr <> 2 Then
+                If Val(digitaloffset) <> 0.0 Then
                     MyRadio.DigiOffset = 0.0
                 End If
             End If
 
-            If Not DigitalMMTYIo.AutoTXOffset2 Then
-                If Val(digitaloffset) > 0.0 Then
+            If Not DigitalMMTYIo.AutoTXOffset2 AndAlso MyRadio.RadioNr <> 1 Then
+                If Val(digitaloffset) <> 0.0 Then
                     MyRadio.DigiOffset = 0.0
                 End If
             End If
