@@ -223,7 +223,7 @@ Partial Public Class PSKEngine
 
             ' Waits through sSleep(2000) before the mode is sent to an Icom radio; this blocks the
             ' window for that time.
-            If MyRadio.IsIcom Then sSleep(2000)
+            If MyRadio() IsNot Nothing AndAlso MyRadio.IsIcom Then sSleep(2000)
 
             ' Set the mode also in the radio when modes is changed in PSKEngine window.
             If MyRadio() IsNot Nothing Then
@@ -340,9 +340,6 @@ Partial Public Class PSKEngine
                             AlleRelCommon.MainEntryWindow.SwapFocus(True, -1)
                         Else
                             If (AlleRelCommon.IsFocusOther AndAlso AlleRelCommon.Station.AreBothCallsBlank AndAlso (AlleRelCommon.SendingRadioNr <> RadioNr)) Then
-                                AlleRelCommon.MainEntryWindow.SwapFocus(True, -1)
-                            End If
-                            If (AlleRelCommon.IsFocusOther AndAlso (AlleRelCommon.SendingRadioNr <> RadioNr)) Then
                                 AlleRelCommon.MainEntryWindow.SwapFocus(True, -1)
                             End If
                         End If
