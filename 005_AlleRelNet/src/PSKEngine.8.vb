@@ -260,6 +260,7 @@ ExitSub:
             BandpassOnOff = False
             mnufilterOnOff.Text = "Enable BPF "
             CommonWithPost.SaveCYRETECSetting("MMVARInBPF", 0)
+            Timer1.Enabled = True
         Catch ex As Exception
             SharedCode.HandleError(ex, "", "", "")
         End Try
