@@ -530,12 +530,20 @@ Partial Public Class PSKEngine
                     mnuShiftSelect2.Checked = True
 
                 Case 3
-                    ' Cancel or non-numeric input makes Val return 0, and that 0 is then applied
-                    ' as the shift.
-                    RttyShift = Val(InputBox("Please Enter Shift Frequency.", "Shift", ""))
-                    MMVARI.dblRxShift(0) = RttyShift
-                    MMVARI.dblTxShift = RttyShift
-                    mnuShiftSelect3.Checked = True
+                    ' Cancel, or input whose Val is not above zero, keeps the current shift and
+                    ' restores its check mark (none while no shift was chosen yet).
+                    Dim temp2 As String = Trim(InputBox("Please Enter Shift Frequency.", "Shift", ""))
+                    If Val(temp2) > 0 Then
+                        RttyShift = Val(temp2)
+                        MMVARI.dblRxShift(0) = RttyShift
+                        MMVARI.dblTxShift = RttyShift
+                        mnuShiftSelect3.Checked = True
+                    Else
+                        mnuShiftSelect0.Checked = (RttyShift = 170)
+                        mnuShiftSelect1.Checked = (RttyShift = 200)
+                        mnuShiftSelect2.Checked = (RttyShift = 23)
+                        mnuShiftSelect3.Checked = RttyShift > 0 AndAlso Not (mnuShiftSelect0.Checked Or mnuShiftSelect1.Checked Or mnuShiftSelect2.Checked)
+                    End If
 
             End Select
             Timer1.Enabled = True
