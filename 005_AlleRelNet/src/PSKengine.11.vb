@@ -63,7 +63,7 @@ Partial Public Class PSKEngine
                 Case 2
                     mnuMultiChanRX.Text = "Close MultiRX Browser"
                     If Not (frmMultiRXBrowser2 Is Nothing) Then
-                        If frmMultiRXBrowser2.MyInterfaceNumber = 1 Then
+                        If frmMultiRXBrowser2.MyInterfaceNumber = 2 Then
                             frmMultiRXBrowser2.Close()
                             For i = 1 To TotalMultiRxChannels
                                 MMVARI.bRxEnabled(i) = False
@@ -194,7 +194,7 @@ Partial Public Class PSKEngine
                     cb.Items.Add("62" & DecimalSeparator() & "5")
                     cb.Items.Add("125")
                     cb.Items.Add("250")
-                    Speed0.Enabled = True
+                    cb.Enabled = True
 
                 Case "rtty-L", "rtty-U"
                     ' The port type matters only when MMVARIType is FSK; any other type falls
@@ -204,12 +204,12 @@ Partial Public Class PSKEngine
                         Case "EXTFSK"
                             cb.Items.Clear()
                             cb.Items.Add("45" & DecimalSeparator() & "45")
-                            Speed0.Enabled = False
+                            cb.Enabled = False
                         Case "EXTFSK64"
                             cb.Items.Clear()
                             cb.Items.Add("45" & DecimalSeparator() & "45")
                             cb.Items.Add("75")
-                            Speed0.Enabled = True
+                            cb.Enabled = True
 
                         Case "FSK8250"
                             cb.Items.Clear()
@@ -221,7 +221,7 @@ Partial Public Class PSKEngine
                             cb.Items.Add("110")
                             cb.Items.Add("150")
                             cb.Items.Add("200")
-                            Speed0.Enabled = True
+                            cb.Enabled = True
 
                         Case Else
                             cb.Items.Clear()
@@ -233,7 +233,7 @@ Partial Public Class PSKEngine
                             cb.Items.Add("110")
                             cb.Items.Add("150")
                             cb.Items.Add("200")
-                            Speed0.Enabled = True
+                            cb.Enabled = True
 
                     End Select
 
@@ -241,7 +241,7 @@ Partial Public Class PSKEngine
                     cb.Items.Clear()
                     cb.Items.Add("15" & DecimalSeparator() & "625")
                     cb.Items.Add("31" & DecimalSeparator() & "25")
-                    Speed0.Enabled = True
+                    cb.Enabled = True
 
 
             End Select
@@ -273,28 +273,28 @@ Partial Public Class PSKEngine
             Dim i As Integer
             Select Case Index
                 Case 0
-                    If IsNumeric(Val(Speed0.Text)) Then
+                    If IsNumeric(Speed0.Text) Then
                         MMVARI.dblSpeed(Index) = Speed0.Text
                     Else
                         SpeedTextChange(Index)
                         Speed0.SelectedIndex = Index
                     End If
                 Case 1
-                    If IsNumeric(Val(Speed1.Text)) Then
+                    If IsNumeric(Speed1.Text) Then
                         MMVARI.dblSpeed(Index) = Speed1.Text
                     Else
                         SpeedTextChange(Index)
                         Speed1.SelectedIndex = Index
                     End If
                 Case 2
-                    If IsNumeric(Val(Speed2.Text)) Then
+                    If IsNumeric(Speed2.Text) Then
                         MMVARI.dblSpeed(Index) = Speed2.Text
                     Else
                         SpeedTextChange(Index)
                         Speed2.SelectedIndex = Index
                     End If
                 Case 3
-                    If IsNumeric(Val(Speed3.Text)) Then
+                    If IsNumeric(Speed3.Text) Then
                         MMVARI.dblSpeed(Index) = Speed3.Text
                     Else
                         SpeedTextChange(Index)
@@ -368,9 +368,9 @@ Partial Public Class PSKEngine
                 Case 0
                     SwapRTF = rtfRX1RTF
                     Hostform.rtfRX(0).Text = ""
-                    Hostform.rtfRX(0).SelectedText = SwapRTF
+                    Hostform.rtfRX(0).SelectedRtf = SwapRTF
                     Hostform.rtfRX(Index + 1).Text = ""
-                    Hostform.rtfRX(Index + 1).SelectedText = TempRTF
+                    Hostform.rtfRX(Index + 1).SelectedRtf = TempRTF
                     MMVARI.wRxCarrier(0) = MMVARI.wRxCarrier(1)
                     MMVARI.strMode(0) = MMVARI.strMode(1)
                     ModeSelect0.Text = ModeSelect1.Text
@@ -391,9 +391,9 @@ Partial Public Class PSKEngine
                 Case 1
                     SwapRTF = rtfRX2RTF
                     Hostform.rtfRX(0).Text = ""
-                    Hostform.rtfRX(0).SelectedText = SwapRTF
+                    Hostform.rtfRX(0).SelectedRtf = SwapRTF
                     Hostform.rtfRX(Index + 1).Text = ""
-                    Hostform.rtfRX(Index + 1).SelectedText = TempRTF
+                    Hostform.rtfRX(Index + 1).SelectedRtf = TempRTF
                     MMVARI.wRxCarrier(0) = MMVARI.wRxCarrier(2)
                     MMVARI.strMode(0) = MMVARI.strMode(2)
                     ModeSelect0.Text = ModeSelect2.Text
@@ -412,9 +412,9 @@ Partial Public Class PSKEngine
                 Case 2
                     SwapRTF = rtfRX3RTF
                     Hostform.rtfRX(0).Text = ""
-                    Hostform.rtfRX(0).SelectedText = SwapRTF
+                    Hostform.rtfRX(0).SelectedRtf = SwapRTF
                     Hostform.rtfRX(Index + 1).Text = ""
-                    Hostform.rtfRX(Index + 1).SelectedText = TempRTF
+                    Hostform.rtfRX(Index + 1).SelectedRtf = TempRTF
                     MMVARI.wRxCarrier(0) = MMVARI.wRxCarrier(3)
                     MMVARI.strMode(0) = MMVARI.strMode(3)
                     ModeSelect0.Text = ModeSelect3.Text
