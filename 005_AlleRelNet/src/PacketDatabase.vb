@@ -34,6 +34,7 @@ Namespace AlleRel.Net
 
         If Not OpenSQLConnection(DBFileDetails.FilePath) Then
           MsgBox("Could not open " & DBFileDetails.FilePath, MsgBoxStyle.Critical, "Can't Open Database")
+          Return
         End If
 
         ' Every first construction trims the store, so the file never keeps more than the last 60
@@ -41,6 +42,7 @@ Namespace AlleRel.Net
         PurgeAllSpotsButLast60HoursFromPacketDb()
 
         OnEndNew()
+        _constructed = True
 
       Catch ex As Exception
         HandleError(ex)
@@ -124,6 +126,7 @@ Namespace AlleRel.Net
 
 
     Private Shared _dbInstance As PacketDatabase = Nothing
+    Private _constructed As Boolean = False
 
     Private Shared _isPacketDatabaseActiveLockObject As Object = New Object
     Private Shared _isPacketDatabaseActive As Boolean = False
@@ -147,8 +150,14 @@ Namespace AlleRel.Net
     Public Shared Function GetSingletonInstance() As PacketDatabase
       SyncLock GetSingletonInstanceSyncObject
         If _dbInstance Is Nothing Then
-          _dbInstance = New PacketDatabase()
-          ' The flag is set only when a new instance is built. Later calls leave it as it is.
+          Dim instance As New PacketDatabase()
+          If Not instance._constructed Then
+            SetIsPacketDatabaseActive(False)
+            Return instance
+          End If
+          _dbInstance = instance
+          ' The flag is set to True only when a new instance is built and opened. Once it is
+          ' cached, later calls leave it as it is.
           SetIsPacketDatabaseActive(True)
         End If
         Return _dbInstance
