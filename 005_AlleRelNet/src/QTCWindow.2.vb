@@ -208,7 +208,7 @@ Partial Public Class QTCWindow
                 ' F1 to F12 become zero-based indexes (F1 gives 0, F10 gives 9, F12 gives 11).
                 ' TUButton and AgainButton are compared against these, so they use the same
                 ' zero-based numbering.
-                Case Keys.F1 To Keys.F8, Keys.F10 To Keys.F12     ' Function keys
+                Case Keys.F1 To Keys.F12     ' Function keys
                     Dim ctrlfunc As Short
                     Select Case e.KeyCode
                         Case Keys.F1
