@@ -170,10 +170,16 @@ Partial Public Class QTCWindow
                                                 BtnSaveQTC.BackColor = Color.LightGreen
                                                 BtnSaveQTC.Focus()
                                             End If
-                                        ' Other interface types follow the same sequence, but the
-                                        ' receive box is not cleared first. No wait is done for
+                                        ' Other interface types follow the same sequence. The receive box
+                                        ' that the wait reads is cleared first. No wait is done for
                                         ' types other than MMTTY, FLDIGI and MMVARI.
                                         Case Else
+                                            Select Case DigitalMMTYIo.DigitalInterface1.InterfaceType
+                                                Case "MMTTY", "FLDIGI"
+                                                    DigitalMMTYIo.DigitalInterface1.rtfRX(4).Text = ""
+                                                Case "MMVARI"
+                                                    DigitalMMTYIo.DigitalInterface1.rtfRX(0).Text = ""
+                                            End Select
                                             t = vbCrLf & strSendAllHead
                                             t = Replace(t, "{QTC}", DigitalMMTYIo.QTCNum) ' again buttons fix
                                             QTC = t
@@ -250,6 +256,7 @@ Partial Public Class QTCWindow
                                             End If
 
                                     End Select
+                                    QTCSent = True
                                 ' Same sequence as for interface 1, using DigitalInterface2.
                                 Case 2
                                     Select Case DigitalMMTYIo.DigitalInterface2.InterfaceType
@@ -332,6 +339,12 @@ Partial Public Class QTCWindow
                                         ' Same as the interface 1 branch for other types, using
                                         ' DigitalInterface2.
                                         Case Else
+                                            Select Case DigitalMMTYIo.DigitalInterface2.InterfaceType
+                                                Case "MMTTY", "FLDIGI"
+                                                    DigitalMMTYIo.DigitalInterface2.rtfRX(4).Text = ""
+                                                Case "MMVARI"
+                                                    DigitalMMTYIo.DigitalInterface2.rtfRX(0).Text = ""
+                                            End Select
                                             t = vbCrLf & strSendAllHead
                                             t = Replace(t, "{QTC}", DigitalMMTYIo.QTCNum) ' again buttons fix
                                             QTC = t
@@ -407,13 +420,13 @@ Partial Public Class QTCWindow
                                             End If
                                     End Select
                                     QTCSent = True
-                                    DigitalMMTYIo.Macro1Clicked = False
 
                             End Select
 
 
                         Case Else
                     End Select
+                    DigitalMMTYIo.Macro1Clicked = False
 
 
                 Case "CW"
