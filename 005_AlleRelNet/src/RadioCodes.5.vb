@@ -37,9 +37,6 @@ Partial Module RadioCodes
         'a byte is not an integer is not a double... A String is not a string.
 
         Try
-            ' An empty slot stays empty, so a code is stored only where the slot already holds a
-            ' value.
-            If var Is Nothing Then Exit Sub
             'Translate the CR Marker
             Dim Tmpstr As String = Replace(aStr, "{CR}", vbCr, 1, -1, CompareMethod.Text)
             If Len(Tmpstr) = 0 Then Exit Sub
@@ -169,7 +166,7 @@ Partial Module RadioCodes
         Dim ReturnStr As String
         Try
             ReturnStr = " "
-            If Station.RadioFor(RadioNR).IsIcom Then
+            If Station.RadioFor(RadioNR).IsIcom AndAlso TypeName(var) = "Byte()" Then
                 Dim codeBytes() As Byte = var
                 For i = 0 To UBound(codeBytes)
                     ' Hex has no leading zero, so 10 shows as "A", and SetCode parses it back to
