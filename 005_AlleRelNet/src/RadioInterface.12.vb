@@ -489,10 +489,13 @@ Partial Public Class RadioInterface
                 BytesReceivedFT8X7 = RightByte(BytesReceivedFT8X7, BytesReceivedFT8X7.Length - ExpectedBytes)
             End If
 
-            ' This recurses while at least one whole packet remains, so every complete packet is
-            ' decoded in this call. A shorter tail stays in the buffer and is joined to the next
-            ' bytes read.
-            If BytesReceivedFT8X7.Length > ExpectedBytes - 1 Then
+            ' This decodes or recurses while at least one whole packet remains, so every complete
+            ' packet is decoded in this call. A shorter tail stays in the buffer and is joined to
+            ' the next bytes read.
+            If BytesReceivedFT8X7.Length > ExpectedBytes AndAlso BytesReceivedFT8X7.Length < ExpectedBytes + ExpectedBytes Then
+                InterpretResponse(LeftByte(BytesReceivedFT8X7, ExpectedBytes))
+                BytesReceivedFT8X7 = RightByte(BytesReceivedFT8X7, BytesReceivedFT8X7.Length - ExpectedBytes)
+            ElseIf BytesReceivedFT8X7.Length > ExpectedBytes - 1 Then
                 RxFT8X7Comm()
             End If
         Catch ex As Exception
