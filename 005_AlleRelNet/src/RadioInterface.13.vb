@@ -54,7 +54,7 @@ Partial Public Class RadioInterface
             RespStart = InStr(LastIcomResponse, "FEFE")
             If RespStart > 0 Then RespEnd = InStr(Mid(LastIcomResponse, RespStart), "FD")
 
-            If RespStart > 0 AndAlso RespEnd > RespStart Then
+            If RespStart > 0 AndAlso RespEnd > 0 Then
                 ' RespEnd counts the position of "FD" from RespStart, so a length of RespEnd + 1
                 ' takes the frame up to and including both FD characters. For example, FEFE at 1
                 ' and FD at 11 gives 12 characters.
@@ -63,7 +63,7 @@ Partial Public Class RadioInterface
                 If Len(LastIcomResponse) = Len(BRtn) Then
                     LastIcomResponse = ""
                 Else
-                    LastIcomResponse = Mid(LastIcomResponse, RespEnd + 2)
+                    LastIcomResponse = Mid(LastIcomResponse, RespStart + RespEnd + 1)
                     RxIcomComm()
                 End If
             ElseIf RespStart > 1 Then
@@ -132,6 +132,7 @@ Partial Public Class RadioInterface
 
         Dim Buffer
         Dim Loc As Short
+        Dim StartLen As Integer = Len(DX77response)
 
         ' Each reply type has a fixed length: AL3I 11, AL3G 13 and AL3H 34 characters. A shorter
         ' buffer waits for more data.
@@ -171,7 +172,7 @@ Partial Public Class RadioInterface
             DX77response = ""
         End If
         ' Another pass while a reply and an acknowledgement may still be waiting.
-        If InStr(DX77response, "AL") > 0 AndAlso InStr(DX77response, "OK") > 0 Then
+        If InStr(DX77response, "AL") > 0 AndAlso InStr(DX77response, "OK") > 0 AndAlso Len(DX77response) < StartLen Then
             RxDx77()
         End If
     End Sub
@@ -314,9 +315,8 @@ Partial Public Class RadioInterface
                 FT1000Response = RightByte(FT1000Response, FT1000Response.Length - 37)
             End If
 
-            ' Recurse only when more than 37 bytes remain. Exactly 37 left over wait for the next
-            ' receive call.
-            If FT1000Response.Length > 37 Then
+            ' Recurse while at least one full 37-byte reply remains.
+            If FT1000Response.Length >= 37 Then
                 RxFT1000Comm()
             End If
 
@@ -677,7 +677,7 @@ Partial Public Class RadioInterface
 
 
             IsSplit = ((LocalBuff(18) And &H4) <> 0)
-            If (LocalBuff(18) And &H64) = 0 Then IsVFOA = True Else IsVFOA = False
+            If (LocalBuff(18) And &H60) = 0 Then IsVFOA = True Else IsVFOA = False
 
             ' On the Com2 interface the split state is copied to the other radio.
             If RadioInterfaceType = RadioTypes.FT8X0_900Com2 Then
