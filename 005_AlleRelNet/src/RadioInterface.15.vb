@@ -105,8 +105,8 @@ Partial Public Class RadioInterface
 
             ' Each pass reads one response: a header line containing "_", its value lines, and the
             ' closing RPRT line. response, frequency, vfo and filter are not reset between passes,
-            ' so trailing lines with no RPRT line of their own are applied with the previous
-            ' response's values.
+            ' so a trailing response with a header but no RPRT line of its own is applied with the
+            ' previous return code. Trailing lines with no header are not applied.
             Do While LastResponseIdx < lines.Length - 1
                 For nextidx = LastResponseIdx + 1 To lines.Length - 1
                     str2 = lines(nextidx)
@@ -133,6 +133,7 @@ Partial Public Class RadioInterface
                 ' After Exit For, nextidx is the index of the RPRT line, so the next pass starts
                 ' just after it. If the For runs out without finding an RPRT line, nextidx becomes
                 ' lines.Length and the Do loop ends.
+                If nextidx > lines.Length - 1 AndAlso SplitFrequency <= LastResponseIdx Then Exit Do
                 LastResponseIdx = nextidx
 
                 ' A non-zero Hamlib return code stops the rest of the buffer from being read. If
