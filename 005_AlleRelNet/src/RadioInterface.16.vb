@@ -251,7 +251,7 @@ Partial Public Class RadioInterface
                 RxFT8X7Comm(True)
                 Exit Sub
             End If
-            If ((VFOAFrequency - TrvrOffset + DigiOffset > 56000) Or (VFOAFrequency - TrvrOffset + DigiOffset > 56000)) Then
+            If ((VFOAFrequency - TrvrOffset + DigiOffset > 56000) Or (VFOBFrequency - TrvrOffset + DigiOffset > 56000)) Then
                 Exit Sub
             End If
 
