@@ -100,7 +100,7 @@ Partial Public Class RadioInterface
                 Case 4
                     VFOBMode = "AM"
                 Case 5
-                    VFOBMode = "RTTY"
+                    VFOBMode = "AFSK"
                 Case 6
                     VFOBMode = "FM"
                 Case 7
@@ -300,6 +300,7 @@ Partial Public Class RadioInterface
                 tmpFreq = (HexOf(c4) + HexOf(c3) + HexOf(c2) + HexOf(c1)) / 100
             Else
                 ShowStatus("FT-757 VFOB polling data invalid!!", True, False, 1, False)
+                tmpFreq = 0
             End If
 
             If tmpFreq > 100 And tmpFreq < 35000 Then tVFOB = tmpFreq
