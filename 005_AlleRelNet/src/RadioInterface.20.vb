@@ -187,7 +187,7 @@ Partial Public Class RadioInterface
                         ' A rotor shared by several antennas for the band gets only one form.
                         If AlleRelCommon.RotorFormMgr.GetIndex(Rotors(rcount)) < 0 Then
                             index = AlleRelCommon.RotorFormMgr.Add(Rotors(rcount))
-                            Me.AllRotorDesc += "," & CurrentRotorDesc
+                            Me.AllRotorDesc += "," & Rotors(rcount)
 
                             If index >= 0 Then
                                 ' Text is set before RestoreFormPosition because positions are
