@@ -977,7 +977,7 @@ Partial Public Class RadioInterface
                 Case 237
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts Then
                         Output(FreqToByteArray(lcAFreq, 138, True))
-                        VFOAFrequency = lcAFreq + TrvrOffset + DigiOffset
+                        VFOBFrequency = lcAFreq + TrvrOffset + DigiOffset
                         If (MakeActive OrElse
                             IsSplit) AndAlso
                             Not IsLeaveSplit Then
@@ -1262,7 +1262,10 @@ Partial Public Class RadioInterface
                             OtherRadio.IsVFOA = False
                             OtherRadio.IsSplit = False
                             CmdManager.Add(3, sDualRxOn(RadioNr), "")
-                            OtherRadio.IsDualReceive = True
+                            IsDualReceive = True
+                            If Not IsSO2R Then
+                                OtherRadio.IsDualReceive = True
+                            End If
                         ElseIf Not MakeActive _
                         AndAlso lcIsDualRx Then
                             If Not IsSplit Then
@@ -1579,6 +1582,7 @@ Partial Public Class RadioInterface
                                 IsSplit Then
                             If Not IsLeaveSplit Then 'CYRETEC+ ver 1.0.7087
                                 Output(sVFOARx(RadioNr))
+                                IsVFOA = True
                                 If Not RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts Then
                                     OtherRadio.IsVFOA = IsVFOA
                                 End If
@@ -1650,8 +1654,8 @@ Partial Public Class RadioInterface
                                 Not IsVFOA Then
                         If IsVFOA Then
                             ' Right("0000" & ..., 11) pads lcAFreq * 1000 to eleven digits. For
-                            ' 14025 the command is AL0A00014025000 followed by CR.
-                            Output("AL0A" & Right("0000" &
+                            ' 14025 the command is AL0B00014025000 followed by CR.
+                            Output("AL0B" & Right("0000" &
                             Format(lcAFreq * 1000, "000000"), 11) & vbCr)
                         Else
                             Output("AL0B" & Right("0000" &
@@ -1671,7 +1675,7 @@ Partial Public Class RadioInterface
                         End If
                     Else
                         If IsVFOA Then
-                            Output("AL0B" & Right("0000" &
+                            Output("AL0A" & Right("0000" &
                             Format(lcAFreq * 1000, "000000"), 11) & vbCr)
                         Else
                             Output("AL0A" & Right("0000" &
