@@ -170,7 +170,7 @@ Namespace AlleRel.Net
                 Case RadioInterfaceTypes.RIG
                 Case 1 'SO2RDirect
                     Select Case Port.RadioType
-                        Case 210, 215, 220, 230, 235, 242, 245, 255, 256
+                        Case 210, 215, 220, 225, 230, 233, 235, 242, 245, 255, 256
                             'for VFOB == A, K3 only answers on the command queried.
                         Case Else
                             ' On the second VFO the same offset rules are applied to
