@@ -204,9 +204,9 @@ Partial Public Class RadioInterface
             If UCase(Me.Mode) = "BOTH" Then Me.Mode = "USB"
 
 
-            ' Frequencies are only assigned when VFO A reads 0 or ForceFreq is set, even for the
-            ' radio 2 cases that store VFO B.
-            If Me.VFOAFrequency = 0 OrElse ForceFreq Then
+            ' Frequencies are only assigned when VFO A reads 0, when VFO B reads 0 for radio 2
+            ' outside SO2R, or when ForceFreq is set.
+            If Me.VFOAFrequency = 0 OrElse (RadioNr = 2 AndAlso Not AlleRelCommon.IsSO2R AndAlso Me.VFOBFrequency = 0) OrElse ForceFreq Then
                 Select Case Me.Mode
                     Case "USB", "LSB"
 
