@@ -19,10 +19,10 @@ Partial Public Class RadioInterface
 
         Friend Sub QsyToSpot()
             Try
-                Dim spotMode As String = Spot.Mode()
                 If AlleRelCommon.IsNotObject(Spot) Then
                     Return
                 End If
+                Dim spotMode As String = Spot.Mode()
                 With Spot
                     ' With the run box checked in a DXPEDITION contest, only the frequency is set.
                     ' Mode, split, spot selection and highlighting are all skipped, but Finally
