@@ -43,9 +43,10 @@ Partial Public Class RadioInterface
             ' so it is discarded up to and including that ";".
             If index > 0 And index < 4 Then
                 commstring = Mid(commstring, InStr(commstring, ";") + 1)
+                index = InStr(commstring, ";")
             End If
 
-            If index > 3 Then
+            If index > 0 Then
                 RxYaesu1Comm()
             End If
         Catch ex As Exception
