@@ -229,7 +229,7 @@ Partial Public Class RadioInterface
 
                 Case Is = "IF"
                     ' At least 38 bytes are needed, because the highest offset read below is 34.
-                    ' Bytes 18 to 22 hold RIT, 23 RIT on, 24 XIT on, 25 transmit, 29 mode, 32 sub
+                    ' Bytes 18 to 22 hold RIT, 23 RIT on, 24 XIT on, 28 transmit, 29 mode, 32 sub
                     ' receiver mute and 34 submode.
                     If UBound(DataString) < 37 Then Exit Sub
                     ' The submode is stored one-based to match the data mode cases, so digit 0
@@ -247,7 +247,7 @@ Partial Public Class RadioInterface
                     Else
                         IsXITOn = False
                     End If
-                    If DataString(25) = 49 Then ' "1"
+                    If DataString(28) = 49 Then ' "1"
                         RadioReportedTxState = True
                     Else
                         RadioReportedTxState = False
@@ -494,7 +494,7 @@ Partial Public Class RadioInterface
                     Exit Select
 
                 Case Else
-                    RaiseEvent UnknownResponse("InterpretK3Response")
+                    RaiseEvent UnknownResponse(System.Text.Encoding.ASCII.GetString(DataString))
             End Select
 
         Catch ex As Exception
