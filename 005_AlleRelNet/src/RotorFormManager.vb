@@ -15,6 +15,7 @@ Public Class RotorFormManager
         If Not mColRotorForms.ContainsKey(rotordesc) Then
             Dim index As Int16, istring As String
             index = Unusedindex()
+            If index = -1 Then Return -1
             istring = index & ":1"
             mColRotorForms.Add(rotordesc, istring)
             Add = index
