@@ -163,9 +163,9 @@ Public Class SafeSerialPort
         If IO.Path.DirectorySeparatorChar = "/"c Then portnamearray = IO.Directory.GetFiles(".", "COM*").Select(Function(f) IO.Path.GetFileName(f)).ToArray
         ' With no ports, UBound is -1 and the loop does not run, so an empty array is returned.
         For index = 0 To UBound(portnamearray)
+            ' Removes every character outside '0' to 'z' (U+0030 to U+007A).
+            portnamearray(index) = System.Text.RegularExpressions.Regex.Replace(portnamearray(index), "[^\u0030-\u007A]+", String.Empty)
             If portarraylist.Contains(portnamearray(index)) = False Then
-                ' Removes every character outside '0' to 'z' (U+0030 to U+007A).
-                portnamearray(index) = System.Text.RegularExpressions.Regex.Replace(portnamearray(index), "[^\u0030-\u007A]+", String.Empty)
                 portarraylist.Add(portnamearray(index))
             Else
                 ' DupePortWarning is not reset here, so the box appears once however often this is
