@@ -1,6 +1,7 @@
 Option Explicit On
 
 Imports System.Data.SQLite
+Imports System.Security
 Imports System.Xml.Serialization
 
 Namespace AlleRel.Net
@@ -275,21 +276,21 @@ Class ScoreClass
             Description = Description & vbTab & "<contest>" & Station.CurrentContestInstance.SubType & "-" & Station.CurrentContest.CabrilloName & "</contest>" & vbNewLine
         End If
 
-        Description = Description & vbTab & "<call>" & Trim(Station.MyCall) & "</call>" & vbNewLine
-        Description = Description & vbTab & "<ops>" & Station.CurrentContestInstance.Operators & "</ops>" & vbNewLine
-        Description = Description & vbTab & "<class power=""" & Station.CurrentContestInstance.PowerCategory
-        Description = Description & """ assisted = """ & Station.CurrentContestInstance.AssistedCategory & """ transmitter="""
-        Description = Description & Station.CurrentContestInstance.TransmitterCategory & """ ops=""" & Operators & """ bands="""
-        Description = Description & Station.CurrentContestInstance.BandCategory & """ mode="""
-        Description = Description & Station.CurrentContestInstance.ModeCategory & """ overlay="""
-        Description = Description & Station.CurrentContestInstance.OverlayCategory & """ station=""" & StationCategories & """ ></class>" & vbNewLine
-        Description = Description & vbTab & "<club>" & Station.Club & "</club>" & vbNewLine
+        Description = Description & vbTab & "<call>" & SecurityElement.Escape(Trim(Station.MyCall)) & "</call>" & vbNewLine
+        Description = Description & vbTab & "<ops>" & SecurityElement.Escape(Station.CurrentContestInstance.Operators) & "</ops>" & vbNewLine
+        Description = Description & vbTab & "<class power=""" & SecurityElement.Escape(Station.CurrentContestInstance.PowerCategory)
+        Description = Description & """ assisted = """ & SecurityElement.Escape(Station.CurrentContestInstance.AssistedCategory) & """ transmitter="""
+        Description = Description & SecurityElement.Escape(Station.CurrentContestInstance.TransmitterCategory) & """ ops=""" & SecurityElement.Escape(Operators) & """ bands="""
+        Description = Description & SecurityElement.Escape(Station.CurrentContestInstance.BandCategory) & """ mode="""
+        Description = Description & SecurityElement.Escape(Station.CurrentContestInstance.ModeCategory) & """ overlay="""
+        Description = Description & SecurityElement.Escape(Station.CurrentContestInstance.OverlayCategory) & """ station=""" & SecurityElement.Escape(StationCategories) & """ ></class>" & vbNewLine
+        Description = Description & vbTab & "<club>" & SecurityElement.Escape(Station.Club) & "</club>" & vbNewLine
         Description = Description & vbTab & "<qth>" & vbNewLine
-        Description = Description & vbTab & vbTab & "<dxcccountry>" & Station.MyCountry.CountryPrefix & "</dxcccountry>" & vbNewLine
+        Description = Description & vbTab & vbTab & "<dxcccountry>" & SecurityElement.Escape(Station.MyCountry.CountryPrefix) & "</dxcccountry>" & vbNewLine
         Description = Description & vbTab & vbTab & "<cqzone>" & Station.CQZone & "</cqzone>" & vbNewLine
         Description = Description & vbTab & vbTab & "<iaruzone>" & Station.IARUZone & "</iaruzone>" & vbNewLine
-        If Len(Station.ARRLSection) > 0 Then Description = Description & vbTab & vbTab & "<arrlsection>" & Station.ARRLSection & "</arrlsection>" & vbNewLine
-        If Len(Station.State) > 0 Then Description = Description & vbTab & vbTab & "<stprvoth>" & Station.State & "</stprvoth>" & vbNewLine
+        If Len(Station.ARRLSection) > 0 Then Description = Description & vbTab & vbTab & "<arrlsection>" & SecurityElement.Escape(Station.ARRLSection) & "</arrlsection>" & vbNewLine
+        If Len(Station.State) > 0 Then Description = Description & vbTab & vbTab & "<stprvoth>" & SecurityElement.Escape(Station.State) & "</stprvoth>" & vbNewLine
         ' Only a 4- or 6-character grid is sent. Any other length gives no grid element.
         If Len(Station.GridSquare) = 4 Then
             Description = Description & vbTab & vbTab & "<grid4>" & Station.GridSquare & "</grid4>" & vbNewLine
