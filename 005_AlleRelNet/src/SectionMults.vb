@@ -291,7 +291,7 @@ Friend Class SectionMults
                     End If
 
                     ' New column styles are added only past the columns that already existed.
-                    For i As Integer = OrigCols - 1 To .ColumnCount - 1
+                    For i As Integer = Max(OrigCols, 1) To .ColumnCount - 1
                         .ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, CellWidth))
                     Next
                     For i As Integer = 1 To OrigCols - 1
@@ -315,7 +315,7 @@ Friend Class SectionMults
                             End If
                         End Try
                     Next
-                    For rownum As Integer = OrigRows - 1 To .RowCount - 1
+                    For rownum As Integer = OrigRows To .RowCount - 1
                         .RowStyles.Add(New RowStyle(SizeType.Absolute, RowHeight))
                     Next
                     ' The header row is taller by TopRowFactor to fit vertical labels.
@@ -426,13 +426,16 @@ Friend Class SectionMults
                         eventArgs.Graphics.FillRectangle(expectedMultBrush, eventArgs.CellBounds)
                 End Select
                 Dim r As Rectangle = eventArgs.CellBounds
+                ' The last row of this panel is the one whose next description label is missing or blank.
+                Dim nextDesc As Control = Panels(PanelNumber).Controls(CStr(PanelNumber) & "-Desc" & CStr(RowNumber + 1))
+                Dim IsLastRow As Boolean = nextDesc Is Nothing OrElse nextDesc.Text = ""
                 Select Case True
                     ' The last column of the last row of the panel, or of the last mult, gets a
                     ' full rectangle.
-                    Case ColumnNumber = Mults(thisMult).Length And (SortedIndex = Mults.Count - 1 Or RowNumber = NetTLPRows)
+                    Case ColumnNumber = Mults(thisMult).Length And (SortedIndex = Mults.Count - 1 Or IsLastRow)
                         'last mult: draw complete border
                         eventArgs.Graphics.DrawRectangle(BorderPen, r.X, r.Y, r.Width - 1, r.Height - 1)
-                    Case SortedIndex = Mults.Count - 1 Or RowNumber = NetTLPRows
+                    Case SortedIndex = Mults.Count - 1 Or IsLastRow
                         'last mult: draw bottom line with  border below last line
                         eventArgs.Graphics.DrawRectangle(BorderPen, r.X, r.Y, r.Width, r.Height - 1)
                     Case ColumnNumber = Mults(thisMult).Length
