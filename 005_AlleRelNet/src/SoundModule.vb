@@ -19,6 +19,7 @@ Module SoundModule
             ' Card settings are 1-based and the control's indexes are 0-based, so setting 1
             ' selects device 0.
             .PlayDeviceIndex = TXSoundCard - 1
+            LastSoundRadio = 0
 
             Select Case DVKRecordingBits
                 Case 1
@@ -83,7 +84,7 @@ Module SoundModule
                 Exit Sub
             End If
             ' Playback routing is cached per radio, so repeated calls for the same radio leave the
-            ' control alone until another radio is selected.
+            ' control alone until another radio is selected or the wave parameters are reapplied.
             If LastSoundRadio = RadioNr Then Exit Sub
             If SO2ROption = 1 Then
                 If IsNotObject(WaveControl) Then Exit Sub
