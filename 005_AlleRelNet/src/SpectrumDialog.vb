@@ -72,12 +72,12 @@ Public Class SpectrumDialog
             End If
             ' Choosing the ExtIO source always takes the shutdown path, as does a dialog opened on
             ' an ExtIO processor (see SetRadioButton).
+            Dim ShutdownRequiredNow As Boolean = IsProgramShutdownRequired
             If ExtIOButton.Checked = True Then
-                IsProgramShutdownRequired = True
+                ShutdownRequiredNow = True
             End If
-            If IsProgramShutdownRequired Then
-                ' Answering No leaves the dialog open without copying anything, and the shutdown
-                ' flag stays set.
+            If ShutdownRequiredNow Then
+                ' Answering No leaves the dialog open without copying anything.
                 If MsgBox("This operation requires that CYRETEC+ close without saving other window settings. Is that ok?", MsgBoxStyle.YesNo, "Shutdown Required") = MsgBoxResult.No Then
                     Exit Sub
                 End If
