@@ -94,8 +94,8 @@ Partial Public Class SpectrumWindow
                     End If
                 End If
                 ' gr draws into fr_bm, so the shifted content of to_bm lands there. Only the
-                ' freshly exposed strip of to_bm is repainted below, and to_bm is the image the
-                ' waterfall shows.
+                ' freshly exposed strip of to_bm is repainted below; the caller copies fr_bm to
+                ' to_bm, the image the waterfall shows, after a scroll.
                 gr.DrawImage(to_bm, UpdatedDest, UpdatedSrc, GraphicsUnit.Pixel)    'Copy the scrollable part into place
                 UpdatedSrc = New Rectangle(0, 0, fr_bm.Width, fr_bm.Height)
                 UpdatedDest = New Rectangle(0, 0, fr_bm.Width, fr_bm.Height)
@@ -182,6 +182,9 @@ Partial Public Class SpectrumWindow
         Dim gr As Graphics = Graphics.FromImage(fr_bm)
         FillBackground(gr, aRect)
         gr.Dispose()
+        gr = Graphics.FromImage(to_bm)
+        FillBackground(gr, aRect)
+        gr.Dispose()
 
         ' The waterfall always displays to_bm, and fr_bm is the working copy.
         Waterfall.Image = to_bm
@@ -238,12 +241,14 @@ Partial Public Class SpectrumWindow
 
             Dim gr As Graphics = Graphics.FromImage(colorbm)
             gr.FillRectangle(lgBrush, New Rectangle(0, 0, 500, 1))
+            gr.Dispose()
             ' ColorArray and ColorInteger must already hold at least 500 entries. Index 0 is black
             ' and index 499 is the red end.
             For i = 0 To 499
                 ColorArray(i) = colorbm.GetPixel(i, 0)
                 ColorInteger(i) = ColorArray(i).ToArgb()
             Next
+            colorbm.Dispose()
         End Using
     End Sub
 
