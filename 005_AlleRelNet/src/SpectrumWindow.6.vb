@@ -7,8 +7,8 @@ Partial Public Class SpectrumWindow
 
     Public Sub PlotRxAndTxFrequencies()
         With Spectrum
-            ' Both axes are cleared because every band, rx and tx strip is re-added on each call.
-            ' Without clearing they would pile up.
+            ' Every band, rx and tx strip is re-added to the X axis on each call, so the strips are
+            ' cleared first. Without clearing they would pile up.
             .ChartAreas(0).AxisY.StripLines.Clear()
             .ChartAreas(0).AxisX.StripLines.Clear()
 
@@ -101,7 +101,7 @@ Partial Public Class SpectrumWindow
                 End If
 
                 If IsBarChart() Then
-                    .ChartAreas(0).AxisY.StripLines.Add(sh)
+                    .ChartAreas(0).AxisX.StripLines.Add(sh)
                 Else
                     .ChartAreas(0).AxisX.StripLines.Add(sh)
                 End If
@@ -143,7 +143,7 @@ Partial Public Class SpectrumWindow
                         End If
 
                         If IsBarChart() Then
-                            .ChartAreas(0).AxisY.StripLines.Add(sh)
+                            .ChartAreas(0).AxisX.StripLines.Add(sh)
                         Else
                             .ChartAreas(0).AxisX.StripLines.Add(sh)
                         End If
