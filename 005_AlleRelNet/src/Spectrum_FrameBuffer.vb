@@ -79,9 +79,8 @@ Public Class SpectrumFrameBuffer : Implements IDisposable
         Dim MaxSignalLevel As Single = 0.0
         Dim MinWidth As Integer
         For d = TargetBin + StartPos To TargetBin + StopPos
-            ' Each nonzero bin overwrites the previous one, so the level kept is that of the
-            ' highest-numbered nonzero bin in the window.
-            If Not SpectrumData.SpectrumLevels(d) = 0 Then
+            ' The highest level in the window is kept.
+            If SpectrumData.SpectrumLevels(d) > MaxSignalLevel Then
                 MaxSignalLevel = SpectrumData.SpectrumLevels(d)
             End If
         Next
@@ -207,13 +206,13 @@ Public Class SpectrumFrameBuffer : Implements IDisposable
                 ReturnedSignal.Frequency = LowScopeFrequency + ((TargetBin + StartPos + ReturnedSignal.UpperEdge) * kHzPerPixel)
             End If
 
-            ' With StartPos -20 and StopPos 20 the index is 20 + 10 = 30, which is offset +10
-            ' above the target.
-            ReturnedSignal.CorrelationCount = CorrelationArray(StopPos - StartPos / 2)
+            ' With StartPos -20 the index is 20, which is the target itself.
+            ReturnedSignal.CorrelationCount = CorrelationArray(0 - StartPos)
         Catch ex As Exception
-            ' Any exception, such as a window reaching past the spectrum, ends here, and the
-            ' signal built so far is returned instead of Nothing.
+            ' Any exception, such as a window reaching past the spectrum, ends here, and
+            ' Nothing is returned.
             HandleError(ex, "", "", "")
+            Return Nothing
         End Try
         Return ReturnedSignal
     End Function
@@ -233,8 +232,9 @@ Public Class SpectrumFrameBuffer : Implements IDisposable
         Try
             For t = radiuswidth + 1 To _spectrumubound - radiuswidth Step maxrbw
                 minWidth = MinWidthInBins(t, -maxWidth, maxWidth)
-                ' The radius grows beyond 2 kHz when the level calls for a wider minimum width.
-                radiuswidth = Max(maxWidth, minWidth)
+                ' The radius grows beyond 2 kHz when the level calls for a wider minimum width,
+                ' but never past either end of the spectrum.
+                radiuswidth = Math.Min(Max(maxWidth, minWidth), Math.Min(t, _spectrumubound - t))
                 ReturnedSignal = CalculateCorrelationAgainstTargetBin(t, -radiuswidth, radiuswidth)
                 If ReturnedSignal IsNot Nothing Then
                     'Slot spots on 0.5 boundaries.
@@ -304,9 +304,9 @@ Public Class SpectrumFrameBuffer : Implements IDisposable
             End If
 
             ' Finally, if we aren't in the list already, add our slot to the list. Never delete anything here.
-            If AtSameTuneSPot Is Nothing AndAlso AtHigherTuneSpot Is Nothing AndAlso AtLowerTuneSpot Is Nothing Then
-                ' All three lookups happen before any removal, so if a weaker neighbour was
-                ' removed, this signal is not added in this call.
+            If AtSameTuneSPot Is Nothing AndAlso Not SpectrumData.ManagedSignals.ContainsKey(aSignal.Slot + 0.5) AndAlso Not SpectrumData.ManagedSignals.ContainsKey(aSignal.Slot - 0.5) Then
+                ' Neighbours are checked after removal, so if a weaker neighbour was
+                ' removed, this signal takes its place in this call.
                 SpectrumData.ManagedSignals.Add(aSignal.Slot, aSignal)
             End If
 
