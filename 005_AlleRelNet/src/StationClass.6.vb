@@ -312,7 +312,7 @@ Partial Friend Class StationClass
         Dim cLogRecord As Contact
         Dim IsPostCabrillo As Boolean
         Dim line As String
-        Dim q As SQLite.SQLiteDataReader
+        Dim q As SQLite.SQLiteDataReader = Nothing
         Dim Encoder As Text.Encoding = Nothing
         IsResetRadios = True
 
@@ -376,9 +376,9 @@ Partial Friend Class StationClass
                                 cLogRecord.FromRow(q, True)
                                 ctr += 1
                                 ' This is true only for multiples of 100, because \ is integer
-                                ' division. For example 250 \ 100 * 100 = 200, which is not 250,
+                                ' division. For example (250 \ 100) * 100 = 200, which is not 250,
                                 ' but 300 gives 300. So status shows every 100th contact.
-                                If ctr \ 100 * 100 = ctr Then
+                                If (ctr \ 100) * 100 = ctr Then
                                     ShowStatus("Exporting contact #" & CStr(ctr), False, False, 1, False)
                                 End If
 
@@ -416,6 +416,8 @@ Partial Friend Class StationClass
             ' is ByRef, so the caller still gets whatever path was picked.
             MsgBox("Error opening " & FileName & " -- Export aborted", MsgBoxStyle.Critical, "Open Error")
             Return False
+        Finally
+            If q IsNot Nothing Then q.Close()
         End Try
     End Function
 
