@@ -252,6 +252,9 @@ Public Class SuperCheckPartialManager
            End If
          End If
        End Sub)
+      If Me.CancellationPending Then
+        Return SuperCheckPartialSearchResult.Cancelled
+      End If
       ' The count passed is the list length, not the number of entries actually compared.
       Return New SuperCheckPartialSearchResult(listOfCallResults.Where(Function(x) x IsNot Nothing).ToArray(), CUInt(arr.Length))
     End If
