@@ -67,7 +67,6 @@ Namespace AlleRel.Net
             If Not tcpconn Then
                 Return False
             End If
-            OldIPandPort = IPandPort
             Return True
         End Function
 
@@ -90,6 +89,7 @@ Namespace AlleRel.Net
                     TCPConnection = tcp.TryConnect(ConnectIP, IPandPort(1), 15, AddressOf TCPRxFlexData)
                     If TCPConnection Then
                         tcpconn = True
+                        OldIPandPort = CType(IPandPort.Clone(), String())
                         sSleep(1000)
                         Retvalue = tcp.Senddata(Cmd)
                     End If
@@ -137,6 +137,7 @@ Namespace AlleRel.Net
                             rx_data = 0
                             Return
                         End If
+                        rx_data = markerposition
                         length = Min(Min(spectrumdata.Length, arr.Length), arr.Count() - markerposition)
                         System.Buffer.BlockCopy(arr, markerposition, spectrumdata, data, length)
                     End If
