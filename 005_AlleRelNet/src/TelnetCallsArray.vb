@@ -61,7 +61,7 @@ Public Class TelnetCallsArray
     ''' </summary>
     Private Sub LoadCurrentData()
 
-        If [lock].TryEnterReadLock(-1) Then
+        If [lock].TryEnterWriteLock(-1) Then
             Try
                 Dim calls As New List(Of String)(_dictionary.Keys)
                 _currentlyActiveCalls.Clear()
@@ -73,7 +73,7 @@ Public Class TelnetCallsArray
 
 
             Finally
-                [lock].ExitReadLock()
+                [lock].ExitWriteLock()
             End Try
         End If
 
