@@ -8,7 +8,7 @@ Friend Class TextBoxYankState
     Private _tb As RichTextBox = Nothing
     Private _rtf As String = Nothing
     Private _calls As CallResult() = Nothing
-    Private _callsPerLineDictionary As Dictionary(Of Byte, List(Of CallResult)) = Nothing
+    Private _callsPerLineDictionary As Dictionary(Of Integer, List(Of CallResult)) = Nothing
     Private _dictionaryInitialized As Boolean = False
     Private _textboxMaxLineNumber As Integer = -1
 
@@ -28,7 +28,7 @@ Friend Class TextBoxYankState
     Private Sub EnsureInitialization()
 
         If _dictionaryInitialized = False Then
-            _callsPerLineDictionary = New Dictionary(Of Byte, List(Of CallResult))()
+            _callsPerLineDictionary = New Dictionary(Of Integer, List(Of CallResult))()
             For Each call1 As CallResult In _calls
                 Dim fnd As Integer = _tb.Find(call1.CallSign, RichTextBoxFinds.WholeWord Or RichTextBoxFinds.NoHighlight)
                 If fnd <> -1 Then
