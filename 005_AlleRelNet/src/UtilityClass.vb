@@ -98,7 +98,7 @@ Friend Class UtilityClass
                 Next
             End If
         Next
-        Return ip
+        Return If(SetLocalIP, ip)
     End Function
     Friend Function LocalHostName() As String
         Return SystemInformation.ComputerName.ToUpperInvariant()
@@ -212,7 +212,9 @@ Friend Class UtilityClass
     Private Sub LoadPrivateFonts(ByVal fonts As IEnumerable(Of Byte()))
 
         For Each fbytes As Byte() In fonts
-            pfc.AddMemoryFont(System.Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(fbytes, 0), fbytes.Length)
+            Dim fontPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(fbytes.Length)
+            System.Runtime.InteropServices.Marshal.Copy(fbytes, 0, fontPtr, fbytes.Length)
+            pfc.AddMemoryFont(fontPtr, fbytes.Length)
         Next
     End Sub
 
@@ -251,19 +253,20 @@ Friend Class UtilityClass
             End If
             blurb = Client.DownloadString(CYRETECLibPrefix + "_getdownloadlink.php?category=programlatestupdate&order=wp_posts.post_date%20DESC&limit=10")
             If InStr(blurb, "file count") = 0 Then
-                MessageBox.Show("Download problem",
-                                      "Error checking for new version on website. Operation will continue with previously installed version.",
+                MessageBox.Show("Error checking for new version on website. Operation will continue with previously installed version.",
+                                      "Download problem",
                                       MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
             If InStr(blurb, "file count:0<br>") > 0 Then
-                MessageBox.Show("Download problem",
-                                      "Error checking for new version on website. Zero records returned",
+                MessageBox.Show("Error checking for new version on website. Zero records returned",
+                                      "Download problem",
                                       MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
 
             For j As Integer = 0 To CYRETECVers.maxvers - 1
+                If InStr(idx, blurb, "PostID:") = 0 Then Exit For
                 Try
                     idx = InStr(idx, blurb, "PostID:") + 6
                     t = blurb.Substring(idx)
@@ -294,6 +297,7 @@ Friend Class UtilityClass
                     MessageBox.Show(ex.Message,
                          "Error checking for new version on website.", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     HandleError(ex)
+                    Continue For
                 End Try
                 CYRETECVers.add(j, Version, d, Url, t, pDate)
             Next
@@ -319,6 +323,7 @@ Friend Class UtilityClass
         Try
             Dim Client As New WebClient
             S = Client.DownloadString("http://downloads.example/tiki-list_file_gallery.php?galleryId=7")
+            If InStr(S, "+ FullInstaller") = 0 Then Return False
             Version = Mid(S, InStr(S, "+ FullInstaller") + 16, 9)
             If Right(Version, 1) = "." Then
                 Version = Left(Version, 8)
@@ -398,7 +403,7 @@ Friend Class CYRETECUpdateVersions
     End Sub
     Public Function FindVersion(aStr As String) As CYRETECUpdateVersion
         For Each nm As CYRETECUpdateVersion In Vers
-            If nm.Description = aStr Then Return nm
+            If nm IsNot Nothing AndAlso nm.Description = aStr Then Return nm
         Next
         Return Nothing
     End Function
