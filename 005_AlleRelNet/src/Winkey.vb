@@ -633,6 +633,7 @@ Public Class Winkey
 
 
         minorTimer.Stop()
+        Waiting_For_Minor_Version = False
         CW.Minor_Version = 10
         init2()
 
