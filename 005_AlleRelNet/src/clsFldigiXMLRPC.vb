@@ -124,7 +124,7 @@ Public Class clsFldigiXMLRPC
 
     Public Function iIncModemCarrier(Increment As Integer) As Integer
 
-        iIncModemCarrier = m_FLDIGI.Modem_Set_Carrier(Increment)
+        iIncModemCarrier = m_FLDIGI.Modem_Set_Carrier(m_FLDIGI.Modem_Get_Carrier() + Increment)
 
     End Function
 
@@ -559,6 +559,7 @@ Public Class clsFldigiXMLRPC
         ' in progress.
         holdTX = True
         len1 = iGetNumCharactersinRXBuffer()
+        If len1 < RxPtr Then RxPtr = 0
         sGetRXTextold = m_FLDIGI.Text_Get_RX(RxPtr, len1 - RxPtr)
         RxPtr = len1
         ' Clearing happens after the read, so the text returned already covers everything up to
@@ -568,8 +569,8 @@ Public Class clsFldigiXMLRPC
             nClearRX()
 
         End If
-        holdTX = False
 L0:
+        holdTX = False
 
     End Function
 
