@@ -263,7 +263,7 @@ Class CRFChamp
             If (Len(c.Exchange1) > 4 And CShort(Right(c.Exchange1, Len(c.Exchange1) - 1)) > 3000) Then
                 QsoErrorString = "Check RcvdNr : serial > 3000 ???"
                 Exit Function
-            ElseIf (CDbl(Left(c.Exchange1, 1)) < 1 Or CDbl(Left(c.Exchange1, 1)) > 7) Then
+            ElseIf (Val(Left(c.Exchange1, 1)) < 1 Or Val(Left(c.Exchange1, 1)) > 7) Then
                 QsoErrorString = "Zone number should be from 1 to 7!"
                 Exit Function
             End If
@@ -607,7 +607,8 @@ Class CRFChamp
                     Next
                     ' The lookup key is the first digit plus the character after it. For example,
                     ' "RA3AA" gives "3A". With no digit in the call, the key is empty.
-                    OblastFor = DBSupport.ValidateInLookup("OBLAST", Mid(c.Callsign, i, 2), "", False)
+                    s = DBSupport.ValidateInLookup("OBLAST", Mid(c.Callsign, i, 2), "", False)
+                    OblastFor = s
 
                 Else
                     For i = 1 To Len(c.Callsign) Step 1
