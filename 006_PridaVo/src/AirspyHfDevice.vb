@@ -296,8 +296,9 @@ Friend Class AirspyHfDevice
                 ' still active - this avoids a Stop/Start cycle.
                 If freq <> _currentFreqHz Then
                     ' An unchanged frequency skips the USB call entirely.
-                    AirspyHfApi.airspyhf_set_freq(_device, CUInt(freq))
-                    _currentFreqHz = freq
+                    If AirspyHfApi.airspyhf_set_freq(_device, CUInt(freq)) = 0 Then
+                        _currentFreqHz = freq
+                    End If
                 End If
             End If
         End SyncLock
