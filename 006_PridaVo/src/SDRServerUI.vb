@@ -121,7 +121,7 @@ Public Class SDRServerUI
 
                     Case 1
                         .Name = "Address" & col
-                        .Text = sdr.SampleFrequency
+                        .Text = sdr.Owner & " (" & UDPListener.ReceivePort & ")"
 
                     Case 2
                         .Name = "SampRate" & col
