@@ -97,11 +97,12 @@ Friend Class SdrPlayDuoDevice
 
     Public Sub UseLibrary(fileName As String) Implements ISdrDevice.UseLibrary
         ' The order matters: load the DLL, open, lock, enumerate, select, unlock, then fetch
-        ' params. Each failure before the unlock unlocks first, because the Catch below only calls
-        ' sdrplay_api_Close.
+        ' params. Each failure before the unlock unlocks first, because the Catch below does not
+        ' unlock.
         SyncLock _lock
             Dim rc As Integer
             Dim openedApi As Boolean = False
+            Dim selectedDev As Boolean = False
 
             Try
                 Log($"UseLibrary: start, fileName={fileName}")
@@ -173,6 +174,7 @@ Friend Class SdrPlayDuoDevice
                 ' dev/tuner/rspDuoMode are now "current" from the API's point of
                 ' view, and all of these remain stable for this session.
                 SdrplayApi.sdrplay_api_UnlockDeviceApi()
+                selectedDev = True
 
                 ' These are read only after SelectDevice, because the ByRef call fills in dev,
                 ' tuner and rspDuoMode.
@@ -191,14 +193,6 @@ Friend Class SdrPlayDuoDevice
                 If rc <> 0 OrElse _deviceParamsPtr = IntPtr.Zero Then
                     Throw New ApplicationException($"sdrplay_api_GetDeviceParams failed: {ErrName(rc)}")
                 End If
-            Catch ex As Exception
-                Log("UseLibrary: caught exception: " & ex.Message)
-                If openedApi Then
-                    Log("UseLibrary: cleaning up - calling sdrplay_api_Close")
-                    SdrplayApi.sdrplay_api_Close()
-                End If
-                Throw
-            End Try
 
             ' PtrToStructure copies the data. _devParams and _chParams are therefore snapshots,
             ' and edits to them reach the device only through StructureToPtr in
@@ -232,6 +226,18 @@ Friend Class SdrPlayDuoDevice
 
             ' This is set last, so any exception above leaves the device marked as not open.
             _isHardwareOpen = True
+            Catch ex As Exception
+                Log("UseLibrary: caught exception: " & ex.Message)
+                If selectedDev Then
+                    Log("UseLibrary: cleaning up - calling sdrplay_api_ReleaseDevice")
+                    SdrplayApi.sdrplay_api_ReleaseDevice(_selectedDevice)
+                End If
+                If openedApi Then
+                    Log("UseLibrary: cleaning up - calling sdrplay_api_Close")
+                    SdrplayApi.sdrplay_api_Close()
+                End If
+                Throw
+            End Try
         End SyncLock
     End Sub
 
