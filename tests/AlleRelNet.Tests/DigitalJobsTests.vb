@@ -151,4 +151,20 @@ Public Class DigitalJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheWordUnderTheMouseAtTheStartOfALineIsThatWordUpperCased()
+        ' The mouse rests on the first letter of the second received line.
+        Dim word As String = logger.OnUi(Function()
+                                             Using f As New Form With {.Width = 600, .Height = 200}
+                                                 Dim rtb As New RichTextBox With {.Dock = DockStyle.Fill}
+                                                 f.Controls.Add(rtb)
+                                                 f.Show()
+                                                 rtb.Text = "CQ TEST" & vbLf & "k1abc k1abc"
+                                                 Dim at As Drawing.Point = rtb.GetPositionFromCharIndex(rtb.Text.IndexOf("k1abc"))
+                                                 Return New DigitalProcessing().GetWordUnderMouse(rtb, at.X + 2, at.Y + 2)
+                                             End Using
+                                         End Function)
+        Assert.Equal("K1ABC", word)
+    End Sub
+
 End Class
