@@ -293,7 +293,7 @@ Partial Public Class DigitalInterface
 
                         xmit = False
                         RTTYIsSending = False
-                        RTTY2isSending = False
+                        RTTY1isSending = False
 
                         IsSending = False
 
