@@ -146,10 +146,10 @@ Partial Public Class DigitalInterface
 
     Private Sub FigsTxt_MouseMove(sender As Object, e As MouseEventArgs) Handles FigsTxt.MouseMove
 
-        ' This acts only when the channel under the mouse is flagged in DI1Pause, QTCMode is "QSO"
+        ' This acts only when the channel under the mouse is paused on this interface, QTCMode is "QSO"
         ' and WindowScroll is "Scrolling". The state goes to ChannelpauseRtn as the string
         ' "False", not a Boolean.
-        If DI1Pause(MouseIndex) = True Then
+        If If(MyInterfacenr = 2, DI2Pause(MouseIndex), DI1Pause(MouseIndex)) = True Then
             If AlleRelCommon.QTCMode = "QSO" Then
                 If WindowScroll = "Scrolling" Then
                     Call ChannelpauseRtn(MouseIndex, "False")
