@@ -278,7 +278,7 @@ ModeOK:
     ''' </summary>
     Private Sub FraRX_MouseMove(sender As Object, e As MouseEventArgs)
         Try
-            If DigitalMMTYIo.DI1Pause(MouseIndex) = True Then
+            If If(MyInterfacenr = 2, DigitalMMTYIo.DI2Pause(MouseIndex), DigitalMMTYIo.DI1Pause(MouseIndex)) = True Then
                 If QTCMode = "QSO" Then
                     If DigitalMMTYIo.WindowScroll = "Scrolling" Then
                         ChannelpauseRtn(MouseIndex, "False")
