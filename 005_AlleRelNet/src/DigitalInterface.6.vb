@@ -397,7 +397,7 @@ Partial Public Class DigitalInterface
         Try
             ' Moving the mouse over the label releases a paused channel, but only in QSO mode with
             ' scrolling windows.
-            If DI1Pause(MouseIndex) = True AndAlso QTCMode = "QSO" Then
+            If If(MyInterfacenr = 2, DI2Pause(MouseIndex), DI1Pause(MouseIndex)) = True AndAlso QTCMode = "QSO" Then
                 If WindowScroll = "Scrolling" Then ChannelpauseRtn(MouseIndex, "False")
             End If
         Catch ex As Exception
