@@ -167,4 +167,44 @@ Public Class DigitalJobsTests
         Assert.Equal("K1ABC", word)
     End Sub
 
+    <Fact>
+    Public Sub FldigisDialFollowsARadioTunedBelowTenMegahertz()
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(logger.UserRoot, "fldigi")).FullName
+        File.WriteAllText(Path.Combine(folder, "fldigi_def.xml"), "<FLDIGI_DEFS><CONFIRMEXIT>0</CONFIRMEXIT></FLDIGI_DEFS>")
+        If Not File.Exists(Path.Combine(folder, "fldigi.exe")) Then Process.Start(New ProcessStartInfo("ln", "-s /usr/bin/fldigi " & Path.Combine(folder, "fldigi.exe")) With {.UseShellExecute = False}).WaitForExit()
+        ' fldigi's dial frequency in Hz, asked over its XML-RPC port.
+        Dim dialHz As Func(Of Double) = Function()
+                                            Using web As New Net.WebClient()
+                                                Dim answer As String = web.UploadString("http://127.0.0.1:7362/RPC2", "<?xml version=""1.0""?><methodCall><methodName>main.get_frequency</methodName><params></params></methodCall>")
+                                                Return Double.Parse(Text.RegularExpressions.Regex.Match(answer, "<double>([^<]*)</double>").Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
+                                            End Using
+                                        End Function
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Dim freq As Double = logger.OnUi(Function() Station.leftRadio.Frequency)
+        Try
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("FldigiPath1", Path.Combine(folder, "fldigi.exe"))
+                            SaveCYRETECSetting("DigitalType1", "Soundcard")
+                            SaveCYRETECSetting("DILastUsedInterface1", "Fldigi")
+                            logger.MenuItem("mnu_WindowDigitalInterface1").PerformClick()
+                        End Sub)
+            Assert.True(logger.WaitFor(Function() DigitalInterface1 IsNot Nothing AndAlso DigitalInterface1.InterfaceType = "Fldigi"), "the Digital Interface did not start fldigi")
+            logger.OnUi(Sub() Station.leftRadio.SetFrequency(3580.125, False, False, False, True))
+            ' The radio's 3580.125 kHz, less the audio offset where one is set: not ten times as much.
+            Dim last As Double
+            Assert.True(Threading.SpinWait.SpinUntil(Function()
+                                                         last = dialHz()
+                                                         Return Math.Abs(last - 3580125) < 5000
+                                                     End Function, 10000), "fldigi's dial is at " & last & " Hz")
+        Finally
+            logger.OnUi(Sub()
+                            DigitalInterface1?.Close()
+                            Station.leftRadio.SetFrequency(freq, False, False, False, True)
+                            EnterInCallBox(mode)
+                            SaveCYRETECSetting("DigitalType1", "None")
+                            SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
+                        End Sub)
+        End Try
+    End Sub
+
 End Class
