@@ -464,4 +464,15 @@ Public Class EntryJobsTests
                                                   End Function)
         Assert.Contains("K4WLD", calls)
     End Sub
+
+    <Fact>
+    Public Sub AReceivedNumberTooLongForAnIntegerIsCappedAt32767()
+        ' A number grabbed from a digital window is put in the box as it stands, past its length.
+        Try
+            logger.OnUi(Sub() Ctl(Of TextBox)("RcvNrText").Text = "99999999999")
+            Assert.Equal(32767, logger.OnUi(Function() Station.CurrentContact(1).NR))
+        Finally
+            logger.OnUi(Sub() Ctl(Of TextBox)("RcvNrText").Text = "")
+        End Try
+    End Sub
 End Class
