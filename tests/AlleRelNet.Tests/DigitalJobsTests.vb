@@ -207,4 +207,16 @@ Public Class DigitalJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub JTTYTypedInTheCallBoxSetsTheDigitalModeOfJTTY()
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Try
+            ' No digital interface window is open; the mode is set for the one opened next.
+            logger.OnUi(Sub() EnterInCallBox("JTTY"))
+            Assert.Equal(26S, logger.OnUi(Function() DigitalMMTYIo.DigitalMode))
+        Finally
+            logger.OnUi(Sub() EnterInCallBox(mode))
+        End Try
+    End Sub
+
 End Class
