@@ -343,7 +343,7 @@ files that you want to preserve to the new location.
                 CWPort.SetCWControlString(Station.MyCall,
                                           LastContactLogged(Station.ActiveRadio.RadioNr).CallSign,
                                           Station.ActiveRadio.CWSpeed,
-                                          LastContactLogged(RadioNr).SentNR, Nothing, Nothing)
+                                          LastContactLogged(Station.ActiveRadio.RadioNr).SentNR, Nothing, Nothing)
             End If
         End If
 
@@ -379,7 +379,7 @@ files that you want to preserve to the new location.
                 CWPort.SetCWControlString(Station.MyCall,
                                           LastContactLogged(Station.ActiveRadio.RadioNr).CallSign,
                                           Station.ActiveRadio.CWSpeed,
-                                          LastContactLogged(RadioNr).SentNR, Nothing, Nothing)
+                                          LastContactLogged(Station.ActiveRadio.RadioNr).SentNR, Nothing, Nothing)
             End If
         End If
 
