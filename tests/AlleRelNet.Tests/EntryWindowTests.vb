@@ -158,4 +158,43 @@ Public Class EntryWindowTests
                         End Using
                     End Sub)
     End Sub
+
+    ''' <summary>The window's macro button of that index (the buttons are private to the window).</summary>
+    Private Function SendButton(ByVal i As Integer) As Button
+        Dim all As Object = GetType(EntryWindow).GetField("SendBtn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(w)
+        Return CType(all.Item(i), Button)
+    End Function
+
+    <Fact>
+    Public Sub AMacroSetOfFiveKeysLeavesTheOtherButtonsBlank()
+        Try
+            logger.OnUi(Sub() w.LoadButtons(False, True, False))
+            Assert.NotEqual("", logger.OnUi(Function() SendButton(5).Text))
+            ' Each set keeps its first five keys.
+            logger.OnUi(Sub()
+                            For Each setName As String In {"CWBUTTON", "SSBBUTTON", "RTTYBTN"}
+                                AdminDb.ExecuteNonQuery("Delete from lookup where Type = @Type and AutoNR not in (Select AutoNR from lookup where Type = @Type order by AutoNR limit 5)",
+                                                        New List(Of SQLiteParameter) From {New SQLiteParameter("@Type", setName)})
+                            Next
+                            w.LoadButtons(False, True, False)
+                        End Sub)
+            Assert.NotEqual("", logger.OnUi(Function() SendButton(4).Text))
+            For i As Integer = 5 To 11
+                Assert.Equal("", logger.OnUi(Function() SendButton(i).Text))
+                Assert.Equal("", logger.OnUi(Function() CStr(SendButton(i).Tag)))
+            Next
+        Finally
+            logger.OnUi(Sub()
+                            LoadFunctionKeyMacros()
+                            w.LoadButtons(False, True, False)
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheNeededMultsQueryLosesItsModeClauseAndKeepsItsBandClause()
+        Dim sql As Object() = {"CountryPrefix = 'DL' and band = 14 and Mode = 'CW'"}
+        logger.OnUi(Sub() GetType(EntryWindow).GetMethod("ShowNeededMults1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w, sql))
+        Assert.Equal("CountryPrefix = 'DL' and band = 14", sql(0))
+    End Sub
 End Class
