@@ -86,7 +86,7 @@ Partial Public Class GraphicalBandmap
                     Dim sMessage1 As String
                     ' Tooltips do not treat "&&" as an escaped ampersand the way label text does,
                     ' so it is collapsed here.
-                    sMessage1 = $"Computer: {ps.CallSign}({ps.name}), Operator: {ps.Comment}{vbCrLf}Tuned to: {Format(ps.Freq, "0.00")} Hz, Running mode: {ps.MiscText.Replace("&&", "&")}"
+                    sMessage1 = $"Computer: {ps.CallSign}({ps.name}), Operator: {ps.Comment}{vbCrLf}Tuned to: {Format(ps.Freq, "0.00")} kHz, Running mode: {ps.MiscText.Replace("&&", "&")}"
                     If ToolTip1.Active Then
                         If ToolTip1.GetToolTip(Callsign(Index)) <> sMessage1 Then
                             ToolTip1.SetToolTip(Callsign(Index), sMessage1)
