@@ -89,6 +89,8 @@ Namespace AlleRel.Net
                     If Mults.Keys.Contains(ss) Then
                         ' Already worked, so there is no need to start the redraw timer again.
                         If Mults.Item(ss)(0) = 1 Then Exit Sub
+                        ' Only a mode the log query (ModeSQL) counts marks the field worked.
+                        If IndexforMode(c.Mode) < 0 Then Exit Sub
                         Mults.Item(ss)(0) = 1
                         TimerOn(False)
                     End If
@@ -179,7 +181,7 @@ Namespace AlleRel.Net
                         End If
                         If m Is Nothing Then
                             Const SpotDelay As Integer = 2000
-                            Dim cmb As New CustomMessageBox("Mult Not Found", "Couldn't find mult " & ss & " on this band ", "Ok", "", "", Me) With {.AutoCloseMsec = SpotDelay, .x = Top + Height / 2, .y = Left + Width / 2}
+                            Dim cmb As New CustomMessageBox("Mult Not Found", "Couldn't find mult " & ss & " on this band ", "Ok", "", "", Me) With {.AutoCloseMsec = SpotDelay, .x = Left + Width / 2, .y = Top + Height / 2}
                             cmb.Show()
                             ShowStatus("Couldn't find mult on this band", False, False, 1, False)
                             Exit Sub
@@ -252,7 +254,7 @@ Namespace AlleRel.Net
                         End If
                         If m Is Nothing Then
                             Const SpotDelay As Integer = 2000
-                            Dim cmb As New CustomMessageBox("Mult Not Found", "Couldn't find mult " & ss & " on this band ", "Ok", "", "", Me) With {.AutoCloseMsec = SpotDelay, .x = Top + Height / 2, .y = Left + Width / 2}
+                            Dim cmb As New CustomMessageBox("Mult Not Found", "Couldn't find mult " & ss & " on this band ", "Ok", "", "", Me) With {.AutoCloseMsec = SpotDelay, .x = Left + Width / 2, .y = Top + Height / 2}
                             cmb.Show()
                             ShowStatus("Couldn't find mult on this band", False, False, 1, False)
                             Exit Sub
