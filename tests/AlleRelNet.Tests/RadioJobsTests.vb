@@ -255,4 +255,14 @@ Public Class RadioJobsTests
             logger.OnUi(Sub() SaveCYRETECSetting("IsMK2RPort7", False))
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AFrequencyHeardInARadioModeAliasIsKeptUnderItsBandMode()
+        ' DIG is the radio's name for RTTY, CW/DIG for CW.
+        Dim mgr As New FrequencyManager
+        Dim rtty As BandModeFrequency = logger.OnUi(Function() mgr.AddReplace("DIG", 14085.0))
+        Dim cw As BandModeFrequency = logger.OnUi(Function() mgr.AddReplace("CW/DIG", 14025.0))
+        Assert.Equal("RTTY 14085", If(rtty Is Nothing, "", rtty.Mode & " " & rtty.Frequency))
+        Assert.Equal("CW 14025", If(cw Is Nothing, "", cw.Mode & " " & cw.Frequency))
+    End Sub
 End Class
