@@ -481,4 +481,14 @@ Public Class ViewJobsTests
             File.Delete(map)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TheGridSquareMultsWindowOfAHamSpiritContestShowsItsSectors()
+        ' Every Ham Spirit contest (CW, SSB or both) keeps its sector in MiscText.
+        InContest("HAMSPIRCW", Sub(nr)
+                                   Dim mults As GridSquareMults = logger.OnUi(Function() GridSquareMults.GetInstance())
+                                   logger.OnUi(Sub() mults.FormLoad())
+                                   Assert.Equal("Sectors MiscText", mults.WindowName & " " & mults.MultType)
+                               End Sub)
+    End Sub
 End Class
