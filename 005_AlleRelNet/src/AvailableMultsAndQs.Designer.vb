@@ -420,7 +420,7 @@ Partial Class AvailableMultsAndQs
         Me.MultList.TabIndex = 130
         Me.MultList.TintSortColumn = True
         Me.MultList.UnfocusedHighlightBackgroundColor = System.Drawing.Color.White
-        Me.MultList.UnfocusedHighlightForegroundColor = System.Drawing.Color.White
+        Me.MultList.UnfocusedHighlightForegroundColor = System.Drawing.Color.Black
         Me.MultList.UseCompatibleStateImageBehavior = False
         Me.MultList.UseHotItem = True
         Me.MultList.UseTranslucentHotItem = True
