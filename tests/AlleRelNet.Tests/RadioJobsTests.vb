@@ -265,4 +265,15 @@ Public Class RadioJobsTests
         Assert.Equal("RTTY 14085", If(rtty Is Nothing, "", rtty.Mode & " " & rtty.Frequency))
         Assert.Equal("CW 14025", If(cw Is Nothing, "", cw.Mode & " " & cw.Frequency))
     End Sub
+
+    <Fact>
+    Public Sub ARotorAddedWhenAllSlotsAreTakenGetsNoneAndOneAddedAfterARemoveGetsTheFreedSlot()
+        Dim mgr As New RotorFormManager
+        For i As Integer = 0 To 20
+            Assert.Equal(CShort(i), mgr.Add("Rotor" & i))
+        Next
+        Assert.Equal(-1S, mgr.Add("Rotor21"))
+        Assert.Equal(5S, mgr.Remove("Rotor5"))
+        Assert.Equal(5S, mgr.Add("Rotor22"))
+    End Sub
 End Class
