@@ -465,4 +465,23 @@ Public Class SpotNetJobsTests
             logger.OnUi(Sub() PacketManager.DeleteExactSpot("ZD5SPT", 14025))
         End Try
     End Sub
+    <Fact>
+    Public Sub AMessageWhoseFirstCharacterArrivesAloneAfterATildeIsQueuedWhole()
+        Dim manager As MultiOpManager = MultiOpMgr
+        Try
+            ' A station not added to the manager: its messages stay queued for the test to read.
+            Dim peer As MultiStation = logger.OnUi(Function()
+                                                       MultiOpMgr = New MultiOpManager
+                                                       Return MultiOpMgr.CreateStation("127.0.0.1", "PEERTLD")
+                                                   End Function)
+            logger.OnUi(Sub()
+                            peer.DataArrivalQueing("00%PEERTLD%TALK%one%~0")
+                            peer.DataArrivalQueing("0%PEERTLD%TALK%two%~")
+                        End Sub)
+            Dim queue = CType(GetType(MultiStation).GetField("receivedMessageQueueHighPriority", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(peer), Concurrent.ConcurrentQueue(Of Tuple(Of String, String)))
+            Assert.Equal({"TALK", "TALK"}, queue.Select(Function(m) m.Item1).ToArray)
+        Finally
+            MultiOpMgr = manager
+        End Try
+    End Sub
 End Class
