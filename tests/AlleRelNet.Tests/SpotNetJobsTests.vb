@@ -484,4 +484,19 @@ Public Class SpotNetJobsTests
             MultiOpMgr = manager
         End Try
     End Sub
+    <Fact>
+    Public Sub AClubNameWithAnAmpersandIsSentInWellFormedScoreXml()
+        Dim club As String = logger.OnUi(Function() Station.Club)
+        Try
+            Dim text As String = logger.OnUi(Function()
+                                                 Station.Club = "Rock & Roll <DX> Club"
+                                                 Return Score.XMLDescription()
+                                             End Function)
+            Dim start As Integer = text.IndexOf("<dynamicresults>")
+            Dim xml As XElement = XElement.Parse(text.Substring(start, text.IndexOf("</dynamicresults>") + "</dynamicresults>".Length - start))
+            Assert.Equal("Rock & Roll <DX> Club", xml.Element("club").Value)
+        Finally
+            logger.OnUi(Sub() Station.Club = club)
+        End Try
+    End Sub
 End Class
