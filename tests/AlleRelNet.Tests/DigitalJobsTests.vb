@@ -208,6 +208,33 @@ Public Class DigitalJobsTests
     End Sub
 
     <Fact>
+    Public Sub AligningAPskSignalAlreadyOnItsToneLeavesLocalSpottingOn()
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Dim spotting As Boolean = logger.OnUi(Function() IsSpotAllCallsLocally)
+        Try
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("DigitalType1", "Soundcard")
+                            EnterInCallBox("PSK31")
+                        End Sub)
+            Assert.True(logger.WaitFor(Function() PSKEngine1 IsNot Nothing AndAlso PSKEngine1.ModeSelect0.Text = "bpsk"), "the PSK modem did not come up in bpsk")
+            ' The signal on channel 0 already sits on the align tone (1500 Hz by default): nothing moves.
+            logger.OnUi(Sub()
+                            IsSpotAllCallsLocally = True
+                            PSKEngine1.MMVARI.wRxCarrier(0) = CShort(Val(GetCYRETECSetting("DigitalMMVARIAlignFreqOther", "1500")))
+                            PSKEngine1.Alignbtn_OnLButtonClick()
+                        End Sub)
+            Assert.True(logger.OnUi(Function() IsSpotAllCallsLocally), "the align button left local spotting off")
+        Finally
+            logger.OnUi(Sub()
+                            IsSpotAllCallsLocally = spotting
+                            DigitalInterface1?.Close()
+                            EnterInCallBox(mode)
+                            SaveCYRETECSetting("DigitalType1", "None")
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub JTTYTypedInTheCallBoxSetsTheDigitalModeOfJTTY()
         Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
         Try
