@@ -92,4 +92,29 @@ Public Class SpectrumJobsTests
             logger.OnUi(Sub() sw.Close())
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AStrongSignalAtTheSpectrumsLowEndIsScannedWithoutReadingPastIt()
+        Dim errors As Integer = logger.LoggedExceptions.Length
+        ' 1024 bins over 32 kHz; a strong signal (120) in bins 0 to 200 rises over four frames.
+        Dim found As CorrelatedSignal() = logger.OnUi(Function()
+                                                          Dim data As New AbstractSpectrumProcessing With {.Radio = Station.leftRadio, .SpectrumPixels = 1024, .LowScopeFrequency = 14000, .HighScopeFrequency = 14032, .ScalingFactor = 0.390625}
+                                                          ReDim data.SpectrumLevels(1023)
+                                                          For i As Integer = 0 To 200
+                                                              data.SpectrumLevels(i) = 120
+                                                          Next
+                                                          Using buffer As New SpectrumFrameBuffer(1, 4, data)
+                                                              For frame As Integer = 1 To 4
+                                                                  Dim row(1023) As UShort
+                                                                  For i As Integer = 0 To 200
+                                                                      row(i) = CUShort(30 * frame)
+                                                                  Next
+                                                                  buffer.AddRow(row, 0)
+                                                              Next
+                                                              Return buffer.FindAllSignals().Values.ToArray
+                                                          End Using
+                                                      End Function)
+        Assert.Empty(logger.LoggedExceptions.Skip(errors))
+        Assert.All(found, Sub(s) Assert.InRange(s.Frequency, 14000.0, 14032.0))
+    End Sub
 End Class
