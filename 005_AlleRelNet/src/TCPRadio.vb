@@ -44,6 +44,7 @@ Class AsyncTcpClient
             End If
 
             connectDone.Reset()
+            IsAsyncClientShuttingDown = False
 
             ' Create a TCP/IP socket.
             client = New NorveNix.CYRETECSocket(remoteEndpoint.AddressFamily, SocketType.Stream, ProtocolType.Tcp, AddressOf SharedCode.IsNetworkTracingEnabledCheck, AddressOf SharedCode.LogTcpNetworkTraceMessageIfEnabled)
@@ -51,12 +52,13 @@ Class AsyncTcpClient
             ' Connect to the remote endpoint.
             Dim asyncResult As IAsyncResult = client.BeginConnect(remoteEndpoint, New AsyncCallback(AddressOf ConnectCallback), client)
 
-            ' Wait for the connect to complete.
-            asyncResult.AsyncWaitHandle.WaitOne()
-            asyncResult.AsyncWaitHandle.Dispose()
+            ' Wait for the connect to complete or time out.
+            If asyncResult.AsyncWaitHandle.WaitOne(connectionTimeOutInSeconds * 1000) Then
+                asyncResult.AsyncWaitHandle.Dispose()
 
-            ' Wait for the connect event to complete or timeout.
-            connectDone.WaitOne(connectionTimeOutInSeconds * 1000)
+                ' Wait for the connect event to complete or timeout.
+                connectDone.WaitOne(connectionTimeOutInSeconds * 1000)
+            End If
 
             ' Success is judged by the socket state, not by the waits, so a timeout and a refused
             ' connect both end up here.
@@ -71,7 +73,7 @@ Class AsyncTcpClient
             End If
         Catch ex As Exception
             NorveNix.CYRETECTracer.[Error]("There was an error to connect to {0}. {1}", hostname, NorveNix.SharedLib.FlattenExceptionForLogging(ex))
-            ' Close returns at once if the socket never connected.
+            ' Close also releases a socket that never connected.
             Close()
             Return False
         End Try
@@ -81,6 +83,8 @@ Class AsyncTcpClient
         SyncLock syncLockObject
             If Not IsConnected Then
                 NorveNix.CYRETECTracer.Information("AsyncTcpClient.Close: Already closed.")
+                If client IsNot Nothing Then client.Close()
+                client = Nothing
                 Return
             End If
 
@@ -201,6 +205,8 @@ Class AsyncTcpClient
             End If
         Catch ex As Exception
             ' Unfortunately, there's no avoiding Exceptions here, as we can't anticipate everything as one thread shuts down its Socket while a read is occurring in the other thread.
+            NorveNix.CYRETECTracer.Warning("AsyncTcpClient.ReceiveCallback: Receiving failed with {0}.", ex)
+            If Not (CWIFMain.IsShuttingDown OrElse IsAsyncClientShuttingDown) AndAlso client Is Me.client Then Close()
         End Try
     End Sub
 
@@ -268,6 +274,8 @@ Public Class TCPRadio
     Dim IsIcom As Boolean = False
 
     Dim syncLockObject As New Object
+    Dim cmdQueueLock As New Object
+    Dim cmdQueue As Task = Task.FromResult(True)
 
     Sub New(ByRef mine As RadioInterface)
         'This sub is executed when the Radio is created.
@@ -306,28 +314,37 @@ Public Class TCPRadio
         Dim addressText As String
 
         addressText = caller.Port.TCPAddress
-        IPandPort = Split(addressText, ":")
+        Dim parts() As String = Split(addressText, ":")
 
-        If IPandPort.Count <> 2 Then Return False
-        If Not IsNumeric(IPandPort(1)) Then Return False
+        If parts.Count <> 2 Then Return False
+        If Not IsNumeric(parts(1)) Then Return False
         ' The port must be numeric and within 0 to 65535.
-        If Val(IPandPort(1)) < 0 Then Return False
-        If Val(IPandPort(1)) > 65535 Then Return False
+        If Val(parts(1)) < 0 Then Return False
+        If Val(parts(1)) > 65535 Then Return False
 
         ' MakeATCP runs on a background task, so tcpconn below still holds the state left by
         ' earlier commands. The first command after an address change returns False even if that
         ' connect later succeeds.
-        Task.Run(Sub() MakeATCP(RadioCmd))
+        SyncLock cmdQueueLock
+            cmdQueue = cmdQueue.ContinueWith(Sub(t) RunTCPCmd(parts, RadioCmd), TaskScheduler.Default)
+        End SyncLock
         If Not tcpconn Then
             Return False
-        Else
-            'Save the TCP Addres so we know if it changes.
-            OldIPandPort = IPandPort
         End If
 
         Return True
 
     End Function
+
+    Private Sub RunTCPCmd(parts() As String, cmd As Object)
+        ' Commands run one at a time in arrival order, and the address fields change only under the lock.
+        SyncLock syncLockObject
+            IPandPort = parts
+            MakeATCP(cmd)
+            'Save the TCP Addres so we know if it changes.
+            If tcpconn Then OldIPandPort = IPandPort
+        End SyncLock
+    End Sub
 
     Private Sub MakeATCP(cmd As Object)
         'This sub send the command to the device.
