@@ -54,10 +54,10 @@ Partial Friend Class StationClass
 
                     End If
 
-                    ' Integer division makes this true only on every 100th contact: 200 \ 100 *
-                    ' 100 = 200, but 201 \ 100 * 100 = 200. This keeps status updates to one per
+                    ' Integer division makes this true only on every 100th contact: (200 \ 100)
+                    ' * 100 = 200, but (201 \ 100) * 100 = 200. This keeps status updates to one per
                     ' hundred rows.
-                    If idx \ 100 * 100 = idx Then
+                    If (idx \ 100) * 100 = idx Then
                         ShowStatus("Exporting contact #" & CStr(idx), False, False, 1, False)
                     End If
                     PrintLine(FileNum, Callinfo.REG1TESTString())
@@ -317,7 +317,7 @@ Partial Friend Class StationClass
                     ' exported total.
                     If Not Callinfo.IsQTC Then
                         idx = idx + 1
-                        If idx \ 100 * 100 = idx Then
+                        If (idx \ 100) * 100 = idx Then
                             ShowStatus("Exporting contact #" & CStr(idx), False, False, 1, False)
                         End If
                         PrintLine(FileNum, Callinfo.ADIFString)
@@ -376,7 +376,7 @@ Partial Friend Class StationClass
                 Do While rdr.Read()
                     Callinfo.FromRow(rdr, True)
                     idx = idx + 1
-                    If idx \ 100 * 100 = idx Then
+                    If (idx \ 100) * 100 = idx Then
                         ShowStatus("Exporting contact #" & CStr(idx), False, False, 1, False)
                     End If
                     If IsMultiUser Then
