@@ -276,4 +276,34 @@ Public Class RadioJobsTests
         Assert.Equal(5S, mgr.Remove("Rotor5"))
         Assert.Equal(5S, mgr.Add("Rotor22"))
     End Sub
+
+    <Fact>
+    Public Sub ARadioLinkOverTcpClosedAndOpenedAgainStillHearsTheRadio()
+        ' The radio's network end, as a TCP radio or the panadapter of a networked radio.
+        Dim radioEnd As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        radioEnd.Start()
+        Dim port As Integer = CType(radioEnd.LocalEndpoint, Net.IPEndPoint).Port
+        Dim heard As New System.Collections.Concurrent.ConcurrentQueue(Of String)
+        Dim link As New AsyncTcpClient()
+        Dim first As Net.Sockets.Socket = Nothing
+        Dim second As Net.Sockets.Socket = Nothing
+        Try
+            Assert.True(link.TryConnect("127.0.0.1", port, 5, Sub(bytes, text, count) heard.Enqueue(text)))
+            first = radioEnd.AcceptSocket()
+            first.Send(System.Text.Encoding.ASCII.GetBytes("FA00014025000;"))
+            Assert.True(SpinWait.SpinUntil(Function() heard.Contains("FA00014025000;"), 5000), "the first link hears nothing")
+
+            ' The address is changed and back (or a send failed): the link is closed and opened again.
+            link.Close()
+            Assert.True(link.TryConnect("127.0.0.1", port, 5, Sub(bytes, text, count) heard.Enqueue(text)))
+            second = radioEnd.AcceptSocket()
+            second.Send(System.Text.Encoding.ASCII.GetBytes("FA00007012000;"))
+            Assert.True(SpinWait.SpinUntil(Function() heard.Contains("FA00007012000;"), 5000), "the link opened again hears nothing")
+        Finally
+            first?.Close()
+            second?.Close()
+            link.Close()
+            radioEnd.Stop()
+        End Try
+    End Sub
 End Class
