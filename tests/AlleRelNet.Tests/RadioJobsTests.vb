@@ -306,4 +306,14 @@ Public Class RadioJobsTests
             radioEnd.Stop()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AnElecraftReportingTransmitInItsStatusIsSeenTransmitting()
+        ' The status reply: frequency, blanks, RIT offset, RIT and XIT off, a blank, memory 00,
+        ' then transmit on (offset 28), mode CW and the remaining flags off.
+        Dim status As Byte() = System.Text.Encoding.ASCII.GetBytes("IF00014025000     +000000 0013000001 ;")
+        Dim radio As New RadioInterface()
+        logger.OnUi(Sub() radio.InterpretK3Response(status))
+        Assert.True(radio.RadioReportedTxState)
+    End Sub
 End Class
