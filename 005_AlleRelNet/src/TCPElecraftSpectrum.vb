@@ -22,6 +22,8 @@ Namespace AlleRel.Net
         Private OldIPandPort(2) As String
         Private tcpconn As Boolean = False
         Private syncLockObject As New Object()
+        Private cmdQueueLock As New Object()
+        Private cmdQueue As Task = Task.FromResult(True)
 
         Public Sub New(ByRef mine As RadioInterface)
             caller = mine
@@ -48,22 +50,25 @@ Namespace AlleRel.Net
         ''' </summary>
         Public Function SendCmd(aRadioCmd As String) As Boolean
             Dim btmp As String = caller.Port.TCPAddress
-            IPandPort = Split(btmp, ":")
-            If IPandPort.Count <> 2 Then
+            Dim parts() As String = Split(btmp, ":")
+            If parts.Count <> 2 Then
                 Return False
             End If
-            If Not IsNumeric(IPandPort(1)) Then
+            If Not IsNumeric(parts(1)) Then
                 Return False
             End If
-            If Val(IPandPort(1)) < 0 Then
+            If Val(parts(1)) < 0 Then
                 Return False
             End If
-            If Val(IPandPort(1)) > 65535 Then
+            If Val(parts(1)) > 65535 Then
                 Return False
             End If
             'Ncat runs on port 1 more than TELNET. This may be a bug in Ncat.
-            IPandPort(1) = CStr(CInt(IPandPort(1)) + 1)
-            Task.Run(Sub() MakeATCP(aRadioCmd))
+            parts(1) = CStr(CInt(parts(1)) + 1)
+            ' Commands run one at a time in arrival order.
+            SyncLock cmdQueueLock
+                cmdQueue = cmdQueue.ContinueWith(Sub(x) MakeATCP(parts, aRadioCmd), TaskScheduler.Default)
+            End SyncLock
             If Not tcpconn Then
                 Return False
             End If
@@ -74,9 +79,10 @@ Namespace AlleRel.Net
         ''' The lock keeps reconnects and sends in order across calls. The client is rebuilt when
         ''' there is no connection or the address changed since the last successful call.
         ''' </summary>
-        Private Sub MakeATCP(Cmd As String)
+        Private Sub MakeATCP(parts() As String, Cmd As String)
             Dim Retvalue As Boolean
             SyncLock syncLockObject
+                IPandPort = parts
                 If (Not tcpconn) OrElse ((IPandPort(0) <> OldIPandPort(0)) Or (IPandPort(1) <> OldIPandPort(1))) Then
                     tcp.Close()
                     tcp = New AsyncTcpClient
