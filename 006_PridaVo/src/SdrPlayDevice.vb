@@ -104,6 +104,7 @@ Friend Class SdrPlayDevice
         ' same SDRplay state.
         SyncLock _lock
             Dim apiOpened As Boolean = False
+            Dim deviceSelected As Boolean = False
             '' The "RSP1" prefix (which represents the original RSP1) selects an RSP1
             '' rather than the native RSP1A default. This comparison is case insensitive.
             Dim upperName As String = If(fileName, "").ToUpper()
@@ -195,10 +196,10 @@ Friend Class SdrPlayDevice
                 End If
 
                 ' The device API lock is released on every path once selection ends. Each failure
-                ' branch above unlocks before it throws, because the Catch block only closes the
-                ' API.
+                ' branch above unlocks before it throws, because the Catch block does not unlock.
                 sdrplay_api_UnlockDeviceApi()
                 _selectedDevice = devList(selectIdx)
+                deviceSelected = True
                 _dev = devList(selectIdx).dev
 
                 Log("UseLibrary: calling sdrplay_api_GetDeviceParams")
@@ -208,18 +209,6 @@ Friend Class SdrPlayDevice
                 If result <> 0 OrElse _deviceParamsPtr = IntPtr.Zero Then
                     Throw New ApplicationException("sdrplay_api_GetDeviceParams failed: " & ErrName(result))
                 End If
-
-            Catch ex As Exception
-
-                '' If we successfully opened the SDRplay API, close it again.
-                If apiOpened Then
-                    ' Close is called only if sdrplay_api_Open succeeded, so an Open failure is
-                    ' not followed by an unmatched Close.
-                    sdrplay_api_Close()
-                End If
-                Throw
-
-            End Try
 
             ''  Read the pointers out of the device params struct and read the structs themselves.
             Dim dp As SdrplayApi.SdrplayDeviceParamsT = CType(Marshal.PtrToStructure(_deviceParamsPtr, GetType(SdrplayApi.SdrplayDeviceParamsT)), SdrplayApi.SdrplayDeviceParamsT)
@@ -252,6 +241,18 @@ Friend Class SdrPlayDevice
             ' Set only after every step above has succeeded, so OpenHW reports 0 after any
             ' failure.
             _isHardwareOpen = True
+            Catch ex As Exception
+
+                If deviceSelected Then sdrplay_api_ReleaseDevice(_selectedDevice)
+                '' If we successfully opened the SDRplay API, close it again.
+                If apiOpened Then
+                    ' Close is called only if sdrplay_api_Open succeeded, so an Open failure is
+                    ' not followed by an unmatched Close.
+                    sdrplay_api_Close()
+                End If
+                Throw
+
+            End Try
 
         End SyncLock
     End Sub
