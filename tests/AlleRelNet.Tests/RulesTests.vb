@@ -135,4 +135,28 @@ Public Class RulesTests
             UserDefContest.CName = savedName
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ARussianChampionshipExchangeWithALetterForItsZoneIsReportedAsABadZone()
+        Dim rules As New CRFChamp With {.api = New ContestPlugInAPI}
+        Dim c As Object = New Contact With {.CountryPrefix = "UA", .Exchange1 = "A123"}
+        Assert.Equal("Zone number should be from 1 to 7!", rules.QsoErrorString(c))
+    End Sub
+
+    <Fact>
+    Public Sub ARussianChampionshipPortableCallKeepsTheOblastOfItsCall()
+        ' No oblast list is bundled: the user's imported list says 3A is Moscow (MA).
+        AdminDb.LookupTable.InsertInto("OBLAST", "3A", "MA")
+        Try
+            Dim rules As New CRFChamp With {.api = New ContestPlugInAPI}
+            Dim home As Object = New Contact With {.CallSign = "RA3AA", .CountryPrefix = "UA"}
+            Dim portable As Object = New Contact With {.CallSign = "RA3AA/P", .CountryPrefix = "UA"}
+            Assert.Equal("MA", rules.OblastFor(home))
+            Assert.Equal("MA", CStr(home.Sect))
+            Assert.Equal("MA", rules.OblastFor(portable))
+            Assert.Equal("MA", CStr(portable.Sect))
+        Finally
+            AdminDb.LookupTable.DeleteByTypeAndAbbreviation("OBLAST", "3A")
+        End Try
+    End Sub
 End Class
