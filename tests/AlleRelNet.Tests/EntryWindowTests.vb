@@ -197,4 +197,16 @@ Public Class EntryWindowTests
         logger.OnUi(Sub() GetType(EntryWindow).GetMethod("ShowNeededMults1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w, sql))
         Assert.Equal("CountryPrefix = 'DL' and band = 14", sql(0))
     End Sub
+
+    <Fact>
+    Public Sub TheCallsOfACheckWindowLineBeyondLine255AreFoundForYanking()
+        Dim calls As List(Of CallResult) = logger.OnUi(Function()
+                                                           Using tb As New RichTextBox
+                                                               tb.Text = String.Join(vbLf, Enumerable.Range(0, 300).Select(Function(i) "K" & i & "AA"))
+                                                               Dim state As New TextBoxYankState(tb, {New CallResult("K280AA", Byte.MaxValue)}, tb.Rtf)
+                                                               Return state.GetCallsForLine(280)
+                                                           End Using
+                                                       End Function)
+        Assert.Equal("K280AA", Assert.Single(calls).CallSign)
+    End Sub
 End Class
