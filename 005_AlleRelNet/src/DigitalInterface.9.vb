@@ -617,19 +617,14 @@ Partial Public Class DigitalInterface
             mnuDigCallStackEnableFIFOMults.Checked = False
 
             ' Stacking mode is shared, so the other window's menu is kept in step with this one.
-            If DigitalInterface2 IsNot Nothing Then
-                DigitalInterface2.mnuDigCallStackEnableFIFO.Checked = False
-                DigitalInterface2.mnuDigCallStackEnableLIFO.Checked = False
-                DigitalInterface2.mnuDigCallStackDisabled.Checked = False
-                DigitalInterface2.mnuDigCallStackEnableFIFOMults.Checked = False
-
-            End If
-            If DigitalInterface1 IsNot Nothing Then
-                DigitalInterface1.mnuDigCallStackEnableFIFO.Checked = False
-                DigitalInterface1.mnuDigCallStackEnableLIFO.Checked = False
-                DigitalInterface1.mnuDigCallStackDisabled.Checked = False
-                DigitalInterface1.mnuDigCallStackEnableFIFOMults.Checked = False
-            End If
+            For Each other As DigitalInterface In {DigitalInterface1, DigitalInterface2}
+                If other IsNot Nothing Then
+                    other.mnuDigCallStackEnableFIFO.Checked = False
+                    other.mnuDigCallStackEnableLIFO.Checked = False
+                    other.mnuDigCallStackDisabled.Checked = False
+                    other.mnuDigCallStackEnableFIFOMults.Checked = False
+                End If
+            Next
 
             ' Index codes are 0 FIFO, 1 LIFO, 2 FIFO with mults first and 3 disabled. A value
             ' outside 0 to 3 leaves every item unchecked but is still saved.
