@@ -3,7 +3,7 @@
 Namespace My
     ''' <summary>
     ''' The start: the INI in the user folder, the colours and settings, the rotor list (which
-    ''' opens the ports and listens for the logger), then the main window.
+    ''' opens the ports), then the main window, which listens for the logger once it loads.
     ''' </summary>
     Partial Friend Class MyApplication
         Protected Overrides Sub OnCreateMainForm()

@@ -80,6 +80,7 @@ Friend Class RotorForm
         SetColors(Me)
         ApplyOnTop()
         RefreshTimer.Start()
+        Rotors.Listen()
     End Sub
 
     Private Sub RotorForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing

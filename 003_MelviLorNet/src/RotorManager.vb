@@ -26,6 +26,10 @@ Friend Class RotorManager
             rotorList(i).OpenPort()
         Next
         listener = New CYRETECUdpClient(StartPort, AddressOf IsNetworkTracingEnabledCheck, AddressOf LogUdpNetworkTraceMessageIfEnabled)
+    End Sub
+
+    ''' <summary>Takes the logger's orders, those sent since the port opened first; the main window calls it once its handle exists.</summary>
+    Public Sub Listen()
         listener.BeginReceive(AddressOf HandleDatagram, Nothing)
     End Sub
 

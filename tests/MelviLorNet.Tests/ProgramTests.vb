@@ -70,7 +70,7 @@ Public Class ProgramTests
         StartProgram()
         Send("<MelviLor><rotor>Tribander</rotor><goazi>90.0</goazi><offset>0.0</offset><bidirectional>0</bidirectional><freqband>14.0</freqband></MelviLor>")
         Assert.True(HeadingReported(Function(h) h = 900))
-        Assert.Equal(90, simHeading)
+        Assert.True(SpinWait.SpinUntil(Function() simHeading = 90, 5000))
     End Sub
 
     <Fact>
