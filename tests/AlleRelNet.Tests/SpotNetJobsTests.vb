@@ -117,7 +117,7 @@ Public Class SpotNetJobsTests
         Dim spotFreq As Double = Math.Round(logger.OnUi(Function() Station.ActiveRadio.Frequency)) + 2
         Try
             ' The paint the opening scheduled (100 ms) is over before the spot comes.
-            Threading.Thread.Sleep(1000)
+            Assert.True(logger.WaitFor(Function() Not bandmap.PaintBandMapTimer.Enabled), "the opening's paint is still due")
             logger.OnUi(Sub() Packet.AddRowForImmediateProcessing("ZD6MNU", SharedCode.GMTNow(), spotFreq, "CQ", 0, "K9TST"))
             Dim label = Function() bandmap.Controls.OfType(Of Label).FirstOrDefault(Function(l) l.Visible AndAlso l.Text.StartsWith("ZD6MNU"))
             Assert.True(logger.WaitFor(Function() label() IsNot Nothing), "the spot is not on the bandmap")
