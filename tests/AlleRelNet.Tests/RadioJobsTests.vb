@@ -57,7 +57,8 @@ Public Class RadioJobsTests
         rig.BeginOutputReadLine()
         Dim manualFreq As Double = logger.OnUi(Function() Station.leftRadio.Frequency)
         Try
-            Assert.True(SpinWait.SpinUntil(Function() rigFreq = 7012000, 5000))
+            ' A program start: a loaded machine may take seconds.
+            Assert.True(SpinWait.SpinUntil(Function() rigFreq = 7012000, 30000), "the radio stand-in did not start")
             ConfigureRadio1(47, 100, "Kenwood")
             Assert.True(logger.WaitFor(Function() w.Text.StartsWith("7012.00 CW Kenwood")), "the entry window shows: " & logger.OnUi(Function() w.Text))
 
