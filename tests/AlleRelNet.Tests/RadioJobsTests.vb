@@ -135,6 +135,9 @@ Public Class RadioJobsTests
         start.EnvironmentVariables("HOME") = logger.UserRoot
         Dim rotorProgram As Process = Process.Start(start)
         Try
+            ' Mono's Process.Start returns before the new process runs the program: until then its
+            ' command line is the test runner's, and the OK would not find the rotor program.
+            Assert.True(SpinWait.SpinUntil(Function() IsRotorExeOpen(), 30000), "the rotor program is not seen running")
             logger.OnUi(Sub()
                             Dim cfg As New Configurer
                             cfg.Show(w)
