@@ -189,9 +189,9 @@ Partial Public Class DigitalInterface
             ' Clearing the type stops later AFC calls from going to Fldigi.
             InterfaceType = ""
             Fldigi1.FldigiTerminate()
-            ' Fldigi frees its XML-RPC port only when it has ended, a few seconds later; a Fldigi
-            ' started before that runs without XML-RPC.
-            fldigiProcess?.WaitForExit(10000)
+            ' Fldigi frees its XML-RPC port only when it has ended, a few seconds later (more than
+            ' ten on a busy machine); a Fldigi started before that runs without XML-RPC.
+            fldigiProcess?.WaitForExit(30000)
             FldigiLoaded = False
             Fldigi1 = Nothing
         End If
