@@ -55,11 +55,12 @@ Public Class clsFldigiXMLRPC
     ''' The version, asked again while the Fldigi started as fldigiProcess runs and does not answer
     ''' yet. A Fldigi with no fldigi_def.xml in its config folder (the folder it is started in)
     ''' shows its setup wizard first and serves XML-RPC after it, so it is asked until it answers;
-    ''' one with its config answers within seconds, so it is asked for 30 seconds at most.
+    ''' one with its config answers within seconds (over twenty on a busy machine), so it is asked
+    ''' for 60 seconds at most.
     ''' </summary>
     Public Function sGetVersionOnceUp(ByVal fldigiProcess As Process) As String
         Dim firstStart As Boolean = fldigiProcess IsNot Nothing AndAlso Not IO.File.Exists(IO.Path.Combine(fldigiProcess.StartInfo.WorkingDirectory, "fldigi_def.xml"))
-        Dim giveUp As Date = Now.AddSeconds(30)
+        Dim giveUp As Date = Now.AddSeconds(60)
         Do
             Try
                 Return sGetVersion()
