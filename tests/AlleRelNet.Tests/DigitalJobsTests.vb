@@ -81,7 +81,8 @@ Public Class DigitalJobsTests
                             logger.MenuItem("mnu_WindowCWReader").PerformClick()
                         End Sub)
             reader = logger.OnUi(Function() CType(CWReader1, DigitalMultiRXWindow))
-            Assert.True(logger.WaitFor(Function() reader.MSComm1.IsOpen), "the CW reader did not open its TNC port")
+            ' The reader starts its engine five seconds after its window shows (its LoadTimer): up to 30 s.
+            Assert.True(Threading.SpinWait.SpinUntil(Function() logger.WaitFor(Function() reader.MSComm1.IsOpen), 30000), "the CW reader did not open its TNC port")
             File.WriteAllText(tncEnd, "CQ CQ DE K9CWR K9CWR K" & vbCrLf)
             Assert.True(logger.WaitFor(Function() reader.rtfRX0.Text.Contains("CQ CQ DE K9CWR K9CWR K")), "the CW reader shows: " & logger.OnUi(Function() reader.rtfRX0.Text))
         Finally
