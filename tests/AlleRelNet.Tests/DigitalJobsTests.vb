@@ -20,7 +20,7 @@ Public Class DigitalJobsTests
         tncEnd = Path.Combine(Path.GetTempPath(), comName & "-tnc-" & Guid.NewGuid().ToString("N"))
         Dim socat As Process = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & comName & " pty,raw,echo=0,link=" & tncEnd) With {.UseShellExecute = False})
         Dim linked As String = tncEnd
-        Assert.True(Threading.SpinWait.SpinUntil(Function() File.Exists(comName) AndAlso File.Exists(linked), 5000), "socat made no pty pair")
+        Assert.True(Threading.SpinWait.SpinUntil(Function() File.Exists(comName) AndAlso File.Exists(linked), 30000), "socat made no pty pair")
         Return socat
     End Function
 
