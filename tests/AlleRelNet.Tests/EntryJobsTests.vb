@@ -144,10 +144,16 @@ Public Class EntryJobsTests
         Dim wasRun As Boolean = logger.OnUi(Function() runBox.Checked)
         Dim wasRepeat As Boolean = IsCQRepeat
         Try
-            logger.OnUi(Sub() Ctl(Of RadioButton)("btnRun").PerformClick())
-            Assert.True(logger.OnUi(Function() runBox.Checked))
-            logger.OnUi(Sub() Ctl(Of RadioButton)("btnSP").PerformClick())
-            Assert.False(logger.OnUi(Function() runBox.Checked), "run")
+            ' Each click is looked at in the same turn of the window's thread: the radio poll (each
+            ' second) puts the window back to running on the CQ frequency the run click marked.
+            Assert.True(logger.OnUi(Function()
+                                        Ctl(Of RadioButton)("btnRun").PerformClick()
+                                        Return runBox.Checked
+                                    End Function))
+            Assert.False(logger.OnUi(Function()
+                                         Ctl(Of RadioButton)("btnSP").PerformClick()
+                                         Return runBox.Checked
+                                     End Function), "run")
 
             ' Alt+R turns CQ repeat on; dueling CQs then turns it off again.
             If IsCQRepeat Then Key(Keys.R Or Keys.Alt)
