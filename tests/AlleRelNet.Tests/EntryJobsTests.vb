@@ -8,12 +8,30 @@ Imports System.Windows.Forms
 ''' </summary>
 <Collection("Logger")>
 Public Class EntryJobsTests
+    Implements IDisposable
     Private ReadOnly logger As StartedLogger
     Private ReadOnly w As EntryWindow
+    ''' <summary>The frequencies of the bandmap's CQ marks before the test.</summary>
+    Private ReadOnly cqMarksBefore As List(Of Double)
 
     Public Sub New(logger As StartedLogger)
         Me.logger = logger
         w = logger.Window
+        cqMarksBefore = logger.OnUi(Function() PacketManager.AllSpots().Where(Function(ps) ps.IsCQ()).Select(Function(ps) ps.Freq).ToList)
+    End Sub
+
+    ''' <summary>
+    ''' The CQ marks the test made (a run click or a CQ marks the radio's frequency) are taken off,
+    ''' and the window takes the mode the radio poll gives it: on a mark the poll (each second) keeps
+    ''' it running, which the search-and-pounce tests that come later, in any class, do not expect.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        logger.OnUi(Sub()
+                        For Each ps In PacketManager.AllSpots().Where(Function(s) s.IsCQ() AndAlso Not cqMarksBefore.Contains(s.Freq)).ToList
+                            PacketManager.DeleteSpot(ps.CallSign, ps.Freq)
+                        Next
+                        w.SetRunBox()
+                    End Sub)
     End Sub
 
     Private Function Ctl(Of T As Control)(ByVal name As String) As T
