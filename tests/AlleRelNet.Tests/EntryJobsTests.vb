@@ -42,6 +42,17 @@ Public Class EntryJobsTests
         logger.OnUi(Sub() w.EntryWindow_KeyDown(w, New KeyEventArgs(k)))
     End Sub
 
+    ''' <summary>
+    ''' Presses the key and tells whether a message plays, in the same turn of the window's thread:
+    ''' on a loaded machine a short message can be over before the test's thread runs again.
+    ''' </summary>
+    Private Function KeyPlays(ByVal k As Keys) As Boolean
+        Return logger.OnUi(Function()
+                               w.EntryWindow_KeyDown(w, New KeyEventArgs(k))
+                               Return NAudioPlayer.IsNAudioPlaying
+                           End Function)
+    End Function
+
     Private Sub LogCall(ByVal aCall As String)
         logger.OnUi(Sub() w.CallSign.Text = aCall)
         Key(Keys.Return)
@@ -121,8 +132,7 @@ Public Class EntryJobsTests
         AddHandler Station.AudioPlayerMessageArrived, h
         Try
             Assert.Equal("USB", logger.OnUi(Function() ModeClass.ContactMode(1)))
-            Key(Keys.F1)
-            Assert.True(NAudioPlayer.IsNAudioPlaying, "nothing plays")
+            Assert.True(KeyPlays(Keys.F1), "nothing plays")
             Assert.NotEmpty(labels)
         Finally
             RemoveHandler Station.AudioPlayerMessageArrived, h
@@ -147,8 +157,7 @@ Public Class EntryJobsTests
             Using reader As New NAudio.Wave.WaveFileReader(wav)
                 Assert.True(reader.TotalTime.TotalMilliseconds >= 300, "recorded " & reader.TotalTime.ToString)
             End Using
-            Key(Keys.F3)
-            Assert.True(NAudioPlayer.IsNAudioPlaying, "the recorded message does not play")
+            Assert.True(KeyPlays(Keys.F3), "the recorded message does not play")
         Finally
             Key(Keys.Escape)
             logger.WaitFor(Function() Not IsSending AndAlso Not NAudioPlayer.IsNAudioPlaying)
