@@ -356,9 +356,11 @@ Partial Public Class EntryWindow
 
     Private Sub CheckForNewVersion()
         If My.Computer.Network.IsAvailable Then
-            Task.Run(Sub()
-                         NewVersionNag()
-                     End Sub)
+            ' Started once Load has returned: while Load runs, InvokeRequired reads False on other
+            ' threads under Mono, and the nag's message would be written from the pool thread.
+            BeginInvoke(Sub() Task.Run(Sub()
+                                           NewVersionNag()
+                                       End Sub))
         End If
     End Sub
     Private Sub NewVersionNag()
