@@ -141,6 +141,8 @@ Public Class ViewJobsTests
                                   DXLogDb.ExecuteNonQuery("Update DXLog set Points = 0 where ContestNR = " & nr)
                                   logger.OnUi(Sub() logger.MenuItem("mnu_ToolsRescoreContest").PerformClick())
                                   Assert.True(logger.WaitFor(Function() CLng(Scalar("Select sum(Points) from DXLog where ContestNR = @NR", nr)) = 10))
+                                  ' The rescore ends before the contest is left (one asked for while another runs is refused).
+                                  logger.OnUi(Sub() WaitForRescore())
                               End Sub)
     End Sub
 
@@ -418,6 +420,7 @@ Public Class ViewJobsTests
                                       Assert.EndsWith("Score : 0", logger.OnUi(Function() summary.SummaryText.Text.Trim))
                                       logger.OnUi(Sub() logger.MenuItem("mnu_ToolsRescoreContest").PerformClick())
                                       Assert.True(logger.WaitFor(Function() summary.SummaryText.Text.Trim.EndsWith("Score : 12")), logger.OnUi(Function() summary.SummaryText.Text))
+                                      logger.OnUi(Sub() WaitForRescore())
                                   Finally
                                       logger.OnUi(Sub() summary.Close())
                                   End Try
