@@ -77,7 +77,9 @@ Public Class ProgramTests
     Public Sub StopHaltsTheTurn()
         StartProgram()
         Send("<MelviLor><rotor>*</rotor><goazi>180.0</goazi><offset>0.0</offset><bidirectional>0</bidirectional><freqband>14.0</freqband></MelviLor>")
-        Assert.True(HeadingReported(Function(h) h >= 300))
+        ' The controller rounds its reply (+0030 from 29.5 degrees), the stand-in's heading line
+        ' cuts the tenths off: once 31 is reported, the stand-in is past 30.
+        Assert.True(HeadingReported(Function(h) h >= 310))
         Send("<MelviLor><stop><rotor>Tribander</rotor><freqband>14.0</freqband></stop></MelviLor>")
         Thread.Sleep(1000)
         Dim stoppedAt As Integer = simHeading
