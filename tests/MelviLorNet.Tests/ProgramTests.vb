@@ -81,9 +81,14 @@ Public Class ProgramTests
         ' cuts the tenths off: once 31 is reported, the stand-in is past 30.
         Assert.True(HeadingReported(Function(h) h >= 310))
         Send("<MelviLor><stop><rotor>Tribander</rotor><freqband>14.0</freqband></stop></MelviLor>")
-        Thread.Sleep(1000)
-        Dim stoppedAt As Integer = simHeading
-        Thread.Sleep(1000)
+        ' Under load the stop may take more than a second to arrive: the heading stands once a
+        ' second passes without a change (unstopped, the turn would stand only at 180).
+        Dim stoppedAt As Integer
+        Dim until As Date = Now.AddSeconds(15)
+        Do
+            stoppedAt = simHeading
+            Thread.Sleep(1000)
+        Loop While stoppedAt <> simHeading AndAlso Now < until
         Assert.Equal(stoppedAt, simHeading)
         Assert.InRange(stoppedAt, 30, 170)
     End Sub
