@@ -144,7 +144,10 @@ Public Class ProgramTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each p As Process In {program, sim}
-            If p IsNot Nothing AndAlso Not p.HasExited Then p.Kill()
+            If p IsNot Nothing AndAlso Not p.HasExited Then
+                p.Kill()
+                p.WaitForExit()
+            End If
         Next
         headings.Close()
     End Sub
