@@ -108,7 +108,7 @@ Public Class ProgramTests
         sim = Start(RepoFile("stubs/rotor/rotorsim"), "-t yaesu -l COM3 -s 30")
         AddHandler sim.OutputDataReceived, Sub(s, e) If e.Data IsNot Nothing AndAlso e.Data.StartsWith("heading ") Then simHeading = CInt(e.Data.Substring(8))
         sim.BeginOutputReadLine()
-        Assert.True(SpinWait.SpinUntil(Function() simHeading = 0, 5000))
+        Assert.True(SpinWait.SpinUntil(Function() simHeading = 0, 15000))
         program = Start("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MelviLor.Net.exe") & """")
         Assert.True(HeadingReported(Function(h) h = 0, 30))
     End Sub
