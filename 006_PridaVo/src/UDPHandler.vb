@@ -9,6 +9,11 @@ Imports System.Xml
 Public Class UDPHandler
 
     Private ReceivingUdpClient As UdpClient = Nothing
+    ''' <summary>
+    ''' Held by Close and round the handler's receive calls: a close while a message is handled
+    ''' never meets a half-closed or vanished client.
+    ''' </summary>
+    Private ReadOnly ClientLock As New Object
     Private ReuseOption As Integer = 4
     Public ReceivePort As Integer = 13065                         ' The ports to be used to receive incoming UDP Messages
 
@@ -50,15 +55,17 @@ Public Class UDPHandler
         Dim ZoomOut As Boolean = False
 
 
-        If ReceivingUdpClient Is Nothing OrElse ReceivingUdpClient.Client Is Nothing Then Exit Sub
-        Try
-            Data = ReceivingUdpClient.EndReceive(state, Source)
-        Catch ex As ObjectDisposedException
-            Exit Sub
-        Catch ex As SocketException When ex.SocketErrorCode = SocketError.Interrupted
-            ' Mono's form of the same close: a pending receive ends "interrupted".
-            Exit Sub
-        End Try
+        SyncLock ClientLock
+            If ReceivingUdpClient Is Nothing OrElse ReceivingUdpClient.Client Is Nothing Then Exit Sub
+            Try
+                Data = ReceivingUdpClient.EndReceive(state, Source)
+            Catch ex As ObjectDisposedException
+                Exit Sub
+            Catch ex As SocketException When ex.SocketErrorCode = SocketError.Interrupted
+                ' Mono's form of the same close: a pending receive ends "interrupted".
+                Exit Sub
+            End Try
+        End SyncLock
 
         Using r As XmlReader = XmlReader.Create(New StringReader(Encoding.ASCII.GetString(Data)), New XmlReaderSettings With {.CheckCharacters = False})
 
@@ -115,21 +122,26 @@ Public Class UDPHandler
             Catch ex As Exception
                 HandleError(ex, "", "", "")
             Finally
-                ReceivingUdpClient.BeginReceive(AddressOf HandleUDPMessage, ReceivingUdpClient)
+                ' Closed while this message was handled: nothing more to receive.
+                SyncLock ClientLock
+                    If ReceivingUdpClient IsNot Nothing Then ReceivingUdpClient.BeginReceive(AddressOf HandleUDPMessage, ReceivingUdpClient)
+                End SyncLock
             End Try
         End Using
     End Sub
 
     Public Sub Close()
         Try
-            If ReceivingUdpClient Is Nothing Then
-                Exit Sub
-            End If
-            With ReceivingUdpClient
-                .Close()
-                .Dispose()
-            End With
-            ReceivingUdpClient = Nothing
+            SyncLock ClientLock
+                If ReceivingUdpClient Is Nothing Then
+                    Exit Sub
+                End If
+                With ReceivingUdpClient
+                    .Close()
+                    .Dispose()
+                End With
+                ReceivingUdpClient = Nothing
+            End SyncLock
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try
