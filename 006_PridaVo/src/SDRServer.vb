@@ -129,12 +129,14 @@ Friend Class SDRServer
 
     ''' <summary>
     ''' Raised on the device's thread. Real carries Q and Imaginary carries I; the buffer holds I + jQ.
-    ''' A retune starts the buffer again, so one frame never mixes two LO frequencies.
+    ''' A retune starts the buffer again, so one frame never mixes two LO frequencies. Samples
+    ''' before the device reports itself started are dropped: a native device streams before it
+    ''' sets the LO that GetHWLO gives.
     ''' </summary>
     Private Sub anExtIO_SamplesAvailable(sender As Object, ByRef data() As Complex, len As Integer, RadioNr As Integer) Handles anExtIO.SamplesAvailable
         TotalBuffersReceived += 1
         Try
-            If Owner.Length = 0 OrElse FrequencyBins < 2 OrElse DisplayBins < 1 Then Exit Sub
+            If Owner.Length = 0 OrElse FrequencyBins < 2 OrElse DisplayBins < 1 OrElse Not anExtIO.IsHardwareStarted Then Exit Sub
             If SampleBuffer.Length <> FrequencyBins OrElse BufferLO <> anExtIO.GetHWLO Then
                 ReDim SampleBuffer(FrequencyBins - 1)
                 BufferCount = 0
