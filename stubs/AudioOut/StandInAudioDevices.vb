@@ -92,13 +92,16 @@ Namespace AudioOut
             worker.Start()
         End Sub
 
-        ''' <summary>100 ms of silence every 100 ms.</summary>
+        ''' <summary>Every 100 ms, the silence of the time gone by since the last, as a sound card gives it.</summary>
         Private Sub Produce()
-            Dim size As Integer = WaveFormat.AverageBytesPerSecond \ 10
-            size -= size Mod WaveFormat.BlockAlign
+            Dim started As Date = Date.UtcNow
+            Dim bytesDone As Long = 0
             Do While Not isStopping
                 Thread.Sleep(100)
-                RaiseEvent DataAvailable(Me, New WaveInEventArgs(New Byte(size - 1) {}, size))
+                Dim size As Integer = CInt((Date.UtcNow - started).TotalSeconds * WaveFormat.AverageBytesPerSecond - bytesDone)
+                size -= size Mod WaveFormat.BlockAlign
+                bytesDone += size
+                If size > 0 Then RaiseEvent DataAvailable(Me, New WaveInEventArgs(New Byte(size - 1) {}, size))
             Loop
             RaiseEvent RecordingStopped(Me, New StoppedEventArgs(Nothing))
         End Sub
