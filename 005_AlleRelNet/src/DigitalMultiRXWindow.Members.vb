@@ -315,7 +315,7 @@ Partial Public Class DigitalMultiRXWindow
             Fldigi1.nReleaseRigControl()
             SaveCYRETECSetting("FldigiLastUsedMode" & Trim(MyRXid), Fldigi1.sGetModemName)
             Fldigi1.FldigiTerminate()
-            fldigiProcess?.WaitForExit(10000)
+            fldigiProcess?.WaitForExit(30000)
         Catch ex As Exception
             HandleError(ex)
         End Try
