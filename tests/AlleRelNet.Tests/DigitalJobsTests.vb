@@ -82,7 +82,7 @@ Public Class DigitalJobsTests
                         End Sub)
             reader = logger.OnUi(Function() CType(CWReader1, DigitalMultiRXWindow))
             ' The reader starts its engine five seconds after its window shows (its LoadTimer): up to 30 s.
-            Assert.True(Threading.SpinWait.SpinUntil(Function() logger.WaitFor(Function() reader.MSComm1.IsOpen), 30000), "the CW reader did not open its TNC port")
+            Assert.True(logger.WaitFor(Function() reader.MSComm1.IsOpen, 30), "the CW reader did not open its TNC port")
             File.WriteAllText(tncEnd, "CQ CQ DE K9CWR K9CWR K" & vbCrLf)
             Assert.True(logger.WaitFor(Function() reader.rtfRX0.Text.Contains("CQ CQ DE K9CWR K9CWR K")), "the CW reader shows: " & logger.OnUi(Function() reader.rtfRX0.Text))
         Finally

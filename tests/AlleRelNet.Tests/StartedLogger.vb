@@ -91,10 +91,10 @@ Public NotInheritable Class StartedLogger
 
     ''' <summary>
     ''' Asks the window's thread until the condition holds (the program hands work on through
-    ''' timers and background threads); False after ten seconds.
+    ''' timers and background threads); False after the seconds given, ten unless told.
     ''' </summary>
-    Public Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
-        Dim until As Date = Date.UtcNow.AddSeconds(10)
+    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
+        Dim until As Date = Date.UtcNow.AddSeconds(seconds)
         Do
             If OnUi(condition) Then Return True
             Thread.Sleep(100)
