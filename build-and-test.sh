@@ -15,12 +15,16 @@ runner="$packages/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe"
 export MONO_IOMAP=all
 # the radio tests open a pseudo-terminal as a serial port, which Mono does only with the modem-line shim
 export LD_PRELOAD="$PWD/stubs/rotor/libptyshim.so"
-run=(mono)
+# a mono that crashes or hangs fails the run instead of stalling it: no-gdb-backtrace skips Mono's crash dumper, which
+# can hang after a native abort, and each test assembly (the longest ~6 min) is killed after 15 min with the programs
+# its tests started; stdin is not the terminal, or mono in timeout's process group stops at its first colour
+export MONO_DEBUG=no-gdb-backtrace
+run=(timeout -k 30 900 mono)
 # -noreset: Xvfb resets when its last client (a program a test started) leaves, and refuses connections meanwhile
-if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then run=(xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono); fi
+if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then run=(xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" "${run[@]}"); fi
 status=0
 for project in $(dotnet sln AlleRel.sln list | tr '\\' / | grep '^tests/.*\.Tests\.[a-z]*proj$'); do
   name=$(basename "${project%.*}")
-  "${run[@]}" "$runner" "$(dirname "$project")/bin/Debug/net48/$name.dll" -nologo -noshadow || status=1
+  "${run[@]}" "$runner" "$(dirname "$project")/bin/Debug/net48/$name.dll" -nologo -noshadow </dev/null || status=1
 done
 exit $status
