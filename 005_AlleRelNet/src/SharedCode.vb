@@ -60,6 +60,13 @@ Partial Module SharedCode
     Private Sub ShowErrorMessageWindow(ByVal txt As String)
         ' No window is shown while the program closes or when there is no desktop to show it on.
         If CWIFMain.IsShuttingDown OrElse Not Environment.UserInteractive Then Return
+        ' Under Mono a worker thread's error (a port reader's, the rescore's) is shown on the main
+        ' window's thread, as libgdiplus is not safe for windows drawn on two threads at once.
+        Dim main As EntryWindow = AlleRelCommon.MainEntryWindow
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso main IsNot Nothing AndAlso main.IsHandleCreated AndAlso main.InvokeRequired Then
+            main.BeginInvoke(Sub() ShowErrorMessageWindow(txt))
+            Return
+        End If
         Try
             Using msgw As New MessageWindow
                 msgw.Text = "A runtime error occurred. Use Copy to Clipboard and paste the text into an email to the support team."
