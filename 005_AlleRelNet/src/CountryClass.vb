@@ -14,6 +14,9 @@ Public Class CountryClass
     Public Property Latitude As Double
     Public Property Longitude As Double
     Public Property GMTCorrection As Double
+    ''' <summary>The zone was given for the call or its prefix, not only for the whole country.</summary>
+    Public Property IsSpecificCQZone As Boolean
+    Public Property IsSpecificIARUZone As Boolean
 
     Private Sub Clear()
         CountryPrefix = ""
@@ -24,6 +27,8 @@ Public Class CountryClass
         Latitude = 0
         Longitude = 0
         GMTCorrection = 0
+        IsSpecificCQZone = False
+        IsSpecificIARUZone = False
     End Sub
 
     ''' <summary>
@@ -66,16 +71,18 @@ Public Class CountryClass
         Latitude = cty.Latitude
         Longitude = cty.Longitude
         GMTCorrection = cty.GMTCorrection
-        If found.CqZone > 0 Then CQZone = found.CqZone
-        If found.IaruZone > 0 Then IARUZone = found.IaruZone
+        IsSpecificCQZone = found.CqZone > 0
+        IsSpecificIARUZone = found.IaruZone > 0
+        If IsSpecificCQZone Then CQZone = found.CqZone
+        If IsSpecificIARUZone Then IARUZone = found.IaruZone
 
         Dim zones As Dictionary(Of String, AdminDatabase.DbCtyPrefix) = Nothing
         If AdminDb.TryGetMasterPrefixToPrefixDictionary(found.MasterPrefix, zones) Then
             For n As Integer = theCall.Length To 1 Step -1
                 Dim z As AdminDatabase.DbCtyPrefix = Nothing
                 If zones.TryGetValue(Left(theCall, n), z) Then
-                    If z.CqZone.HasValue Then CQZone = z.CqZone.Value
-                    If z.IaruZone.HasValue Then IARUZone = z.IaruZone.Value
+                    If z.CqZone.HasValue Then CQZone = z.CqZone.Value : IsSpecificCQZone = True
+                    If z.IaruZone.HasValue Then IARUZone = z.IaruZone.Value : IsSpecificIARUZone = True
                     Exit For
                 End If
             Next
