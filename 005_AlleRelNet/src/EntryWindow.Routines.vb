@@ -1220,6 +1220,15 @@ Partial Public Class EntryWindow
     End Sub
 
     ''' <summary>
+    ''' A disposed window lets go of the shared CW port its constructor took, so neither a closed
+    ''' second window nor one only made to be read (the translation tool's, never loaded, with no
+    ''' radio) still answers the port's stops.
+    ''' </summary>
+    Private Sub EntryWindow_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        CWIFInt = Nothing
+    End Sub
+
+    ''' <summary>
     ''' The exchange boxes of the contest (its EntryWindowInfo, in that order) are shown side by
     ''' side in the exchange frame, as wide as the contest asks, under the frame's caption: the
     ''' contest's words, each over its box (AdjustedFrameText); the other boxes and the exchange
