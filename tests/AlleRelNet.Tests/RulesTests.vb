@@ -8,6 +8,11 @@ Imports System.Threading
 ''' </summary>
 <Collection("Logger")>
 Public Class RulesTests
+    Private ReadOnly logger As StartedLogger
+
+    Public Sub New(logger As StartedLogger)
+        Me.logger = logger
+    End Sub
 
     <Fact>
     Public Sub BandsIncludeTheirEdgesAndNothingBeside()
@@ -110,6 +115,12 @@ Public Class RulesTests
     End Sub
 
     <Fact>
+    Public Sub AUsCallInAHamSpiritContestTakesTheItuZoneOfItsCallArea()
+        ' The country file gives the United States ITU zone 8; a W6 call is in zone 6.
+        Assert.Equal(6S, New CHamSpirit().ConvertZone(New Contact With {.CallSign = "W6ABC"}))
+    End Sub
+
+    <Fact>
     Public Sub AContestWithoutMultipliersScoresItsPoints()
         ' Outside RUSYLOM this class runs contests with no multiplier: the score is the point total.
         Assert.NotEqual("RUSYLOM", Station.CurrentContest.Name)
@@ -126,7 +137,8 @@ Public Class RulesTests
         UserDefContest.CName = "MYSERIAL"
         Try
             Dim c As Object = New Contact
-            Dim box As Object = New TextBox With {.Text = "15"}
+            ' A control is made on the window's thread, as the program makes its boxes.
+            Dim box As Object = logger.OnUi(Function() New TextBox With {.Text = "15"})
             Call New CUserChoice().Exchange1Changed(c, box)
             Assert.Equal(15, CInt(c.NR))
             Assert.NotEqual("15", c.Sect)
