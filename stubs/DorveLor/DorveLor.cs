@@ -1,6 +1,6 @@
 // Stand-in for the interop assembly of the outside wave record/play ActiveX control (namespace
 // DorveLor, made by the type library importer): its dispatch interface and its events interface,
-// with the members the AxHost wrapper in 001_AxDorveLor calls. There is no COM here, so nothing
+// with the members the AxHost wrapper in AxDorveLor calls. There is no COM here, so nothing
 // implements _DN1MMV12Wave; the wrapper builds against it.
 using System.Runtime.InteropServices;
 

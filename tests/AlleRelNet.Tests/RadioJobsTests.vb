@@ -131,7 +131,7 @@ Public Class RadioJobsTests
     <Fact>
     Public Sub RotorBoxesTickedInTheConfigurerAreReadBackAtTheNextStart()
         ' The rotor program runs (its settings in the test's user folder), so the OK that starts it finds it running.
-        Dim start As New ProcessStartInfo(RepoFile("003_MelviLorNet/src/bin/Debug/net48/MelviLor.Net.exe")) With {.UseShellExecute = False}
+        Dim start As New ProcessStartInfo(RepoFile("MelviLorNet/src/bin/Debug/net48/MelviLor.Net.exe")) With {.UseShellExecute = False}
         start.EnvironmentVariables("HOME") = logger.UserRoot
         Dim rotorProgram As Process = Process.Start(start)
         Try
