@@ -323,8 +323,8 @@ Partial Module AlleRelCommon
             ' and "b.mc" becomes "<operator>\b.mc".
             If AssociatedFkFilename.Contains("\") Then
                 Dim i As Integer = AssociatedFkFilename.LastIndexOf("\")
-                filePath = CStr(Left$(AssociatedFkFilename, i)) + "\" + CurrentOperator + "\" +
-                    CStr(Right$(AssociatedFkFilename, AssociatedFkFilename.Length - i - 1))
+                filePath = Left$(AssociatedFkFilename, i) + "\" + CurrentOperator + "\" +
+                    Right$(AssociatedFkFilename, AssociatedFkFilename.Length - i - 1)
             Else
                 filePath = CurrentOperator + "\" + AssociatedFkFilename
             End If
@@ -353,9 +353,9 @@ Partial Module AlleRelCommon
             If AssociatedFkFilename.Contains("\") Then
                 Dim i As Integer = AssociatedFkFilename.LastIndexOf("\")
                 If CurrentOperator = Station.MyCall OrElse Not IsPerOperatorFKeyMessages Then
-                    Return CStr(Left$(AssociatedFkFilename, i))
+                    Return Left$(AssociatedFkFilename, i)
                 Else
-                    Return CStr(Left$(AssociatedFkFilename, i)) + "\" + CurrentOperator
+                    Return Left$(AssociatedFkFilename, i) + "\" + CurrentOperator
                 End If
             End If
             ' With no folder in the name and no mapping, "" stands for the macro root itself.

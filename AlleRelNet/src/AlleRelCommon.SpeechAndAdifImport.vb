@@ -107,7 +107,7 @@ Partial Module AlleRelCommon
                 With proc
                     .StandardInput.WriteLine(aStr)
                     ' PriorityClass can only be set on a started process.
-                    .PriorityClass = CType(ProcessPriorityClass.High, ProcessPriorityClass)
+                    .PriorityClass = ProcessPriorityClass.High
 
                     Try
                         ' Reading the output is retried when the file is still in use: 5 attempts,

@@ -126,7 +126,7 @@ Partial Public Class ControlLabels
     End Function
 
     Private Shared Function CsvField(ByVal value As Object) As String
-        Dim s As String = CStr(NullsOk(value))
+        Dim s As String = NullsOk(value)
         If s.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then s = """" & s.Replace("""", """""") & """"
         Return s
     End Function
