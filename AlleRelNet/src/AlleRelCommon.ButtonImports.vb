@@ -527,8 +527,7 @@ Partial Module AlleRelCommon
     ''' Returns true if Radio 1 or Radio 2 are interface radios.
     ''' </summary>
     Public Function IsDigital() As Boolean
-        Dim rc As Boolean = DigitalInterface1 IsNot Nothing Or DigitalInterface2 IsNot Nothing
-        Return rc
+        Return DigitalInterface1 IsNot Nothing Or DigitalInterface2 IsNot Nothing
     End Function
 
     ''' <summary>

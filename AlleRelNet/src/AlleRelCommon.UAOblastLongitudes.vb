@@ -226,13 +226,11 @@ Partial Module AlleRelCommon
     End Function
 
     Private Function LatitudeOfUAOblast(ByVal CallSign As String) As Double
-        Dim Latitude = LatitudeForUAOblast(UAOblastFromCallsign(CallSign))
-        Return Latitude
+        Return LatitudeForUAOblast(UAOblastFromCallsign(CallSign))
     End Function
 
     Private Function LongitudeOfUAOblast(ByVal CallSign As String) As Double
-        Dim Longitude = LongitudeForUAOblast(UAOblastFromCallsign(CallSign))
-        Return Longitude
+        Return LongitudeForUAOblast(UAOblastFromCallsign(CallSign))
     End Function
 
     ''' <summary>

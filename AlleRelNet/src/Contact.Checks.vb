@@ -371,8 +371,7 @@ Namespace AlleRel.Net
         Public Function IsValidQ()
             ' Uses And, not AndAlso, so IsDupe always runs and always rewrites ContactType, even
             ' when the contact is not workable.
-            Dim retVal = Station.CurrentContest.IsWorkable(Me) And Not IsDupe()
-            Return retVal
+            Return Station.CurrentContest.IsWorkable(Me) And Not IsDupe()
         End Function
 
         Public Function WPXCallArea() As String
