@@ -432,7 +432,7 @@ Partial Module AlleRelCommon
 
     End Sub
 
-    Private ahi As Long
+    Private lastSleepTime As Long
     Public Sub ReleaseControl(Optional ByRef Mode As String = "NotCW", Optional ByRef UsingWinkey As Boolean = False)
         If Not IsSending Then Return
         ' Yielding is skipped unless sending is under way on a single processor. It is also
@@ -441,13 +441,13 @@ Partial Module AlleRelCommon
 
         If UsingWinkey AndAlso Left(Mode, 2) = "CW" Then Exit Sub
 
-        Dim ahi2 As Long = TimeGetTime
-        ' ahi is shared between calls and starts at 0, so the first call sleeps. After that,
+        Dim timeNow As Long = TimeGetTime
+        ' lastSleepTime is shared between calls and starts at 0, so the first call sleeps. After that,
         ' sSleep(1) runs only when more than 10 TimeGetTime units have passed since the last
         ' sleep.
-        If ahi2 - ahi > 10 Then
+        If timeNow - lastSleepTime > 10 Then
             sSleep(1)
-            ahi = ahi2
+            lastSleepTime = timeNow
         End If
 
     End Sub

@@ -635,11 +635,11 @@ Partial Module AlleRelCommon
     Public Sub RemoveInvalidExchChars(ByRef InputStr As String, ByVal IncludeSlash As Boolean, ByVal ToUpperCase As Boolean, ByVal IsName As Boolean, ByVal FieldString As String)
         Dim intStrChar As Integer
         Dim strChar As Integer
-        Dim Char48 As Integer = 48
+        Dim lowestKeptChar As Integer = 48
         Dim strOutStr As String = ""
         Dim strWorkingStr As String = InputStr
         If ToUpperCase Then strWorkingStr = strWorkingStr.ToUpper
-        If IncludeSlash Then Char48 = 47
+        If IncludeSlash Then lowestKeptChar = 47
 
         ' Keeps digits, A-Z and a-z, plus "/" when IncludeSlash. In name fields "-" is kept and
         ' other characters are dropped silently. Otherwise each dropped character is reported by
@@ -647,7 +647,7 @@ Partial Module AlleRelCommon
         For intStrChar = 1 To Len(strWorkingStr)
             strChar = Asc(Mid$(strWorkingStr, intStrChar, 1))
 
-            If (strChar < (Char48) Or strChar > 57 And strChar < 65) Or (strChar > 90 And strChar < 97 Or strChar > 122) Then
+            If (strChar < (lowestKeptChar) Or strChar > 57 And strChar < 65) Or (strChar > 90 And strChar < 97 Or strChar > 122) Then
                 If IsName Then
                     If strChar = 45 Then
                         strOutStr = strOutStr & Chr(strChar)

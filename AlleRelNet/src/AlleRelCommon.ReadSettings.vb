@@ -26,7 +26,7 @@ Partial Module AlleRelCommon
         Dim outputDevice1 As String
         Dim outputDevice2 As String
         Dim inputDevice1 As String
-        Dim Works As String = ""
+        Dim ahkFileSetting As String = ""
 
 
         Try
@@ -696,12 +696,12 @@ Partial Module AlleRelCommon
             Temp = GetCYRETECSetting("Packet Telnet Auto Logon", True)
             IsTelnetAutoLogon = UCase(Temp) = "TRUE"
 
-            Works = GetCYRETECSetting("AHKFile", "Not Set")
+            ahkFileSetting = GetCYRETECSetting("AHKFile", "Not Set")
             ' "Not Set" is the stored sentinel for no script file and maps to an empty name.
-            If Works = "Not Set" Then
+            If ahkFileSetting = "Not Set" Then
                 AHK_File_Name = ""
             Else
-                AHK_File_Name = Trim(Works)
+                AHK_File_Name = Trim(ahkFileSetting)
             End If
 
             'Transition to New Setting screen

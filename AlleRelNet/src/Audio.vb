@@ -95,7 +95,7 @@ Partial Class Audio
         Dim Files As Integer
         Dim DownloadResponse As Integer
         Dim DownloadAllResponse As Integer
-        Dim del50 As Integer
+        Dim fileNr As Integer
 
 
         Try
@@ -130,21 +130,21 @@ Partial Class Audio
                 Return
             End If
 
-            del50 = 2
+            fileNr = 2
             BuildDownloadArray()
             DownloadPiperFiles(DownloadFileArray(0), False)
             DownloadPiperFiles(DownloadFileArray(1), False)
-            DownloadResponse = GetResponse(del50, DownloadFileArray.Count / 2)
+            DownloadResponse = GetResponse(fileNr, DownloadFileArray.Count / 2)
 
             DownloadAllResponse = 0
             Select Case DownloadResponse
                 Case 1
                     For Files = 2 To DownloadFileArray.Count - 1 Step 2
                         DownloadPiperFiles(DownloadFileArray(Files), False)
-                        del50 += 1
+                        fileNr += 1
                         DownloadPiperFiles(DownloadFileArray(Files + 1), False)
-                        del50 += 1
-                        If DownloadAllResponse = 0 Then DownloadResponse = GetResponse(del50, DownloadFileArray.Count / 2)
+                        fileNr += 1
+                        If DownloadAllResponse = 0 Then DownloadResponse = GetResponse(fileNr, DownloadFileArray.Count / 2)
                         If DownloadResponse = 3 Then Exit For
                         If DownloadResponse = 2 Then DownloadAllResponse = 1 ' Yes to All
                     Next

@@ -185,8 +185,8 @@ Partial Public Class ControlLabels
 
                     If PropertyExistsByName(fLF, "GetMsgDict") Then
                         'The new form has a dictionary with form text, any such text needs to be written now...
-                        Dim didct As Dictionary(Of String, String) = CallByName(fLF, "GetMsgDict", CallType.Get)
-                        For Each rec As KeyValuePair(Of String, String) In didct
+                        Dim msgDict As Dictionary(Of String, String) = CallByName(fLF, "GetMsgDict", CallType.Get)
+                        For Each rec As KeyValuePair(Of String, String) In msgDict
                             ' Dictionary messages are stored under the type "dictmsgs", with the
                             ' key as the control name.
                             WriteTrnRow(lviControl.Text, 1, rec.Key, "dictmsgs", "Text", LID, 0, fLF.Name, "", rec.Value, False, False)

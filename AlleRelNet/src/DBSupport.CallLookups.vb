@@ -55,14 +55,14 @@ Partial Module DBSupport
     End Sub
 
     Public Sub AddCallAreas()
-        Dim Cow As Boolean
+        Dim IsTrue As Boolean
 
-        Cow = True
+        IsTrue = True
 
         ' Select Case True idiom: the cases are tested in order and the first one whose expression
         ' is True runs. The comparisons go through UCase, so any casing of SECTION, STATE,
         ' PROVINCE or CQWWRTTYS matches.
-        Select Case Cow
+        Select Case IsTrue
 
             Case (SharedCode.UCase(Station.CurrentContest.MultWindowType()) = "SECTION")
                 SetSubTypeCallArea()

@@ -88,11 +88,11 @@ Partial Module DBSupport
             sb.Append(where_block)
         End If
 
-        ' vfo_test is the cache key. It gets the same fragments as sb except the TS filters, so it
+        ' cacheKey is the cache key. It gets the same fragments as sb except the TS filters, so it
         ' does not depend on the contact's time.
-        Dim vfo_test = New StringBuilder
-        Dim vfo_test_use_me As Boolean = True
-        vfo_test.Append(sb.ToString)
+        Dim cacheKey = New StringBuilder
+        Dim useCache As Boolean = True
+        cacheKey.Append(sb.ToString)
 
         Select Case TypeName(c)
 
@@ -102,7 +102,7 @@ Partial Module DBSupport
                         Dim fragment As String
                         fragment = String.Format(" and RoverLocation = '{0}'", Replace(Station.RoverQTH, "'", "''"))
                         sb.Append(fragment)
-                        vfo_test.Append(fragment)
+                        cacheKey.Append(fragment)
                     End If
                 End If
 
@@ -113,7 +113,7 @@ Partial Module DBSupport
                         Dim fragment As String
                         fragment = String.Format(" and RoverLocation = '{0}'", Replace(CStr(c.RoverLocation), "'", "''"))    ' specific RoverLocation required
                         sb.Append(fragment)
-                        vfo_test.Append(fragment)
+                        cacheKey.Append(fragment)
                     End If
                 End If
 
@@ -123,7 +123,7 @@ Partial Module DBSupport
                 ' result depends on its own time, which the cache key lacks, so the cache is
                 ' skipped.
                 If System.Math.Abs(time_diff.TotalSeconds) > 1 Then
-                    vfo_test_use_me = False
+                    useCache = False
                 End If
                 ' With a timestamp of 12:00:05 this gives TS < 12:00:04. That excludes the
                 ' contact's own row if it is already saved, and any later QSOs.
@@ -137,7 +137,7 @@ Partial Module DBSupport
             ' hmm. this may be one or two lines of code that we need to put in to
             ' enable dupe reset during a contest (right now it is unreliable)
 
-            vfo_test_use_me = False
+            useCache = False
 
             If TypeName(c) = "Contact" Then
                 ' A contact logged after the reset is checked only against QSOs since the reset.
@@ -169,13 +169,13 @@ Partial Module DBSupport
         ' than not choosing this sort order will allow the SQLite indexes to improve performance
         '
         Dim sort_order As String = " Order by contestnr, call"
-        vfo_test.Append(sort_order)
+        cacheKey.Append(sort_order)
         sb.Append(sort_order)
 
         Dim dup_cache As IsDupeCache = IsDupeCache.GetInstance
         ' Only dupes are stored, so a cache hit always means True. A miss always goes to the
         ' database.
-        If vfo_test_use_me AndAlso dup_cache.WasCachedBefore(vfo_test.ToString) Then
+        If useCache AndAlso dup_cache.WasCachedBefore(cacheKey.ToString) Then
             Return True
         End If
 
@@ -186,9 +186,9 @@ Partial Module DBSupport
 
         ' Negative results are not cached, because a call that is not a dupe becomes one once it
         ' is logged.
-        If vfo_test_use_me Then
+        If useCache Then
             If retval Then
-                dup_cache.AddToCache(vfo_test.ToString)
+                dup_cache.AddToCache(cacheKey.ToString)
             End If
         End If
 
@@ -222,15 +222,15 @@ Partial Module DBSupport
             sb.Append(Station.CurrentContest.ClaimedQSOSQLWhereString).Append(" and ")
             sb.Append(multstring)
 
-            Dim vfo_test As New StringBuilder
-            vfo_test.Append(sb.ToString)
-            Dim will_use_vfo_test As Boolean = True
+            Dim cacheKey As New StringBuilder
+            cacheKey.Append(sb.ToString)
+            Dim useCache As Boolean = True
 
             If TypeOf c Is Contact Then
                 Dim r As Contact = c
                 Dim time_diff = r.Timestamp - GMT()
                 If System.Math.Abs(time_diff.TotalSeconds) > 1 Then
-                    will_use_vfo_test = False
+                    useCache = False
                 End If
                 sb.AppendFormat(" and TS < '{0}' ", uTS(DateAdd(DateInterval.Second, -1, r.Timestamp)))
             End If
@@ -239,15 +239,15 @@ Partial Module DBSupport
                 Case IContest.MultPer.Onceperband
                     Dim fragment As String = String.Format(" and band = {0}", uNum(BandFor(c.Freq)))
                     sb.Append(fragment)
-                    vfo_test.Append(fragment)
+                    cacheKey.Append(fragment)
                 Case IContest.MultPer.Oncepermode
                     Dim fragment As String = OncePerModeSql(c)
                     sb.Append(fragment)
-                    vfo_test.Append(fragment)
+                    cacheKey.Append(fragment)
                 Case IContest.MultPer.OncePerBandAndMode
                     Dim fragment As String = String.Format(" and band = {0}{1}", uNum(BandFor(c.Freq)), OncePerModeSql(c))
                     sb.Append(fragment)
-                    vfo_test.Append(fragment)
+                    cacheKey.Append(fragment)
                 ' No band or mode filter is added, so the key covers the whole log for this
                 ' multiplier.
                 Case IContest.MultPer.OncePerContest
@@ -259,7 +259,7 @@ Partial Module DBSupport
             ReleaseControl("NotCW", False)
             ' The cache holds only "already worked" keys, so a hit means False. A worked
             ' multiplier stays worked.
-            If will_use_vfo_test AndAlso mult_cache.WasCachedBefore(vfo_test.ToString) Then
+            If useCache AndAlso mult_cache.WasCachedBefore(cacheKey.ToString) Then
                 IsMultiplier = False
             Else
                 Dim retval As Integer = 0
@@ -282,8 +282,8 @@ Partial Module DBSupport
                     IsMultiplier = (retval < 4)
                 End If
 
-                If will_use_vfo_test AndAlso Not IsMultiplier Then
-                    mult_cache.AddToCache(vfo_test.ToString)
+                If useCache AndAlso Not IsMultiplier Then
+                    mult_cache.AddToCache(cacheKey.ToString)
                 End If
             End If
 
@@ -314,9 +314,9 @@ Partial Module DBSupport
             sb.Append(Station.CurrentContest.ClaimedQSOSQLWhereString).Append(" and ")
             sb.Append(multstring)
 
-            Dim vfo_test As New StringBuilder
-            vfo_test.Append(sb.ToString)
-            Dim will_use_vfo_test As Boolean = True
+            Dim cacheKey As New StringBuilder
+            cacheKey.Append(sb.ToString)
+            Dim useCache As Boolean = True
 
             Select Case TypeName(c)
                 Case "Country"
@@ -324,7 +324,7 @@ Partial Module DBSupport
                     ' the cache may be used.
                     Dim time_diff = (Station.ActiveContact.Timestamp - GMT()).TotalSeconds
                     If System.Math.Abs(time_diff) > 1 Then
-                        will_use_vfo_test = False
+                        useCache = False
                     End If
                     ' For a Country, only the active contact's own row is excluded, so QSOs logged
                     ' after it still count. This filter goes to sb only, not to the cache key.
@@ -334,7 +334,7 @@ Partial Module DBSupport
                     Dim r As Contact = c
                     Dim time_diff = (r.Timestamp - GMT()).TotalSeconds
                     If System.Math.Abs(time_diff) > 1 Then
-                        will_use_vfo_test = False
+                        useCache = False
                     End If
                     Dim fragment As String = String.Format(" and TS < '{0}' ", uTS(DateAdd(DateInterval.Second, -1, c.Timestamp)))
                     sb.Append(fragment)
@@ -344,29 +344,29 @@ Partial Module DBSupport
                 Case IContest.MultPer.Onceperband
                     Dim fragment As String = String.Format(" and band = {0}", uNum(BandFor(c.Freq)))
                     sb.Append(fragment)
-                    vfo_test.Append(fragment)
+                    cacheKey.Append(fragment)
                 Case IContest.MultPer.Oncepermode
                     Dim fragment As String = OncePerModeSql(c)
                     sb.Append(fragment)
-                    vfo_test.Append(fragment)
+                    cacheKey.Append(fragment)
                 Case IContest.MultPer.OncePerBandAndMode
                     Dim fragment As String = String.Format(" and band = {0}{1}", uNum(BandFor(c.Freq)), OncePerModeSql(c))
                     sb.Append(fragment)
-                    vfo_test.Append(fragment)
+                    cacheKey.Append(fragment)
                 Case IContest.MultPer.OncePerContest
                     ' nothing to do here.  Multipliers per contest must avoid background checking
             End Select
 
             Dim mult_cache As IsMultiplier2Cache = IsMultiplier2Cache.GetInstance
-            If will_use_vfo_test AndAlso mult_cache.WasCachedBefore(vfo_test.ToString) Then
+            If useCache AndAlso mult_cache.WasCachedBefore(cacheKey.ToString) Then
                 IsMultiplierTwo = False
             Else
                 Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery(sb.ToString)
                     IsMultiplierTwo = Not rdr.HasRows
                 End Using
 
-                If will_use_vfo_test AndAlso Not IsMultiplierTwo Then
-                    mult_cache.AddToCache(vfo_test.ToString)
+                If useCache AndAlso Not IsMultiplierTwo Then
+                    mult_cache.AddToCache(cacheKey.ToString)
                 End If
             End If
 
@@ -396,15 +396,15 @@ Partial Module DBSupport
             sb.Append(Station.CurrentContest.ClaimedQSOSQLWhereString).Append(" and ")
             sb.Append(multstring)
 
-            Dim vfo_test As New StringBuilder
-            vfo_test.Append(sb.ToString)
-            Dim will_use_vfo_test As Boolean = True
+            Dim cacheKey As New StringBuilder
+            cacheKey.Append(sb.ToString)
+            Dim useCache As Boolean = True
 
             Select Case TypeName(c)
                 Case "Country"
                     Dim time_diff = (Station.ActiveContact.Timestamp - GMT()).TotalSeconds
                     If System.Math.Abs(time_diff) > 1 Then
-                        will_use_vfo_test = False
+                        useCache = False
                     End If
                     Dim fragment As String = String.Format(" and TS <> '{0}' ", uTS(Station.ActiveContact.Timestamp))
                     sb.Append(fragment)
@@ -412,7 +412,7 @@ Partial Module DBSupport
                     Dim r As Contact = c
                     Dim time_diff = (r.Timestamp - GMT()).TotalSeconds
                     If System.Math.Abs(time_diff) > 1 Then
-                        will_use_vfo_test = False
+                        useCache = False
                     End If
                     Dim fragment As String = String.Format(" and TS < '{0}' ", uTS(DateAdd(DateInterval.Second, -1, c.Timestamp)))
                     sb.Append(fragment)
@@ -422,29 +422,29 @@ Partial Module DBSupport
                 Case IContest.MultPer.Onceperband
                     Dim fragment As String = String.Format(" and band = {0}", uNum(BandFor(c.Freq)))
                     sb.Append(fragment)
-                    vfo_test.Append(fragment)
+                    cacheKey.Append(fragment)
                 Case IContest.MultPer.Oncepermode
                     Dim fragment As String = OncePerModeSql(c)
                     sb.Append(fragment)
-                    vfo_test.Append(fragment)
+                    cacheKey.Append(fragment)
                 Case IContest.MultPer.OncePerBandAndMode
                     Dim fragment As String = String.Format(" and band = {0}{1}", uNum(BandFor(c.Freq)), OncePerModeSql(c))
                     sb.Append(fragment)
-                    vfo_test.Append(fragment)
+                    cacheKey.Append(fragment)
                 Case IContest.MultPer.OncePerContest
                     ' nothing to do here.  Multipliers per contest must avoid background checking
             End Select
 
             Dim mult_cache As IsMultiplier3Cache = IsMultiplier3Cache.GetInstance
-            If will_use_vfo_test AndAlso mult_cache.WasCachedBefore(vfo_test.ToString) Then
+            If useCache AndAlso mult_cache.WasCachedBefore(cacheKey.ToString) Then
                 IsMultiplierThree = False
             Else
                 Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery(sb.ToString)
                     IsMultiplierThree = Not rdr.HasRows
                 End Using
 
-                If will_use_vfo_test AndAlso Not IsMultiplierThree Then
-                    mult_cache.AddToCache(vfo_test.ToString)
+                If useCache AndAlso Not IsMultiplierThree Then
+                    mult_cache.AddToCache(cacheKey.ToString)
                 End If
             End If
             ReleaseControl("NotCW", False)
