@@ -3,7 +3,7 @@
 # the xunit console runner; with no display, under xvfb-run. Fails when the build or a test fails.
 set -euo pipefail
 cd "$(dirname "$0")"
-# the stand-in devices in stubs/ (C, built with cc) first: 006's build copies stubs/sdr/bin beside PridaVo.exe
+# the stand-in devices in stubs/ (C, built with cc) first: PridaVo's build copies stubs/sdr/bin beside PridaVo.exe
 cc -O2 -o stubs/rotor/rotorsim stubs/rotor/rotorsim.c
 cc -shared -fPIC -o stubs/rotor/libptyshim.so stubs/rotor/ptyshim.c -ldl
 cc -O2 -o stubs/rig/rigsim stubs/rig/rigsim.c

@@ -1,5 +1,5 @@
 // Stand-in for Microsoft.VisualBasic.PowerPacks (ShapeContainer, Shape, LineShape), which is not to be had here.
-// Only the members that the rotor program (003) and the logger's bandmap (005) call: a container control
+// Only the members that the rotor program (MelviLorNet) and the logger's bandmap (AlleRelNet) call: a container control
 // that draws the line shapes it holds, behind its parent's other controls.
 using System;
 using System.Collections;

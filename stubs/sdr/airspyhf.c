@@ -1,4 +1,4 @@
-/* Stand-in for the Airspy HF+ library (libairspyhf / airspyhf.dll), as the SDR server (006) calls it.
+/* Stand-in for the Airspy HF+ library (libairspyhf / airspyhf.dll), as the SDR server (PridaVo) calls it.
  * No hardware: one device with a fixed serial number; once started, a thread delivers interleaved
  * float I/Q at the sample rate the program set, holding a carrier 5 kHz above the tuned frequency
  * plus a little noise, through the program's own callback, every 10 ms until airspyhf_stop. */

@@ -1,5 +1,5 @@
 #!/bin/sh
-# Builds the SDR stand-ins (see each .c file's top) into stubs/sdr/bin; 006's project copies them
+# Builds the SDR stand-ins (see each .c file's top) into stubs/sdr/bin; PridaVo's project copies them
 # beside PridaVo.exe, where Mono finds libairspyhf.so and libsdrplay_api.so for its DllImports.
 set -e
 cd "$(dirname "$0")"

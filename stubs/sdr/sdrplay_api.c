@@ -1,4 +1,4 @@
-/* Stand-in for the SDRplay API library (libsdrplay_api / sdrplay_api.dll), as the SDR server (006)
+/* Stand-in for the SDRplay API library (libsdrplay_api / sdrplay_api.dll), as the SDR server (PridaVo)
  * calls it. No hardware and no service: two devices, an RSP1A (hwVer 255) and an RSPduo (hwVer 3).
  * sdrplay_api_Init starts a thread per device that delivers 16-bit I and Q through the program's
  * stream callback every 10 ms, at the output rate the program's parameters give (ADC rate fsHz,
