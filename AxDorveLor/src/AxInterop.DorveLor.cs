@@ -442,48 +442,42 @@ namespace AxDorveLor {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Init", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short ret = this.ocx.Init();
-            return ret;
+            return this.ocx.Init();
         }
         
         public virtual short StartRecord() {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("StartRecord", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short ret = this.ocx.StartRecord();
-            return ret;
+            return this.ocx.StartRecord();
         }
         
         public virtual short StopRecord() {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("StopRecord", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short ret = this.ocx.StopRecord();
-            return ret;
+            return this.ocx.StopRecord();
         }
         
         public virtual short StartPlay() {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("StartPlay", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short ret = this.ocx.StartPlay();
-            return ret;
+            return this.ocx.StartPlay();
         }
         
         public virtual short StopPlay() {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("StopPlay", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short ret = this.ocx.StopPlay();
-            return ret;
+            return this.ocx.StopPlay();
         }
         
         public virtual string GetDeviceList() {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetDeviceList", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.GetDeviceList();
-            return ret;
+            return this.ocx.GetDeviceList();
         }
         
         /// <summary>
@@ -495,32 +489,28 @@ namespace AxDorveLor {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetRecordingSourceListForDevice", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.GetRecordingSourceListForDevice(deviceIndex);
-            return ret;
+            return this.ocx.GetRecordingSourceListForDevice(deviceIndex);
         }
         
         public virtual string GetPlaySourceListForDevice(short deviceIndex) {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetPlaySourceListForDevice", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ret = this.ocx.GetPlaySourceListForDevice(deviceIndex);
-            return ret;
+            return this.ocx.GetPlaySourceListForDevice(deviceIndex);
         }
         
         public virtual short StartSO2R() {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("StartSO2R", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short ret = this.ocx.StartSO2R();
-            return ret;
+            return this.ocx.StartSO2R();
         }
         
         public virtual short StopSO2R() {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("StopSO2R", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short ret = this.ocx.StopSO2R();
-            return ret;
+            return this.ocx.StopSO2R();
         }
         
         /// <summary>
@@ -531,8 +521,7 @@ namespace AxDorveLor {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SetSoundOut", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short ret = this.ocx.SetSoundOut(deviceIndex, state);
-            return ret;
+            return this.ocx.SetSoundOut(deviceIndex, state);
         }
         
         /// <summary>
@@ -543,8 +532,7 @@ namespace AxDorveLor {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SetSoundIn", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short ret = this.ocx.SetSoundIn(deviceIndex, portIndex, state);
-            return ret;
+            return this.ocx.SetSoundIn(deviceIndex, portIndex, state);
         }
         
         /// <summary>
