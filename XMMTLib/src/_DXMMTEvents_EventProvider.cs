@@ -219,8 +219,7 @@ namespace XMMTLib
 				// events, so adds and removes on different events never interleave.
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -244,8 +243,7 @@ namespace XMMTLib
 				{
 					// Null when no handler has been added yet or the last one was removed; remove
 					// is then a no-op.
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
@@ -254,8 +252,7 @@ namespace XMMTLib
 							// Only the first helper whose delegate of this event equals value is
 							// removed, so a handler added twice must be removed twice. A value
 							// that was never added leaves the list and connection untouched.
-							bool matches = sinkHelper.m_OnPttEventDelegate != null && sinkHelper.m_OnPttEventDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnPttEventDelegate != null && sinkHelper.m_OnPttEventDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								// The cookie saved at add time identifies this helper's own
@@ -266,8 +263,7 @@ namespace XMMTLib
 								// fields nulled, so the next add runs Init again. While other
 								// handlers of any event remain attached, the connection point is
 								// kept.
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									// Releases the runtime callable wrapper reference taken in
 									// Init; the field is nulled right after so it is never used
@@ -290,8 +286,7 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -307,20 +302,17 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
 						{
 							_DXMMTEvents_SinkHelper sinkHelper = (_DXMMTEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-							bool matches = sinkHelper.m_OnBusyEventDelegate != null && sinkHelper.m_OnBusyEventDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnBusyEventDelegate != null && sinkHelper.m_OnBusyEventDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									Marshal.ReleaseComObject(this.m_ConnectionPoint);
 									this.m_ConnectionPoint = null;
@@ -340,8 +332,7 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -357,20 +348,17 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
 						{
 							_DXMMTEvents_SinkHelper sinkHelper = (_DXMMTEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-							bool matches = sinkHelper.m_OnDisconnectedDelegate != null && sinkHelper.m_OnDisconnectedDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnDisconnectedDelegate != null && sinkHelper.m_OnDisconnectedDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									Marshal.ReleaseComObject(this.m_ConnectionPoint);
 									this.m_ConnectionPoint = null;
@@ -390,8 +378,7 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -407,20 +394,17 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
 						{
 							_DXMMTEvents_SinkHelper sinkHelper = (_DXMMTEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-							bool matches = sinkHelper.m_OnCharRcvdDelegate != null && sinkHelper.m_OnCharRcvdDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnCharRcvdDelegate != null && sinkHelper.m_OnCharRcvdDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									Marshal.ReleaseComObject(this.m_ConnectionPoint);
 									this.m_ConnectionPoint = null;
@@ -440,8 +424,7 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -457,20 +440,17 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
 						{
 							_DXMMTEvents_SinkHelper sinkHelper = (_DXMMTEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-							bool matches = sinkHelper.m_OnConnectedDelegate != null && sinkHelper.m_OnConnectedDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnConnectedDelegate != null && sinkHelper.m_OnConnectedDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									Marshal.ReleaseComObject(this.m_ConnectionPoint);
 									this.m_ConnectionPoint = null;
@@ -490,8 +470,7 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -507,20 +486,17 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
 						{
 							_DXMMTEvents_SinkHelper sinkHelper = (_DXMMTEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-							bool matches = sinkHelper.m_OnMessageResultDelegate != null && sinkHelper.m_OnMessageResultDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnMessageResultDelegate != null && sinkHelper.m_OnMessageResultDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									Marshal.ReleaseComObject(this.m_ConnectionPoint);
 									this.m_ConnectionPoint = null;
@@ -540,8 +516,7 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -557,20 +532,17 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
 						{
 							_DXMMTEvents_SinkHelper sinkHelper = (_DXMMTEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-							bool matches = sinkHelper.m_OnNotifyNMMTDelegate != null && sinkHelper.m_OnNotifyNMMTDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnNotifyNMMTDelegate != null && sinkHelper.m_OnNotifyNMMTDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									Marshal.ReleaseComObject(this.m_ConnectionPoint);
 									this.m_ConnectionPoint = null;
@@ -590,8 +562,7 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -607,20 +578,17 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
 						{
 							_DXMMTEvents_SinkHelper sinkHelper = (_DXMMTEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-							bool matches = sinkHelper.m_OnNotifyXYDelegate != null && sinkHelper.m_OnNotifyXYDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnNotifyXYDelegate != null && sinkHelper.m_OnNotifyXYDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									Marshal.ReleaseComObject(this.m_ConnectionPoint);
 									this.m_ConnectionPoint = null;
@@ -640,8 +608,7 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -657,20 +624,17 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
 						{
 							_DXMMTEvents_SinkHelper sinkHelper = (_DXMMTEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-							bool matches = sinkHelper.m_OnNotifyFFTDelegate != null && sinkHelper.m_OnNotifyFFTDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnNotifyFFTDelegate != null && sinkHelper.m_OnNotifyFFTDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									Marshal.ReleaseComObject(this.m_ConnectionPoint);
 									this.m_ConnectionPoint = null;
@@ -690,8 +654,7 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool notInitialized = this.m_ConnectionPoint == null;
-					if (notInitialized)
+					if (this.m_ConnectionPoint == null)
 					{
 						this.Init();
 					}
@@ -707,20 +670,17 @@ namespace XMMTLib
 			{
 				lock (this)
 				{
-					bool hasSinks = this.m_aEventSinkHelpers != null;
-					if (hasSinks)
+					if (this.m_aEventSinkHelpers != null)
 					{
 						int count = this.m_aEventSinkHelpers.Count;
 						for (int i = 0; i < count; i++)
 						{
 							_DXMMTEvents_SinkHelper sinkHelper = (_DXMMTEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-							bool matches = sinkHelper.m_OnGetProfileNameDelegate != null && sinkHelper.m_OnGetProfileNameDelegate.Equals(value);
-							if (matches)
+							if (sinkHelper.m_OnGetProfileNameDelegate != null && sinkHelper.m_OnGetProfileNameDelegate.Equals(value))
 							{
 								this.m_aEventSinkHelpers.RemoveAt(i);
 								this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
-								bool isLast = count <= 1;
-								if (isLast)
+								if (count <= 1)
 								{
 									Marshal.ReleaseComObject(this.m_ConnectionPoint);
 									this.m_ConnectionPoint = null;
