@@ -19,16 +19,14 @@ namespace AxDorveLor
 
         public virtual void PlayDone()
         {
-            System.EventArgs e = new System.EventArgs();
             // The host control is passed as sender, so handlers see the control rather than this
             // sink.
-            this.parent.RaiseOnPlayDone(this.parent, e);
+            this.parent.RaiseOnPlayDone(this.parent, new System.EventArgs());
         }
 
         public virtual void FileSaveError()
         {
-            System.EventArgs e = new System.EventArgs();
-            this.parent.RaiseOnFileSaveError(this.parent, e);
+            this.parent.RaiseOnFileSaveError(this.parent, new System.EventArgs());
         }
     }
 }

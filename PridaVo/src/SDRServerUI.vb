@@ -131,8 +131,7 @@ Public Class SDRServerUI
                         .Name = "Frequency" & col
                         ' Example: 14050000 / 1000 = 14050, shown as "14,050.000" under a culture
                         ' with comma grouping.
-                        Dim temp As Double = (sdr.Frequency) / 1000.0
-                        .Text = temp.ToString("N3")
+                        .Text = (sdr.Frequency / 1000.0).ToString("N3")
 
                     Case 4
                         .Name = "ZoomIndex" & col
@@ -258,8 +257,7 @@ Public Class SDRServerUI
                             Case "SampRate" & i.ToString
                                 aControl.Text = sdr.SampleFrequency
                             Case "Frequency" & i.ToString
-                                Dim temp As Double = (sdr.Frequency) / 1000.0
-                                aControl.Text = temp.ToString
+                                aControl.Text = (sdr.Frequency / 1000.0).ToString
                             Case "ZoomIndex" & i.ToString
                                 aControl.Text = sdr.ExtIOZoomFactor
                         End Select
