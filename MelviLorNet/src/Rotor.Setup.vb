@@ -141,7 +141,7 @@ Friend Class Setup
             Else
                 ' The selection is set before the description because the change handler clears
                 ' the description when the type is None.
-                RotorType(i).SelectedIndex = CShort(r.RotorType)
+                RotorType(i).SelectedIndex = r.RotorType
                 Description(i).Text = r.Description
             End If
 
@@ -192,7 +192,7 @@ Friend Class Setup
 
             intJ = CInt(CStr(Len(Me.Description(idx).Text)))
             For intI = 1 To intJ
-                strChr = Mid(CStr(Me.Description(idx).Text), CInt(intI), 1)
+                strChr = Mid(Me.Description(idx).Text, CInt(intI), 1)
                 ' Any >, <, - or & anywhere in a description rejects the whole dialog.
                 If strChr = ">" Or strChr = "<" Or strChr = "&" Or strChr = "-" Then
                     MsgBox("Rotor description has illegal character >, <, - or &", MsgBoxStyle.Critical, "Error in Setup")
