@@ -300,7 +300,7 @@ Public Class SDRServerUI
                         "Server, they will need separate UDP ports.   These should be assigned automatically." + vbCrLf + "3. The source will have " &
                         "the same name as the dll that is controlling the spectrum. ",
                         "Setup Instructions", MessageBoxButtons.OK, MessageBoxIcon.Information,
-                        MessageBoxDefaultButton.Button1, CType(262144, MessageBoxOptions))
+                        MessageBoxDefaultButton.Button1, CType(MB_Topmost, MessageBoxOptions))
 
     End Sub
 
@@ -403,7 +403,7 @@ Public Class SDRServerUI
                         UDPListener.ReceivePort = SharedCode.PassedPort
                     End If
                 Case Else
-                    MessageBox.Show(MainWindow, "Unknown argument: " & arg1 & vbCrLf & vbCrLf & "Format is PridaVo.exe /DLLName:dllname /Port:nnnn /RadioNr:n", "Invalid argument(s)", MessageBoxButtons.OK, MessageBoxIcon.Stop, MessageBoxDefaultButton.Button1, CType(262144, MessageBoxOptions))
+                    MessageBox.Show(MainWindow, "Unknown argument: " & arg1 & vbCrLf & vbCrLf & "Format is PridaVo.exe /DLLName:dllname /Port:nnnn /RadioNr:n", "Invalid argument(s)", MessageBoxButtons.OK, MessageBoxIcon.Stop, MessageBoxDefaultButton.Button1, CType(MB_Topmost, MessageBoxOptions))
                     ' Close does not stop the loop, and loading continues after this returns.
                     Me.Close()
             End Select

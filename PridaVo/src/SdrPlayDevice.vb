@@ -161,9 +161,9 @@ Friend Class SdrPlayDevice
                 For idx As Integer = 0 To CInt(numDevs) - 1
                     Dim isMatchingHwVer As Boolean
                     If _isBareRsp1 Then
-                        isMatchingHwVer = (devList(idx).hwVer = 1)
+                        isMatchingHwVer = (devList(idx).hwVer = SDRPLAY_RSP1_ID)
                     Else
-                        isMatchingHwVer = (devList(idx).hwVer = 255 OrElse devList(idx).hwVer = 6)
+                        isMatchingHwVer = (devList(idx).hwVer = SDRPLAY_RSP1A_ID OrElse devList(idx).hwVer = SDRPLAY_RSP1B_ID)
                     End If
                     If isMatchingHwVer Then
                         Dim serial As String = SerNoToString(devList(idx).SerNo)
@@ -395,7 +395,7 @@ Friend Class SdrPlayDevice
     Private Sub ShowSettingsDialog()
         ' Uses the selected device's hwVer. UseLibrary chose that device so that hwVer = 1 exactly
         ' when _isBareRsp1 was set.
-        Dim isBareRsp1 As Boolean = (_selectedDevice.hwVer = 1)
+        Dim isBareRsp1 As Boolean = (_selectedDevice.hwVer = SDRPLAY_RSP1_ID)
         ' The original RSP1 allows LNA states 0–1, the others 0–9; ApplyFrequencyAndParams clamps
         ' with the same bounds.
         Dim maxLna As Integer = If(isBareRsp1, 1, 9)
@@ -486,7 +486,7 @@ Friend Class SdrPlayDevice
 
         ' Clamp any given LNA state to the valid bounds for the selected device.
         ' The original RSP1 has a narrower LNA state range than the native RSP1A.
-        Dim maxLna As Integer = If(_selectedDevice.hwVer = 1, 1, 9)
+        Dim maxLna As Integer = If(_selectedDevice.hwVer = SDRPLAY_RSP1_ID, 1, 9)
         ' Example: a saved LNA state of 7 on an RSP1 is sent as 1, and -2 is sent as 0. The clamp
         ' also keeps the CByte conversion below in range.
         Dim lnaState As Integer = Math.Max(0, Math.Min(maxLna, _lnaState))

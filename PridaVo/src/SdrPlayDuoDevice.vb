@@ -143,7 +143,7 @@ Friend Class SdrPlayDuoDevice
                 For i As Integer = 0 To CInt(numDevs) - 1
                     ' The first match wins, so with two RSPduos connected the second one is never
                     ' chosen.
-                    If devices(i).hwVer = 3 Then
+                    If devices(i).hwVer = SdrplayApi.SDRPLAY_RSPduo_ID Then
                         selectedIndex = i
                         Exit For
                     End If
@@ -206,7 +206,7 @@ Friend Class SdrPlayDuoDevice
             _devParamsPtr = dev.devParams
 
             ' Pick this tuner's channel (B for tuner B, otherwise A).
-            _rxChannelPtr = If(_assignedTuner = 2 AndAlso dev.rxChannelB <> IntPtr.Zero, dev.rxChannelB, dev.rxChannelA)
+            _rxChannelPtr = If(_assignedTuner = SdrplayApi.SDRPLAY_TUNER_B AndAlso dev.rxChannelB <> IntPtr.Zero, dev.rxChannelB, dev.rxChannelA)
             Log($"UseLibrary: using rxChannel{If(_rxChannelPtr = dev.rxChannelB, "B", "A")} at {_rxChannelPtr.ToString()}")
 
             _devParams = CType(Marshal.PtrToStructure(_devParamsPtr, GetType(SdrplayApi.SdrplayDevParamsT)), SdrplayApi.SdrplayDevParamsT)
@@ -214,7 +214,7 @@ Friend Class SdrPlayDuoDevice
 
             ' Load this channel's saved settings (a separate settings file per
             ' tuner, using the channel's _A/_B suffix).
-            Dim chSuffix As String = If(_assignedTuner = 2, "_B", "_A")
+            Dim chSuffix As String = If(_assignedTuner = SdrplayApi.SDRPLAY_TUNER_B, "_B", "_A")
             _settingsPath = SharedCode.NativeDeviceSettingsFilePath("RSPduo", SerNoToString(_selectedDevice.SerNo), chSuffix)
             Dim saved As Dictionary(Of String, String) = SharedCode.ReadNativeDeviceSettings(_settingsPath)
             ' A missing key or an unparsable value keeps the current default. AgcEnabled is stored
@@ -284,7 +284,7 @@ Friend Class SdrPlayDuoDevice
 
             ' Our tuner's stream goes to StreamCallback; the other tuner's
             ' stream goes to UnusedStreamCallback.
-            If _assignedTuner = 2 Then
+            If _assignedTuner = SdrplayApi.SDRPLAY_TUNER_B Then
                 ' The callbacks must be in _cbFns before Init, which receives the struct. Keeping
                 ' the delegates in a field means they stay reachable for as long as this object
                 ' does.
@@ -370,7 +370,7 @@ Friend Class SdrPlayDuoDevice
 
     ' Show the settings dialog and save any changed settings for this channel.
     Private Sub ShowSettingsDialog()
-        Dim chName As String = If(_assignedTuner = 2, "B", "A")
+        Dim chName As String = If(_assignedTuner = SdrplayApi.SDRPLAY_TUNER_B, "B", "A")
 
         ' Gain reduction is limited to 20 to 59 dB and LNA state to 0 to 9, in steps of 1.
         Dim gainField As New NativeDeviceSettingField("GainReductionDb", "Gain Reduction (dB)", 20, 59, _gainReductionDb, DefaultGainReductionDb, 1)
@@ -432,7 +432,7 @@ Friend Class SdrPlayDuoDevice
         Log($"ApplyFrequencyAndParams: called with freqHz={freqHz} _assignedRspDuoMode={_assignedRspDuoMode}")
 
         ' In Slave mode the rate is set by the Master, so leave it alone
-        If _assignedRspDuoMode <> 8 Then
+        If _assignedRspDuoMode <> SdrplayApi.SDRPLAY_RSPDUOMODE_SLAVE Then
             Log($"ApplyFrequencyAndParams: not a pure Slave, setting fsFreq.fsHz={RawAdcRateHz}")
             _devParams.fsFreq.fsHz = RawAdcRateHz
             _devParams.ppm = 0
