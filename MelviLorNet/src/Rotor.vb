@@ -7,7 +7,7 @@ Imports System.Threading
 ''' <summary>
 ''' One rotor controller on serial port Com1..Com16: its type and description from the INI, and
 ''' the go-to, stop and position query of that controller's own command set. The position is
-''' polled every reTard seconds and each reading is reported to the logger.
+''' polled every PollSeconds seconds and each reading is reported to the logger.
 ''' </summary>
 Friend Class Rotor
     Public ReadOnly Index As Short
@@ -44,7 +44,7 @@ Friend Class Rotor
             commport.WriteTimeout = 500
             commport.Open()
             Heading = -1
-            pollTimer = New Timer(AddressOf Poll, Nothing, 200, CInt(Math.Max(reTard, 0.2!) * 1000))
+            pollTimer = New Timer(AddressOf Poll, Nothing, 200, CInt(Math.Max(PollSeconds, 0.2!) * 1000))
             Status(commport.PortName & " open: " & Description)
         Catch ex As Exception
             LogError("Cannot open " & commport.PortName & " for " & Description & ": " & ex.Message, commport.PortName)

@@ -19,7 +19,7 @@ Friend Class RotorManager
     Public Sub New()
         StartPort = CInt(Val(GetPrivateSetting("Settings", "StartPort", "12040")))
         ipaddrs = Split(GetPrivateSetting("Settings", "HeadingTo", "127.0.0.1"), " ")
-        reTard = CSng(Val(GetPrivateSetting("Settings", "PollSeconds", "1")))
+        PollSeconds = CSng(Val(GetPrivateSetting("Settings", "PollSeconds", "1")))
         RotationLimit = CShort(Val(GetPrivateSetting("Settings", "RotationLimit", "360")))
         For i As Short = 1 To 16
             rotorList(i) = New Rotor(i)

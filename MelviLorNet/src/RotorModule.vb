@@ -98,7 +98,7 @@ Module RotorModule
     Public Const REG_OPTION_NON_VOLATILE As Short = 0
     Public IsAlwaysOnTop As Boolean
     Public [Namespace] As String
-    Public reTard As Single
+    Public PollSeconds As Single
     Public RotorTypeName() As String
     Public RotationLimit As Short
     Public IsMouseDown As Boolean
