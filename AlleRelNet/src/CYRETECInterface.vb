@@ -1006,7 +1006,7 @@ Namespace AlleRel.Net
 
         Private Function ULongToCurrency(ByVal value As Integer) As Decimal
             If value < 0 Then
-                Return CType((value And &H7FFFFFFF), Decimal) + CType((CType(&H7FFFFFFFL, Long) + 1), Double)
+                Return CType((value And &H7FFFFFFF), Decimal) + CType((&H7FFFFFFFL + 1), Double)
             Else
                 Return CType(value, Decimal)
             End If

@@ -234,9 +234,9 @@ Public Class MorseRunnerParams
     Private Sub SaveCheckBoxVar(ByRef aCheckBoxControl As CheckBox, ByRef aRegString As String)
 
         If aCheckBoxControl.Checked Then
-            SaveCYRETECSetting(aRegString, CStr("True"))
+            SaveCYRETECSetting(aRegString, "True")
         Else
-            SaveCYRETECSetting(aRegString, CStr("False"))
+            SaveCYRETECSetting(aRegString, "False")
         End If
 
     End Sub

@@ -304,7 +304,7 @@ Friend Class SectionMults
                         ' This names which part was Nothing. If none of the three checks matches,
                         ' the exception is dropped and the loop goes on with the next column.
                         Try
-                            .Controls(aPanel.Name & "-Hdr" & CStr(i)).Text = CType(BandLabels((i - 1) Mod BandLabels.Count), String)
+                            .Controls(aPanel.Name & "-Hdr" & CStr(i)).Text = BandLabels((i - 1) Mod BandLabels.Count)
                         Catch ex As Exception
                             If BandLabels Is Nothing Then
                                 Throw New NullReferenceException("BandLabels Is Nothing", ex)
@@ -341,7 +341,7 @@ Friend Class SectionMults
                                 .TextAlign = ContentAlignment.MiddleRight
                             Else
                                 Band = (i - 1) \ BandColumns() 'for mode colors or not, same thing here
-                                .Text = CType(BandLabels((i - 1) Mod BandLabels.Count), String)
+                                .Text = BandLabels((i - 1) Mod BandLabels.Count)
                                 SetColumnHeaderColor(hdrlabel, Band) 'label per mode column
                             End If
                             .Font = MultFont
