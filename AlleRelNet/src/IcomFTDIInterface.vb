@@ -114,8 +114,7 @@ Public Class IcomFTDIInterface
     End Function
 
     Friend Function GetSerialNumber(deviceInfo As FT_DEVICE_INFO) As String
-        Dim astring As String = anFTDI.GetSerialNumber(deviceInfo)
-        Return astring
+        Return anFTDI.GetSerialNumber(deviceInfo)
     End Function
 
     Friend Function Open(ByVal astring As String, ByVal Nr As Integer) As FT_STATUS

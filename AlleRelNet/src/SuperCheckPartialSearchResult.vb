@@ -43,8 +43,7 @@ Namespace AlleRel.Net
         End Sub
 
         Public Shared Function Cancelled() As SuperCheckPartialSearchResult
-            Dim result = New SuperCheckPartialSearchResult With {._cancelled = True}
-            Return result
+            Return New SuperCheckPartialSearchResult With {._cancelled = True}
         End Function
 
         Public Function Combine(otherResult As SuperCheckPartialSearchResult) As SuperCheckPartialSearchResult

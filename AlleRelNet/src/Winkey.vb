@@ -138,8 +138,7 @@ Public Class Winkey
     End Sub
     Public ReadOnly Property GetManualSpeed As Integer
         Get
-            Dim j As Integer = ManualSpeed
-            Return j
+            Return ManualSpeed
 
         End Get
 
