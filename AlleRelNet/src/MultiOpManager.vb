@@ -514,7 +514,7 @@ Namespace AlleRel.Net
         End Function
 
         Public Function StationForPort(ByRef port As Integer) As Integer
-            StationForPort = ((port - 12070) Mod 16)
+            StationForPort = ((port - DefaultNetworkedComputerPort) Mod 16)
         End Function
 
         Public Function stnForRemotePortandIP(ByRef port As Integer, ByRef ip As String) As MultiStation

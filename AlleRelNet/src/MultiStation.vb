@@ -1579,7 +1579,7 @@ Public Class MultiStation
 
     Private Sub ForceStopNetworking()
         ' This sequence is to reset the MULTI OP STATUS and MESSAGE window to empty
-        Dim rcode As Int32 = &H10 'WM_CLOSE
+        Dim rcode As Int32 = WM_CLOSE
         IsMultiUser = False
 
         GenericInvoker(Station.EntryWindowFor(1), "StartStopMultiUserMode")
