@@ -218,7 +218,7 @@ Friend MustInherit Class IContest
         OncePerBandAndMode = 3
         OncePerContest = 4
         Always = 5
-        ' The grid windows spell these as another version did: VHF1 or Band counts a square once
+        ' The grid windows use these other names: VHF1 or Band counts a square once
         ' per band, VHF2 or BandMode once per band and mode, QSO on every contact. Summit and the
         ' kinds of multiplier below have values of their own.
         Band = Onceperband
