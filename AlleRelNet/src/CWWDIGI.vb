@@ -18,9 +18,7 @@ Class CWWDIGI
 
     Friend Overrides ReadOnly Property MultWindowType() As String
         Get
-            Dim tmp As String = ""
-
-            Return tmp
+            Return ""
 
         End Get
     End Property

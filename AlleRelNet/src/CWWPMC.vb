@@ -8,9 +8,7 @@ Class CWWPMC
     Friend Overrides ReadOnly Property MultWindowType As String
         Get
 
-            Dim cont As String = "WWPMC"
-
-            Return cont
+            Return "WWPMC"
 
         End Get
     End Property

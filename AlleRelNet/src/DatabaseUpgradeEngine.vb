@@ -20,9 +20,7 @@ Public NotInheritable Class DatabaseUpgradeEngine
     End Property
 
     Public Function GetCurrentDBVersion() As Integer
-        Dim result As Object = db.ExecuteScalar("pragma user_version", New List(Of SQLiteParameter), True, True)
-
-        Return CInt(result)
+        Return CInt(db.ExecuteScalar("pragma user_version", New List(Of SQLiteParameter), True, True))
     End Function
 
     Public Function TableExists(tableName As String) As Boolean

@@ -1039,13 +1039,11 @@ Namespace AlleRel.Net
         End Function
 
         Public Function MyPassFrequency() As Double
-            Dim aStation As MultiStation = MyStation()
-            MyPassFrequency = aStation.PassFrequency
+            MyPassFrequency = MyStation().PassFrequency
         End Function
 
         Public Function MyCQFrequency() As Double
-            Dim aStation As MultiStation = MyStation()
-            MyCQFrequency = aStation.CQFrequency
+            MyCQFrequency = MyStation().CQFrequency
         End Function
 
         Public Sub CheckSums(ByRef ts As Date, ByRef endts As Date, ByVal NumMinutes As Integer, ResyncAll As Boolean, RescoreRequested As Boolean)

@@ -77,9 +77,7 @@ Class YankHelperClass
             callSource = calls.Where(Function(x) x.DisplayAsDupe = False).ToArray()
 
         End If
-        Dim retVal = New TextBoxYankState(tb, callSource, rtf)
-
-        Return retVal
+        Return New TextBoxYankState(tb, callSource, rtf)
     End Function
 
     ''' <summary>
