@@ -194,16 +194,16 @@ Friend Class ExtIOSpectrumProcessing
             LastHighScopeFrequency = HighScopeFrequency
 
             Dim asciival As UInt16 = 0
-            Dim sss As String
+            Dim levelText As String
             For i = 0 To Ubound()
 
-                sss = CStr(thespectrum(i))
+                levelText = CStr(thespectrum(i))
 
                 ' Parsing fails only above 65535. That pixel keeps its previous RawLevel.
-                If UInt16.TryParse(sss, asciival) Then
+                If UInt16.TryParse(levelText, asciival) Then
                     RawLevel(i) = asciival
                 Else
-                    LogError(String.Format("There was an error in the data coming from the source. Value '{0}' could not be parsed as a ushort", sss) & CallStackString(), "", False)
+                    LogError(String.Format("There was an error in the data coming from the source. Value '{0}' could not be parsed as a ushort", levelText) & CallStackString(), "", False)
                 End If
 
             Next
@@ -429,7 +429,7 @@ Friend Class ExtIOSpectrumProcessing
 
 
             BufferCount += 1
-            Dim asixe As Integer = 0
+            Dim sampleIndex As Integer = 0
             Dim ASample As Complex
             Dim count As Integer = data.Count
 
@@ -438,20 +438,20 @@ Friend Class ExtIOSpectrumProcessing
                 ' FrequencyBins = 4096, block 0 fills 0–511 and block 7 fills 3584–4095. If the
                 ' block length does not divide FrequencyBins, the tail of the last block is
                 ' dropped.
-                asixe = i + (BufferCount * count)
-                If asixe < FrequencyBins Then                'Dont overload the buffer
+                sampleIndex = i + (BufferCount * count)
+                If sampleIndex < FrequencyBins Then                'Dont overload the buffer
                     ' Real and imaginary are swapped when exactly one of ImaginaryFirst and
                     ' IsIQReversed is set. The swap mirrors the spectrum about the centre
                     ' frequency.
                     If (ImaginaryFirst And Not IsIQReversed) Or (Not ImaginaryFirst And IsIQReversed) Then
                         'With EXTIO the imaginary part is fft part is first.
                         ASample = New Complex(data(i).Imaginary, data(i).Real)
-                        SampleBuffer(asixe) = ASample
+                        SampleBuffer(sampleIndex) = ASample
                     Else
-                        SampleBuffer(asixe) = data(i)
+                        SampleBuffer(sampleIndex) = data(i)
                     End If
                 End If
-                If asixe >= FrequencyBins - 1 Then
+                If sampleIndex >= FrequencyBins - 1 Then
                     BufferCount = -1
                     ' Sampling is suspended so that new blocks do not overwrite SampleBuffer while
                     ' the FFT reads it.

@@ -181,8 +181,8 @@ Public Module OneDriveHelper
 
     Public Sub CheckForOneDrive()
         Dim userFolderPath = FilePathMgr.FolderPathUser
-        Dim abc = IsLikelyOneDrivePath(userFolderPath)
-        ShowMessage($"IsLikelyOneDrivePath: {abc}")
+        Dim isLikelyOneDrive = IsLikelyOneDrivePath(userFolderPath)
+        ShowMessage($"IsLikelyOneDrivePath: {isLikelyOneDrive}")
         ' "*.*" checks every file in the tree, not only database files.
         Dim unpinned2 = GetUnpinnedCloudFiles(userFolderPath, "*.*")
         ShowMessage($"Unpinned files found: {unpinned2.Count}")
