@@ -151,8 +151,7 @@ Partial Class CQSOpartyNr
     ''' Always False, so no QSO party here uses a different country list.
     ''' </summary>
     Friend Overrides Function UsesWAECountries() As Boolean
-        Dim buruk As Boolean = False
-        Return buruk
+        Return False
     End Function
 #End Region
 #Region "Abstract Functions"

@@ -5,9 +5,7 @@ Partial Class CQSOpartyNr
     Friend Overrides Function GenericPrintString(ByRef c As Object) As String
 
         ' This contest always prints an empty generic line.
-        Dim result As String = ""
-
-        Return result
+        Return ""
 
     End Function
 

@@ -92,8 +92,7 @@ Namespace AlleRel.Net
 
 
         Private Function IsNoMults() As Boolean
-            Dim bResult As Boolean = False
-            Return bResult
+            Return False
         End Function
         Private Function IsRST() As Boolean
             Select Case api.SubType()
@@ -123,17 +122,12 @@ Namespace AlleRel.Net
             End Select
         End Function
         Private Function IsSection() As Boolean
-            Dim bResult As Boolean = False
-            Return bResult
+            Return False
         End Function
 
 
         Friend Overrides Function SpecialInstructions() As String
-            Dim sResult As String = ""
-
-
-
-            Return sResult
+            Return ""
         End Function
 
         ''' <summary>

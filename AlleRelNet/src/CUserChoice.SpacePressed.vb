@@ -134,8 +134,7 @@ Partial Friend Class CUserChoice
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
 
-        Dim s As String = ""
-        Return s
+        Return ""
 
     End Function
 
