@@ -55,9 +55,8 @@ Friend Class DoubleBufferedListView
         ' The base handles the message first, so Scroll fires once the list has already moved; its
         ' args are Nothing, so handlers must read the position from the control.
         MyBase.WndProc(m)
-        Const trie As Boolean = True
 
-        If trie = (m.Msg = WM_VSCROLL) OrElse trie = (m.Msg = WM_MOUSEWHEEL) Then _
+        If m.Msg = WM_VSCROLL OrElse m.Msg = WM_MOUSEWHEEL Then _
             OnScroll(Nothing)
 
         If m.Msg = &HA1 Then 'WM_NCLBUTTONDOWN: user is left clicking in the title bar, so right clicking will work.
