@@ -16,7 +16,7 @@ Partial Public Class AvailableMultsAndQs
 
     Private Function IsPointsColumnVisible() As Boolean
         Dim col = ColForName("cachedPoints")
-        Return CBool(If(col Is Nothing, False, col.IsVisible))
+        Return If(col Is Nothing, False, col.IsVisible)
     End Function
 
     ''' <summary>

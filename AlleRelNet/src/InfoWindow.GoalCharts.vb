@@ -484,7 +484,7 @@ Partial Friend Class InfoWindow
                 .Series(1).Points.AddXY(5, 0)
 
                 .Series(1).IsValueShownAsLabel = True
-                .Series(1).LabelForeColor = CType(ForeColorFor(AppStyles.GridMainColor), Color)
+                .Series(1).LabelForeColor = ForeColorFor(AppStyles.GridMainColor)
 
                 ' The area series draws a flat line at the default goal behind the six zero-height
                 ' columns.
@@ -511,7 +511,7 @@ Partial Friend Class InfoWindow
 
                 .ChartAreas(0).BackColor = AppStyles.FormBackColor
                 .ChartAreas(0).BorderWidth = 1
-                .ChartAreas(0).BorderColor = CType(ForeColorFor(AppStyles.GridMainColor), Color)
+                .ChartAreas(0).BorderColor = ForeColorFor(AppStyles.GridMainColor)
                 .ChartAreas(0).BorderDashStyle = DataVisualization.Charting.ChartDashStyle.Solid
 
                 .BackColor = AppStyles.FormBackColor
