@@ -248,13 +248,13 @@ Partial Public Class AvailableMultsAndQs
     ''' ShowModeOption is a bit mask, and 0 means all modes. For example, 5 is CW (1) plus RTTY (4).
     ''' </summary>
     Private Sub SetModeFilterVars()
-        IsModeAll = (ShowModeOption(inst) = 0)
-        IsModeCw = (ShowModeOption(inst) And 1) <> 0
-        IsModePhone = (ShowModeOption(inst) And 2) <> 0
-        IsModeRtty = (ShowModeOption(inst) And 4) <> 0
-        IsModePsk = (ShowModeOption(inst) And 8) <> 0
-        IsModeRadio = (ShowModeOption(inst) And 16) <> 0
-        IsModeContest = (ShowModeOption(inst) And 32) <> 0
+        IsModeAll = (ShowModeOption(inst) = AllModes)
+        IsModeCw = (ShowModeOption(inst) And CWMode) <> 0
+        IsModePhone = (ShowModeOption(inst) And PhoneMode) <> 0
+        IsModeRtty = (ShowModeOption(inst) And RttyMode) <> 0
+        IsModePsk = (ShowModeOption(inst) And PskMode) <> 0
+        IsModeRadio = (ShowModeOption(inst) And RadioMode) <> 0
+        IsModeContest = (ShowModeOption(inst) And ContestMode) <> 0
     End Sub
 
 

@@ -547,18 +547,18 @@ Partial Public Class AvailableMultsAndQs
                     Dim Ok As Boolean = False
                     ' mbd bit 1 admits spots on the focus radio's band. Bit 2 admits spots on the
                     ' non-focus radio's band and is ignored in SO1V.
-                    If (mbd And 1) = 1 AndAlso SpotBand = BandFor(FocusRadio.Frequency) Then
+                    If (mbd And FocusRadioBand) = FocusRadioBand AndAlso SpotBand = BandFor(FocusRadio.Frequency) Then
                         Ok = True
                     End If
 
-                    If Not Ok AndAlso Not IsSO1V AndAlso (mbd And 2) = 2 AndAlso SpotBand = BandFor(NonFocusRadio.Frequency) Then
+                    If Not Ok AndAlso Not IsSO1V AndAlso (mbd And NonFocusRadioBand) = NonFocusRadioBand AndAlso SpotBand = BandFor(NonFocusRadio.Frequency) Then
                         Ok = True
                     End If
 
                     If Not Ok Then
                         ' If a radio-band bit is set and the spot missed that radio's band, the
                         ' spot is rejected outright and the per-band bits are never consulted.
-                        If (mbd And 1) <> 0 OrElse (Not IsSO1V AndAlso (mbd And 2) <> 0) Then
+                        If (mbd And FocusRadioBand) <> 0 OrElse (Not IsSO1V AndAlso (mbd And NonFocusRadioBand) <> 0) Then
                             Return False
                         End If
                         ' The per-band bits sit one position above the band index. For BandIndex 3
