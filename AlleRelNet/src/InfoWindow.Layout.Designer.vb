@@ -599,7 +599,7 @@ Partial Class InfoWindow
         Me.TimeOnBandFrame.Name = "TimeOnBandFrame"
         Me.TimeOnBandFrame.Padding = New System.Windows.Forms.Padding(0)
         Me.TimeOnBandFrame.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.TimeOnBandFrame.Size = New System.Drawing.Size(110, DefaultGoal)
+        Me.TimeOnBandFrame.Size = New System.Drawing.Size(110, 50)
         Me.TimeOnBandFrame.TabIndex = 28
         Me.TimeOnBandFrame.TabStop = False
         Me.TimeOnBandFrame.Text = "10 Min Band Timer"
@@ -823,7 +823,7 @@ Partial Class InfoWindow
         Me.LastQSOTimeFrame.Name = "LastQSOTimeFrame"
         Me.LastQSOTimeFrame.Padding = New System.Windows.Forms.Padding(0)
         Me.LastQSOTimeFrame.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.LastQSOTimeFrame.Size = New System.Drawing.Size(110, DefaultGoal)
+        Me.LastQSOTimeFrame.Size = New System.Drawing.Size(110, 50)
         Me.LastQSOTimeFrame.TabIndex = 30
         Me.LastQSOTimeFrame.TabStop = False
         Me.LastQSOTimeFrame.Text = "Since Last QSO"
@@ -855,7 +855,7 @@ Partial Class InfoWindow
         Me.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
-        Me.Location = New System.Drawing.Point(WindowWidthBufferVal, 29)
+        Me.Location = New System.Drawing.Point(10, 29)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "InfoWindow"

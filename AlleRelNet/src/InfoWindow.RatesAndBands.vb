@@ -35,9 +35,8 @@ Partial Class InfoWindow
                 QSOGoal = GetGoalForTime(GraphTime)
             End If
             ReleaseControl("NotCW", False)
-            ' WindowWidthBufferVal is 10 here, which makes this the last-10 rate. rate10Points is
-            ' reused as the points output for every call below.
-            Last10Qs = RateForLastNQs(WindowWidthBufferVal, GraphTime, mnu_ViewNetworkedRate.Checked, rate10Points)
+            ' The last-10 rate. rate10Points is reused as the points output for every call below.
+            Last10Qs = RateForLastNQs(10, GraphTime, mnu_ViewNetworkedRate.Checked, rate10Points)
             Last10Points = rate10Points
             ReleaseControl("NotCW", False)
             Last100Qs = RateForLastNQs(100, GraphTime, mnu_ViewNetworkedRate.Checked, rate10Points)
@@ -58,7 +57,7 @@ Partial Class InfoWindow
                     ' The networked rate is on screen, so this station's own last-10 and last-100
                     ' rates are recomputed without other stations' contacts before they are stored
                     ' for the multi-op manager.
-                    tl10 = RateForLastNQs(WindowWidthBufferVal, GraphTime, False, rate10Points)
+                    tl10 = RateForLastNQs(10, GraphTime, False, rate10Points)
                     tl100 = RateForLastNQs(100, GraphTime, False, rate10Points)
                 End If
                 With MultiOpMgr.MyStation
@@ -169,7 +168,7 @@ Partial Class InfoWindow
             QsoCount = QsoCount - 1
             ' With fewer than 10 contacts the elapsed time is floored at 60 seconds. For example,
             ' 3 contacts in the last 20 s give 3/(60/3600) = 180 per hour instead of 540.
-            If QsoCount < WindowWidthBufferVal Then
+            If QsoCount < 10 Then
                 RateForLastNQs = QsoCount / (Max(60, DateDiff(DateInterval.Second, dontattempt, GraphTime)) / 3600)
             Else
                 RateForLastNQs = QsoCount / (DateDiff(DateInterval.Second, dontattempt, GraphTime) / 3600)
