@@ -21,10 +21,10 @@ Partial Public Class AvailableMultsAndQs
     End Sub
 
     Private Sub SumTbl_LabelMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Dim bob As Label
-        bob = CType(sender, Label)
+        Dim clickedLabel As Label
+        clickedLabel = CType(sender, Label)
         Dim Tag As TableLayoutPanelCellPosition
-        Tag = SumTbl.GetPositionFromControl(bob)
+        Tag = SumTbl.GetPositionFromControl(clickedLabel)
         Dim column As Int32 = Tag.Column
         Dim row As Int32 = Tag.Row
         Dim cell As Control = SumTbl.GetControlFromPosition(column, 0)
@@ -90,16 +90,16 @@ Partial Public Class AvailableMultsAndQs
     ''' itself in its own tick.
     ''' </summary>
     Private Sub Label_Click(ByVal sender As Object, ByVal backcolor As Color)
-        Dim bob = CType(sender, Label)
-        bob.BackColor = backcolor
-        bob.ForeColor = AlleRelCommon.ForeColorFor(backcolor)
+        Dim clickedLabel = CType(sender, Label)
+        clickedLabel.BackColor = backcolor
+        clickedLabel.ForeColor = AlleRelCommon.ForeColorFor(backcolor)
         Dim t2 As New Timer
         t2.Interval = 500
         AddHandler t2.Tick, Sub()
                                 t2.Stop()
                                 t2.Dispose()
-                                bob.BackColor = SystemColors.ButtonFace
-                                bob.ForeColor = SystemColors.ControlText
+                                clickedLabel.BackColor = SystemColors.ButtonFace
+                                clickedLabel.ForeColor = SystemColors.ControlText
                             End Sub
         t2.Start()
     End Sub
@@ -370,9 +370,9 @@ Partial Public Class AvailableMultsAndQs
                     End If
                 Next
             End If
-            Dim bob = AlleRelCommon.PacketManager.FindspotOnThisBand(c.CallSign, c.Freq, c.Mode)
-            If bob IsNot Nothing Then
-                bob.IsDupe = True
+            Dim workedSpot = AlleRelCommon.PacketManager.FindspotOnThisBand(c.CallSign, c.Freq, c.Mode)
+            If workedSpot IsNot Nothing Then
+                workedSpot.IsDupe = True
                 ' Sorting is deferred and happens when the mouse leaves the list, so rows do not
                 ' jump under the cursor.
                 LastUserSelectedSpotIndex = MultList.SelectedIndex

@@ -210,8 +210,8 @@ Partial Friend Class CQSOpartyNr
 
         ' Example: "ABC/DEF" returns "ABC". Text without a slash is returned whole.
         If InStr(EXCH, "/") = 0 Then Return EXCH
-        Dim veex() As String = Split(EXCH, "/")
-        Return veex(0)
+        Dim parts() As String = Split(EXCH, "/")
+        Return parts(0)
 
     End Function
 

@@ -88,8 +88,8 @@ Partial Friend Class CQSOpartyNr
                 If idx < c.callsign.length Then
                     ' For a 9-character call with "/" at position 7, Mid returns the last two
                     ' characters.
-                    Dim B4currentlyvalidApres = DBSupport.ValidateInLookup("QSOPARTY", Mid(c.Callsign, idx + 1), api.ContestSubType, False)
-                    If B4currentlyvalidApres.Length > 0 Then
+                    Dim suffixLookup = DBSupport.ValidateInLookup("QSOPARTY", Mid(c.Callsign, idx + 1), api.ContestSubType, False)
+                    If suffixLookup.Length > 0 Then
                         GoTo skip
                     End If
                 End If

@@ -234,7 +234,7 @@ Partial Friend Class CUserChoice
 
     Private Function CalcPointsMultAtTime(ByRef c As Object) As Single
 
-        Dim YIKES As Date = c.Timestamp
+        Dim contactTime As Date = c.Timestamp
 
         CalcPointsMultAtTime = 1
 
@@ -244,7 +244,7 @@ Partial Friend Class CUserChoice
             theArray = Split(UserDefContest.CPointsMultAtTimeLocal, ",")
             ' Only the time of day is compared, so the window repeats daily; begin is inclusive,
             ' end exclusive, and a window with begin later than end never matches.
-            If YIKES.TimeOfDay >= PointsMultAtTimeGMTBegin.TimeOfDay And YIKES.TimeOfDay < PointsMultAtTimeGMTEnd.TimeOfDay Then
+            If contactTime.TimeOfDay >= PointsMultAtTimeGMTBegin.TimeOfDay And contactTime.TimeOfDay < PointsMultAtTimeGMTEnd.TimeOfDay Then
                 If IsNumeric(theArray(2)) Then CalcPointsMultAtTime = CSng(theArray(2))
             End If
         End If
@@ -252,7 +252,7 @@ Partial Friend Class CUserChoice
         ' wins. Only the third comma field of either setting is read here.
         If UserDefContest.CPointsMultAtTimeGMT <> "" Then
             theArray = Split(UserDefContest.CPointsMultAtTimeGMT, ",")
-            If YIKES.TimeOfDay >= PointsMultAtTimeGMTBegin.TimeOfDay And YIKES.TimeOfDay < PointsMultAtTimeGMTEnd.TimeOfDay Then
+            If contactTime.TimeOfDay >= PointsMultAtTimeGMTBegin.TimeOfDay And contactTime.TimeOfDay < PointsMultAtTimeGMTEnd.TimeOfDay Then
                 If IsNumeric(theArray(2)) Then CalcPointsMultAtTime = CSng(theArray(2))
             End If
         End If
