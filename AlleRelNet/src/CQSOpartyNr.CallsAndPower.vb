@@ -99,11 +99,9 @@ Partial Friend Class CQSOpartyNr
     Private Sub CorrectCountryPrefix(ByVal c As Object)
 
         If InStr(c.Callsign, "/") > 0 Then
-            Dim xx As Boolean = True
-
-            ' xx is always True, so this branch runs only when three or more characters follow the
-            ' slash. Example: "W1AW/ESX" has the slash at 5 and length 8, and 8 > 7.
-            If xx = (Len(c.Callsign) > InStr(c.Callsign, "/") + 2) Then
+            ' This branch runs only when three or more characters follow the slash. Example:
+            ' "W1AW/ESX" has the slash at 5 and length 8, and 8 > 7.
+            If Len(c.Callsign) > InStr(c.Callsign, "/") + 2 Then
 
                 ' A non-empty lookup result means the suffix after the slash is a county for this
                 ' contest. If it is not found, the prefix is left unchanged and the /R or /M
@@ -117,7 +115,7 @@ Partial Friend Class CQSOpartyNr
                     End Select
                     Return
                 End If
-            ElseIf xx = (Len(c.Callsign) = InStr(c.Callsign, "/") + 1) AndAlso (InStr(c.Callsign, "/R") > 0 Or InStr(c.Callsign, "/M") > 0) Then
+            ElseIf Len(c.Callsign) = InStr(c.Callsign, "/") + 1 AndAlso (InStr(c.Callsign, "/R") > 0 Or InStr(c.Callsign, "/M") > 0) Then
 
                 Select Case api.ContestSubType
                     Case "BC", "MCC", "ON", "QC"
