@@ -86,7 +86,7 @@ Partial Public Class AvailableMultsAndQs
         IsClosing = True
     End Sub
 
-#Region "Relayed station and radio events (queued on the window's thread by AvailableMultsAndQs.2.vb)"
+#Region "Relayed station and radio events (queued on the window's thread by the station's event handlers)"
     Private Sub HandleSpotsDeleted(ByVal spots As IEnumerable(Of PacketSpot))
         HandleSpotDeleted(spots)
     End Sub

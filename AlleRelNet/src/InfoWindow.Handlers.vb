@@ -214,7 +214,7 @@ Partial Friend Class InfoWindow
 
 #End Region
 
-#Region "Listed events"
+#Region "Timer, control and menu events"
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Try

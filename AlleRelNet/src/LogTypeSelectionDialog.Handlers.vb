@@ -7,7 +7,7 @@ Namespace AlleRel.Net
 ''' </summary>
 Partial Friend Class LogTypeSelectionDialog
 
-#Region "Members the dialog's code uses"
+#Region "Contest names, lists and file labels"
 
     ''' <summary>The contest being set up: the one chosen for a new log, else the log's.</summary>
     Private Function WorkingContestName() As String
