@@ -342,7 +342,7 @@ Partial Friend Class Configurer
         Dim ComPortExists As Boolean = False
         ' Held True while the controls are filled and cleared only at the end, after
         ' EnableControls.
-        Ignoreflag3 = True
+        SettingPortControls = True
         ' Rebuilt from scratch, and only COM numbers from 1 to 999 are added.
         ComInUse.Clear()
         ' Locked for the whole walk so the port list cannot change while it is being enumerated.
@@ -415,7 +415,7 @@ Partial Friend Class Configurer
         _so2r_2.Enabled = True
         _so2r_2.Checked = IsNeverShow2ndWindow
         EnableControls()
-        Ignoreflag3 = False
+        SettingPortControls = False
 
     End Sub
 

@@ -291,12 +291,12 @@ Partial Friend Class Configurer
     End Sub
 
     Private Sub DigitalCheckBox_CheckChanged(sender As Object, e As EventArgs)
-        If formload AndAlso Not Ignoreflag3 Then
+        If formload AndAlso Not SettingPortControls Then
             If sender.Tag <> Nothing Then
                 With newCYRETECPorts.Ports(sender.Tag - 1)
                     ' This toggles the flag instead of reading Checked, so the flag stays in step
-                    ' only if every change to the checkbox made by code happens while Ignoreflag3
-                    ' is True.
+                    ' only if every change to the checkbox made by code happens while
+                    ' SettingPortControls is True.
                     .IsDigitalPort = Not .IsDigitalPort
                     ' A digital port serves the first Digital Interface window that no other
                     ' digital port serves (two at most, as EnableControls allows).
@@ -314,9 +314,9 @@ Partial Friend Class Configurer
     End Sub
 
     Private Sub CWCheckBox_CheckChanged(sender As Object, e As EventArgs)
-        If formload AndAlso Not Ignoreflag3 Then
+        If formload AndAlso Not SettingPortControls Then
             With CType(newCYRETECPorts.Ports(sender.Tag - 1), CYRETECPort)
-                ' This also toggles, so it has the same Ignoreflag3 rule as the digital checkbox.
+                ' This also toggles, so it has the same SettingPortControls rule as the digital checkbox.
                 .IsOtherPort = Not .IsOtherPort
                 If .IsOtherPort Then
                     ' Turning the port on loads its defaults. Turning it off clears the WinKey and

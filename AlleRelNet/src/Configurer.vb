@@ -71,7 +71,7 @@ Partial Friend Class Configurer
 
     Friend WithEvents AppStyler As ApplicationStyles
 
-    Dim Ignoreflag3 As Boolean
+    Dim SettingPortControls As Boolean
     Dim newCYRETECPorts As CYRETECPortManager
 
     Dim MsgOutput As Boolean
