@@ -193,10 +193,8 @@ Namespace AlleRel.Net
 
         End Function
         Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-            Dim sql As String
-            sql = "EXIT"
             ' This contest never has a third multiplier query.
-            Return sql
+            Return "EXIT"
         End Function
 
         Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal

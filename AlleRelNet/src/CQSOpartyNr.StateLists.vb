@@ -21,9 +21,7 @@ Partial Class CQSOpartyNr
     End Function
 
     Friend Overrides Function GenericPrintStringHeader() As String
-        Dim result As String
-        result = "Freq  Md Date       Time MyCall        Exch       Call          Exch             Pt Comment"
-        Return result
+        Return "Freq  Md Date       Time MyCall        Exch       Call          Exch             Pt Comment"
     End Function
 
     Friend Overrides Function MultiplierBands() As Short

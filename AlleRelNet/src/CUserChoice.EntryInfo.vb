@@ -71,9 +71,7 @@ Partial Class CUserChoice : Inherits IContest
     ''' Returns the configured frame text; c is not read.
     ''' </summary>
     Friend Overrides Function FrameText(ByRef c As Object) As String
-        Dim c1 As String
-        c1 = UserDefContest.CFrameText
-        Return c1
+        Return UserDefContest.CFrameText
 
 
     End Function

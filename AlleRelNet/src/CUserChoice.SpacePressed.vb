@@ -124,11 +124,7 @@ Partial Friend Class CUserChoice
 
     Friend Overrides Function Version() As String
 
-        Dim v As String = ""
-
-        v = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-
-        Return v
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
 
     End Function
 
@@ -156,11 +152,7 @@ Partial Friend Class CUserChoice
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
-        Dim d As String
-
-        d = UserDefContest.CDefaultcontestexchange
-
-        Return d
+        Return UserDefContest.CDefaultcontestexchange
     End Function
 
     Friend Overrides Function IsWorkable(ByRef c As Object) As Boolean
@@ -233,10 +225,7 @@ Partial Friend Class CUserChoice
 
     Friend Overrides Function SpecialInstructions() As String
 
-        Dim s As String
-        s = UserDefContest.CSpecialInstructions
-
-        Return s
+        Return UserDefContest.CSpecialInstructions
     End Function
 
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
