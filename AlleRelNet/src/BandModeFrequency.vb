@@ -7,8 +7,7 @@ Namespace AlleRel.Net
     ''' </summary>
     Class BandModeFrequency
         Function Band() As Double
-            Dim temp As Double = BandFor(Frequency)
-            Return temp
+            Return BandFor(Frequency)
         End Function
         Public Property Frequency As Double
         Public Property Mode As String

@@ -306,8 +306,7 @@ Friend Class CAGCW
 
     Friend Overrides Function ScoreSqlString() As String
 
-        Dim t As String = "Sum(points) as TotalScore"
-        Return t
+        Return "Sum(points) as TotalScore"
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String

@@ -377,9 +377,7 @@ Class CArrlRtty
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim ReturnStr = "EXIT"
-
-        Return ReturnStr
+        Return "EXIT"
 
     End Function
 

@@ -34,8 +34,7 @@ Friend Class CARRLVHF
     End Sub
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim retvalue As Boolean = True
-        Return retvalue
+        Return True
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean

@@ -3,8 +3,7 @@ Class CAsRuChamp
     Inherits IContest
     Friend Overrides ReadOnly Property MultWindowType() As String
         Get
-            Dim rtnVal As String = ""
-            Return rtnVal
+            Return ""
         End Get
     End Property
     Friend Overrides Sub Initialize(ByRef interface_Renamed As ContestPlugInAPI)
@@ -16,8 +15,7 @@ Class CAsRuChamp
 
     End Sub
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim rtnVal As Boolean = True
-        Return rtnVal
+        Return True
     End Function
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
         Dim rtnVal As String
@@ -25,12 +23,10 @@ Class CAsRuChamp
         Return rtnVal
     End Function
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Dim rtnVal As Boolean = False
-        Return rtnVal
+        Return False
     End Function
     Friend Overrides Function Nummults() As Short
-        Dim rtnVal As Short = 0
-        Return rtnVal
+        Return 0
     End Function
     ''' <summary>
     ''' Points are the coordinate distance between the received code and this station. The first

@@ -107,9 +107,7 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-            Dim myString As String = ""
-
-            Return myString
+            Return ""
         End Function
 
         Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -164,8 +162,7 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function SpotInfo(ByRef c As Object) As String
-            Dim myspotinfo As String = ""
-            Return myspotinfo
+            Return ""
         End Function
 
         Friend Overrides Function CabrilloFormat() As Short
@@ -195,8 +192,7 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function SpecialInstructions() As String
-            Dim mSpecialInstructions As String = ""
-            Return mSpecialInstructions
+            Return ""
         End Function
 
         Friend Overrides Function StartOfContest(ByRef dte As Date) As Date

@@ -120,8 +120,7 @@ Class CBSCI
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim SQLString As String = "EXIT"
-        Return SQLString
+        Return "EXIT"
     End Function
 
     Friend Overrides Function QsoErrorString(ByRef c As Object) As String
@@ -230,8 +229,7 @@ Class CBSCI
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
 
-        Dim SifInfo As String = ""
-        Return SifInfo
+        Return ""
     End Function
 
     Friend Overrides Function CabrilloFormat() As Short

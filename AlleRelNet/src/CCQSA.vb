@@ -66,13 +66,11 @@ GetOut:
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
         ' Serial numbers are zero-padded to at least three digits, so 7 becomes "007" and 1234
         ' stays "1234".
-        Dim RcvdExchString As String = Format(c.NR, "000")
-        Return RcvdExchString
+        Return Format(c.NR, "000")
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        Dim SentExchString As String = Format(c.SentNR, "000")
-        Return SentExchString
+        Return Format(c.SentNR, "000")
     End Function
 
     Friend Overrides Sub SetRcvdExch(ByRef aStr As String, ByRef c As Object)
@@ -156,9 +154,7 @@ GetOut:
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
-        Dim Str As String = ""
-
-        Return Str
+        Return ""
     End Function
 
 
@@ -240,9 +236,7 @@ ExitSub:
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim SqlString As String = "EXIT"
-
-        Return SqlString
+        Return "EXIT"
     End Function
 
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String

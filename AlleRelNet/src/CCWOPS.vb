@@ -70,12 +70,10 @@ Class CCWOPS
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
-        Dim Temp As String = "EXIT"
-        Return Temp
+        Return "EXIT"
     End Function
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim Temp As String = "EXIT"
-        Return Temp
+        Return "EXIT"
     End Function
     Friend Overrides Function QsoErrorString(ByRef c As Object) As String
         If Len(c.name) = 0 Then
@@ -106,8 +104,7 @@ Class CCWOPS
         Return ""
     End Function
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim Temp As String = ""
-        Return Temp
+        Return ""
     End Function
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
         Dim [CObj] As LogItems = CObj_Renamed

@@ -16,8 +16,7 @@ Friend Class CECLIPSEQSO
 
     Friend Overrides ReadOnly Property CabrilloSubmissionEmailAddress As String
         Get
-            Dim email = "Contest sponsor <https://hamsci.org/>"
-            Return email
+            Return "Contest sponsor <https://hamsci.org/>"
         End Get
     End Property
 
@@ -347,9 +346,7 @@ Friend Class CECLIPSEQSO
     End Function
     Friend Overrides Function GenericPrintString(ByRef c As Object) As String
 
-        Dim strTemp = ""
-
-        Return strTemp
+        Return ""
 
     End Function
 
@@ -359,9 +356,7 @@ Friend Class CECLIPSEQSO
 
     Friend Overrides Function GenericPrintStringHeader() As String
 
-        Dim strTemp = ""
-
-        Return strTemp
+        Return ""
 
     End Function
 

@@ -295,8 +295,7 @@ Friend Class CEQSO
         ' steps back to the latest Saturday on or before the date; the added 0.75 day makes the
         ' start 18:00. A Tuesday has Weekday 4, so the start is three days earlier, Saturday
         ' 18:00. Formatting to a date string first drops the time of day.
-        Dim StartStr As DateTime = DateTime.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 0.75)
-        Return StartStr
+        Return DateTime.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 0.75)
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As System.DateTime) As System.DateTime

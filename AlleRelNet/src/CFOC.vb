@@ -4,8 +4,7 @@ Class CFOC
 
     Friend Overrides ReadOnly Property MultWindowType() As String
         Get
-            Dim s As String = "N/A"
-            Return s
+            Return "N/A"
         End Get
     End Property
 
@@ -21,33 +20,27 @@ Class CFOC
     End Sub
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim b As Boolean = True
-        Return b
+        Return True
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
-        Dim b As Boolean = False
-        Return b
+        Return False
     End Function
 
     Friend Overrides Function ZoneType() As String
-        Dim s As String = "CQ"
-        Return s
+        Return "CQ"
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-        Dim s As String = aStr
-        Return s
+        Return aStr
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Dim b As Boolean = False
-        Return b
+        Return False
     End Function
 
     Friend Overrides Function Nummults() As Short
-        Dim retval As Short = 2
-        Return retval
+        Return 2
     End Function
 
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
@@ -97,18 +90,15 @@ Class CFOC
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
         ' Val turns non-numeric text into 0, so "ABC" shows as "0000" and 123 shows as "0123".
-        Dim s As String = Format(Val(c.Exchange1), "0000")
-        Return s
+        Return Format(Val(c.Exchange1), "0000")
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        Dim s As String = Format(Val(api.ContestSentExch()), "0000")
-        Return s
+        Return Format(Val(api.ContestSentExch()), "0000")
     End Function
 
     Friend Overrides Function SectionADIFName() As String
-        Dim s As String = "STATE"
-        Return s
+        Return "STATE"
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
@@ -128,8 +118,7 @@ Class CFOC
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim s As String = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -150,8 +139,7 @@ Class CFOC
     End Sub
 
     Friend Overrides Function FrameText(ByRef c As Object) As String
-        Dim s As String = "Snt         Rcv       FOCNr"
-        Return s
+        Return "Snt         Rcv       FOCNr"
     End Function
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
@@ -191,19 +179,15 @@ Class CFOC
 
     Friend Overrides Function Version() As String
         ' The build number is left out, so this shows only Major.Minor.Revision.
-        Dim s As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-        Return s
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
-        Dim s As String = ""
-
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function CabrilloFormat() As Short
-        Dim retval As Short = 1
-        Return retval
+        Return 1
     End Function
 
 
@@ -212,18 +196,15 @@ Class CFOC
     End Function
 
     Friend Overrides Function IsWorkable(ByRef c As Object) As Boolean
-        Dim b As Boolean = True
-        Return b
+        Return True
     End Function
 
     Friend Overrides Function SpecialInstructions() As String
-        Dim s As String = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
-        Dim s As String = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
@@ -243,19 +224,16 @@ Class CFOC
 
     End Function
     Friend Overrides Function IsMultPer(ByRef m As Short) As IContest.MultPer
-        Dim retval As IContest.MultPer = IContest.MultPer.OncePerContest
-        Return retval
+        Return IContest.MultPer.OncePerContest
     End Function
 
     Friend Overrides Function MinimumOffTime() As Short
-        Dim retval As Short = 30
-        Return retval
+        Return 30
     End Function
 
 
     Friend Overrides Function UsesWAECountries() As Boolean
-        Dim b As Boolean = False
-        Return b
+        Return False
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
@@ -271,44 +249,36 @@ Class CFOC
     End Function
 
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
-        Dim s As String = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
         ' The mult counts are ignored because their bonuses are already inside PointTotal.
-        Dim d As Decimal = PointTotal
-        Return d
+        Return PointTotal
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String
-        Dim s As String = "DXC,Con"
-        Return s
+        Return "DXC,Con"
     End Function
 
     Friend Overrides Function CabrilloString(ByRef c As Object) As String
-        Dim s As String = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function GenericPrintString(ByRef c As Object) As String
-        Dim s As String = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
-        Dim b As Boolean = False
-        Return b
+        Return False
     End Function
 
     Friend Overrides Function GenericPrintStringHeader() As String
-        Dim s As String = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Dim retval As Short = 1000
-        Return retval
+        Return 1000
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

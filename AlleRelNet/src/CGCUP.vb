@@ -11,9 +11,7 @@ Friend Class CGCUP
 
     Friend Overrides ReadOnly Property MultWindowType() As String
         Get
-            Dim strA As String = ""
-
-            Return strA
+            Return ""
         End Get
     End Property
 
@@ -25,46 +23,32 @@ Friend Class CGCUP
     End Sub
 
     Friend Overrides Function SelfSpotAllowed() As Boolean
-        Dim strA As Boolean = True
-
-        Return strA
+        Return True
     End Function
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim strA As Boolean = True
-
-        Return strA
+        Return True
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
-        Dim strA As Boolean = False
-
-        Return strA
+        Return False
     End Function
 
     Friend Overrides Function ZoneType() As String
-        Dim strA As String = "IARU"
-
-        Return strA
+        Return "IARU"
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-        Dim strA As String = CStr(aStr)
-
-        Return strA
+        Return CStr(aStr)
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Dim strA As Boolean = False
-
-        Return strA
+        Return False
     End Function
 
 
     Friend Overrides Function Nummults() As Short
-        Dim strA As Short = 3
-
-        Return strA
+        Return 3
     End Function
 
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
@@ -113,9 +97,7 @@ Friend Class CGCUP
     End Sub
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
-        Dim strA As String = c.Sect
-
-        Return strA
+        Return c.Sect
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
@@ -129,9 +111,7 @@ Friend Class CGCUP
 
     Friend Overrides Function SectionADIFName() As String
         ' Return what this section is called in the ADIF spec
-        Dim strA As String = "ITUZ"
-
-        Return strA
+        Return "ITUZ"
     End Function
 
 
@@ -240,9 +220,7 @@ Friend Class CGCUP
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim strA As String = ""
-
-        Return strA
+        Return ""
     End Function
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -262,9 +240,7 @@ Friend Class CGCUP
     End Sub
 
     Friend Overrides Function FrameText(ByRef c As Object) As String
-        Dim strA As String = "Snt        Rcv      ITU-Zn"
-
-        Return strA
+        Return "Snt        Rcv      ITU-Zn"
     End Function
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
@@ -342,33 +318,23 @@ Friend Class CGCUP
 
     End Sub
     Friend Overrides Function Version() As String
-        Dim strA As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-
-        Return strA
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
-        Dim strA As String = ""
-
-        Return strA
+        Return ""
     End Function
 
     Friend Overrides Function CabrilloFormat() As Short
-        Dim strA As Short = 99
-
-        Return strA
+        Return 99
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
-        Dim strA As String = CStr(api.IARUZone)
-
-        Return strA
+        Return CStr(api.IARUZone)
     End Function
 
     Friend Overrides Function IsWorkable(ByRef c As Object) As Boolean
-        Dim strA As Boolean = True
-
-        Return strA
+        Return True
     End Function
 
     Friend Overrides Function SpecialInstructions() As String
@@ -383,25 +349,19 @@ Friend Class CGCUP
     End Function
 
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
-        Dim strA As String = ""
-
-        Return strA
+        Return ""
     End Function
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
         ' The format string drops the time of day. Weekday with Saturday as day 1 steps back to
         ' the Saturday on or before dte, and +0.5 sets 12:00. Example: a Monday gives Weekday 3,
         ' so the date moves -3 + 1 = -2 days, to Saturday noon.
-        Dim strA As Date = Date.FromOADate(CDate(Format$(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 0.5)
-
-        Return strA
+        Return Date.FromOADate(CDate(Format$(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 0.5)
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
         ' The contest lasts exactly one day, from Saturday 12:00 to Sunday 12:00.
-        Dim strA As Date = Date.FromOADate(StartOfContest(dte).ToOADate + 1)
-
-        Return strA
+        Return Date.FromOADate(StartOfContest(dte).ToOADate + 1)
     End Function
 
     ''' <summary>
@@ -424,42 +384,30 @@ Friend Class CGCUP
     End Function
 
     Friend Overrides Function MinimumOffTime() As Short
-        Dim strA As Short = 60
-
-        Return strA
+        Return 60
     End Function
 
     Friend Overrides Function UsesWAECountries() As Boolean
-        Dim strA As Boolean = False
-
-        Return strA
+        Return False
     End Function
 
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
-        Dim strA As String = ""
-
-        Return strA
+        Return ""
     End Function
 
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef Mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
         ' The score is the point total times the sum of the three multiplier counts. Example: 500
         ' points with 20 + 5 + 1 multipliers gives 13000. ScoreSqlString must give the same
         ' result.
-        Dim strA As Decimal = (PointTotal * (Mult1Count + Mult2Count + Mult3Count))
-
-        Return strA
+        Return (PointTotal * (Mult1Count + Mult2Count + Mult3Count))
     End Function
 
     Friend Overrides Function ScoreSqlString() As String
-        Dim strA As String = "(sum(isMultiplier1) + sum(IsMultiplier2)+ sum(IsMultiplier3)) * sum(Points) as TotalScore"
-
-        Return strA
+        Return "(sum(isMultiplier1) + sum(IsMultiplier2)+ sum(IsMultiplier3)) * sum(Points) as TotalScore"
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String
-        Dim strA As String = "Zn,SpS,Sp2"
-
-        Return strA
+        Return "Zn,SpS,Sp2"
     End Function
 
     Friend Overrides Function CabrilloString(ByRef c As Object) As String
@@ -523,21 +471,15 @@ Friend Class CGCUP
     End Function
 
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
-        Dim strA As Boolean = False
-
-        Return strA
+        Return False
     End Function
 
     Friend Overrides Function GenericPrintStringHeader() As String
-        Dim strA As String = "Date     Time   Freq   Mode MyCall     Snt Exch    Call          Rec Exch  Mult Pts"
-
-        Return strA
+        Return "Date     Time   Freq   Mode MyCall     Snt Exch    Call          Rec Exch  Mult Pts"
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Dim strA As Short = 1000
-
-        Return strA
+        Return 1000
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -306,8 +306,7 @@ Class CHOLYLAND
     Friend Overrides Function EndOfContest(ByRef dte As DateTime) As DateTime
         ' One OA-date unit is one day, so the contest runs 24 hours, from Friday 21:00 to Saturday
         ' 21:00.
-        Dim dteEnd As DateTime = DateTime.FromOADate(StartOfContest(dte).ToOADate + 1)
-        Return dteEnd
+        Return DateTime.FromOADate(StartOfContest(dte).ToOADate + 1)
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As MultPer

@@ -99,8 +99,7 @@ Class CHSCCW
     End Sub
 
     Friend Overrides Function SectionADIFName() As String
-        Dim sectionADIFNameRet As String = "COMMENT"
-        Return sectionADIFNameRet
+        Return "COMMENT"
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
@@ -119,13 +118,11 @@ Class CHSCCW
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
-        Dim multSqlString2Ret As String = "EXIT"
-        Return multSqlString2Ret
+        Return "EXIT"
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim multSqlString3Ret As String = "EXIT"
-        Return multSqlString3Ret
+        Return "EXIT"
     End Function
 
     ''' <summary>
@@ -148,9 +145,7 @@ Class CHSCCW
 
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim createKeysSQLStringRet As String = ""
-
-        Return createKeysSQLStringRet
+        Return ""
 
     End Function
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -196,8 +191,7 @@ Class CHSCCW
     Friend Overrides Function FrameText(ByRef c As Object) As String
         ' These labels line up with the three entry fields that EntryWindowInfo adds: sent report,
         ' received report and exchange.
-        Dim frameTextRet As String = "Snt     Rcv     Exch"
-        Return frameTextRet
+        Return "Snt     Rcv     Exch"
     End Function
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
@@ -238,16 +232,11 @@ Class CHSCCW
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
-        Dim spotInfoRet As String = ""
-
-        Return spotInfoRet
+        Return ""
     End Function
 
     Friend Overrides Function CabrilloFormat() As Short
-        Dim cabrilloFormatRet As Short = 1
-
-
-        Return cabrilloFormatRet
+        Return 1
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
@@ -256,10 +245,7 @@ Class CHSCCW
     End Function
 
     Friend Overrides Function IsWorkable(ByRef c As Object) As Boolean
-        Dim isWorkableRet As Boolean = True
-
-
-        Return isWorkableRet
+        Return True
     End Function
 
     Friend Overrides Function SpecialInstructions() As String
@@ -267,8 +253,7 @@ Class CHSCCW
     End Function
 
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
-        Dim DupeSqlStringRet As String = ""
-        Return DupeSqlStringRet
+        Return ""
     End Function
 
     ''' <summary>

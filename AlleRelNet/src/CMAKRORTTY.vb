@@ -139,8 +139,7 @@ Friend Class CMAKRORTTY
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
         ' The sent exchange is the same for every contact. The contact passed in is not read.
-        Dim temp As String = Trim(api.ContestSentExch)
-        Return temp
+        Return Trim(api.ContestSentExch)
     End Function
 
 
@@ -152,8 +151,7 @@ Friend Class CMAKRORTTY
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
-        Dim tStr As String = "EXIT"
-        Return tStr
+        Return "EXIT"
     End Function
 
     Friend Overrides Function QsoErrorString(ByRef c As Object) As String
@@ -294,13 +292,11 @@ Friend Class CMAKRORTTY
         'list of country mults per band if your contest needs
         'to handle it this way.  Otherwise return a blank
         'string
-        Dim tStr As String = "EXIT"
-        Return tStr
+        Return "EXIT"
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim tStr As String = "EXIT"
-        Return tStr
+        Return "EXIT"
     End Function
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
         Return ""
@@ -309,14 +305,11 @@ Friend Class CMAKRORTTY
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
         'Call this function to compute the final score.
         'Pass in the numbers from the database query.
-        Dim tStr As Decimal = PointTotal
-        Return tStr
+        Return PointTotal
     End Function
     Friend Overrides Function ScoreSqlString() As String
         'Return a string used to query the database for the score
-        Dim tStr As String = "Sum(points) as TotalScore"
-
-        Return tStr
+        Return "Sum(points) as TotalScore"
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String

@@ -146,8 +146,7 @@ Friend Class CNaQso
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim s As String = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -163,9 +162,7 @@ Friend Class CNaQso
     End Sub
 
     Friend Overrides Function FrameText(ByRef c As Object) As String
-        Dim s As String = "Name                 State"
-
-        Return s
+        Return "Name                 State"
     End Function
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
@@ -325,9 +322,7 @@ Friend Class CNaQso
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
         ' Return a SQL string to use in determining 3rd multiplier
-        Dim s As String = "EXIT"
-
-        Return s
+        Return "EXIT"
     End Function
 
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
@@ -380,8 +375,7 @@ Friend Class CNaQso
     End Function
 
     Friend Overrides Function GenericPrintString(ByRef c As Object) As String
-        Dim s As String = ""
-        Return s
+        Return ""
 
     End Function
 
@@ -390,8 +384,7 @@ Friend Class CNaQso
     End Function
 
     Friend Overrides Function GenericPrintStringHeader() As String
-        Dim s As String = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function MultiplierBands() As Short

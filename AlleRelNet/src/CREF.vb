@@ -4,9 +4,7 @@ Friend Class CREF
 
     Friend Overrides ReadOnly Property MultWindowType() As String
         Get
-            Dim ReturnType = "REF"
-
-            Return ReturnType
+            Return "REF"
         End Get
     End Property
 
@@ -18,21 +16,15 @@ Friend Class CREF
     End Sub
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim ReturnValue = True
-
-        Return ReturnValue
+        Return True
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
-        Dim ReturnValue = False
-
-        Return ReturnValue
+        Return False
     End Function
 
     Friend Overrides Function ZoneType() As String
-        Dim ReturnType = "CQ"
-
-        Return ReturnType
+        Return "CQ"
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
@@ -44,9 +36,7 @@ Friend Class CREF
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Dim ReturnValue = False
-
-        Return ReturnValue
+        Return False
     End Function
 
     Friend Overrides Function Nummults() As Short
@@ -459,8 +449,7 @@ Friend Class CREF
     End Function
 
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
-        Dim sent As String = ""
-        Return sent
+        Return ""
     End Function
 
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal

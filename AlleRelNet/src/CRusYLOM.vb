@@ -9,10 +9,7 @@ Friend Class CRusYLOM
 
     Friend Overrides ReadOnly Property MultWindowType As String
         Get
-            Dim s As String = ""
-
-
-            Return s
+            Return ""
         End Get
     End Property
 
@@ -33,27 +30,19 @@ Friend Class CRusYLOM
     End Function
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim bRetVal As Boolean = False
-
-        Return bRetVal
+        Return False
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
-        Dim bRetVal As Boolean = False
-
-        Return bRetVal
+        Return False
     End Function
 
     Friend Overrides Function ZoneType() As String
-        Dim strRetval As String = "CQ"
-
-        Return strRetval
+        Return "CQ"
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Dim bRetVal As Boolean = False
-
-        Return bRetVal
+        Return False
     End Function
 
     Friend Overrides Function Nummults() As Short
@@ -118,9 +107,7 @@ Friend Class CRusYLOM
     End Sub
 
     Friend Overrides Function SectionADIFName() As String
-        Dim strRetval As String = "COMMENT"
-
-        Return strRetval
+        Return "COMMENT"
     End Function
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
         Dim strRetval As String = "EXIT"
@@ -163,8 +150,7 @@ Friend Class CRusYLOM
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim retstring As String = ""
-        Return retstring
+        Return ""
     End Function
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -264,15 +250,11 @@ Friend Class CRusYLOM
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
-        Dim ri As String = ""
-
-        Return ri
+        Return ""
     End Function
 
     Friend Overrides Function CabrilloFormat() As Short
-        Dim strRetval As Short = 99
-
-        Return strRetval
+        Return 99
     End Function
 
 
@@ -411,33 +393,23 @@ Friend Class CRusYLOM
 
 
     Friend Overrides Function MinimumOffTime() As Short
-        Dim strRetval As Short = 30
-
-        Return strRetval
+        Return 30
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
-        Dim strRetval As String = "EXIT"
-
-
-        Return strRetval
+        Return "EXIT"
     End Function
 
     Friend Overrides Function UsesWAECountries() As Boolean
-        Dim strRetval As Boolean = False
-
-        Return strRetval
+        Return False
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim strRetval As String = "EXIT"
-
-        Return strRetval
+        Return "EXIT"
     End Function
 
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
-        Dim ret As String = ""
-        Return ret
+        Return ""
     End Function
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
         ' Points are multiplied by the sum of all three multiplier counts. For example, 40 points
@@ -475,36 +447,24 @@ Friend Class CRusYLOM
     End Function
 
     Friend Overrides Function GenericPrintString(ByRef c As Object) As String
-        Dim txt As String = ""
-
-        Return txt
+        Return ""
 
     End Function
 
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
-        Dim strRetval As Boolean = False
-
-
-        Return strRetval
+        Return False
     End Function
 
     Friend Overrides Function GenericPrintStringHeader() As String
-        Dim txt As String = ""
-
-        Return txt
+        Return ""
 
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Dim strRetval As Short = 1000
-
-
-        Return strRetval
+        Return 1000
     End Function
     Friend Function IsYL(ByRef c As Object) As Boolean
         ' A contact counts as YL only when Exchange1 is exactly "88".
-        Dim bRetVal As Boolean = (c.Exchange1 = "88")
-
-        Return bRetVal
+        Return (c.Exchange1 = "88")
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
 

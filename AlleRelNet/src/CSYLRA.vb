@@ -297,17 +297,13 @@ Friend Class CSYLRA
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
 
-        Dim result As String = "EXIT"
-
-        Return result
+        Return "EXIT"
 
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
 
-        Dim result As String = "EXIT"
-
-        Return result
+        Return "EXIT"
 
     End Function
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String

@@ -118,9 +118,7 @@ Friend Class CTaraGrid
         'this is a generic function for handling a USState, Region, or similar type Field as a multiplier.
         'This function should just always use the same field regardless of contact countries.
 
-        Dim result As String = "GridSquare = '" & Replace(CStr(c.GridSquare), "'", "''") & "'"
-
-        Return result
+        Return "GridSquare = '" & Replace(CStr(c.GridSquare), "'", "''") & "'"
 
     End Function
 
@@ -271,17 +269,13 @@ Friend Class CTaraGrid
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
 
-        Dim result As String = "EXIT"
-
-        Return result
+        Return "EXIT"
 
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
 
-        Dim result As String = "EXIT"
-
-        Return result
+        Return "EXIT"
 
     End Function
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String

@@ -10,8 +10,7 @@ Class CUBAON
     ''' </summary>
     Friend Overrides ReadOnly Property MultWindowType() As String
         Get
-            Dim Res As String = "UBASECT"
-            Return Res
+            Return "UBASECT"
         End Get
     End Property
     Friend Overrides Sub Initialize(ByRef interface_Renamed As ContestPlugInAPI)
@@ -23,27 +22,22 @@ Class CUBAON
     End Sub
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim Res As Boolean = True
-        Return Res
+        Return True
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
-        Dim Res As Boolean = False
-        Return Res
+        Return False
     End Function
     Friend Overrides Function ZoneType() As String
-        Dim Res As String = "CQ"
-        Return Res
+        Return "CQ"
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-        Dim Res As String = CStr(aStr)
-        Return Res
+        Return CStr(aStr)
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Dim Res As Boolean = False
-        Return Res
+        Return False
     End Function
 
     Friend Overrides Function Nummults() As Short
@@ -85,17 +79,14 @@ Class CUBAON
     End Sub
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
-        Dim Res As String = c.Sect
-        Return Res
+        Return c.Sect
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        Dim Res As String = api.ContestSentExch()
-        Return Res
+        Return api.ContestSentExch()
     End Function
     Friend Overrides Function SectionADIFName() As String
-        Dim Res As String = "SECT"
-        Return Res
+        Return "SECT"
     End Function
 
     ''' <summary>
@@ -128,14 +119,11 @@ Class CUBAON
 
     End Function
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim Res As String = "EXIT"
-
-        Return Res
+        Return "EXIT"
     End Function
 
     Friend Function IsMultsPerBand() As Boolean
-        Dim Res As Boolean = True
-        Return Res
+        Return True
     End Function
 
     Friend Overrides Function QsoErrorString(ByRef c As Object) As String
@@ -189,8 +177,7 @@ Class CUBAON
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim Res As String = " "
-        Return Res
+        Return " "
     End Function
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -289,18 +276,14 @@ Class CUBAON
     Friend Overrides Sub GenericLogInfo(ByRef CObj_Renamed As Object)
     End Sub
     Friend Overrides Function Version() As String
-        Dim Res As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-        Return Res
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
     End Function
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
 
-        Dim Res As String = ""
-
-        Return Res
+        Return ""
     End Function
     Friend Overrides Function CabrilloFormat() As Short
-        Dim Res As Short = 99
-        Return Res
+        Return 99
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
@@ -337,13 +320,11 @@ Class CUBAON
         Return Res
     End Function
     Friend Overrides Function SpecialInstructions() As String
-        Dim Res As String = ""
-        Return Res
+        Return ""
     End Function
 
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
-        Dim Res As String = ""
-        Return Res
+        Return ""
     End Function
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
@@ -351,13 +332,11 @@ Class CUBAON
         ' following day. Weekday(..., vbSaturday) counts Saturday as 1, so a Wednesday (5) gives
         ' date - 5 + 2, the Sunday three days back. The Format/CDate round trip drops the time of
         ' day before the 0.25-day (6 hour) offset is added.
-        Dim Res = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbSaturday) + 2 + 0.25)
-        Return Res
+        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbSaturday) + 2 + 0.25)
     End Function
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
         ' 10/60 of a day is 4 hours, so the contest runs from 06:00 to 10:00.
-        Dim Res = Date.FromOADate(StartOfContest(dte).ToOADate + 10 / 60)
-        Return Res
+        Return Date.FromOADate(StartOfContest(dte).ToOADate + 10 / 60)
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As IContest.MultPer
@@ -376,18 +355,15 @@ Class CUBAON
     End Function
 
     Friend Overrides Function MinimumOffTime() As Short
-        Dim Res As Short = 30
-        Return Res
+        Return 30
     End Function
 
     Friend Overrides Function UsesWAECountries() As Boolean
-        Dim Res As Boolean = False
-        Return Res
+        Return False
     End Function
 
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
-        Dim Res As String = ""
-        Return Res
+        Return ""
     End Function
 
     ''' <summary>
@@ -395,8 +371,7 @@ Class CUBAON
     ''' gives 60 × 15 = 900.
     ''' </summary>
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
-        Dim Res As Decimal = PointTotal * (Mult1Count + mult2Count + Mult3Count)
-        Return Res
+        Return PointTotal * (Mult1Count + mult2Count + Mult3Count)
     End Function
 
     Friend Overrides Function ScoreSqlString() As String
@@ -500,8 +475,7 @@ Class CUBAON
     End Function
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
 
-        Dim Res As Boolean = False
-        Return Res
+        Return False
 
     End Function
 
@@ -567,8 +541,7 @@ Class CUBAON
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Dim Res As Short = 1002
-        Return Res
+        Return 1002
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
     End Sub
@@ -599,16 +572,13 @@ Class CUBAON
     End Function
 
     Friend Function IsUBAON() As Boolean
-        Dim Res As Boolean = (api.ContestName = "UBAON")
-        Return Res
+        Return (api.ContestName = "UBAON")
     End Function
     Friend Function IsUBAWINTER() As Boolean
-        Dim Res As Boolean = (api.ContestName = "UBAWINTER")
-        Return Res
+        Return (api.ContestName = "UBAWINTER")
     End Function
     Friend Function IsUBASPRING() As Boolean
-        Dim Res As Boolean = (api.ContestName = "UBASPRING")
-        Return Res
+        Return (api.ContestName = "UBASPRING")
     End Function
     Friend Overrides Sub NameChanged(ByRef c As Object, ByRef NameTextBox As Object)
     End Sub
@@ -625,12 +595,10 @@ Class CUBAON
     End Function
 
     Friend Overrides Function ExchLookupQuery() As String
-        Dim Res As String = "Select Key from lookup where type = 'UBASECT'"
-        Return Res
+        Return "Select Key from lookup where type = 'UBASECT'"
     End Function
     Friend Overrides Function SCPTextBoxName() As String
-        Dim Res As String = "SECT"
-        Return Res
+        Return "SECT"
     End Function
 
 End Class

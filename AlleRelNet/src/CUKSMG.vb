@@ -4,8 +4,7 @@ Friend Class CUKSMG
 
     Friend Overrides ReadOnly Property MultWindowType As String
         Get
-            Dim tmp As String = ""
-            Return tmp
+            Return ""
         End Get
     End Property
     Friend Overrides Sub Initialize(ByRef interface_Renamed As ContestPlugInAPI)
@@ -20,36 +19,31 @@ Friend Class CUKSMG
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
 
-        Dim tmp As Boolean = True
-        Return tmp
+        Return True
 
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
 
-        Dim tmp As Boolean = False
-        Return tmp
+        Return False
 
     End Function
 
     Friend Overrides Function ZoneType() As String
 
-        Dim tmp As String = "CQ"
-        Return tmp
+        Return "CQ"
 
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
 
-        Dim tmp As Boolean = False
-        Return tmp
+        Return False
 
     End Function
 
     Friend Overrides Function Nummults() As Short
 
-        Dim tmp As Short = 3
-        Return tmp
+        Return 3
 
     End Function
 
@@ -80,15 +74,13 @@ Friend Class CUKSMG
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
 
-        Dim tmp As String = c.GridSquare & " " & c.Comment
-        Return tmp
+        Return c.GridSquare & " " & c.Comment
 
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
 
-        Dim tmp As String = Trim(api.ContestSentExch)
-        Return tmp
+        Return Trim(api.ContestSentExch)
 
     End Function
 
@@ -99,8 +91,7 @@ Friend Class CUKSMG
 
     Friend Overrides Function SectionADIFName() As String
 
-        Dim tmp As String = ""
-        Return tmp
+        Return ""
 
     End Function
 
@@ -156,9 +147,7 @@ Friend Class CUKSMG
     End Sub
 
     Friend Overrides Function FrameText(ByRef c As Object) As String
-        Dim tmp As String = "Snt    SntNR   Rcv     RcvNR        Grid         UKSMGNr"
-
-        Return tmp
+        Return "Snt    SntNR   Rcv     RcvNR        Grid         UKSMGNr"
 
 
     End Function
@@ -194,52 +183,45 @@ Friend Class CUKSMG
 
     Friend Overrides Function Version() As String
 
-        Dim tmp As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-        Return tmp
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
 
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
 
-        Dim tmp As String = ""
-        Return tmp
+        Return ""
 
     End Function
 
     Friend Overrides Function CabrilloFormat() As Short
 
-        Dim tmp As Short = 99
-        Return tmp
+        Return 99
 
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
 
         ' At most the first 6 characters of my grid are sent.
-        Dim tmp As String = Microsoft.VisualBasic.Left(api.MyGridSquare, 6)
-        Return tmp
+        Return Microsoft.VisualBasic.Left(api.MyGridSquare, 6)
 
     End Function
 
     Friend Overrides Function IsWorkable(ByRef c As Object) As Boolean
 
-        Dim tmp As Boolean = True
-        Return tmp
+        Return True
 
     End Function
 
     Friend Overrides Function SpecialInstructions() As String
 
-        Dim tmp As String = "Please make sure that information in the header of the log file is correct."
-        Return tmp
+        Return "Please make sure that information in the header of the log file is correct."
 
     End Function
 
 
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
 
-        Dim tmp As String = ""
-        Return tmp
+        Return ""
 
     End Function
 
@@ -249,45 +231,39 @@ Friend Class CUKSMG
         ' Strips the time of day, then steps back to a Friday at 22:00 (22/24 = 0.9166…). With
         ' Saturday as day 1, Saturday lands on the day before and Friday on the Friday a week
         ' earlier.
-        Dim tmp As Date = DateTime.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbSaturday) + 0.9166666666666666)
-        Return tmp
+        Return DateTime.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, vbSaturday) + 0.9166666666666666)
 
     End Function
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
 
         ' Runs 1.75 days (42 hours) from the start, so a Friday 22:00 start ends Sunday 16:00.
-        Dim tmp As Date = DateTime.FromOADate(StartOfContest(dte).ToOADate + 1.75)
-        Return tmp
+        Return DateTime.FromOADate(StartOfContest(dte).ToOADate + 1.75)
 
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As IContest.MultPer
 
         ' Each multiplier counts once for the whole contest, not per band or mode.
-        Dim tmp As MultPer = MultPer.OncePerContest
-        Return tmp
+        Return MultPer.OncePerContest
 
     End Function
 
     Friend Overrides Function MinimumOffTime() As Short
 
-        Dim tmp As Short = 30
-        Return tmp
+        Return 30
 
     End Function
 
     Friend Overrides Function UsesWAECountries() As Boolean
 
-        Dim tmp As Boolean = False
-        Return tmp
+        Return False
 
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
 
         ' Doubling single quotes keeps the prefix inside the SQL string literal.
-        Dim tmp As String = "CountryPrefix = '" & Replace(c.CountryPrefix, "'", "''") & "'"
-        Return tmp
+        Return "CountryPrefix = '" & Replace(c.CountryPrefix, "'", "''") & "'"
 
     End Function
 
@@ -327,30 +303,26 @@ Friend Class CUKSMG
     End Function
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
 
-        Dim tmp As String = ""
-        Return tmp
+        Return ""
 
     End Function
 
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
         ' Every multiplier of any kind adds 500. For example, 15 multipliers and 2400 distance
         ' points give 7500 + 2400 = 9900. ScoreSqlString must use the same formula.
-        Dim tmp As Decimal = ((Mult1Count + mult2Count + Mult3Count) * 500) + PointTotal
-        Return tmp
+        Return ((Mult1Count + mult2Count + Mult3Count) * 500) + PointTotal
 
     End Function
 
     Friend Overrides Function ScoreSqlString() As String
         ' Must agree with ComputeScore, or stored and displayed totals differ.
-        Dim tmp As String = "((Sum(IsMultiplier1) + Sum(IsMultiplier2) + Sum(IsMultiplier3)) * 500) + Sum(Points) as TotalScore"
-        Return tmp
+        Return "((Sum(IsMultiplier1) + Sum(IsMultiplier2) + Sum(IsMultiplier3)) * 500) + Sum(Points) as TotalScore"
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String
 
         ' Order follows multipliers 1, 2 and 3: country prefix, grid, comment.
-        Dim Rstr As String = "DXC,Grd,SMG"
-        Return Rstr
+        Return "DXC,Grd,SMG"
 
     End Function
 
@@ -468,23 +440,20 @@ Friend Class CUKSMG
 
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
 
-        Dim tmp As Boolean = False
-        Return tmp
+        Return False
 
 
     End Function
 
     Friend Overrides Function GenericPrintStringHeader() As String
 
-        Dim tmp As String = "Date     Time Freq     Mode MyCall        Rst  Nr Grid    Call             RST  Nr Grid   Mlt1 Mlt2 Mlt3  Pts"
-        Return tmp
+        Return "Date     Time Freq     Mode MyCall        Rst  Nr Grid    Call             RST  Nr Grid   Mlt1 Mlt2 Mlt3  Pts"
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
 
         ' The band index for 50100 is the only multiplier band.
-        Dim tmp As Short = BandIndexFor(50100.0)
-        Return tmp
+        Return BandIndexFor(50100.0)
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -10,8 +10,7 @@ Class CVHFCFO
     '
     Friend Overrides ReadOnly Property MultWindowType As String
         Get
-            Dim r As String = ""
-            Return r
+            Return ""
         End Get
     End Property
     '
@@ -27,28 +26,23 @@ Class CVHFCFO
     End Sub
     '
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim r As Boolean = True
-        Return r
+        Return True
     End Function
     '
     Friend Overrides Function IsShowWARCBands() As Boolean
-        Dim r As Boolean = False
-        Return r
+        Return False
     End Function
     '
     Friend Overrides Function ZoneType() As String
-        Dim r As String = "CQ"
-        Return r
+        Return "CQ"
     End Function
     '
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Dim r As Boolean = False
-        Return r
+        Return False
     End Function
     '
     Friend Overrides Function Nummults() As Short
-        Dim r As Short = 1
-        Return r
+        Return 1
     End Function
     '
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
@@ -85,15 +79,13 @@ Class CVHFCFO
         '*******************************************************
         ' Called by UpdateTotals 
         '*******************************************************
-        Dim r As String = Format(c.NR, "000") & " " & c.GridSquare
-        Return r
+        Return Format(c.NR, "000") & " " & c.GridSquare
     End Function
     '
     Friend Overrides Function SentExch(ByRef c As Object) As String
         ' The configured sent exchange is kept from its sixth character on, after the three-digit
         ' serial.
-        Dim r As String = Format(c.SentNR, "000") & Mid(api.ContestSentExch(), 6)
-        Return r
+        Return Format(c.SentNR, "000") & Mid(api.ContestSentExch(), 6)
     End Function
     '
     Friend Overrides Sub SetRcvdExch(ByRef aStr As String, ByRef c As Object)
@@ -103,8 +95,7 @@ Class CVHFCFO
     End Sub
     '
     Friend Overrides Function SectionADIFName() As String
-        Dim r As String = "GRID"
-        Return r
+        Return "GRID"
     End Function
     '
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
@@ -127,13 +118,11 @@ Class CVHFCFO
     End Function
     '
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
-        Dim r As String = "EXIT"
-        Return r
+        Return "EXIT"
     End Function
     '
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim r As String = "EXIT"
-        Return r
+        Return "EXIT"
     End Function
     '
     Friend Overrides Function QsoErrorString(ByRef c As Object) As String
@@ -179,9 +168,7 @@ Class CVHFCFO
     End Function
     '
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim r As String = ""
-
-        Return r
+        Return ""
     End Function
     '
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -230,8 +217,7 @@ Class CVHFCFO
     End Sub
     '
     Friend Overrides Function FrameText(ByRef c As Object) As String
-        Dim r As String = "Snt    SntNR    Rcv   RcvNR     Grid"
-        Return r
+        Return "Snt    SntNR    Rcv   RcvNR     Grid"
     End Function
     '
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
@@ -294,13 +280,11 @@ Class CVHFCFO
     Friend Overrides Function Version() As String
         ' The version string comes from the assembly, so it changes only when the assembly version
         ' does.
-        Dim r As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-        Return r
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
     End Function
     '
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
-        Dim r As String = ""
-        Return r
+        Return ""
     End Function
     '
     Friend Overrides Function CabrilloFormat() As Short
@@ -312,9 +296,7 @@ Class CVHFCFO
         ' EXCH is always "rst #"
         ' computed by ContestSentExch
         '*******************************************************
-        Dim r As Short = 0
-
-        Return r
+        Return 0
     End Function
     '
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
@@ -323,23 +305,19 @@ Class CVHFCFO
         ' Country ci.
         ' Must handle the case that ci is Nothing.
         '*******************************************************
-        Dim r As String = "#"
-        Return r
+        Return "#"
     End Function
     '
     Friend Overrides Function IsWorkable(ByRef c As Object) As Boolean
-        Dim r As Boolean = True
-        Return r
+        Return True
     End Function
     '
     Friend Overrides Function SpecialInstructions() As String
-        Dim r As String = ""
-        Return r
+        Return ""
     End Function
     '
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
-        Dim r As String = ""
-        Return r
+        Return ""
     End Function
     '
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
@@ -347,8 +325,7 @@ Class CVHFCFO
         ' Return the UTC date & time of the start of the contest 
         ' which contains dte.  
         '*******************************************************
-        Dim r As Date = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + 22.0 / 24)
-        Return r
+        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + 22.0 / 24)
     End Function
     '
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
@@ -356,30 +333,25 @@ Class CVHFCFO
         ' Return the UTC date & time of the end of the contest 
         ' which contained dte.  
         '*******************************************************
-        Dim r As Date = Date.FromOADate(StartOfContest(dte).ToOADate + 42.0 / 24)
-        Return r
+        Return Date.FromOADate(StartOfContest(dte).ToOADate + 42.0 / 24)
     End Function
     '
     Friend Overrides Function IsMultPer(ByRef m As Short) As MultPer
         ' Each square counts as a multiplier once on each band.
-        Dim r As MultPer = MultPer.Onceperband
-        Return r
+        Return MultPer.Onceperband
     End Function
     '
     Friend Overrides Function MinimumOffTime() As Short
         'Return 6 for no off time.
-        Dim r As Short = 0
-        Return r
+        Return 0
     End Function
     '
     Friend Overrides Function UsesWAECountries() As Boolean
-        Dim r As Boolean = False
-        Return r
+        Return False
     End Function
     '
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
-        Dim r As String = ""
-        Return r
+        Return ""
     End Function
     '
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
@@ -394,14 +366,12 @@ Class CVHFCFO
     End Function
     '
     Friend Overrides Function ScoreSummaryMultNames() As String
-        Dim r As String = "Grd"
-        Return r
+        Return "Grd"
     End Function
     '
     Friend Overrides Function CabrilloString(ByRef c As Object) As String
         'for Cabrillo export.
-        Dim r As String = ""
-        Return r
+        Return ""
     End Function
     '
     Friend Overrides Function GenericPrintString(ByRef c As Object) As String
@@ -456,8 +426,7 @@ Class CVHFCFO
     '
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
         ' Serial numbers run separately on each band.
-        Dim r As Boolean = True
-        Return r
+        Return True
     End Function
     '
     Friend Overrides Function GenericPrintStringHeader() As String
@@ -486,8 +455,7 @@ Class CVHFCFO
     End Function
     '
     Friend Overrides Function MultiplierBands() As Short
-        Dim r As Short = 1003
-        Return r
+        Return 1003
     End Function
     '
     Public Sub New()
@@ -660,12 +628,10 @@ Class CVHFCFO
 
     Friend Function IsVHFCFO() As Boolean
         ' The comparison is exact and case-sensitive against the name registered in Initialize.
-        Dim r As Boolean = api.ContestName = "VHFCFO"
-        Return r
+        Return api.ContestName = "VHFCFO"
     End Function
     Friend Function IsVHFDZCUP() As Boolean
-        Dim r As Boolean = api.ContestName = "VHFDZCUP"
-        Return r
+        Return api.ContestName = "VHFDZCUP"
     End Function
     Friend Overrides Sub NameChanged(ByRef c As Object, ByRef NameTextBox As Object)
 

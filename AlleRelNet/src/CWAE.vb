@@ -67,35 +67,30 @@ Namespace AlleRel.Net
 
         Friend Overrides Function IsShowWARCBands() As Boolean
             'enable the warc bands (30, 17, 12 meters)? true if yes
-            Dim att As Boolean = False
-            Return att
+            Return False
         End Function
 
         Friend Overrides Function ZoneType() As String
             'which types of zones do we use?
             'ex: "CQ" or "ITU" for CQWW
             'ex: "CQ" or "SAC" for CQWPX (experimental)
-            Dim att As String = "CQ"
-            Return att
+            Return "CQ"
         End Function
 
         Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
             'setting of the sent exchange can be done here
-            Dim att As String = aStr
-            Return att
+            Return aStr
         End Function
 
         Friend Overrides Function IsCQZoneMultContest() As Boolean
             'is this multi by CQ zone (and CQ Zone column with mults enabled?) true if yes
             'if we do use mults by zone, we'll have an CQ zone column in the entry windows
-            Dim att As Boolean = False
-            Return att
+            Return False
         End Function
 
         Friend Overrides Function Nummults() As Short
             'how many mults are we using? (between 1 and 3)
-            Dim att As Short = 1
-            Return att
+            Return 1
         End Function
 
         Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
