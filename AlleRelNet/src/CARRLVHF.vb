@@ -38,15 +38,11 @@ Friend Class CARRLVHF
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
-        Dim Retval As Boolean
-        Retval = False
-        Return Retval
+        Return False
     End Function
 
     Friend Overrides Function ZoneType() As String
-        Dim Retval As String
-        Retval = "CQ"
-        Return Retval
+        Return "CQ"
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String

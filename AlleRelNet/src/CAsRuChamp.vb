@@ -18,9 +18,7 @@ Class CAsRuChamp
         Return True
     End Function
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-        Dim rtnVal As String
-        rtnVal = CStr(aStr)
-        Return rtnVal
+        Return CStr(aStr)
     End Function
     Friend Overrides Function IsCQZoneMultContest() As Boolean
         Return False
@@ -235,9 +233,7 @@ Class CAsRuChamp
         Return True
     End Function
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
-        Dim rtnstr As String
-        rtnstr = ""
-        Return rtnstr
+        Return ""
     End Function
     ''' <summary>
     ''' Score = PointTotal + 5 per counted contact. Example: 100 contacts and 250 points give 750.

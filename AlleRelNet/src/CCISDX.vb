@@ -4,11 +4,7 @@ Friend Class CCISDX
 
     Friend Overrides ReadOnly Property MultWindowType As String
         Get
-            Dim RetStr As String
-            RetStr = "CISDX"
-
-
-            Return RetStr
+            Return "CISDX"
         End Get
 
     End Property
@@ -38,15 +34,11 @@ Friend Class CCISDX
     End Function
 
     Friend Overrides Function ZoneType() As String
-        Dim RetStr As String
-        RetStr = "CQ"
-        Return RetStr
+        Return "CQ"
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-        Dim RetStr As String
-        RetStr = aStr
-        Return RetStr
+        Return aStr
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
@@ -92,15 +84,11 @@ Friend Class CCISDX
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        Dim RetStr As String
-        RetStr = api.ContestSentExch
-        Return RetStr
+        Return api.ContestSentExch
     End Function
 
     Friend Overrides Function SectionADIFName() As String
-        Dim RetStr As String
-        RetStr = "SECT"
-        Return RetStr
+        Return "SECT"
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
@@ -234,10 +222,7 @@ Friend Class CCISDX
     End Function
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
         ' Returns a string that appears after a spot.
-        Dim RetStr As String
-        RetStr = ""
-
-        Return RetStr
+        Return ""
     End Function
     Friend Overrides Function CabrilloFormat() As Short
         Return 1

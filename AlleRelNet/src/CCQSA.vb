@@ -8,9 +8,7 @@ Friend Class CCQSA
 
     Friend Overrides ReadOnly Property MultWindowType As String
         Get
-            Dim stemp As String
-            stemp = ""
-            Return stemp
+            Return ""
         End Get
     End Property
 
@@ -21,21 +19,15 @@ Friend Class CCQSA
     End Sub
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim btemp As Boolean
-        btemp = True
-        Return btemp
+        Return True
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Dim btemp As Boolean
-        btemp = False
-        Return btemp
+        Return False
     End Function
 
     Friend Overrides Function Nummults() As Short
-        Dim itemp As Short
-        itemp = 2
-        Return itemp
+        Return 2
     End Function
 
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
@@ -198,9 +190,7 @@ GetOut:
     End Function
 
     Friend Overrides Function MinimumOffTime() As Short
-        Dim iTemp As Short
-        iTemp = 30
-        Return iTemp
+        Return 30
     End Function
 
     Friend Overrides Function UsesWAECountries() As Boolean

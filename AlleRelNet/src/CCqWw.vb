@@ -43,15 +43,11 @@ Namespace AlleRel.Net
         End Property
 
         Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-            Dim result As String
-            result = CStr(aStr)
-            Return result
+            Return CStr(aStr)
         End Function
 
         Friend Overrides Function IsCQZoneMultContest() As Boolean
-            Dim ICQZoneMultContest As Boolean
-            ICQZoneMultContest = True
-            Return ICQZoneMultContest
+            Return True
         End Function
 
         ''' <summary>
@@ -488,9 +484,7 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function UsesWAECountries() As Boolean
-            Dim result As Boolean
-            result = True
-            Return result
+            Return True
         End Function
 
         Friend Overrides Function MultSqlString3(ByRef c As Object) As String

@@ -307,9 +307,7 @@ Friend Class CECLIPSEQSO
     ''' scores 2000.
     ''' </summary>
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
-        Dim theScore As Decimal
-        theScore = (PointTotal * (Mult1Count + mult2Count + Mult3Count))
-        Return theScore
+        Return (PointTotal * (Mult1Count + mult2Count + Mult3Count))
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String

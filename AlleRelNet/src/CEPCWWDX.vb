@@ -66,9 +66,7 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
-        Dim A As String
-        A = Format(c.NR, "000")
-        Return A
+        Return Format(c.NR, "000")
     End Function
 
     ''' <summary>

@@ -7,10 +7,7 @@ Friend Class CEUPSKDX
 
     Friend Overrides ReadOnly Property MultWindowType As String
         Get
-            Dim TempReturn As String
-
-            TempReturn = "EUAREACDS"
-            Return TempReturn
+            Return "EUAREACDS"
         End Get
     End Property
 
@@ -21,39 +18,27 @@ Friend Class CEUPSKDX
     End Sub
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Dim TempReturn As Boolean
-        TempReturn = True
-        Return TempReturn
+        Return True
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
-        Dim TempReturn As Boolean
-        TempReturn = False
-        Return TempReturn
+        Return False
     End Function
 
     Friend Overrides Function ZoneType() As String
-        Dim TempReturn As String
-        TempReturn = "CQ"
-        Return TempReturn
+        Return "CQ"
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-        Dim TempReturn As String
-        TempReturn = aStr
-        Return TempReturn
+        Return aStr
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Dim TempReturn As Boolean
-        TempReturn = False
-        Return TempReturn
+        Return False
     End Function
 
     Friend Overrides Function Nummults() As Short
-        Dim TempReturn As Short
-        TempReturn = 2
-        Return TempReturn
+        Return 2
     End Function
 
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
@@ -126,9 +111,7 @@ Friend Class CEUPSKDX
     End Sub
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
-        Dim TempReturn As String
-        TempReturn = c.Exchange1
-        Return TempReturn
+        Return c.Exchange1
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
@@ -146,9 +129,7 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function SectionADIFName() As String
-        Dim TempReturn As String
-        TempReturn = "COMMENT"
-        Return TempReturn
+        Return "COMMENT"
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
@@ -197,9 +178,7 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim TempReturn As String
-        TempReturn = ""
-        Return TempReturn
+        Return ""
     End Function
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -287,21 +266,15 @@ Friend Class CEUPSKDX
     End Sub
 
     Friend Overrides Function Version() As String
-        Dim TempReturn As String
-        TempReturn = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-        Return TempReturn
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
-        Dim TempReturn As String
-        TempReturn = ""
-        Return TempReturn
+        Return ""
     End Function
 
     Friend Overrides Function CabrilloFormat() As Short
-        Dim TempReturn As Short
-        TempReturn = 99
-        Return TempReturn
+        Return 99
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
@@ -315,21 +288,15 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function IsWorkable(ByRef c As Object) As Boolean
-        Dim TempReturn As Boolean
-        TempReturn = True
-        Return TempReturn
+        Return True
     End Function
 
     Friend Overrides Function SpecialInstructions() As String
-        Dim TempReturn As String
-        TempReturn = ""
-        Return TempReturn
+        Return ""
     End Function
 
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
-        Dim TempReturn As String
-        TempReturn = ""
-        Return TempReturn
+        Return ""
     End Function
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
@@ -351,21 +318,15 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As MultPer
-        Dim TempReturn As MultPer
-        TempReturn = MultPer.Onceperband
-        Return TempReturn
+        Return MultPer.Onceperband
     End Function
 
     Friend Overrides Function MinimumOffTime() As Short
-        Dim TempReturn As Short
-        TempReturn = 30
-        Return TempReturn
+        Return 30
     End Function
 
     Friend Overrides Function UsesWAECountries() As Boolean
-        Dim TempReturn As Boolean
-        TempReturn = False
-        Return TempReturn
+        Return False
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
@@ -377,15 +338,11 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim TempReturn As String
-        TempReturn = "EXIT"
-        Return TempReturn
+        Return "EXIT"
     End Function
 
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
-        Dim TempReturn As String
-        TempReturn = ""
-        Return TempReturn
+        Return ""
     End Function
 
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
@@ -445,9 +402,7 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function GenericPrintString(ByRef c As Object) As String
-        Dim TempReturn As String
-        TempReturn = ""
-        Return TempReturn
+        Return ""
     End Function
 
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
@@ -458,24 +413,18 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function GenericPrintStringHeader() As String
-        Dim TempReturn As String
-        TempReturn = ""
-        Return TempReturn
+        Return ""
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Dim TempReturn As Short
-        TempReturn = 1000
-        Return TempReturn
+        Return 1000
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
     End Sub
 
     Friend Overrides Function DigitalModeSqlString(ByRef c As Object) As String
-        Dim TempReturn As String
-        TempReturn = ""
-        Return TempReturn
+        Return ""
     End Function
 
     Friend Function IsSpecialCase(ByRef c As Object) As Boolean

@@ -104,9 +104,7 @@ Namespace AlleRel.Net
 
         Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
             'Used to create a sqlite keys string used when saving qso data.
-            Dim aStr As String
-            aStr = ""
-            Return aStr
+            Return ""
         End Function
 
         Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -165,9 +163,7 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function SpotInfo(ByRef c As Object) As String
-            Dim aStr As String
-            aStr = ""
-            Return aStr
+            Return ""
             'Used to format information in response to a SPOT command from DXlab
         End Function
 
@@ -298,9 +294,7 @@ Namespace AlleRel.Net
         End Sub
         Friend Overrides ReadOnly Property MultWindowType() As String
             Get
-                Dim aStr As String
-                aStr = ""
-                Return aStr
+                Return ""
             End Get
         End Property
 

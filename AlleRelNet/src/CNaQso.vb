@@ -63,15 +63,11 @@ Friend Class CNaQso
     End Sub
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
-        Dim s As String
-        s = CStr(c.name & " " & c.Sect)
-        Return s
+        Return CStr(c.name & " " & c.Sect)
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        Dim s As String
-        s = api.ContestSentExch
-        Return s
+        Return api.ContestSentExch
     End Function
 
     Friend Overrides Function SectionADIFName() As String

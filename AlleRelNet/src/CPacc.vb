@@ -8,9 +8,7 @@ Class CPacc
 
     Friend Overrides ReadOnly Property MultWindowType As String
         Get
-            Dim s As String
-            s = "Provincie"
-            Return s
+            Return "Provincie"
         End Get
     End Property
 
@@ -23,58 +21,42 @@ Class CPacc
 
     Friend Overrides Function SelfSpotAllowed() As Boolean
 
-        Dim b As Boolean
-        b = True
-        Return b
+        Return True
     End Function
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
 
-        Dim b As Boolean
-        b = True
-        Return b
+        Return True
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
 
-        Dim b As Boolean
-        b = False
-        Return b
+        Return False
     End Function
 
     Friend Overrides Function ZoneType() As String
 
-        Dim s As String
-        s = "CQ"
-        Return s
+        Return "CQ"
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
 
-        Dim s As String
-        s = CStr(aStr)
-        Return s
+        Return CStr(aStr)
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
 
-        Dim b As Boolean
-        b = False
-        Return b
+        Return False
     End Function
 
     Friend Overrides Function Nummults() As Short
 
-        Dim s As Short
-        s = 1
-        Return s
+        Return 1
     End Function
 
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
 
-        Dim cp As Integer
-        cp = 1
-        Return cp
+        Return 1
 
     End Function
 
@@ -111,9 +93,7 @@ Class CPacc
 
     Friend Overrides Function SectionADIFName() As String
 
-        Dim s As String
-        s = "SECT"
-        Return s
+        Return "SECT"
 
     End Function
 
@@ -231,9 +211,7 @@ Class CPacc
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
 
-        Dim s As String
-        s = " "
-        Return s
+        Return " "
     End Function
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -411,23 +389,17 @@ Class CPacc
 
     Friend Overrides Function Version() As String
 
-        Dim s As String
-        s = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-        Return s
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
 
-        Dim s As String
-        s = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function CabrilloFormat() As Short
 
-        Dim s As Short
-        s = 99
-        Return s
+        Return 99
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
@@ -457,16 +429,12 @@ Class CPacc
 
     Friend Overrides Function SpecialInstructions() As String
 
-        Dim s As String
-        s = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
 
-        Dim s As String
-        s = ""
-        Return s
+        Return ""
     End Function
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
@@ -506,23 +474,17 @@ Class CPacc
 
     Friend Overrides Function UsesWAECountries() As Boolean
 
-        Dim b As Boolean
-        b = False
-        Return b
+        Return False
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
 
-        Dim s As String
-        s = "EXIT"
-        Return s
+        Return "EXIT"
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
 
-        Dim r As String
-        r = "EXIT"
-        Return r
+        Return "EXIT"
 
     End Function
 
@@ -639,16 +601,12 @@ Class CPacc
 
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
 
-        Dim b As Boolean
-        b = False
-        Return b
+        Return False
     End Function
 
     Friend Overrides Function GenericPrintStringHeader() As String
 
-        Dim hdr As String
-        hdr = "Date     Time   Freq  Mode  MyCall       RST  Snt   Call            RST   Rcv  Mult  Pts"
-        Return hdr
+        Return "Date     Time   Freq  Mode  MyCall       RST  Snt   Call            RST   Rcv  Mult  Pts"
 
     End Function
 

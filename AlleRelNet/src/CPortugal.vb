@@ -147,9 +147,7 @@ Partial Friend Class CPortugal
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim strTemp As String
-        strTemp = "EXIT"
-        Return strTemp
+        Return "EXIT"
     End Function
 
     Friend Overrides Function QsoErrorString(ByRef c As Object) As String

@@ -7,9 +7,7 @@ Friend Class CRAC
 
     Friend Overrides ReadOnly Property MultWindowType() As String
         Get
-            Dim Mt As String
-            Mt = "13P"
-            Return Mt
+            Return "13P"
         End Get
     End Property
 

@@ -28,11 +28,7 @@ Friend Class CREF
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-        Dim ReturnString As String
-
-        ReturnString = CStr(aStr)
-
-        Return ReturnString
+        Return CStr(aStr)
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean

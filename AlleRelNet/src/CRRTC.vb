@@ -47,11 +47,7 @@ Friend Class CRRTC
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-        Dim r As String
-
-        r = aStr
-
-        Return r
+        Return aStr
     End Function
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean

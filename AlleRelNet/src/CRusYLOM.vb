@@ -82,10 +82,7 @@ Friend Class CRusYLOM
     End Function
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
-        Dim RetVal As String
-
-        RetVal = c.Exchange1
-        Return RetVal
+        Return c.Exchange1
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
@@ -172,11 +169,7 @@ Friend Class CRusYLOM
     End Sub
 
     Friend Overrides Function FrameText(ByRef c As Object) As String
-        Dim Rtmp As String
-
-        Rtmp = "Snt SntExch     Rcv     Exch"
-
-        Return Rtmp
+        Return "Snt SntExch     Rcv     Exch"
     End Function
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
 
@@ -243,10 +236,7 @@ Friend Class CRusYLOM
 
     End Sub
     Friend Overrides Function Version() As String
-        Dim RetStr As String
-
-        RetStr = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-        Return RetStr
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String

@@ -121,9 +121,7 @@ Friend Class CSARTGRTTY
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim k As String
-        k = ""
-        Return k
+        Return ""
     End Function
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
@@ -275,9 +273,7 @@ Friend Class CSARTGRTTY
     ''' 15000. ScoreSqlString must give the same result.
     ''' </summary>
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
-        Dim temp As Decimal
-        temp = PointTotal * (Mult1Count + mult2Count + Mult3Count)
-        Return temp
+        Return PointTotal * (Mult1Count + mult2Count + Mult3Count)
 
     End Function
 

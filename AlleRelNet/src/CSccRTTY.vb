@@ -119,9 +119,7 @@ Friend Class CSccRTTY
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim k As String
-        k = ""
-        Return k
+        Return ""
 
     End Function
 

@@ -229,9 +229,7 @@ Friend Class CTRCDX
     ''' 06:00.
     ''' </summary>
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
-        Dim StartTime As Date
-        StartTime = DateTime.FromOADate(CDate(uDate(dte)).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 0.25)
-        Return StartTime
+        Return DateTime.FromOADate(CDate(uDate(dte)).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 0.25)
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date

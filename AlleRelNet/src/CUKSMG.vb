@@ -118,9 +118,7 @@ Friend Class CUKSMG
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
 
-        Dim tmp As String
-        tmp = ""
-        Return tmp
+        Return ""
 
     End Function
 

@@ -186,9 +186,7 @@ Friend Class CUkrainian
 
     End Function
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
-        Dim Keys As String
-        Keys = " "
-        Return Keys
+        Return " "
     End Function
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
         Dim c As LogItems
