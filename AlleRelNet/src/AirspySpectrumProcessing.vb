@@ -26,7 +26,7 @@ Class AirspySpectrumProcessing
                     ' This is the pixel at the tuned frequency, clamped to 0..datacount-1. For
                     ' example, Radio.Frequency 14025, LowscopeFreq 14000000 and khzPerPixel 0.05
                     ' give (14025 - 14000) / 0.05 = 500.
-                    Dim txOffset As Integer = CInt(Min(datacount - 1, Max(0, CInt(((Radio.Frequency - (CDbl(LowscopeFreq) / 1000)) / khzPerPixel)))))
+                    Dim txOffset As Integer = CInt(Min(datacount - 1, Max(0, CInt(((Radio.Frequency - (LowscopeFreq / 1000)) / khzPerPixel)))))
                     If TxSuppressed(StringArray(txOffset), LowScopeFrequency, datacount, 240) Then
                         Return
                     End If

@@ -131,7 +131,7 @@ Namespace AlleRel.Net
         Private Sub ReceiveCallback(ByVal ar As IAsyncResult)
             SyncLock syncLockObject
                 Dim so As StateObject = CType(ar.AsyncState, StateObject)
-                handler = CType(so.workSocket, Socket)
+                handler = so.workSocket
                 ' Check for protection against exceptions thrown when connection is forcibly closed.
                 If IsAsyncClientShuttingDown Then
                     Return

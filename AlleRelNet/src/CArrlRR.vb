@@ -585,7 +585,7 @@ Class CArrlRR
             ' A check of the sent exchange counts as rookie when contest year minus 2000 minus the
             ' check is 0 to 2. In a 2025 contest, checks 23 to 25 qualify. The default exchange
             ' sends 99, which never qualifies.
-            If (CInt(Year(Station.CurrentContestInstance.StartDate)) - 2000 - CShort(CheckFromExch(api.ContestSentExch)) < 3) And CInt(Year(Station.CurrentContestInstance.StartDate)) - 2000 - CShort(CheckFromExch(api.ContestSentExch())) > -1 Then
+            If (Year(Station.CurrentContestInstance.StartDate) - 2000 - CShort(CheckFromExch(api.ContestSentExch)) < 3) And Year(Station.CurrentContestInstance.StartDate) - 2000 - CShort(CheckFromExch(api.ContestSentExch())) > -1 Then
                 IsMeRookie = True
             End If
         End If
@@ -595,7 +595,7 @@ Class CArrlRR
         On Error GoTo L0
         ' The other station counts as rookie when year minus 2000 minus its check is 0 to 2. Any
         ' late-bound failure on cc.CK jumps to L0 and leaves the result False.
-        If (CInt(Year(Station.CurrentContestInstance.StartDate)) - 2000) - cc.CK < 3 And (CInt(Year(Station.CurrentContestInstance.StartDate)) - 2000 - cc.CK) > -1 Then
+        If (Year(Station.CurrentContestInstance.StartDate) - 2000) - cc.CK < 3 And (Year(Station.CurrentContestInstance.StartDate) - 2000 - cc.CK) > -1 Then
             IsRookie = True
         End If
 

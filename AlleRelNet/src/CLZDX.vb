@@ -359,7 +359,7 @@ Friend Class CLZDX
         ' spaces.
         logline = logline & Space(9 - Len(Format(c.Freq, "0.0"))) & Format(c.Freq, "0.0")
         logline = logline & " " & Left(c.Mode & Space(4), 4)
-        logline = logline & " " & CStr(AlleRelCommon.Station.MyCall) & Space(12 - Len(AlleRelCommon.Station.MyCall))
+        logline = logline & " " & AlleRelCommon.Station.MyCall & Space(12 - Len(AlleRelCommon.Station.MyCall))
         logline = logline & Space(4 - Len(Left(CStr(c.SNT), 3))) & Left(CStr(c.SNT), 3)
 
         If IsNumeric(api.ContestSentExch()) Then

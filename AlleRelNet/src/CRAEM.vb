@@ -397,7 +397,7 @@ Friend Class CRAEM
         Dim strString As String
         ' Fixed-width fields: own call 13, sent serial 5, sent coordinates 8, worked call 13,
         ' received serial 5, received coordinates 8.
-        CabrilloString = api.StrPad(api.MyCall, 13) & api.StrPad(Format(c.SentNR, "000"), 5) & api.StrPad(Trim(UCase(CStr(LastToken(api.ContestSentExch, " ")))), 8) & api.StrPad(c.Callsign, 13) & api.StrPad(Format(c.NR, "000"), 5) & api.StrPad(c.Exchange1, 8)
+        CabrilloString = api.StrPad(api.MyCall, 13) & api.StrPad(Format(c.SentNR, "000"), 5) & api.StrPad(Trim(UCase(LastToken(api.ContestSentExch, " "))), 8) & api.StrPad(c.Callsign, 13) & api.StrPad(Format(c.NR, "000"), 5) & api.StrPad(c.Exchange1, 8)
         '     MultiTwo and Multimulti
         strString = api.OperatorCategory
         If strString = "MULTI-OP" Then
@@ -417,7 +417,7 @@ Friend Class CRAEM
 
         ' These column widths must stay in step with GenericPrintStringHeader.
         Exchstring = Format(c.Timestamp, "yyyyMMdd") & " " & Format(c.Timestamp, "HHmm") & "" & Space(5 - Len(c.Band)) & c.Band & " " & Microsoft.VisualBasic.Left(c.Mode & Space(4), 4) & "  " & AlleRelCommon.Station.MyCall & Space(12 - Len(AlleRelCommon.Station.MyCall)) & "  " & Format(c.SentNR, "000")
-        GenericPrintString = Exchstring & strSpace & Trim(UCase(CStr(LastToken(api.ContestSentExch, " ")))) & Space(9 - Len(LastToken(api.ContestSentExch, " "))) & "  " & c.Callsign & Space(15 - Len(c.Callsign)) & "  " & Format(c.NR, "000") & "   " & c.Exchange1 & Space(9 - Len(Microsoft.VisualBasic.Left(c.Exchange1, 9))) & " " & c.Points
+        GenericPrintString = Exchstring & strSpace & Trim(UCase(LastToken(api.ContestSentExch, " "))) & Space(9 - Len(LastToken(api.ContestSentExch, " "))) & "  " & c.Callsign & Space(15 - Len(c.Callsign)) & "  " & Format(c.NR, "000") & "   " & c.Exchange1 & Space(9 - Len(Microsoft.VisualBasic.Left(c.Exchange1, 9))) & " " & c.Points
 
 
     End Function

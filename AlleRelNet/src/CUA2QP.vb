@@ -293,7 +293,7 @@ Class CUA2QP
         If IsUA2(c) Then
             ' A previously logged exchange for the same call takes priority. Call history fills
             ' the box only when it is empty and the call has no /P, /M or /A suffix.
-            If CBool(GetColumn(c.CallSign, "Exchange1") <> "") = True Then
+            If (GetColumn(c.CallSign, "Exchange1") <> "") = True Then
                 ExchTextBox.Text = GetColumn(c.CallSign, "Exchange1")
             Else
                 If Len(ExchTextBox.Text) = 0 And IsPortable1(c) = False Then

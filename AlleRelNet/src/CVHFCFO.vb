@@ -147,7 +147,7 @@ Class CVHFCFO
             If Len(c.GridSquare) = 4 And IsNumeric(s) Then
                 c.GridSquare = BigGrid(t) & Trim(c.GridSquare)
                 Dim distance As Double = c.KMDistance(api.MyGridSquare)
-                c.Points = (CDbl(Math.Round(distance + 0.5)))
+                c.Points = (Math.Round(distance + 0.5))
                 MsgBox(Left(c.GridSquare, 2) & " added. Grid now: " & c.GridSquare, MsgBoxStyle.Critical, "Warning!")
 
             End If
@@ -260,7 +260,7 @@ Class CVHFCFO
 
             GridSquareTextBox.Text = BigGrid(t) & Trim(c.GridSquare)
             Dim distance As Double = c.KMDistance(api.MyGridSquare)
-            c.Points = (CDbl(Math.Round(distance + 0.5)))
+            c.Points = (Math.Round(distance + 0.5))
 
 
         ElseIf Len(c.GridSquare) = 0 And Len(BigGrid(t)) > 0 Then

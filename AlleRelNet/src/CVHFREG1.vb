@@ -380,7 +380,7 @@ Friend Class CVHFREG1 : Inherits IContest
         ' Any date from Friday to the following Thursday maps to 22:00 on the Friday on or before
         ' it. Weekday with Saturday first gives 1 to 7, taken Mod 7, the date format drops the
         ' time, and 11/12 of a day is 22 hours. A Sunday gives weekday 2, so two days back plus 22 hours.
-        StartOfContest = Date.FromOADate(CDate(Format(CDate(dte), "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + (11 / 12))
+        StartOfContest = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Saturday) Mod 7) + (11 / 12))
 
     End Function
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date

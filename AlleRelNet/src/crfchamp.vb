@@ -338,13 +338,13 @@ Class CRFChamp
         If c.ContestName = "SAMOVAR" Then
             If (IsRu(c)) Then
                 tmpOblast = OblastFor(c)
-                tmpZN = CType(RFZoneForObl(tmpOblast), Short)
+                tmpZN = RFZoneForObl(tmpOblast)
             Else
-                tmpZN = CType(ZoneForDX(c), Short)
+                tmpZN = ZoneForDX(c)
             End If
         Else
             tmpOblast = OblastFor(c)
-            tmpZN = CType(RFZoneForObl(tmpOblast), Short)
+            tmpZN = RFZoneForObl(tmpOblast)
         End If
         ' A zone of 0 means the oblast or zone could not be found, so nothing is prefilled.
         If (Not tmpZN = 0) Then
@@ -391,13 +391,13 @@ Class CRFChamp
         Dim tmpZn As Short
         If ci.ContestName = "SAMOVAR" Then
             If IsMeRu() Then
-                tmpZn = CType(RFZoneForObl(MyOblast), Short)
+                tmpZn = RFZoneForObl(MyOblast)
                 Return CStr(tmpZn)
             Else
                 Return CStr(MyZoneForDX)
             End If
         Else
-            tmpZn = CType(RFZoneForObl(MyOblast), Short)
+            tmpZn = RFZoneForObl(MyOblast)
             Return CStr(tmpZn)
         End If
     End Function
