@@ -4,8 +4,7 @@ Class CEPCWWDX
 
     Friend Overrides ReadOnly Property MultWindowType() As String
         Get
-            Const Wt As String = ""
-            Return Wt
+            Return ""
         End Get
     End Property
 
@@ -18,18 +17,15 @@ Class CEPCWWDX
     End Sub
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
-        Const Tf As Boolean = True
-        Return Tf
+        Return True
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
-        Const Tf As Boolean = False
-        Return Tf
+        Return False
     End Function
 
     Friend Overrides Function ZoneType() As String
-        Const Zt As String = "CQ"
-        Return Zt
+        Return "CQ"
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
@@ -48,13 +44,11 @@ Class CEPCWWDX
     End Sub
 
     Friend Overrides Function IsCQZoneMultContest() As Boolean
-        Const Tf As Boolean = False
-        Return Tf
+        Return False
     End Function
 
     Friend Overrides Function Nummults() As Short
-        Const Nm As Short = 1
-        Return Nm
+        Return 1
     End Function
 
 
@@ -113,8 +107,7 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function SectionADIFName() As String
-        Const Sa As String = ""
-        Return Sa
+        Return ""
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
@@ -126,8 +119,7 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
-        Const St As String = "EXIT"
-        Return St
+        Return "EXIT"
     End Function
 
 
@@ -144,23 +136,19 @@ Class CEPCWWDX
 
 
     Friend Overrides Function IsWorkable(ByRef c As Object) As Boolean
-        Const Tf As Boolean = True
-        Return Tf
+        Return True
     End Function
 
     Friend Overrides Function CabrilloFormat() As Short
-        Const Ss As Short = 99
-        Return Ss
+        Return 99
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
-        Const A As String = "#"
-        Return A
+        Return "#"
     End Function
 
     Friend Overrides Function FrameText(ByRef c As Object) As String
-        Const S As String = "Snt     Rcv     SentNr    RcvNr"
-        Return S
+        Return "Snt     Rcv     SentNr    RcvNr"
     End Function
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
@@ -211,8 +199,7 @@ Class CEPCWWDX
 
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
-        Const S As String = ""
-        Return S
+        Return ""
     End Function
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
@@ -229,19 +216,16 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function MinimumOffTime() As Short
-        Const Mo As Short = 30
-        Return Mo
+        Return 30
     End Function
 
     Friend Overrides Function SpecialInstructions() As String
-        Const Si As String = ""
-        Return Si
+        Return ""
     End Function
 
 
     Friend Overrides Function DupeSqlString(ByRef c As Object) As String
-        Const Dss As String = ""
-        Return Dss
+        Return ""
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
@@ -249,23 +233,19 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As MultPer
-        Const Mp As MultPer = MultPer.Onceperband
-        Return Mp
+        Return MultPer.Onceperband
     End Function
 
     Friend Overrides Function UsesWAECountries() As Boolean
-        Const Tf As Boolean = False
-        Return Tf
+        Return False
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Const St As String = "EXIT"
-        Return St
+        Return "EXIT"
     End Function
 
     Friend Overrides Function SetSentTimeForContact(ByRef c As Object) As String
-        Const T As String = ""
-        Return T
+        Return ""
     End Function
 
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
@@ -275,8 +255,7 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String
-        Const A As String = "DXC"
-        Return A
+        Return "DXC"
     End Function
 
     Friend Overrides Function CabrilloString(ByRef c As Object) As String
@@ -286,24 +265,20 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function GenericPrintString(ByRef c As Object) As String
-        Const A As String = ""
-        Return A
+        Return ""
     End Function
 
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
-        Const A As Boolean = False
-        Return A
+        Return False
     End Function
 
 
     Friend Overrides Function GenericPrintStringHeader() As String
-        Const A As String = ""
-        Return A
+        Return ""
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Const S As Short = 1000
-        Return S
+        Return 1000
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
@@ -311,8 +286,7 @@ Class CEPCWWDX
     End Sub
 
     Friend Overrides Function DigitalModeSqlString(ByRef c As Object) As String
-        Const S As String = ""
-        Return S
+        Return ""
     End Function
 
     Friend Overrides Sub NameChanged(ByRef c As Object, ByRef NameTextBox As Object)
