@@ -64,19 +64,13 @@ Class CAsRuChamp
     End Sub
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
-        Dim rcvdstr As String
-
         ' Received number is zero-padded to 4 digits, e.g. "58" and 7 give "580007".
-        rcvdstr = c.Exchange1 & Format(c.NR, "0000")
-        Return rcvdstr
+        Return c.Exchange1 & Format(c.NR, "0000")
     End Function
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        Dim rtnstr As String
-
         ' Only the text before the first space of the sent exchange is used, so the "#"
         ' placeholder from DefaultContestExchange is dropped.
-        rtnstr = FirstToken(api.ContestSentExch(), " ") & Format(c.SentNR, "0000")
-        Return rtnstr
+        Return FirstToken(api.ContestSentExch(), " ") & Format(c.SentNR, "0000")
     End Function
     Friend Overrides Function SectionADIFName() As String
         Return "OBLAST"
@@ -277,10 +271,8 @@ Class CAsRuChamp
         Return res
     End Function
     Friend Overrides Function ScoreSqlString() As String
-        Dim SqlString As String
         ' Same 5-per-contact bonus as ComputeScore, expressed in SQL.
-        SqlString = "Sum(points) + 5 * Count(*) as TotalScore"
-        Return SqlString
+        Return "Sum(points) + 5 * Count(*) as TotalScore"
     End Function
     Friend Overrides Function ScoreSummaryMultNames() As String
         ScoreSummaryMultNames = ""

@@ -183,10 +183,8 @@ GetOut:
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As IContest.MultPer
-        Dim btemp As IContest.MultPer
         ' Each multiplier counts once in the whole contest, not once per band.
-        btemp = IContest.MultPer.OncePerContest
-        Return btemp
+        Return IContest.MultPer.OncePerContest
     End Function
 
     Friend Overrides Function MinimumOffTime() As Short
@@ -249,10 +247,8 @@ ExitSub:
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String
-        Dim rstr As String
         ' The names are in the same order as multiplier 1 and multiplier 2.
-        rstr = "SA,Con"
-        Return rstr
+        Return "SA,Con"
     End Function
 
     Friend Overrides Function CabrilloString(ByRef c As Object) As String

@@ -29,10 +29,8 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function SetSentExch(ByRef aStr As Object) As String
-        Dim S As String
         ' The sent exchange is read from fixed character positions 49-54 (1-based) of the line.
-        S = Mid(CStr(aStr), 49, 6)
-        Return S
+        Return Mid(CStr(aStr), 49, 6)
 
     End Function
 
@@ -53,10 +51,8 @@ Class CEPCWWDX
 
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
-        Dim A As String
         ' "000" pads to three digits, so 7 becomes "007". Values above 999 keep all their digits.
-        A = Format(c.SentNR, "000")
-        Return A
+        Return Format(c.SentNR, "000")
     End Function
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
@@ -111,11 +107,9 @@ Class CEPCWWDX
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
-        Dim A As String
         ' Single quotes are doubled so that a prefix containing an apostrophe stays inside the SQL
         ' literal.
-        A = "CountryPrefix = '" & Replace(CStr(c.CountryPrefix), "'", "''") & "'"
-        Return A
+        Return "CountryPrefix = '" & Replace(CStr(c.CountryPrefix), "'", "''") & "'"
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String

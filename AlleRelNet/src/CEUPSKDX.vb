@@ -133,11 +133,8 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
-        Dim TempReturn As String
-
         ' Single quotes are doubled so the prefix stays inside the SQL string literal.
-        TempReturn = "CountryPrefix = '" & Replace(c.CountryPrefix, "'", "''") & "'"
-        Return TempReturn
+        Return "CountryPrefix = '" & Replace(c.CountryPrefix, "'", "''") & "'"
     End Function
 
     Friend Overrides Function QsoErrorString(ByRef c As Object) As String
@@ -311,10 +308,8 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
-        Dim TempReturn As Date
         ' The end is exactly one day after the start, which is Sunday at 12:00.
-        TempReturn = DateAdd("d", 1, StartOfContest(dte))
-        Return TempReturn
+        Return DateAdd("d", 1, StartOfContest(dte))
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As MultPer
@@ -330,11 +325,9 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String
-        Dim TempReturn As String
         ' An empty section yields "EXIT" in place of a condition, the same value MultSqlString3
         ' always returns.
-        TempReturn = If(c.Sect = "", "EXIT", "Sect = '" & Replace(c.Sect, "'", "''") & "'")
-        Return TempReturn
+        Return If(c.Sect = "", "EXIT", "Sect = '" & Replace(c.Sect, "'", "''") & "'")
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
@@ -346,27 +339,19 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
-        Dim TempReturn As Decimal
         ' Score is points times the sum of both multiplier counts. For example, 300 points with 40
         ' countries and 25 areas gives 300 × 65 = 19,500. The third count is ignored.
-        TempReturn = PointTotal * (Mult1Count + mult2Count)
-        Return TempReturn
+        Return PointTotal * (Mult1Count + mult2Count)
     End Function
 
     Friend Overrides Function ScoreSqlString() As String
-        Dim TempReturn As String
-
         ' This must give the same result as ComputeScore.
-        TempReturn = "(Sum(IsMultiplier1) + Sum(IsMultiplier2)) * Sum(Points) as TotalScore"
-        Return TempReturn
+        Return "(Sum(IsMultiplier1) + Sum(IsMultiplier2)) * Sum(Points) as TotalScore"
     End Function
 
     Friend Overrides Function ScoreSummaryMultNames() As String
-        Dim TempReturn As String
-
         ' The labels follow the multiplier order: country prefix first, then section.
-        TempReturn = "DXC,EUA"
-        Return TempReturn
+        Return "DXC,EUA"
     End Function
 
     Friend Overrides Function CabrilloString(ByRef c As Object) As String
@@ -406,10 +391,8 @@ Friend Class CEUPSKDX
     End Function
 
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
-        Dim TempReturn As Boolean
         ' QSO numbering per band follows the multi-multi setting of the current contest instance.
-        TempReturn = Station.CurrentContestInstance.IsMultiMulti
-        Return TempReturn
+        Return Station.CurrentContestInstance.IsMultiMulti
     End Function
 
     Friend Overrides Function GenericPrintStringHeader() As String

@@ -264,12 +264,8 @@ Class CHSCCW
         ' Weekday counts Sunday as 1, so subtracting Weekday and adding 1 steps back to that
         ' Sunday. For example, a Wednesday (4) steps back 3 days. Formatting to yyyy-MM-dd drops
         ' the time, and 9/24 of a day adds 09:00.
-        Dim startOfContestRet As Date
-
         ' Sunday on or before the given date, plus 9 hours
-        startOfContestRet = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Sunday) + 1 + (9 / 24))
-
-        Return startOfContestRet
+        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Sunday) + 1 + (9 / 24))
     End Function
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
         ' One third of a day is 8 hours, so a 09:00 start ends at 17:00 the same day.
@@ -296,12 +292,8 @@ Class CHSCCW
     End Function
 
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
-        Dim computeScoreRet As Decimal
-
         ' The score is points times countries. For example, 40 points and 12 countries give 480.
-        computeScoreRet = CDec(PointTotal * Mult1Count)
-
-        Return computeScoreRet
+        Return CDec(PointTotal * Mult1Count)
     End Function
 
     Friend Overrides Function ScoreSqlString() As String

@@ -6,9 +6,8 @@ Friend Class CMAKRORTTY
 
     Friend Overrides ReadOnly Property MultWindowType As String
         Get
-            Dim tStr As String = ""
             ' Return the kind of window you want for Mults/Country display
-            Return tStr
+            Return ""
         End Get
     End Property
 
@@ -53,16 +52,14 @@ Friend Class CMAKRORTTY
 
     Friend Overrides Function IsShowMyCountryStations() As Boolean
         'Indicate whether the Multiplier Window should be highlight stations in your own country (only useful for Mult/Country contests)
-        Dim tBool As Boolean = True
         ' Always True for this contest.
-        Return tBool
+        Return True
     End Function
 
     Friend Overrides Function IsShowWARCBands() As Boolean
         'Indicate whether the Multiplier Window should show WARC bands
-        Dim tBool As Boolean = False
         ' Always False, so WARC bands are not shown.
-        Return tBool
+        Return False
     End Function
 
     Friend Overrides Function ZoneType() As String
@@ -243,13 +240,11 @@ Friend Class CMAKRORTTY
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
         'return the start date of the contest given the current year.
-        Dim retcode As Date
         ' Weekday with Saturday as first day gives 1 for Saturday up to 7 for Friday, so this
         ' steps back to the Saturday on or before dte. Formatting to yyyy-MM-dd first drops the
         ' time of day. Example: a Wednesday gives weekday 5, so 4 days back is the previous
         ' Saturday at 00:00.
-        retcode = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1)
-        Return retcode
+        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1)
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date

@@ -261,20 +261,16 @@ Friend Class CNaQso
 
     Friend Overrides Function StartOfContest(ByRef dte As DateTime) As DateTime
         ' Returns beginning date and time of contest.  This will be used to determine QSO Rate Difference for the score header
-        Dim d As DateTime
         ' Weekday with Saturday as first day gives 1 for Saturday, so subtracting it and adding 1
         ' lands on the Saturday on or before dte; Format drops the time. The 0.75 day adds 18:00,
         ' e.g. a Monday gives 3, so the start is two days earlier at 18:00.
-        d = DateTime.FromOADate(CType(Format(dte, "yyyy-MM-dd"), Date).ToOADate() - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 0.75)
-        Return d
+        Return DateTime.FromOADate(CType(Format(dte, "yyyy-MM-dd"), Date).ToOADate() - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 0.75)
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As DateTime) As DateTime
         ' Returns ending date and time of contest.  This will be used to determine QSO Rate Difference for the score header
-        Dim d As DateTime
         ' Half a day after the start, so the contest ends at 06:00 on the Sunday.
-        d = DateTime.FromOADate(StartOfContest(dte).ToOADate() + 0.5)
-        Return d
+        Return DateTime.FromOADate(StartOfContest(dte).ToOADate() + 0.5)
     End Function
 
 

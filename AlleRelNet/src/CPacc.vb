@@ -439,15 +439,11 @@ Class CPacc
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
 
-        Dim s As Date
-
         ' Weekday with Saturday as day 1 counts back to the Saturday on or before dte, and adding
         ' 1.5 days lands on that Saturday at 12:00. A Sunday gives date - 2 + 1.5 = the previous
         ' day at noon, and a Friday gives date - 7 + 1.5. Only the calendar date of dte is used,
         ' so a Saturday morning still maps to noon of that same day.
-        s = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate() - Weekday(dte, FirstDayOfWeek.Saturday) + Date.FromOADate(1.5).ToOADate())
-
-        Return s
+        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate() - Weekday(dte, FirstDayOfWeek.Saturday) + Date.FromOADate(1.5).ToOADate())
 
     End Function
 
@@ -495,11 +491,9 @@ Class CPacc
 
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
 
-        Dim CScore As Decimal
         ' The score is the point total times the sum of all multiplier counts. For example, 250
         ' points with 40 + 0 + 0 multipliers gives 10000.
-        CScore = CDec(PointTotal * (Mult1Count + mult2Count + Mult3Count))
-        Return CScore
+        Return CDec(PointTotal * (Mult1Count + mult2Count + Mult3Count))
 
     End Function
 

@@ -125,10 +125,8 @@ Partial Friend Class CPortugal
     End Function
 
     Friend Overrides Function MultSqlString(ByRef c As Object) As String
-        Dim strTemp As String
         ' Single quotes are doubled so the prefix stays inside the SQL string literal.
-        strTemp = "CountryPrefix = '" & Replace(CStr(c.CountryPrefix), "'", "''") & "'"
-        Return strTemp
+        Return "CountryPrefix = '" & Replace(CStr(c.CountryPrefix), "'", "''") & "'"
     End Function
 
     Friend Overrides Function MultSqlString2(ByRef c As Object) As String

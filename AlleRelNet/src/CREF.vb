@@ -307,12 +307,8 @@ Friend Class CREF
     End Sub
 
     Friend Overrides Function Version() As String
-        Dim ReturnString As String
-
         ' The build number is left out, so Revision follows Minor directly.
-        ReturnString = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-
-        Return ReturnString
+        Return My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
     End Function
 
 
@@ -358,23 +354,17 @@ Friend Class CREF
 
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
 
-        Dim ReturnDate As Date
-
         ' Strips the time, then steps back by the Sunday-based weekday number modulo 7 (Sunday is 1,
         ' Saturday is 0) and adds a quarter day. A Wednesday gives 4, so the start is the previous
         ' Saturday at 06:00. A Saturday gives 0 and stays on the same day.
-        ReturnDate = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Sunday) Mod 7) + 0.25)
-        Return ReturnDate
+        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - (Weekday(dte, FirstDayOfWeek.Sunday) Mod 7) + 0.25)
 
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
 
-        Dim ReturnDate As Date
-
         ' One and a half days after the Saturday 06:00 start gives Sunday 18:00.
-        ReturnDate = Date.FromOADate(StartOfContest(dte).ToOADate + 1.5)
-        Return ReturnDate
+        Return Date.FromOADate(StartOfContest(dte).ToOADate + 1.5)
 
     End Function
 

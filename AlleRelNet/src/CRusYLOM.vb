@@ -349,23 +349,15 @@ Friend Class CRusYLOM
         Return ret
     End Function
     Friend Overrides Function StartOfContest(ByRef dte As Date) As Date
-        Dim strRetval As Date
-
         ' With Saturday as the first day, Weekday returns 1 for Saturday through 7 for Friday.
         ' Subtracting (Weekday-1) days from the date-only value gives the Saturday on or before
         ' dte, and 7/24 adds 07:00. For a Monday, Weekday=3, so the result is two days earlier at
         ' 07:00.
-        strRetval = Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 7 / 24)
-
-        Return strRetval
+        Return Date.FromOADate(CDate(Format(dte, "yyyy-MM-dd")).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 1 + 7 / 24)
     End Function
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
-        Dim strRetval As Date
-
         ' The contest lasts two hours, so it ends at 09:00 on that Saturday.
-        strRetval = Date.FromOADate(StartOfContest(dte).ToOADate + 2 / 24)
-
-        Return strRetval
+        Return Date.FromOADate(StartOfContest(dte).ToOADate + 2 / 24)
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As MultPer

@@ -233,11 +233,9 @@ Friend Class CTRCDX
     End Function
 
     Friend Overrides Function EndOfContest(ByRef dte As Date) As Date
-        Dim EndTime As Date
         ' End is 18:00 on the Sunday after that Saturday: +2 instead of +1 moves one day on, and
         ' 0.75 of a day is 18:00.
-        EndTime = DateTime.FromOADate(CDate(uDate(dte)).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 2 + 0.75)
-        Return EndTime
+        Return DateTime.FromOADate(CDate(uDate(dte)).ToOADate - Weekday(dte, FirstDayOfWeek.Saturday) + 2 + 0.75)
     End Function
 
     Friend Overrides Function IsMultPer(ByRef m As Short) As MultPer

@@ -86,14 +86,9 @@ Friend Class CVHFREG1 : Inherits IContest
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
         'Need to return the Sent CW Exch
-        Dim tempstr As String
-
         ' The first five characters of the sent exchange setting are dropped and replaced by the
         ' padded serial.
-        tempstr = Format(c.SentNR, "000") & Mid$(api.ContestSentExch, 6)
-
-
-        Return tempstr
+        Return Format(c.SentNR, "000") & Mid$(api.ContestSentExch, 6)
     End Function
     Friend Overrides Sub SetRcvdExch(ByRef aStr As String, ByRef c As Object)
         Return

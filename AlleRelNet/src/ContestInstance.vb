@@ -582,11 +582,9 @@ Public Class ContestInstance
     End Function
 
     Function CabrilloData(ByRef aStr As String) As String
-        Dim results As String
         ' Returns the trimmed text after the first colon. For example, "CLAIMED-SCORE: 1234" gives
         ' "1234". With no colon, InStr gives 0 and the whole string comes back trimmed.
-        results = Trim(Mid(aStr, InStr(aStr, ":") + 1))
-        Return results
+        Return Trim(Mid(aStr, InStr(aStr, ":") + 1))
     End Function
     Function NumContacts()
         NumContacts = NumberOfContacts(ContestNR)
