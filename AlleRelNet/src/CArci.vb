@@ -59,8 +59,8 @@ Friend Class CArci
 
         ' K and VE stations keep their exchange in Sect and all others in Exchange1. RcvdExch,
         ' Exchange1Changed and UpdateContactInfoFromContact must use the same split.
-        Dim st As Object = c.CountryPrefix
-        If st = "K" OrElse st = "VE" Then
+        Dim prefix As Object = c.CountryPrefix
+        If prefix = "K" OrElse prefix = "VE" Then
             c.Sect = aStr
             Return
         End If
@@ -69,8 +69,8 @@ Friend Class CArci
     End Sub
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
-        Dim tr As Object = c.CountryPrefix
-        If tr = "K" OrElse tr = "VE" Then Return c.Sect
+        Dim prefix As Object = c.CountryPrefix
+        If prefix = "K" OrElse prefix = "VE" Then Return c.Sect
         Return c.Exchange1
 
     End Function
@@ -302,10 +302,10 @@ Friend Class CArci
     End Function
 
     Private Function PwrMultiplier() As Short
-        Dim st As String = api.ContestPower
+        Dim power As String = api.ContestPower
         ' Only the exact setting "QRP" applies the factor of 7 that SpecialInstructions describes,
         ' and every other setting uses 1.
-        If st = "QRP" Then
+        If power = "QRP" Then
             Return 7
         End If
         Return 1

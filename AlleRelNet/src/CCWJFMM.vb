@@ -169,11 +169,11 @@ Class CCWJFMM
 
         'Check for / : M, YL, QRP or Empty
 
-        Dim BB As Boolean
-        BB = (Mid(c.Sect, 3, 1) = "/")
-        If BB <> (Right(c.Sect, 2) = "/M") Then
-            If BB <> (Right(c.Sect, 4) = "/QRP") Then
-                If BB <> (Right(c.Sect, 3) = "/YL") Then
+        Dim hasSlash As Boolean
+        hasSlash = (Mid(c.Sect, 3, 1) = "/")
+        If hasSlash <> (Right(c.Sect, 2) = "/M") Then
+            If hasSlash <> (Right(c.Sect, 4) = "/QRP") Then
+                If hasSlash <> (Right(c.Sect, 3) = "/YL") Then
                     Return "After / : M, YL, QRP or Empty"
                 End If
             End If

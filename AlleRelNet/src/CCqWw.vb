@@ -172,24 +172,24 @@ Namespace AlleRel.Net
                     End Select
                 End If
             Else
-                ' FIVE_ELEVEN is always True, so each comparison is true only when the api call
+                ' ItsTrue is always True, so each comparison is true only when the api call
                 ' returns True. RTTY scores 1 for own country, 2 for own continent and 3
                 ' otherwise. Other modes score 0 for own country and 1 for own continent (2 when
                 ' the operator is in NA). Other continents score 3, or 5 in GACW for zones 9 to
                 ' 13.
-                Const FIVE_ELEVEN As Boolean = True
+                Const ItsTrue As Boolean = True
                 If IsRTTY() Then
-                    If FIVE_ELEVEN = api.IsSameCountry(c) Then
+                    If ItsTrue = api.IsSameCountry(c) Then
                         Return 1
-                    ElseIf FIVE_ELEVEN = api.IsSameContinent(c) Then
+                    ElseIf ItsTrue = api.IsSameContinent(c) Then
                         Return 2
                     Else
                         Return 3
                     End If
                 Else
-                    If FIVE_ELEVEN = api.IsSameCountry(c) Then
+                    If ItsTrue = api.IsSameCountry(c) Then
                         Return 0
-                    ElseIf FIVE_ELEVEN = api.IsSameContinent(c) Then
+                    ElseIf ItsTrue = api.IsSameContinent(c) Then
                         If api.MyContinent = "NA" Then
                             Return 2
                         Else

@@ -553,13 +553,13 @@ Friend Class CDruzhba
     ''' starting with R or with UA to UI.
     ''' </summary>
     Private Function IsMeRus() As Boolean
-        Dim a As String
+        Dim prefix As String
 
         '  works both for Russian and Ukrainian contests!
 
         IsMeRus = True
-        a = api.MyCountryPrefix()
-        Select Case a
+        prefix = api.MyCountryPrefix()
+        Select Case prefix
             Case "UA", "UA2", "UA9", "R1MV", "R1FJ"
 
             Case Else
@@ -600,10 +600,10 @@ Friend Class CDruzhba
     End Function
 
     Private Function IsMeRusU() As Boolean
-        Dim aa As String
+        Dim prefix As String
         IsMeRusU = True
-        aa = Left(api.MyCall, 2)
-        Select Case aa
+        prefix = Left(api.MyCall, 2)
+        Select Case prefix
             Case "UA", "UB", "UC", "UD", "UE", "UF", "UG", "UH", "UI"
             Case Else
                 IsMeRusU = False
@@ -611,10 +611,10 @@ Friend Class CDruzhba
 
     End Function
     Private Function IsRusU(ByRef c As Object) As Boolean
-        Dim aa As String
+        Dim prefix As String
         IsRusU = True
-        aa = Left(c.Callsign, 2)
-        Select Case aa
+        prefix = Left(c.Callsign, 2)
+        Select Case prefix
             Case "UA", "UB", "UC", "UD", "UE", "UF", "UG", "UH", "UI"
             Case Else
                 IsRusU = False
@@ -623,8 +623,8 @@ Friend Class CDruzhba
     End Function
 
     Friend Function IsPortable1(ByRef c As Object) As Boolean
-        Dim X = Right(c.Callsign, 2)
-        If X = "/P" Or X = "/M" Or X = "/A" Then Return True
+        Dim suffix = Right(c.Callsign, 2)
+        If suffix = "/P" Or suffix = "/M" Or suffix = "/A" Then Return True
         Return False
     End Function
 

@@ -258,29 +258,29 @@ Friend Class CEPCPSK63
   End Function
 
   Friend Overrides Function CabrilloString(ByRef c As Object) As String
-    Dim b As String
-    Dim a As String
-    Dim z As String
+    Dim number As String
+    Dim exch As String
+    Dim paddedExch As String
 
-    a = api.ContestSentExch()
+    exch = api.ContestSentExch()
     ' A bare "#" is handled like a serial exchange.
-    If a = "#" Then a = "001"
+    If exch = "#" Then exch = "001"
     ' Right$ needs at least three characters here. Whatever follows the first three is read as a
     ' number and padded to five digits, so "EPC12" becomes "EPC00012".
-    If (a.Length) >= 3 AndAlso (a.Length) < 8 Then
-      b = Format$(Val(Right$(a, a.Length - 3)), "00000")
-      z = Left$(a, 3) & Trim$(b)
+    If (exch.Length) >= 3 AndAlso (exch.Length) < 8 Then
+      number = Format$(Val(Right$(exch, exch.Length - 3)), "00000")
+      paddedExch = Left$(exch, 3) & Trim$(number)
     Else
-      z = a
+      paddedExch = exch
     End If
     CabrilloString = api.StrPad(api.MyCall(), 13)
     CabrilloString = CabrilloString & api.StrPad(c.SNT, 3)
 
-    If Left$(a, 3) = "001" Then
+    If Left$(exch, 3) = "001" Then
       ' A 7-wide serial plus one space fills the same 8 columns as the padded exchange.
       CabrilloString = CabrilloString & api.StrPad(Format$(c.SentNR, "000"), 7) & " "
     Else
-      CabrilloString = CabrilloString & api.StrPad(z, 8)
+      CabrilloString = CabrilloString & api.StrPad(paddedExch, 8)
     End If
     CabrilloString = CabrilloString & api.StrPad(c.Callsign, 13)
     CabrilloString = CabrilloString & api.StrPad(c.RCV, 3)

@@ -52,41 +52,41 @@ Friend Class CGCUP
     End Function
 
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
-        Dim strA As Integer = 0
+        Dim points As Integer = 0
         Dim b As Boolean = True
 
         ' Points by distance: 2 in the same country, 3 in another country on the same continent, 4
         ' on another continent. If no branch matches, the value stays 0, and the multipliers below
         ' keep it 0.
         If b = api.IsSameCountry(c) Then
-            strA = 2
+            points = 2
         ElseIf b = (api.IsSameContinent(c) And Not api.IsSameCountry(c)) Then
-            strA = 3
+            points = 3
         ElseIf b = (Not api.IsSameContinent(c)) Then
-            strA = 4
+            points = 4
         End If
 
 
         ' Below 4000 the points are tripled, and from 4000 to below 8000 they are doubled.
         ' Example: another continent, Freq 3700, SSB mode gives 4 x 3 x 2 = 24.
         If c.Freq < 4000 Then
-            strA = strA * 3
+            points = points * 3
         ElseIf c.Freq < 8000 Then
-            strA = strA * 2
+            points = points * 2
         End If
 
         ' Any mode whose last two letters are "SB" counts as phone and doubles the points.
         If Right(c.Mode, 2) = "SB" Then
-            strA = strA * 2
+            points = points * 2
         End If
 
         ' This runs last, so above 144000 the score is a flat 25 whatever the distance, band or
         ' mode.
         If c.Freq > 144000 Then
-            strA = 25
+            points = 25
         End If
 
-        Return strA
+        Return points
     End Function
 
     Friend Overrides Sub SetRcvdExch(ByRef aStr As String, ByRef c As Object)
@@ -369,18 +369,18 @@ Friend Class CGCUP
     ''' This must agree with Nummults, which returns 3.
     ''' </summary>
     Friend Overrides Function IsMultPer(ByRef m As Short) As MultPer
-        Dim strA As MultPer = MultPer.NoMults
+        Dim result As MultPer = MultPer.NoMults
 
         Select Case m
             Case 1
-                strA = MultPer.Onceperband
+                result = MultPer.Onceperband
             Case 2
-                strA = MultPer.OncePerBandAndMode
+                result = MultPer.OncePerBandAndMode
             Case 3
-                strA = MultPer.OncePerBandAndMode
+                result = MultPer.OncePerBandAndMode
         End Select
 
-        Return strA
+        Return result
     End Function
 
     Friend Overrides Function MinimumOffTime() As Short

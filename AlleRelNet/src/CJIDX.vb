@@ -264,10 +264,10 @@ Class CJIDX
         End If
         If Len(ExchTextBox.Text) = 0 Then
             If IsMeJA() Then
-                Dim strZone As Short = c.Country.CQZone
+                Dim zone As Short = c.Country.CQZone
                 ' A zero zone means none is known, and the box is then left empty.
-                If strZone Then
-                    ExchTextBox.Text = strZone
+                If zone Then
+                    ExchTextBox.Text = zone
                     ' For US calls without a specific zone, the last character of the WPX prefix
                     ' picks the zone. 1 to 4 give 5, while 5, 8, 9 and 0 give 4, and anything else
                     ' gives 3. For example, W6 gives 3.
