@@ -176,11 +176,8 @@ Class CAsRuChamp
     Friend Overrides Sub GenericLogInfo(ByRef CObj_Renamed As Object)
     End Sub
     Friend Overrides Function Version() As String
-        Dim d As String
-
         ' The version string leaves out the Build component.
-        d = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
-        Version = d
+        Version = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
     End Function
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
         Return ""
@@ -291,19 +288,13 @@ Class CAsRuChamp
         CabrilloString = formattedString
     End Function
     Friend Overrides Function GenericPrintString(ByRef c As Object) As String
-        Dim formattedString As String
-
-        formattedString = ""
-        GenericPrintString = formattedString
+        GenericPrintString = ""
     End Function
     Friend Overrides Function IsQsoNumbersByBand() As Boolean
         Return False
     End Function
     Friend Overrides Function GenericPrintStringHeader() As String
-        Dim formattedString As String
-
-        formattedString = ""
-        GenericPrintStringHeader = formattedString
+        GenericPrintStringHeader = ""
     End Function
     Friend Overrides Function MultiplierBands() As Short
         Return CType(1000, Short)

@@ -366,13 +366,8 @@ Friend Class CHADX
     End Function
     Friend Overrides Function GenericPrintStringHeader() As String
 
-        Dim s As String
-
-
         ' Column headings line up with the widths built in GenericPrintString.
-        s = "Date     Time  Freq    Mode MyCall       RST  Snt  Call            RST  Rcvd Mult1 Mult2  Pts"
-
-        GenericPrintStringHeader = s
+        GenericPrintStringHeader = "Date     Time  Freq    Mode MyCall       RST  Snt  Call            RST  Rcvd Mult1 Mult2  Pts"
     End Function
 
     Friend Overrides Function MultiplierBands() As Short

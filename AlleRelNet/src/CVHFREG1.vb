@@ -77,11 +77,8 @@ Friend Class CVHFREG1 : Inherits IContest
 
     Friend Overrides Function RcvdExch(ByRef c As Object) As String
         'Needs to return the Received CW Exch
-        Dim tempstr As String
-
         ' The serial is zero-padded to three digits, e.g. 7 and "JN47AB" give "007 JN47AB".
-        tempstr = Format(c.NR, "000") & " " & c.GridSquare
-        RcvdExch = tempstr
+        RcvdExch = Format(c.NR, "000") & " " & c.GridSquare
     End Function
 
     Friend Overrides Function SentExch(ByRef c As Object) As String
