@@ -12,8 +12,8 @@ Class BustedCallChecker
     Private Const NO_BUST As Short = 0
     ' Operations: 
     Private NPATMAX As Short
-    Private Const CHAR_Renamed As Short = 1 ' literal character
-    Private Const Class_Renamed As Short = 2 ' a class of characters
+    Private Const LITERAL As Short = 1 ' literal character
+    Private Const CHARCLASS As Short = 2 ' a class of characters
     Private Const NCLASS As Short = 3 ' inverted class
     Private Const ALPHA As Short = 4 ' alphabetic class
     Private Const DIGIT As Short = 5 ' digit class
@@ -322,7 +322,7 @@ Class BustedCallChecker
                                     badpat("Unknown : type", (source), src)
                                 End If
                             Else
-                                op = CHAR_Renamed
+                                op = LITERAL
                                 Store(op)
                                 storec((pch))
                             End If
@@ -361,7 +361,7 @@ Class BustedCallChecker
         Dim pch As String
         '
         start = src
-        op = Class_Renamed
+        op = CHARCLASS
         ' "[!" inverts the class: it matches one character that is not listed.
         If Mid(source, start, 1) = "!" Then
             start = start + 1
@@ -487,7 +487,7 @@ Class BustedCallChecker
         ' optional and zero-or-more tokens can succeed there.
         Do While pch <> ENDPAT
             Select Case pch
-                Case CHAR_Renamed
+                Case LITERAL
                     dch = Mid(line, src, 1)
                     src = src + 1
                     If dch <> Mid(pattern, dst, 1) Then
@@ -576,7 +576,7 @@ Class BustedCallChecker
                     Loop
                 ' After the op come one count byte and then the entries. Each entry is a literal
                 ' character, or RANGE followed by the low and high characters.
-                Case Class_Renamed, NCLASS
+                Case CHARCLASS, NCLASS
                     dch = Mid(line, src, 1)
                     src = src + 1
                     carg = Asc(Mid(pattern, dst, 1))
@@ -607,15 +607,15 @@ Class BustedCallChecker
                     ' On a hit the loop leaves early, so only a positive class needs the skip
                     ' below. A negative class that reaches here has carg at zero or less, and dst
                     ' is already past the class.
-                    If (pch = Class_Renamed) And (carg <= 0) Then
+                    If (pch = CHARCLASS) And (carg <= 0) Then
                         pmatch = 0
                         Exit Function
                     End If
-                    If ((pch <> Class_Renamed) And (carg > 0)) Then
+                    If ((pch <> CHARCLASS) And (carg > 0)) Then
                         pmatch = 0
                         Exit Function
                     End If
-                    If pch = Class_Renamed Then
+                    If pch = CHARCLASS Then
                         ' For example, "[AB]" hit on A leaves carg 2 and skips the one byte B.
                         ' "[A-Z]" hit leaves carg 1 (3 minus 2) and skips nothing.
                         dst = dst + carg - 1
