@@ -81,15 +81,15 @@ Namespace AlleRel.Net
             If api.ContestName = "EUHFC" Then
                 ' And evaluates both sides, so c.Country must be set even when my continent is not
                 ' EU.
-                If api.MyContinent = "EU" And CObj(c.Country).Continent = "EU" Then
+                If api.MyContinent = "EU" And c.Country.Continent = "EU" Then
                     ComputePoints = 1
                 End If
-            ElseIf (api.MyCountryPrefix = "S5") And CObj(c.CountryPrefix = "S5") And CObj(c.Band = 3.5) Then
-                If CObj(c.Mode = "LSB") Then
+            ElseIf (api.MyCountryPrefix = "S5") And (c.CountryPrefix = "S5") And (c.Band = 3.5) Then
+                If (c.Mode = "LSB") Then
                     ComputePoints = 1
                 End If
 
-                If CObj(c.Mode = "CW") Then
+                If (c.Mode = "CW") Then
                     ComputePoints = 2
                 End If
             End If
@@ -138,9 +138,9 @@ Namespace AlleRel.Net
         Friend Overrides Function MultSqlString(ByRef c As Object) As String
             MultSqlString = ""
             ' A missing year gives an empty string here rather than "EXIT".
-            If CObj(c.Sect = "") Then Exit Function
+            If (c.Sect = "") Then Exit Function
             If api.ContestName = "EUHFC" Then
-                If api.MyContinent = "EU" And CObj(c.Country).Continent = "EU" Then
+                If api.MyContinent = "EU" And c.Country.Continent = "EU" Then
                     ' This uses the same eligibility as ComputePoints, so a year counts as a
                     ' multiplier only on a contact that scores. Quotes are doubled to keep them
                     ' inside the SQL literal, so O'K becomes 'O''K'.
@@ -148,7 +148,7 @@ Namespace AlleRel.Net
                 Else
                     MultSqlString = "EXIT"
                 End If
-            ElseIf (api.MyCountryPrefix = "S5") And CObj(c.CountryPrefix = "S5") And CObj(c.Band = 3.5) Then
+            ElseIf (api.MyCountryPrefix = "S5") And (c.CountryPrefix = "S5") And (c.Band = 3.5) Then
                 MultSqlString = "Sect = '" & Replace(CStr(c.Sect), "'", "''") & "'"
             Else
                 MultSqlString = "EXIT"
@@ -184,12 +184,12 @@ Namespace AlleRel.Net
                 ' For EUHFC a non-EU contact only shows a status message and returns no error
                 ' string, unlike the KVP checks below. ComputePoints and MultSqlString give such a
                 ' contact no points and no multiplier.
-                If api.MyContinent <> "EU" Or CObj(c.Country).Continent <> "EU" Then
+                If api.MyContinent <> "EU" Or c.Country.Continent <> "EU" Then
                     ShowStatus("Only EU-EU contacts allowed", False, False, 1, False)
                 End If
             ElseIf api.MyCountryPrefix <> "S5" Or c.CountryPrefix <> "S5" Then
                 QsoErrorString = "Only S5 to S5 contacts allowed"
-            ElseIf CObj(c.Band <> 3.5) Then
+            ElseIf (c.Band <> 3.5) Then
                 QsoErrorString = "Only 80 m contacts allowed"
             End If
         End Function
@@ -313,11 +313,11 @@ Namespace AlleRel.Net
             If api.ContestName = "EUHFC" Then
                 ' Only the other station's continent is checked here. Our own continent is checked
                 ' in ComputePoints and QsoErrorString.
-                IsWorkable = CObj(c.Country.Continent = "EU")
+                IsWorkable = (c.Country.Continent = "EU")
             Else
                 ' Only the other station's prefix is checked here. Our own prefix and the band are
                 ' checked in QsoErrorString.
-                IsWorkable = CObj(CObj(c.CountryPrefix = "S5"))
+                IsWorkable = (c.CountryPrefix = "S5")
             End If
         End Function
 
