@@ -1,6 +1,0 @@
-Namespace AlleRel.Net
-Partial Public Class DigitalSetupWindow
-    Inherits System.Windows.Forms.Form
-
-End Class
-End Namespace
