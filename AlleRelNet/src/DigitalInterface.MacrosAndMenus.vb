@@ -660,7 +660,7 @@ Partial Public Class DigitalInterface
             SaveCYRETECSetting("EnableDigCallstack", DigitalCallStacking)
             ' The integer code is stored under this key, not a true or false value, so any reader
             ' of the key must expect 0 to 3.
-            SaveCYRETECSetting("DCSLastInFirstOut", CInt(Index))
+            SaveCYRETECSetting("DCSLastInFirstOut", Index)
             Timer2.Enabled = True
         Catch ex As Exception
             HandleError(ex, "", "", "")
