@@ -266,13 +266,10 @@ Partial Public Class DigitalSetupWindow
             res = CommonWithPost.GetCYRETECSetting("FLDIGI On Top", "False")
             FLDIGITOP.Checked = res
 
-            Dim rttyinterval As String = CommonWithPost.GetCYRETECSetting("PreferredRTTYInterface", "MMVARI")
-            DefaultRTTYInt.Text = rttyinterval
-            Dim pskinterface As String = CommonWithPost.GetCYRETECSetting("PreferredPSKInterface", "MMVARI")
-            DefaultPSKInt.Text = pskinterface
+            DefaultRTTYInt.Text = CommonWithPost.GetCYRETECSetting("PreferredRTTYInterface", "MMVARI")
+            DefaultPSKInt.Text = CommonWithPost.GetCYRETECSetting("PreferredPSKInterface", "MMVARI")
 
-            Dim windowscroll As String = CommonWithPost.GetCYRETECSetting("DigitalWindowScroll", "NonScrolling")
-            DefaultWindowScroll.Text = windowscroll
+            DefaultWindowScroll.Text = CommonWithPost.GetCYRETECSetting("DigitalWindowScroll", "NonScrolling")
 
             ' A stored index must lie within the list's items, or setting it throws. An index of
             ' -1 clears the selection.

@@ -324,8 +324,7 @@ Partial Public Class PSKEngine
         Try
             If TypeOf sender Is ComboBox Then
                 ' Each combo's Tag must hold its channel index as a value convertible to Integer.
-                Dim t = CType(CType(sender, ComboBox).Tag, Integer)
-                Speed_Click(t)
+                Speed_Click(CType(CType(sender, ComboBox).Tag, Integer))
             End If
         Catch ex As Exception
             HandleError(ex, "", "", "")

@@ -57,11 +57,7 @@ Partial Public Class PSKEngine
                 Return
             End If
 
-            Dim cmb As ComboBox = CType(sender, ComboBox)
-
-            Dim idx As Integer = CInt(cmb.Tag)
-
-            ModeSelect_Click(idx)
+            ModeSelect_Click(CInt(CType(sender, ComboBox).Tag))
         Catch ex As Exception
             SharedCode.HandleError(ex, "", "", "")
 

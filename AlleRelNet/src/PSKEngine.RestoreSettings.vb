@@ -433,8 +433,7 @@ Partial Public Class PSKEngine
             If AFCstatus = False Then AFCoff()
             If AFCstatus = True Then AFCon()
 
-            Dim NETCStatus As Boolean = GetCYRETECSetting("PSKNetState" & CStr(MyInterfaceNr), True)
-            NetTriggerswitch(NETCStatus)
+            NetTriggerswitch(GetCYRETECSetting("PSKNetState" & CStr(MyInterfaceNr), True))
             mnuSetChannelmarkerDisplay.Checked = GetCYRETECSetting("PSKShowChannelmarkerDisplay", True)
             ShowChannelmarkerDisplay = mnuSetChannelmarkerDisplay.Checked
 

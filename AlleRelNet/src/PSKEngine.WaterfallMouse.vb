@@ -207,8 +207,7 @@ Partial Public Class PSKEngine
                     XMMVView.bAttachMouse = False
                 Else
                     XMMVView.bAttachMouse = False
-                    Dim Freq = WFFreq
-                    XmviewEndragFreq = Freq
+                    XmviewEndragFreq = WFFreq
                     ' A finished drag builds the custom filter and leaves before the carrier code,
                     ' so a drag never retunes. A plain click falls through and sets the carrier.
                     If XmviewMouseDown And XmviewDragging Then
@@ -267,13 +266,11 @@ Partial Public Class PSKEngine
                         ' either direction. From 1500, 1551 starts a drag and 1550 does not.
                         Select Case (Freq > XmviewStdragFreq)
                             Case True
-                                Dim TempNum As Integer = Freq - XmviewStdragFreq
-                                If TempNum > 50 Then
+                                If Freq - XmviewStdragFreq > 50 Then
                                     XmviewDragging = True
                                 End If
                             Case False
-                                Dim TempNum2 As Integer = XmviewStdragFreq - Freq
-                                If TempNum2 > 50 Then
+                                If XmviewStdragFreq - Freq > 50 Then
                                     XmviewDragging = True
                                 End If
                         End Select
