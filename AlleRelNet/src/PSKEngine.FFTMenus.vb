@@ -153,25 +153,25 @@ ExitSub:
         Try
 
             DigitalMMTYIo.Macro1Clicked = True
-            If e.wState = 0 Then
+            If e.wState = txstateRX Then
                 holdTX = False
                 BtnTX.Caption = "TX"
                 MyRadio().DigitalXmitStopped_Renamed()
 
-            ElseIf e.wState = 1 Then
+            ElseIf e.wState = txstateTX Then
                 BtnTX.Caption = "RX"
                 holdTX = False
-            ElseIf e.wState = 2 Then
+            ElseIf e.wState = txstateREQRX Then
                 BtnTX.Caption = "ReqRX"
                 holdTX = False
-            ElseIf e.wState = 3 Then
+            ElseIf e.wState = txstateWAIT Then
                 BtnTX.Caption = "Wait"
                 holdTX = True
             Else
                 BtnTX.Caption = "Tone"
                 holdTX = False
             End If
-            BtnTX.CtlState = (e.wState <> 0)
+            BtnTX.CtlState = (e.wState <> txstateRX)
             DigitalMMTYIo.Macro1Clicked = False
         Catch ex As Exception
             SharedCode.HandleError(ex, "", "", "")
