@@ -1,5 +1,5 @@
 Namespace AlleRel.Net
-' The controls that DigitalInterface's InitializeComponent makes but no other piece declares.
+' The controls that DigitalInterface's InitializeComponent makes but no other file declares.
 Partial Class DigitalInterface
 
     Private components As System.ComponentModel.IContainer
