@@ -218,7 +218,7 @@ Partial Public Class DigitalInterface
                     ' Activated only after InvokeCommand, ComName and Title are in place.
                     XMMR.bActive = VBTrue
 
-                    ShowStatusa()
+                    ShowMMTTYStatus()
                     Kickinbuttcounter = 0
                     XMMR.PostMmttyMessage(0, XMMR.hwnd)
 

@@ -123,7 +123,7 @@ Partial Public Class DigitalInterface
 
                 End Select
                 XMMR.bActive = True
-                ShowStatusa()
+                ShowMMTTYStatus()
                 Kickinbuttcounter = 0
                 XMMR.PostMmttyMessage(0, XMMR.hwnd) ' Tell MMTTY to init the connection
 

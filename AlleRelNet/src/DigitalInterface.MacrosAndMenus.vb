@@ -668,7 +668,7 @@ Partial Public Class DigitalInterface
 
     End Sub
 
-    Public Sub mnuEnableRXWinCallPause_Click1(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEnableRXWinCallPause.Click
+    Public Sub mnuEnableRXWinCallPause_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEnableRXWinCallPause.Click
         Try
 
 

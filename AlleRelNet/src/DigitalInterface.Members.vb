@@ -599,7 +599,7 @@ Partial Public Class DigitalInterface
     ''' <summary>
     ''' Shows in the status label whether MMTTY is connected.
     ''' </summary>
-    Private Sub ShowStatusa()
+    Private Sub ShowMMTTYStatus()
         Dim state As String
         If MMTTYConnected Then
             state = "MMTTY connected"

@@ -402,7 +402,7 @@ Partial Public Class DigitalInterface
     ''' </summary>
     Private Sub XMMR_OnConnected(sender As Object, e As EventArgs) Handles XMMR.OnConnected
         MMTTYConnected = True
-        ShowStatusa()
+        ShowMMTTYStatus()
 
         Select Case MyInterfacenr
             Case 1
@@ -448,7 +448,7 @@ Partial Public Class DigitalInterface
             Case XMMR.sOnExit
                 Me.Text = "MMTTY Failed to close"
             Case XMMR.sOnShow
-                ShowStatusa()
+                ShowMMTTYStatus()
             Case XMMR.sOnHide
                 If GiveMMTTYHelp Then
                     ' A hide event that arrives while a kick is in progress (through DoEvents
@@ -487,7 +487,7 @@ Partial Public Class DigitalInterface
                     ' loop.
                     Me.Text = " MMTTY FAILED TO INITIALIZE! Retrying..."
                     XMMR.bActive = True
-                    ShowStatusa()
+                    ShowMMTTYStatus()
                 End If
         End Select
         IAmKicking = False

@@ -206,7 +206,7 @@ ExitSub:
 
     End Sub
 
-    Private Sub mnuATC0_Click1(sender As Object, e As EventArgs) Handles mnuATC0.Click
+    Private Sub mnuATC0_Click(sender As Object, e As EventArgs) Handles mnuATC0.Click
         Try
             mnuATC0.Checked = False
             mnuATC1.Checked = False
