@@ -8,7 +8,7 @@ Namespace AlleRel.Net
 Partial Public Class GraphicalBandmap
     Inherits CYRETECBaseForm
 
-    Private aal As String
+    Private SearchCall As String
 
     Private Property CenterFreq As Double
 
@@ -20,15 +20,15 @@ Partial Public Class GraphicalBandmap
 
             ' A non-negative ClickIndex means a label was clicked, and its first space-separated
             ' token is searched. Otherwise the user is prompted, and the box is pre-filled with
-            ' the last search because aal persists between calls.
+            ' the last search because SearchCall persists between calls.
             If ClickIndex >= 0 Then
-                aal = FirstToken(Callsign(ClickIndex).Text, " ")
+                SearchCall = FirstToken(Callsign(ClickIndex).Text, " ")
             Else
                 IsResetRadios = True
-                aal = UCase(InputBox("Enter call to search for", "Search for spot", aal))
+                SearchCall = UCase(InputBox("Enter call to search for", "Search for spot", SearchCall))
                 ' Cancelling or entering nothing leaves the handler here. The Finally block still
                 ' runs, so focus returns to the main window.
-                If Len(aal) = 0 Then Exit Sub
+                If Len(SearchCall) = 0 Then Exit Sub
             End If
 
             ' The radio frequency is recorded before the jump, while CenterFreq still holds the
@@ -36,8 +36,8 @@ Partial Public Class GraphicalBandmap
             Station.EntryWindowFor(RadioNR).LastChangedRadioFreq = Me.CenterFreq
 
 
-            s = JumpToNextPacketSpot(aal, Me.BandmapRadio)
-            aNIMB.Title.Text = aal
+            s = JumpToNextPacketSpot(SearchCall, Me.BandmapRadio)
+            aNIMB.Title.Text = SearchCall
             ' An empty result from the jump adds no text, but the message box title is still set
             ' to the searched call.
             If s.Length > 0 Then

@@ -9,7 +9,7 @@ Partial Public Class RadioInterface
     ''' <summary>
     ''' Counts the ticks left at the fast interval once the set-command stack empties; see TimerPop.
     ''' </summary>
-    Dim alp As Short
+    Dim ExtraFastTicks As Short
 
     Public Sub ToggleDualReceive()
         ' Nothing is sent when there is no port, or for interface type 3.
@@ -493,15 +493,15 @@ Partial Public Class RadioInterface
                             RadioTimer.Interval = Me.OutputMinDelay
                         End If
 
-                        ' This forces one extra fast tick. After the stack empties, alp drops to 0
+                        ' This forces one extra fast tick. After the stack empties, ExtraFastTicks drops to 0
                         ' on the next tick, and only the tick after that restores IcomNormalTimer.
-                        alp = 1
+                        ExtraFastTicks = 1
 
                     Else
-                        If Me.alp = 0 Then
+                        If Me.ExtraFastTicks = 0 Then
                             If RadioTimer.Interval <> Me.IcomNormalTimer Then RadioTimer.Interval = Me.IcomNormalTimer
                         Else
-                            If Me.alp > 0 Then Me.alp -= 1S
+                            If Me.ExtraFastTicks > 0 Then Me.ExtraFastTicks -= 1S
                         End If
                     End If
                 End If

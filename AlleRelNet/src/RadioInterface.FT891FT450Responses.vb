@@ -9,7 +9,7 @@ Partial Public Class RadioInterface
     ''' Set only by an EX reply whose seventh character is "0" or "2"; until one arrives, the FT-891
     ''' RIT flag is always reported off.
     ''' </summary>
-    Private ajt As Boolean
+    Private IsFT891RITFlagTrusted As Boolean
 
 
     ''' <summary>
@@ -68,7 +68,7 @@ Partial Public Class RadioInterface
                     ' kHz, and a "-" sign gives -0.15.
                     RITFrequency = Val(Mid(aChar, 16, 4)) / 1000
                     If Mid(aChar, 15, 1) = "-" Then RITFrequency *= -1
-                    If ajt Then
+                    If IsFT891RITFlagTrusted Then
                         IsRITOn = (Mid(aChar, 20, 1) = "1")
                     Else
                         IsRITOn = False
@@ -125,7 +125,7 @@ Partial Public Class RadioInterface
                     End If
                     RITFrequency = Val(Mid(aChar, 16, 4)) / 1000
                     If Mid(aChar, 15, 1) = "-" Then RITFrequency *= -1
-                    If ajt Then
+                    If IsFT891RITFlagTrusted Then
                         IsRITOn = (Mid(aChar, 20, 1) = "1")
                     Else
                         IsRITOn = False
@@ -179,7 +179,7 @@ Partial Public Class RadioInterface
                         LogError("InterpretFT891Response - EX string length error: " & aChar, "", False)
                         Exit Sub
                     End If
-                    ajt = (Mid(aChar, 7, 1) = "0") OrElse (Mid(aChar, 7, 1) = "2")
+                    IsFT891RITFlagTrusted = (Mid(aChar, 7, 1) = "0") OrElse (Mid(aChar, 7, 1) = "2")
 
                 Case Else
                     RaiseEvent UnknownResponse(aChar)

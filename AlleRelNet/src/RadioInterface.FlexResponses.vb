@@ -5,9 +5,9 @@ Namespace AlleRel.Net
 Partial Public Class RadioInterface
 #Region "Varibles and Properties"
 #Region "Variables - rgfwithRegistry"
-    Private ajn As Boolean
-    Private ajo As Boolean
-    Private ajp As Boolean
+    Private LastZZSYFlag As Boolean
+    Private LastDualReceiveFlag As Boolean
+    Private LastZZSWFlag As Boolean
 #End Region
 #End Region
 
@@ -115,8 +115,8 @@ Partial Public Class RadioInterface
                                     IsSplit = False
                                     IsVFOA = False
                                 Else
-                                    ' ajp holds the last ZZSW reply.
-                                    If ajp Then
+                                    ' LastZZSWFlag holds the last ZZSW reply.
+                                    If LastZZSWFlag Then
                                         IsSplit = False
                                     Else
                                         IsSplit = True
@@ -272,20 +272,20 @@ Partial Public Class RadioInterface
                         ' On radios other than 552, diversity is not read from ZZDE. It is derived
                         ' from the last ZZSY and ZZRS/ZZMU replies, so it is correct only after
                         ' those have arrived.
-                        IsDiversity = ajn AndAlso ajo
+                        IsDiversity = LastZZSYFlag AndAlso LastDualReceiveFlag
                     End If
 
                 Case "ZZSY"
                     If Port.RadioType <> 552 Then
-                        ajn = Mid(thestring, 5, 1) = "1"
+                        LastZZSYFlag = Mid(thestring, 5, 1) = "1"
                     End If
 
                 Case "ZZSW"
-                    ajp = Mid(thestring, 5, 1) = "1"
+                    LastZZSWFlag = Mid(thestring, 5, 1) = "1"
                 Case "ZZRS"
                     If Port.RadioType <> 552 Then
-                        ajo = Mid(thestring, 5, 1) = "1"
-                        IsDualReceive = ajo
+                        LastDualReceiveFlag = Mid(thestring, 5, 1) = "1"
+                        IsDualReceive = LastDualReceiveFlag
                     End If
 
                 Case "ZZMB"
@@ -295,8 +295,8 @@ Partial Public Class RadioInterface
                     End If
                 Case "ZZMU"
                     If Port.RadioType <> 552 Then
-                        ajo = Mid(thestring, 5, 1) = "1"
-                        IsDualReceive = ajo
+                        LastDualReceiveFlag = Mid(thestring, 5, 1) = "1"
+                        IsDualReceive = LastDualReceiveFlag
                     End If
 
                 Case "ZZMG"

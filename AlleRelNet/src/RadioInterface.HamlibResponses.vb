@@ -302,7 +302,7 @@ Partial Public Class RadioInterface
     Private Sub InterpretDx77(ByRef Buffer As Object)
         'This handles FTDX-5000 type interfaces
         Dim s As String
-        Dim my5 As String
+        Dim modeCode As String
         Dim f As Double
         Dim CurrentMode As String = Mode
 
@@ -363,8 +363,8 @@ Partial Public Class RadioInterface
                     If RadioInterfaceType = 3 Then
                         If IsVFOA Then Exit Sub
                     End If
-                    my5 = Strings.Mid(s, 3, 2)
-                    Select Case my5
+                    modeCode = Strings.Mid(s, 3, 2)
+                    Select Case modeCode
                         Case "00" : Mode = "LSB"
                         Case "01" : Mode = "USB"
                         Case "02" : Mode = "CW-R"

@@ -341,51 +341,51 @@ Partial Public Class RadioInterface
         ' is the 2-letter tag, 11 characters and ';'.
         pos = InStr(commstring, ";")
         If pos > 0 Then
-            Dim jj As String = Left(commstring, pos)
-            Dim tgn As String = Left(commstring, 2)
+            Dim reply As String = Left(commstring, pos)
+            Dim replyTag As String = Left(commstring, 2)
 
-            Select Case tgn
+            Select Case replyTag
                 Case "IF"
-                    If Len(jj) = 38 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 38 Then
+                        InterpretResponse(reply)
                     End If
                 Case "FA"
-                    If Len(jj) = 14 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 14 Then
+                        InterpretResponse(reply)
                     End If
                 Case "FB"
-                    If Len(jj) = 14 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 14 Then
+                        InterpretResponse(reply)
                     End If
 
                 Case "AG"
                     Select Case Port.RadioType
                         Case 125
-                            If Len(jj) = 6 Then
-                                InterpretResponse(jj)
+                            If Len(reply) = 6 Then
+                                InterpretResponse(reply)
                             End If
                         Case Else
-                            If Len(jj) = 7 Then
-                                InterpretResponse(jj)
+                            If Len(reply) = 7 Then
+                                InterpretResponse(reply)
                             End If
                     End Select
                 Case "DA"
-                    If Len(jj) = 4 Then
+                    If Len(reply) = 4 Then
                         If Port.RadioType = 120 Then
-                            InterpretResponse(jj)
+                            InterpretResponse(reply)
                         End If
                     End If
                 Case "FR", "TB", "SB", "TR", "RT"
-                    If Len(jj) = 4 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 4 Then
+                        InterpretResponse(reply)
                     End If
                 Case "OM"
-                    If Len(jj) = 5 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 5 Then
+                        InterpretResponse(reply)
                     End If
                 Case "RF"
-                    If Len(jj) = 8 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 8 Then
+                        InterpretResponse(reply)
                     End If
             End Select
             ' Every terminated frame is consumed here, even one with an unknown tag or the wrong
@@ -403,9 +403,9 @@ Partial Public Class RadioInterface
         commstring = commstring & Port.CYRETECCommPort.InpString
         p = InStr(commstring, ";")
         If p > 0 Then
-            Dim jj As String = Left(commstring, p)
+            Dim reply As String = Left(commstring, p)
             ' A bare "?;" error reply is discarded and parsing continues with whatever follows.
-            If p = 2 And jj = "?;" Then
+            If p = 2 And reply = "?;" Then
                 commstring = Mid(commstring, p + 1)
                 If InStr(commstring, ";") > 0 Then
                     RxFlexComm()
@@ -414,28 +414,28 @@ Partial Public Class RadioInterface
             End If
             Select Case Left(commstring, 4)
                 Case "ZZIF"
-                    If Len(jj) = 41 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 41 Then
+                        InterpretResponse(reply)
                     End If
                 Case "ZZFA", "ZZFB"
-                    If Len(jj) = 16 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 16 Then
+                        InterpretResponse(reply)
                     End If
                 Case "ZZRG"
-                    If Len(jj) = 11 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 11 Then
+                        InterpretResponse(reply)
                     End If
                 Case "ZZAG", "ZZMG"
-                    If Len(jj) = 8 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 8 Then
+                        InterpretResponse(reply)
                     End If
                 Case "ZZMD", "ZZME"
-                    If Len(jj) = 7 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 7 Then
+                        InterpretResponse(reply)
                     End If
                 Case "ZZDE", "ZZMU", "ZZSY", "ZZRS", "ZZSW", "ZZMB", "ZZXS", "ZZRT", "ZZDX"
-                    If Len(jj) = 6 Then
-                        InterpretResponse(jj)
+                    If Len(reply) = 6 Then
+                        InterpretResponse(reply)
                     End If
                 Case "?;?;"
                     commstring = Mid(commstring, p + 1)
