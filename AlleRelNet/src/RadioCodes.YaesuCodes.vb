@@ -287,7 +287,7 @@ Partial Module RadioCodes
                 DigitalMMTYIo.Offset = 0
                 ' This uses And, not AndAlso, so Station.RadioFor(2) is read even when RadioNR is
                 ' 1 and must be valid then too.
-                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = 3 Then
+                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = kVFORadio Then
                     DigitalMMTYIo.Offset = 128
                 End If
                 ' The lines below read Offset, so they must stay after the assignment above. With
@@ -520,7 +520,7 @@ Partial Module RadioCodes
                 ' This is the same And test as in case 237, so RadioFor(2) is read for radio 1 as
                 ' well. In this branch the digit after each command name is 1 instead of 0, for
                 ' example MD13; against MD03; and SH1011; against SH0011;.
-                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = 3 Then
+                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = kVFORadio Then
                     If IsReverseCw(RadioNR) = True Then
                         sCWMode(RadioNR) = "MD17;"
                     Else
@@ -601,7 +601,7 @@ Partial Module RadioCodes
                 sDeInitRadio(RadioNR) = "AI0;"
                 ' This query also reads FA and FB, which 203 and 206 do not.
                 sGetInfo(RadioNR) = "IF;OI;FA;FB;FT;VS;AG0;MG;VX;"
-                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = 3 Then
+                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = kVFORadio Then
                     If IsReverseCw(RadioNR) = True Then
                         sCWMode(RadioNR) = "MD17;"
                     Else
@@ -677,7 +677,7 @@ Partial Module RadioCodes
 
                 ' Besides the digit change in mode and filter codes, this branch uses AN11;, AN12;
                 ' and AN13; where the other branch uses AN01;, AN02; and AN03;.
-                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = 3 Then
+                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = kVFORadio Then
                     sSSBNarrow(RadioNR) = "NA10;SH1011;"
                     sSSBWide(RadioNR) = "NA10;SH1016;"
                     sCWNarrow(RadioNR) = "NA11;SH1007;"
@@ -766,7 +766,7 @@ Partial Module RadioCodes
             Case 206
                 sDeInitRadio(RadioNR) = "AI0;"
                 sGetInfo(RadioNR) = "IF;OI;FT;VS;AG0;MG;VX;"
-                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = 3 Then
+                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = kVFORadio Then
                     If IsReverseCw(RadioNR) = True Then
                         sCWMode(RadioNR) = "MD17;"
                     Else
@@ -883,7 +883,7 @@ Partial Module RadioCodes
                 sInitRadio(RadioNR) = "AI0;"
                 sDeInitRadio(RadioNR) = ""
                 sGetInfo(RadioNR) = "IF;FR;OI;FT;AG0;"
-                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = 3 Then
+                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = kVFORadio Then
                     ' The filter codes depend on both model and branch. Model 272 on this branch
                     ' sends only NA, while 285 sends both NA and SH.
                     Select Case rCode
@@ -979,7 +979,7 @@ Partial Module RadioCodes
                 sInitRadio(RadioNR) = ""
                 sDeInitRadio(RadioNR) = ""
                 sGetInfo(RadioNR) = "IF;FR;OI;FT;AG0;"
-                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = 3 Then
+                If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = kVFORadio Then
                     sSSBNarrow(RadioNR) = "SH107;"
                     sSSBWide(RadioNR) = "SH112;"
                     sCWNarrow(RadioNR) = "SH107;"

@@ -17,8 +17,8 @@ Partial Public Class RadioInterface
 
         Try
             ' Only interface types 1 and 2 send macro commands; any other type returns silently.
-            If RadioInterfaceType <> 1 AndAlso
-               RadioInterfaceType <> 2 Then
+            If RadioInterfaceType <> RadioCodes.kNormalRadio AndAlso
+               RadioInterfaceType <> RadioCodes.kRelayRadio Then
 
                 Exit Sub
             End If
@@ -118,7 +118,7 @@ Partial Public Class RadioInterface
            Not AlleRelCommon.IsNotObject(Me.Port) Then
             ' SO2V or SO1V setups on interface type 3 never qualify.
             If Not ((AlleRelCommon.IsSO2V OrElse
-                    AlleRelCommon.IsSO1V) AndAlso Me.RadioInterfaceType = 3) Then
+                    AlleRelCommon.IsSO1V) AndAlso Me.RadioInterfaceType = RadioCodes.kVFORadio) Then
 
                 ' A DVK counts as radio PTT only when it is active for this radio and PTT comes
                 ' from the radio's SSB setting, DTR or RTS.
@@ -140,7 +140,7 @@ Partial Public Class RadioInterface
 
         If Not AlleRelCommon.IsNotObject(Me.Port) Then
             If Not ((AlleRelCommon.IsSO2V OrElse
-                    AlleRelCommon.IsSO1V) AndAlso Me.RadioInterfaceType = 3) Then
+                    AlleRelCommon.IsSO1V) AndAlso Me.RadioInterfaceType = RadioCodes.kVFORadio) Then
                 ' Only a real radio with CW keyed on DTR qualifies; RTS is not checked.
                 retVal = Not Me.IsNoRadio() And (
                     Me.Port.DTRFunction = "CW")
@@ -277,7 +277,7 @@ Partial Public Class RadioInterface
     Public Sub VoiceCodecStartRecording()
         Try
             If Not Me.IsRadioCodec Then Exit Sub
-            If Me.RadioInterfaceType = 0 Then Exit Sub
+            If Me.RadioInterfaceType = RadioCodes.kNoRadio Then Exit Sub
             If AlleRelCommon.IsNotObject(Me.Port) Then Exit Sub
             If Not Me.Port.IsPTTviaRadioSsb Then Exit Sub
 
@@ -304,7 +304,7 @@ Partial Public Class RadioInterface
         Try
 
             If Not Me.IsRadioCodec Then Exit Sub
-            If Me.RadioInterfaceType = 0 Then Exit Sub
+            If Me.RadioInterfaceType = RadioCodes.kNoRadio Then Exit Sub
             If AlleRelCommon.IsNotObject(Me.Port) Then Exit Sub
             If Not Me.Port.IsPTTviaRadioSsb Then Exit Sub
 
@@ -328,7 +328,7 @@ Partial Public Class RadioInterface
         Try
 
             If Not IsRadioCodec Then Exit Sub
-            If Me.RadioInterfaceType = 0 Then Exit Sub
+            If Me.RadioInterfaceType = RadioCodes.kNoRadio Then Exit Sub
             If AlleRelCommon.IsNotObject(Me.Port) Then Exit Sub
             If Not Me.Port.IsPTTviaRadioSsb Then Exit Sub
             If RadioCodecEnabled = True Then Exit Sub
@@ -375,7 +375,7 @@ Partial Public Class RadioInterface
         Try
 
             If Not IsRadioCodec Then Exit Sub
-            If Me.RadioInterfaceType = 0 Then Exit Sub
+            If Me.RadioInterfaceType = RadioCodes.kNoRadio Then Exit Sub
             If AlleRelCommon.IsNotObject(Me.Port) Then Exit Sub
             If Not Me.Port.IsPTTviaRadioSsb Then Exit Sub
             ' The flag is cleared only after the guards pass. If one of them exits, the flag stays
@@ -424,7 +424,7 @@ Partial Public Class RadioInterface
 
 
             If Not IsRadioCodec Then Exit Sub
-            If Me.RadioInterfaceType = 0 Then Exit Sub
+            If Me.RadioInterfaceType = RadioCodes.kNoRadio Then Exit Sub
             If AlleRelCommon.IsNotObject(Me.Port) Then Exit Sub
             If Not Me.Port.IsPTTviaRadioDigital Then Exit Sub
             If RadioCodecEnabled = True Then Exit Sub
@@ -468,7 +468,7 @@ Partial Public Class RadioInterface
             RadioCodecEnabled = False
 
             If Not IsRadioCodec Then Exit Sub
-            If Me.RadioInterfaceType = 0 Then Exit Sub
+            If Me.RadioInterfaceType = RadioCodes.kNoRadio Then Exit Sub
             If AlleRelCommon.IsNotObject(Me.Port) Then Exit Sub
             If Not Me.Port.IsPTTviaRadioDigital Then Exit Sub
             ' This exits without sending anything, but the enabled flag was already cleared above.
@@ -514,7 +514,7 @@ Partial Public Class RadioInterface
 
         Try
 
-            If Me.RadioInterfaceType = 0 Then Exit Sub
+            If Me.RadioInterfaceType = RadioCodes.kNoRadio Then Exit Sub
             If AlleRelCommon.IsNotObject(Me.Port) Then Exit Sub
 
             Select Case Me.Port.RadioType
@@ -553,7 +553,7 @@ Partial Public Class RadioInterface
 
         Try
 
-            If Me.RadioInterfaceType = 0 Then Exit Sub
+            If Me.RadioInterfaceType = RadioCodes.kNoRadio Then Exit Sub
             If AlleRelCommon.IsNotObject(Me.Port) Then Exit Sub
 
             ' A MicLevel of 0 or less restores nothing, so a muted mic stays at zero.

@@ -14,7 +14,7 @@ Partial Public Class RadioInterface
     Public Sub ToggleDualReceive()
         ' Nothing is sent when there is no port, or for interface type 3.
         If IsNotObject(Me.Port) Then Return
-        If Me.RadioInterfaceType = 3 Then Return
+        If Me.RadioInterfaceType = RadioCodes.kVFORadio Then Return
 
         Select Case Port.RadioType
 
@@ -110,7 +110,7 @@ Partial Public Class RadioInterface
                 End If
                 ' Except for interface type 1, the other radio object mirrors the new dual-receive
                 ' state.
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
 
@@ -137,7 +137,7 @@ Partial Public Class RadioInterface
                     Output(sDualRxOn(RadioNr))
                     Output(sDualRxOn(RadioNr))
                 End If
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
 
@@ -416,7 +416,7 @@ Partial Public Class RadioInterface
         Dim RadioStr As String = "Radio "
 
         Select Case RadioInterfaceType
-            Case 0
+            Case RadioCodes.kNoRadio
                 If RadioNr = 1 Then
                     If IsSO2R Then
                         D = "Manual " & RadioStr & "1"
@@ -430,7 +430,7 @@ Partial Public Class RadioInterface
                         D = "Manual - VFO B"
                     End If
                 End If
-            Case 1
+            Case RadioCodes.kNormalRadio
                 ' Type 552 radios name their receivers slices.
                 If Port.RadioType = 552 Then RadioStr = "Slice "
                 If RadioNr = 1 Then
@@ -438,11 +438,11 @@ Partial Public Class RadioInterface
                 Else
                     D = Me.name & " " & RadioStr & "2"
                 End If
-            Case 2
+            Case RadioCodes.kRelayRadio
                 RadioStr = " VFO A"
                 If Port.RadioType = 552 Then RadioStr = " Slice 1"
                 D = Me.name & RadioStr
-            Case 3
+            Case RadioCodes.kVFORadio
                 RadioStr = " VFO B"
                 If Port.RadioType = 552 Then RadioStr = " Slice 2"
                 D = Me.name & RadioStr
@@ -463,8 +463,8 @@ Partial Public Class RadioInterface
 
     Public Sub TimerPop()
         ' Only interface types 1 and 2 poll.
-        If RadioInterfaceType <> 1 AndAlso
-            RadioInterfaceType <> 2 Then Return
+        If RadioInterfaceType <> RadioCodes.kNormalRadio AndAlso
+            RadioInterfaceType <> RadioCodes.kRelayRadio Then Return
         GetInformation()
         If IsIcom() AndAlso Not IsNothing(CmdManager) Then
             Dim NowTime As Long

@@ -39,7 +39,7 @@ Partial Public Class RadioInterface
                     End If
 
                 Case Left(Buffer, 4) = "@RMM"
-                    If RadioInterfaceType <> 3 Then
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         chartemp = Right(Buffer, 1)
 
                         Select Case chartemp
@@ -57,7 +57,7 @@ Partial Public Class RadioInterface
                                 Mode = "FM"
                         End Select
 
-                        If RadioInterfaceType = 2 Then
+                        If RadioInterfaceType = RadioCodes.kRelayRadio Then
                             If IsSO2R = False Then OtherRadio.Mode = Mode
                         End If
                     End If
@@ -109,7 +109,7 @@ Partial Public Class RadioInterface
                 Case Left(Buffer, 3) = "@PV"
                     ' Every early exit from this Select also skips the LastResponse update at the
                     ' end, so step replies and ignored polls never move LastResponse.
-                    If RadioInterfaceType = 3 Then Return
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Return
                     Bytes = Val(Mid(Buffer, 4))
                     OrionOffset = OrionOffset + Bytes
 
@@ -149,7 +149,7 @@ Partial Public Class RadioInterface
                     VFOBFrequency = Val(Mid(Buffer, 4)) / 1000 + TrvrOffset + DigiOffset
 
                 Case Left(Buffer, 4) = "@RMM"
-                    If RadioInterfaceType = 2 Or RadioInterfaceType = 1 Then ' 1 = Single Orion, 2 SO2R Master, 3 SO2R Slave
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Or RadioInterfaceType = RadioCodes.kNormalRadio Then ' 1 = Single Orion, 2 SO2R Master, 3 SO2R Slave
                         chartemp = Right(Buffer, 1)
 
                         ' The last character is compared as a number. A digit with no Case leaves
@@ -178,7 +178,7 @@ Partial Public Class RadioInterface
                     End If
 
                 Case Left(Buffer, 4) = "@RSM"
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         chartemp = Right(Buffer, 1)
 
                         Select Case chartemp
@@ -206,7 +206,7 @@ Partial Public Class RadioInterface
 
                 Case Left(Buffer, 4) = "@RMR"
                     If IgnorePoll() Then Exit Sub
-                    If RadioInterfaceType = 2 Or RadioInterfaceType = 1 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Or RadioInterfaceType = RadioCodes.kNormalRadio Then
                         RITFrequency = Val(Mid(Buffer, 5)) / 1000
                     End If
                     ' This runs even when the reply is not for this radio's role, so it uses
@@ -215,7 +215,7 @@ Partial Public Class RadioInterface
 
                 Case Left(Buffer, 4) = "@RSR"
                     If IgnorePoll() Then Exit Sub
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         RITFrequency = Val(Mid(Buffer, 5)) / 1000
                     End If
                     IsRITOn = Not RITFrequency = 0
@@ -225,7 +225,7 @@ Partial Public Class RadioInterface
                     ' The two antenna letters are kept for the later @UC reply. Until a @KV reply
                     ' sets them, dual receive and diversity both read False.
                     Orionantenna = Mid(Buffer, 4, 2)
-                    If RadioInterfaceType <> 3 Then
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         ' Each command string is rebuilt from its first four characters, the
                         ' receiver letter from the reply, and its own sixth character.
                         sSplitOn(RadioNr) = Left(sSplitOn(RadioNr), 4) & Mid(Buffer, 5, 1) & Mid(sSplitOn(RadioNr), 6, 1)

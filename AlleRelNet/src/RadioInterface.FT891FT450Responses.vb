@@ -30,7 +30,7 @@ Partial Public Class RadioInterface
 
             ' The FT-891 path never tracks the active VFO; each reply treats VFO A as active.
             IsVFOA = True
-            If RadioInterfaceType = 2 Then
+            If RadioInterfaceType = RadioCodes.kRelayRadio Then
                 otherradio.IsVFOA = IsVFOA
             End If
 
@@ -61,7 +61,7 @@ Partial Public Class RadioInterface
                     ' The summed value is stored only when the check accepts it; otherwise the
                     ' previous frequency stays.
                     If IsConfirmedVFOAFrequency(aDou) Then VFOAFrequency = aLen + TrvrOffset + DigiOffset
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
                     ' Val yields 0 for non-numeric text rather than throwing. "0150" gives 0.15
@@ -120,7 +120,7 @@ Partial Public Class RadioInterface
                     If IsConfirmedVFOBFrequency(aDou) Then VFOBFrequency = aLen + TrvrOffset + DigiOffset
 
                     ' For interface types other than 3, OI updates only the VFO B frequency.
-                    If RadioInterfaceType <> 3 Then
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
                     RITFrequency = Val(Mid(aChar, 16, 4)) / 1000
@@ -168,7 +168,7 @@ Partial Public Class RadioInterface
                     ' clears it.
                     IsSplit = (Mid(aChar, 3, 2) = "C1")
                     ' Interface type 2 mirrors the split and VFO state onto otherradio.
-                    If RadioInterfaceType = 2 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Then
                         otherradio.IsSplit = IsSplit
                     End If
 
@@ -232,9 +232,9 @@ Partial Public Class RadioInterface
                         Exit Sub
                     End If
                     ' Interface type 3 ignores VS, FT and AG replies.
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     IsVFOA = (Mid(aChar, 3, 1) = "0")
-                    If RadioInterfaceType = 2 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Then
                         otherradio.IsVFOA = IsVFOA
                     End If
 
@@ -244,12 +244,12 @@ Partial Public Class RadioInterface
                         LogError("InterpretFT450Response - FT string length error: " & aChar, "", False)
                         Exit Sub
                     End If
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     ' Split means the transmit VFO differs from the receive VFO. This depends on
                     ' IsVFOA, so a stale VS state gives a wrong split. E.g. IsVFOA True with "FT1"
                     ' gives split on.
                     IsSplit = Not (IsVFOA = (Mid(aChar, 3, 1) = "0"))
-                    If RadioInterfaceType = 2 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Then
                         otherradio.IsSplit = IsSplit
                     End If
 
@@ -261,7 +261,7 @@ Partial Public Class RadioInterface
                     End If
                     ' Only gain for the receiver numbered "0" is used.
                     If Mid(aChar, 3, 1) <> "0" Then Exit Sub
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     ' CShort throws on non-digits; the Catch reports it.
                     AFGain = CShort(Mid(aChar, 4, 3))
 
@@ -282,7 +282,7 @@ Partial Public Class RadioInterface
                     aLen = CDbl(Mid(aChar, 6, 8)) / 1000
                     aDou = aLen + TrvrOffset + DigiOffset
                     If IsConfirmedVFOAFrequency(aDou) Then VFOAFrequency = aLen + TrvrOffset + DigiOffset
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
                     RITFrequency = Val(Mid(aChar, 15, 4)) / 1000
@@ -332,7 +332,7 @@ Partial Public Class RadioInterface
                     aLen = CDbl(Mid(aChar, 6, 8)) / 1000
                     aDou = aLen + TrvrOffset + DigiOffset
                     If IsConfirmedVFOBFrequency(aDou) Then VFOBFrequency = aLen + TrvrOffset + DigiOffset
-                    If RadioInterfaceType <> 3 Then
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
                     RITFrequency = Val(Mid(aChar, 15, 4)) / 1000

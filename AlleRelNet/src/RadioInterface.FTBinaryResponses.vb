@@ -61,7 +61,7 @@ Partial Public Class RadioInterface
             IsVFOA = Not aStatus
 
             IsSplit = (RXBuffer(0) And 1) <> 0
-            If RadioInterfaceType = 2 Then
+            If RadioInterfaceType = RadioCodes.kRelayRadio Then
                 OtherRadio().IsSplit = IsSplit
             End If
             ' This reply carries no RIT or XIT data, so they are cleared on every poll.
@@ -114,7 +114,7 @@ Partial Public Class RadioInterface
                 IsRadioTimeout(RadioNr, False, False)
                 VFOBFrequency = vfo2Freq + TrvrOffset + DigiOffset
                 ' Interface type 3 takes its mode from the block of the other VFO.
-                If Not RadioInterfaceType = 3 Then
+                If Not RadioInterfaceType = RadioCodes.kVFORadio Then
                     Mode = varMode
                     If lastmode <> Mode Then RaiseModeChange()
 
@@ -128,7 +128,7 @@ Partial Public Class RadioInterface
                 VFOAFrequency = vfo2Freq + TrvrOffset + DigiOffset
                 IsRadioTimeout(RadioNr, False, False)
                 VFOBFrequency = freq + TrvrOffset + DigiOffset
-                If Not RadioInterfaceType = 3 Then
+                If Not RadioInterfaceType = RadioCodes.kVFORadio Then
 
                     Mode = VFOBMode
                     If lastmode <> Mode Then RaiseModeChange()
@@ -229,7 +229,7 @@ Partial Public Class RadioInterface
             VFOBFrequency = tVFOB + TrvrOffset + DigiOffset
             Mode = aMode
 
-            If RadioInterfaceType = 3 AndAlso Not IsVFOA Then
+            If RadioInterfaceType = RadioCodes.kVFORadio AndAlso Not IsVFOA Then
 
                 Mode = aMode
 
@@ -362,7 +362,7 @@ Partial Public Class RadioInterface
             VFOBFrequency = tVFOB + TrvrOffset + DigiOffset
 
             Mode = aMode
-            If RadioInterfaceType = 3 AndAlso Not IsVFOA Then
+            If RadioInterfaceType = RadioCodes.kVFORadio AndAlso Not IsVFOA Then
 
                 Mode = bMode
 
@@ -528,7 +528,7 @@ Partial Public Class RadioInterface
         Try
             ' With interface type 3, every command goes to the other radio's port and this
             ' instance never writes its own.
-            If RadioInterfaceType = 3 Then
+            If RadioInterfaceType = RadioCodes.kVFORadio Then
 
                 OtherRadio().Output(aRadioCmd)
                 Exit Sub
@@ -729,7 +729,7 @@ Partial Public Class RadioInterface
                     SuspendRadioTimeout()
                 End If
 
-                If RadioInterfaceType <> 3 And RadioInterfaceType <> 0 Then
+                If RadioInterfaceType <> RadioCodes.kVFORadio And RadioInterfaceType <> RadioCodes.kNoRadio Then
                     If RadioNr = 1 Then
                         ' The timeout setting is in seconds and is compared in milliseconds. A
                         ' setting of 0 turns the check off. KillTheRadio is only called once the
@@ -739,7 +739,7 @@ Partial Public Class RadioInterface
                     End If
 
                     ' Radio 2's timeout is only checked with interface type 1.
-                    If RadioNr = 2 And RadioInterfaceType = 1 Then
+                    If RadioNr = 2 And RadioInterfaceType = RadioCodes.kNormalRadio Then
                         RadioResponse = Transceiver2Timeout * 1000
                         If IsRadioTimeout(RadioNr, True, False) > RadioResponse AndAlso RadioResponse > 0 AndAlso KillTheRadio() Then Exit Sub
                     End If
@@ -769,7 +769,7 @@ Partial Public Class RadioInterface
                 Case 300 To 499
 
                     ' With interface type 3 an Icom radio is never polled here.
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
                     If IsIcomPollingRadio(RadioNr) Then
@@ -826,7 +826,7 @@ Partial Public Class RadioInterface
 
         Try
             ' With interface type 3 this instance has no port of its own to stop.
-            If RadioInterfaceType = 3 Then
+            If RadioInterfaceType = RadioCodes.kVFORadio Then
                 Return False
             End If
             ' A True result tells GetInformation to stop polling. It stays True if an exception

@@ -163,7 +163,7 @@ Partial Public Class RadioInterface
                         End If
                         ' With interface type 3, ZZIF never sets the mode; only ZZME does. For
                         ' every other type only ZZMD does.
-                        If RadioInterfaceType = 3 Then Exit Select
+                        If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Select
 
                         ' An unlisted code leaves Mode unchanged. Unlike ZZMD and ZZME, this table
                         ' has no "30" entry.
@@ -198,7 +198,7 @@ Partial Public Class RadioInterface
                     End If
 
                 Case "ZZMD"
-                    If RadioInterfaceType = 3 Then Exit Select
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Select
 
                     Select Case Mid(thestring, 5, 2)
                         Case "00"
@@ -225,7 +225,7 @@ Partial Public Class RadioInterface
                     End If
 
                 Case "ZZME"
-                    If RadioInterfaceType <> 3 Then Exit Select
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then Exit Select
 
                     Select Case Mid(thestring, 5, 2)
                         Case "00"
@@ -306,12 +306,12 @@ Partial Public Class RadioInterface
                     End If
 
                 Case "ZZRG"
-                    If RadioInterfaceType <> 3 Then
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         RITFrequency = Val(Mid(thestring, 5, 6)) / 1000
                     End If
 
                 Case "ZZRT"
-                    If RadioInterfaceType <> 3 Then
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         IsRITOn = Mid(thestring, 5, 1) = "1"
                         ' Turning RIT off also clears the offset, so a later frequency or display
                         ' sees 0.
@@ -319,7 +319,7 @@ Partial Public Class RadioInterface
                     End If
 
                 Case "ZZXS"
-                    If RadioInterfaceType <> 3 Then
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         IsXITOn = Mid(thestring, 5, 1) = "1"
                     End If
 

@@ -357,10 +357,10 @@ Partial Public Class RadioInterface
                     End If
                     ' Both frequencies are always updated, but interface type 2 takes the mode
                     ' only while VFO A is selected, and type 3 only while VFO B is.
-                    If RadioInterfaceType = 2 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Then
                         If Not IsVFOA Then Exit Sub
                     End If
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         If IsVFOA Then Exit Sub
                     End If
                     modeCode = Strings.Mid(s, 3, 2)
@@ -432,7 +432,7 @@ Partial Public Class RadioInterface
                     End If
                     ' For interface type 2 the split state is copied to the other radio. This runs
                     ' even when the terminator check failed, so the current value is copied.
-                    If RadioInterfaceType = 2 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Then
                         OtherRadio.IsSplit = IsSplit
                     End If
                 Case Asc("O")
@@ -440,7 +440,7 @@ Partial Public Class RadioInterface
                     If Response(2) = 13 Then
                         IsSplit = Response(1) = 1
                     End If
-                    If RadioInterfaceType = 2 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Then
                         OtherRadio.IsSplit = IsSplit
                     End If
                 Case Asc("M")

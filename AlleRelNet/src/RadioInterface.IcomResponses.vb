@@ -132,7 +132,7 @@ Partial Public Class RadioInterface
             VFOBFrequency = Freq / 100 + TrvrOffset + DigiOffset
 
             'Set the RIT Frequency
-            If RadioInterfaceType = 3 Then
+            If RadioInterfaceType = RadioCodes.kVFORadio Then
                 ' The VFO B record starts 16 bytes after VFO A's (frequency at 17 against 1). This
                 ' offset makes the RIT flags, RIT word and mode come from the VFO B record.
                 Value16 = 16
@@ -258,7 +258,7 @@ Partial Public Class RadioInterface
             'Set the RIT Frequency
             Value16 = 0
 
-            If RadioInterfaceType = 3 Then
+            If RadioInterfaceType = RadioCodes.kVFORadio Then
                 ' The VFO B record starts 14 bytes after VFO A's (frequency at 15 against 1). This
                 ' offset moves the RIT and mode reads there.
                 Value16 = 14
@@ -349,7 +349,7 @@ Partial Public Class RadioInterface
         Try
             If IsNothing(CmdManager) Then Exit Sub
             ' For types 1 and 2 each reply starts with VFO A selected, even after an 07 D2 report.
-            If RadioInterfaceType = 2 OrElse RadioInterfaceType = 1 Then
+            If RadioInterfaceType = RadioCodes.kRelayRadio OrElse RadioInterfaceType = RadioCodes.kNormalRadio Then
                 IsVFOA = True
             End If
 
@@ -409,7 +409,7 @@ Partial Public Class RadioInterface
                             ' Twenty-four characters carry five BCD frequency bytes; the IC-7610
                             ' may also send 26 characters with six.
                             If TempString.Length <> 24 AndAlso TempString.Length <> 26 Then
-                                If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                                If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                                 Exit Sub
                             End If
                             If TempString.Length = 24 Then
@@ -421,7 +421,7 @@ Partial Public Class RadioInterface
                         Case Else
 
                             If TempString.Length <> 24 Then
-                                If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                                If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                                 Exit Sub
                             End If
                             hexFrequency = DecodeIcomFrequency(Mid(TempString, 13, 10)) + TrvrOffset + DigiOffset
@@ -445,7 +445,7 @@ Partial Public Class RadioInterface
                             ' kept equal to VFO A plus any RIT offset. Rounding to two decimals
                             ' stops a resend over tiny Double differences.
                             If (IsDiversity = True AndAlso IsDualReceive = True AndAlso (Port.RadioType = PortRadioType.IC7785 OrElse Port.RadioType = PortRadioType.IC7851)) AndAlso
-                                (RadioInterfaceType = 2 OrElse RadioInterfaceType = 1) Then
+                                (RadioInterfaceType = RadioCodes.kRelayRadio OrElse RadioInterfaceType = RadioCodes.kNormalRadio) Then
                                 If IsRITOn = True Then
                                     If Math.Round(VFOAFrequency + RITFrequency, 2) = Math.Round(VFOBFrequency, 2) Then
                                         'Nothing
@@ -482,16 +482,16 @@ Partial Public Class RadioInterface
                     ' Command code 26 is the response when we ask for the mode, data mode and filter width.
 
                     If TempString.Length <> 20 Then
-                        If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                         Exit Sub
                     End If
                     ' Types 1 and 2 keep only selector 00 and type 3 keeps only 01. Any other
                     ' selector is decoded by both.
                     Select Case (Mid(TempString, 11, 2))
                         Case "00"
-                            If RadioInterfaceType = 3 Then Exit Sub
+                            If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                         Case "01"
-                            If RadioInterfaceType <> 3 Then Exit Sub
+                            If RadioInterfaceType <> RadioCodes.kVFORadio Then Exit Sub
 
                     End Select
 
@@ -560,7 +560,7 @@ Partial Public Class RadioInterface
                     ' 42                      07          01           FD
 
                     If TempString.Length <> 16 Then
-                        If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                         Exit Sub
                     End If
 
@@ -597,7 +597,7 @@ Partial Public Class RadioInterface
 
                     ' Twenty characters are the least that holds four frequency bytes plus FD.
                     If Len(TempString) < 20 Then
-                        If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                         Exit Sub
                     End If
                     If IsVFOA = True Then
@@ -667,7 +667,7 @@ Partial Public Class RadioInterface
 
                 Case &HFA
                     Select Case RadioInterfaceType
-                        Case 3
+                        Case RadioCodes.kVFORadio
                             Exit Sub
                         Case Else
 
@@ -687,7 +687,7 @@ Partial Public Class RadioInterface
 
 
                     If Len(TempString) <> 14 Then
-                        If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                         Exit Sub
                     End If
 
@@ -732,7 +732,7 @@ Partial Public Class RadioInterface
                     ' 42                       01                         03 FD
 
                     If Len(TempString) < 7 Then
-                        If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                         Exit Sub
                     End If
 
@@ -749,9 +749,9 @@ Partial Public Class RadioInterface
 
                     ' Mode is decoded only for VFO A on types 1 and 2 or for VFO B on type 3. The
                     ' radio timeout below runs either way.
-                    If (IsVFOA = True AndAlso RadioInterfaceType = 2) _
-                        OrElse (IsVFOA = False AndAlso RadioInterfaceType = 3) _
-                        OrElse (IsVFOA = True AndAlso RadioInterfaceType = 1) Then
+                    If (IsVFOA = True AndAlso RadioInterfaceType = RadioCodes.kRelayRadio) _
+                        OrElse (IsVFOA = False AndAlso RadioInterfaceType = RadioCodes.kVFORadio) _
+                        OrElse (IsVFOA = True AndAlso RadioInterfaceType = RadioCodes.kNormalRadio) Then
                         Select Case CShort(Val(Mid(TempString, 11, 2)))
                             Case 0
                                 If icomLastMode2 = 0 Then
@@ -823,7 +823,7 @@ Partial Public Class RadioInterface
                 Case &H14
                     ' Command code 14 is used to process a response to a query of audio gain
                     If Len(TempString) < 18 Then
-                        If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                         Exit Sub
                     End If
                     ' The level is two BCD bytes from character 13. Starting at 14 skips the
@@ -837,7 +837,7 @@ Partial Public Class RadioInterface
                     ' Command code 16 is used to process a response to diversity query
                     ' FEFE(response address)(control addr)E0(command code)01FD
                     If Len(TempString) < 16 Then
-                        If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                         Exit Sub
                     End If
                     IsDiversity = Mid(TempString, 13, 2) = "01"
@@ -872,7 +872,7 @@ Partial Public Class RadioInterface
                     Select Case Port.RadioType
                         Case PortRadioType.IC705
                             If Len(TempString) < 18 Then
-                                If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                                If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                                 Exit Sub
                             End If
                             ' The IC-705 answers with sub code 04 and others with 06. The value
@@ -883,7 +883,7 @@ Partial Public Class RadioInterface
                             icomLastMode2 = CShort(Val(Mid$(TempString, 13, 2)))
                         Case Else
                             If Len(TempString) < 16 Then
-                                If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                                If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                                 Exit Sub
                             End If
                             If 6 <> CDbl(Val(Mid$(TempString, 11, 2))) Then Exit Sub
@@ -895,7 +895,7 @@ Partial Public Class RadioInterface
                     ' Command code 21 is the response when we ask for the RIT offset (sub code 00)
                     ' or for the RIT on/off state (other sub codes).
                     If Len(TempString) < 14 Then
-                        If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                         Exit Sub
                     End If
                     ' Sub code 00 carries a three-byte offset from character 13 and needs 18
@@ -916,7 +916,7 @@ Partial Public Class RadioInterface
                 ' Any other command counts as a bad reply except on type 3.
                 Case Else
 
-                    If RadioInterfaceType <> 3 Then CmdManager.GotBadResponse()
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                     Exit Sub
 
             End Select

@@ -127,8 +127,8 @@ FixUpRadioTypes:
 
             ' Interface type 3 reuses the left radio's CmdManager. The left radio must already be
             ' initialized for this to pick up a working manager.
-            If RadioInterfaceType = 2 OrElse RadioInterfaceType = 1 Then CmdManager = New RadioCommandManager(Me)
-            If RadioInterfaceType = 3 Then CmdManager = AlleRelCommon.Station.leftRadio.CmdManager
+            If RadioInterfaceType = RadioCodes.kRelayRadio OrElse RadioInterfaceType = RadioCodes.kNormalRadio Then CmdManager = New RadioCommandManager(Me)
+            If RadioInterfaceType = RadioCodes.kVFORadio Then CmdManager = AlleRelCommon.Station.leftRadio.CmdManager
 
 
             ' Without a Port object, default command strings are loaded instead of the
@@ -160,7 +160,7 @@ FixUpRadioTypes:
                 End If
                 ' Applied again because Port may have just been replaced by the left radio's port.
                 Port.SetPortSettings()
-                If RadioInterfaceType <> 3 Then
+                If RadioInterfaceType <> RadioCodes.kVFORadio Then
                     If Port.RadioType = 242 OrElse Port.RadioType = 245 OrElse Port.RadioType = 200 OrElse Port.RadioType = 205 _
                          OrElse Port.RadioType = 204 Then
                         IsVFOA = True

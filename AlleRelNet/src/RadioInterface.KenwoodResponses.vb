@@ -158,7 +158,7 @@ Partial Public Class RadioInterface
                     ' is type 3 (the second receiver), and "1" is applied only for type 3, so each setup
                     ' follows one receiver.
                     If Mid(DataString, 3, 1) = "0" Then
-                        If RadioInterfaceType <> 3 Then
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then
                             If Me.Mode <> Mode Then
                                 ModeChanged = True
                             End If
@@ -166,7 +166,7 @@ Partial Public Class RadioInterface
                         End If
                     Else
                         If Mid(DataString, 3, 1) = "1" Then
-                            If RadioInterfaceType = 3 Then
+                            If RadioInterfaceType = RadioCodes.kVFORadio Then
                                 If Me.Mode <> Mode Then
                                     ModeChanged = True
                                 End If
@@ -328,7 +328,7 @@ Partial Public Class RadioInterface
                     End If
                     ' With interface type 3 the mode and SDR offset are not taken from IF. They come
                     ' only from MD$ replies, which are handled below.
-                    If RadioInterfaceType = 3 Then Exit Select
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Select
 
                     Select Case DataString(29)
                         Case Is = 49 '"1"
@@ -389,7 +389,7 @@ Partial Public Class RadioInterface
 
                 Case Is = "MD"
                     If UBound(DataString) < 4 Then Exit Sub
-                    If RadioInterfaceType <> 3 Then Exit Select
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then Exit Select
                     ' Only the "$" form of MD is used, and only for interface type 3. Every other MD
                     ' reply is ignored.
                     If DataString(2) <> 36 Then Exit Select ' "$"

@@ -172,7 +172,7 @@ Partial Public Class RadioInterface
             rettext = temp
             ' For this interface type no command is sent. The mode is only recorded, stored with
             ' the VFO A frequency, and announced.
-            If RadioInterfaceType = 0 Then
+            If RadioInterfaceType = RadioCodes.kNoRadio Then
                 Me.Mode = temp
 
                 If (IsNothing(FreqMgr)) Then
@@ -309,7 +309,7 @@ Partial Public Class RadioInterface
             ' For an Elecraft K3 / K3s the compmand format is identical to the format for USB or LSB
             ' So when we send a MM command we retrurn a SM command.
 
-            If Port.RadioType = 500 AndAlso RadioInterfaceType = 3 Then
+            If Port.RadioType = 500 AndAlso RadioInterfaceType = RadioCodes.kVFORadio Then
                 mycmd = Replace(mycmd, "MM", "SM")
             End If
 
@@ -318,7 +318,7 @@ Partial Public Class RadioInterface
             Select Case Port.RadioType
                 Case 200 To 299
 
-                    If RadioInterfaceType = 3 AndAlso TypeName(mycmd) <> "String" Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio AndAlso TypeName(mycmd) <> "String" Then
 
                         ' The array is copied element by element into bytes. The DCD bit below is
                         ' set on element 3, so the command must hold at least four entries.

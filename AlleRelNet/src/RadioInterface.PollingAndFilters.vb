@@ -8,13 +8,13 @@ Partial Public Class RadioInterface
         If CWIFMain.IsShuttingDown Then Exit Sub
         ' Interface type 2 also drops the right radio to type 0, and sets 21200 there if it has no
         ' frequency.
-        If RadioInterfaceType = 2 Then
-            Station.rightRadio.RadioInterfaceType = 0
+        If RadioInterfaceType = RadioCodes.kRelayRadio Then
+            Station.rightRadio.RadioInterfaceType = RadioCodes.kNoRadio
             If Station.rightRadio.Frequency() = 0 Then Station.rightRadio.SetFrequency(21200, False, False, False, True)
         End If
         ' Raised before RadioInterfaceType is cleared.
         RaiseEvent RadioDied()
-        RadioInterfaceType = 0
+        RadioInterfaceType = RadioCodes.kNoRadio
         Initialize(RadioNr)
         ' 14200 is set only when no frequency is known.
         If Frequency() = 0 Then SetFrequency(14200, False, False, False, True)

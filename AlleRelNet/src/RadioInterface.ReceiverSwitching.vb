@@ -8,7 +8,7 @@ Partial Public Class RadioInterface
 #Region "Rig Control code that is called by CYRETEC"
 
     Public Sub RxRightOn()
-        If RadioInterfaceType = 0 Then
+        If RadioInterfaceType = RadioCodes.kNoRadio Then
             ' N/A, No radio
             Exit Sub
         End If
@@ -30,7 +30,7 @@ Partial Public Class RadioInterface
                 IsDualReceive = True
                 ' Except when RadioInterfaceType is 1, OtherRadio gets the same dual-receive flag,
                 ' so both windows report one state for the rig.
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
                 'For Yaesu with ft1000 mp, dual receive to sub.
@@ -49,7 +49,7 @@ Partial Public Class RadioInterface
                 IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
                 Output(sDualRxOn(RadioNr))
                 IsDualReceive = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
                 'For Icom set subreceiver (right receiver)
@@ -67,13 +67,13 @@ Partial Public Class RadioInterface
                 If IsDualReceive = False Then CmdManager.Add(3, sDualRxOn(RadioNr), "")
                 CmdManager.Add(3, sSelectSub(RadioNr), "")
                 IsDualReceive = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
                 ' Sub selected means VFO B is the one listened to; OtherRadio is kept in step
                 ' below.
                 IsVFOA = False
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
             Case 145, 181, 182, 183, 550, 551, 552 ' ICOM CI-V
@@ -93,12 +93,12 @@ Partial Public Class RadioInterface
             Case 500 ' Thetis
                 Output("*KVABA" & vbCr) 'set both vfo to same freq
                 IsVFOA = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
                 IsDualReceive = True
                 Output(sDualRxOn(RadioNr))
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
             Case 255, 256 ' VB Command set
@@ -108,7 +108,7 @@ Partial Public Class RadioInterface
     End Sub
 
     Public Sub RxRightOff()
-        If RadioInterfaceType = 0 Then
+        If RadioInterfaceType = RadioCodes.kNoRadio Then
             ' N/A, No radio
             Exit Sub
         End If
@@ -130,7 +130,7 @@ Partial Public Class RadioInterface
                     IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
                     Output(sVFOARx(RadioNr))
                     IsDualReceive = False
-                    If RadioInterfaceType <> 1 Then
+                    If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                         OtherRadio.IsDualReceive = IsDualReceive
                     End If
                 End If
@@ -148,12 +148,12 @@ Partial Public Class RadioInterface
                 If Not IsDualRx Then 'If true the user wants sub receiver also listening, turns off if false
                     CmdManager.Add(3, sDualRxOff(RadioNr), "")
                     IsDualReceive = False
-                    If RadioInterfaceType <> 1 Then
+                    If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                         OtherRadio.IsDualReceive = IsDualReceive
                     End If
                 End If
                 IsVFOA = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
 
@@ -167,7 +167,7 @@ Partial Public Class RadioInterface
                         Output(sDualRxOff(RadioNr))
                         CW.sSleep(300L)
                         IsDualReceive = False
-                        If RadioInterfaceType <> 1 Then
+                        If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                             OtherRadio.IsDualReceive = IsDualReceive
                         End If
                     End If
@@ -184,7 +184,7 @@ Partial Public Class RadioInterface
                 'set to the current VFOA frequency/mode
                 Output("*KVABA" & vbCr)
                 IsVFOA = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
                 ' Thetis and the VB command set test the shared AlleRelCommon.IsDualRx setting.
@@ -193,7 +193,7 @@ Partial Public Class RadioInterface
                     Output(sDualRxOff(RadioNr))
                 End If
                 ' OtherRadio is updated even when IsDualReceive did not change above.
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
             Case 255, 256 ' VB Command set
@@ -202,7 +202,7 @@ Partial Public Class RadioInterface
                 If Not AlleRelCommon.IsDualRx Then
                     Output(sDualRxOff(RadioNr))
                     IsDualReceive = False
-                    If RadioInterfaceType <> 1 Then
+                    If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                         OtherRadio.IsDualReceive = IsDualReceive
                     End If
                 End If
@@ -214,7 +214,7 @@ Partial Public Class RadioInterface
     End Sub
 
     Public Sub RxLeftOn()
-        If RadioInterfaceType = 0 Then
+        If RadioInterfaceType = RadioCodes.kNoRadio Then
             ' N/A, No radio
             Exit Sub
         End If
@@ -233,7 +233,7 @@ Partial Public Class RadioInterface
                 IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
                 Output(sDualRxOn(RadioNr))
                 IsDualReceive = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
             Case 203, 250 ' ICOM Class III
@@ -250,7 +250,7 @@ Partial Public Class RadioInterface
                 IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
                 Output(sDualRxOn(RadioNr))
                 IsDualReceive = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
 
@@ -263,11 +263,11 @@ Partial Public Class RadioInterface
                 CmdManager.Add(3, sSelectMain(RadioNr), "")
 
                 IsDualReceive = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
                 IsVFOA = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
 
@@ -288,7 +288,7 @@ Partial Public Class RadioInterface
                 ' Left side keeps IsVFOA true; RxLeftOff sends the same command but sets it false.
                 Output("*KVABB" & vbCr) 'just copy the frequency from vfoA to vfoB
                 IsVFOA = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
             Case 255, 256 ' VB Command set
@@ -300,7 +300,7 @@ Partial Public Class RadioInterface
     End Sub
 
     Public Sub RxLeftOff()
-        If RadioInterfaceType = 0 Then
+        If RadioInterfaceType = RadioCodes.kNoRadio Then
             ' N/A, No radio
             Exit Sub
         End If
@@ -320,7 +320,7 @@ Partial Public Class RadioInterface
                     ' this group.
                     Output(sVFOBRx(RadioNr))
                     IsDualReceive = False
-                    If RadioInterfaceType <> 1 Then
+                    If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                         OtherRadio.IsDualReceive = IsDualReceive
                     End If
                 End If
@@ -336,7 +336,7 @@ Partial Public Class RadioInterface
                     IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
                     Output(sVFOBRx(RadioNr))
                     IsDualReceive = False
-                    If RadioInterfaceType <> 1 Then
+                    If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                         OtherRadio.IsDualReceive = IsDualReceive
 
                     End If
@@ -349,11 +349,11 @@ Partial Public Class RadioInterface
                 If IsDualReceive = False Then CmdManager.Add(3, sDualRxOn(RadioNr), "")
                 CmdManager.Add(3, sSelectSub(RadioNr), "")
                 IsDualReceive = True
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
                 IsVFOA = False
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
             Case 145, 181, 182, 183, 550, 551, 552 ' ICOM CI-V
@@ -370,7 +370,7 @@ Partial Public Class RadioInterface
             Case 500 ' Thetis
                 Output("*KVABB" & vbCr)
                 IsVFOA = False
-                If RadioInterfaceType <> 1 Then
+                If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
             Case 255, 256 ' VB Command set
@@ -385,7 +385,7 @@ Partial Public Class RadioInterface
         ' This is used in a situation where no radio port is selected
         ' in cyretec logger. The goal is to get a band change in CYRETEC
         ' to take effect for such a setup.
-        If RadioInterfaceType = 0 Then
+        If RadioInterfaceType = RadioCodes.kNoRadio Then
             ' Example: a stored 14025 with TrvrOffset 0 and DigiOffset 1.5 gives VFO A 14026.5.
             ' Nothing happens when a radio is configured.
             VFOAFrequency = SetFrequencyStoredFreq + TrvrOffset + DigiOffset

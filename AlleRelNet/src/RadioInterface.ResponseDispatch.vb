@@ -63,7 +63,7 @@ Partial Public Class RadioInterface
     Public Sub RaiseModeChange()
         If AlleRelCommon.IsSO1V Then
             ' No ModeChange is raised for interface type 3 in SO1V.
-            If RadioInterfaceType = 3 Then ' Don't do anything if P3 or K3 in SO1V mode
+            If RadioInterfaceType = RadioCodes.kVFORadio Then ' Don't do anything if P3 or K3 in SO1V mode
                 Exit Sub
             End If
         End If
@@ -225,7 +225,7 @@ Partial Public Class RadioInterface
             End Select
             currentMode = AlleRelCommon.ModeClass.ContactMode(RadioNr, -1)
             Select Case RadioInterfaceType
-                Case 1
+                Case RadioCodes.kNormalRadio
                     ' For interface type 1, only VFO A readings are recorded. Changes while on VFO
                     ' B are ignored here.
                     If IsVFOA Then
@@ -235,13 +235,13 @@ Partial Public Class RadioInterface
                             lastVFOAFrequency = VFOAFrequency
                         End If
                     End If
-                Case 2
+                Case RadioCodes.kRelayRadio
                     If lastVFOAFrequency <> VFOAFrequency Then
                         FreqMgr.AddReplace(currentMode, VFOAFrequency, "")
                         AlleRelCommon.Station.EntryWindowFor(1).SetBandButtonToolTips(False, VFOAFrequency, currentMode)
                         lastVFOAFrequency = VFOAFrequency
                     End If
-                Case 3
+                Case RadioCodes.kVFORadio
                     If lastVFOBFrequency <> VFOBFrequency Then
                         FreqMgr.AddReplace(currentMode, VFOBFrequency, "")
                         AlleRelCommon.Station.EntryWindowFor(2).SetBandButtonToolTips(False, VFOBFrequency, currentMode)
@@ -252,7 +252,7 @@ Partial Public Class RadioInterface
             'This code updates the right Radio in the station class
             'But it is only done in this manner for K3 radios
             'Other radios are different yet...
-            If RadioInterfaceType = 2 Then
+            If RadioInterfaceType = RadioCodes.kRelayRadio Then
                 ' For interface type 2 the same reply is also parsed by the right radio, which
                 ' updates its own state from it.
                 AlleRelCommon.Station.rightRadio.InterpretResponse(commbuffer)

@@ -105,7 +105,7 @@ Partial Public Class RadioInterface
 
             ' With interface type 0 no command is sent. VFO A and the per-mode store take the
             ' requested value, split is cleared, and the method ends after InitiateInterrupt.
-            If RadioInterfaceType = 0 Then
+            If RadioInterfaceType = RadioCodes.kNoRadio Then
 
                 VFOAFrequency = AFreq
                 FreqMgr.AddReplace(Mode, VFOAFrequency)

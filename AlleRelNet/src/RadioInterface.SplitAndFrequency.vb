@@ -47,7 +47,7 @@ Namespace AlleRel.Net
                         ' For interface type 3 with a dual-receive code, the opposite command is
                         ' queued: split on sends sSplitOff here, and the simplex branch sends
                         ' sSplitOn.
-                        If RadioInterfaceType = 3 _
+                        If RadioInterfaceType = RadioCodes.kVFORadio _
                             AndAlso IsRadioCode(sDualRxOn(CInt(RadioNr))) Then
                             If Not IsNothing(CmdManager) Then CmdManager.Add(5, sSplitOff(CInt(RadioNr)), "")
                         Else
@@ -67,7 +67,7 @@ Namespace AlleRel.Net
                             If Not IsNothing(CmdManager) Then CmdManager.Add(5, sSplitOn(CInt(RadioNr)), "")
                         End If
                     ElseIf aPort = 255 Or aPort = 256 Then
-                        If RadioInterfaceType = 3 Then
+                        If RadioInterfaceType = RadioCodes.kVFORadio Then
                             Output(sSplitOff(CInt(RadioNr)))
                         Else
                             Output(sSplitOn(CInt(RadioNr)))
@@ -79,14 +79,14 @@ Namespace AlleRel.Net
                     ' going to Simplex
                     aPort = Port.RadioType
                     If aPort >= 300 And aPort <= 499 Then
-                        If RadioInterfaceType = 3 _
+                        If RadioInterfaceType = RadioCodes.kVFORadio _
                             AndAlso IsRadioCode(sDualRxOn(CInt(RadioNr))) Then
                             If Not IsNothing(CmdManager) Then CmdManager.Add(5, sSplitOn(CInt(RadioNr)), "")
                         Else
                             If Not IsNothing(CmdManager) Then CmdManager.Add(5, sSplitOff(CInt(RadioNr)), "")
                         End If
                     ElseIf aPort = 255 Or aPort = 256 Then
-                        If RadioInterfaceType = 3 Then
+                        If RadioInterfaceType = RadioCodes.kVFORadio Then
                             Output(sSplitOn(CInt(RadioNr)))
                         Else
                             Output(sSplitOff(CInt(RadioNr)))
@@ -114,9 +114,9 @@ Namespace AlleRel.Net
             ' State is set after the commands are queued. For types 2 and 3 both radio objects
             ' share the split flag, so both are updated and both raise an interrupt.
             IsSplit = aBool
-            If RadioInterfaceType = 2 Or RadioInterfaceType = 3 Then OtherRadio.IsSplit = aBool
+            If RadioInterfaceType = RadioCodes.kRelayRadio Or RadioInterfaceType = RadioCodes.kVFORadio Then OtherRadio.IsSplit = aBool
             InitiateInterrupt()
-            If RadioInterfaceType = 2 Or RadioInterfaceType = 3 Then OtherRadio.InitiateInterrupt()
+            If RadioInterfaceType = RadioCodes.kRelayRadio Or RadioInterfaceType = RadioCodes.kVFORadio Then OtherRadio.InitiateInterrupt()
         End Sub
 
         ''' <summary>
@@ -131,7 +131,7 @@ Namespace AlleRel.Net
 
             Select Case RadioInterfaceType
                 Case RadioInterfaceTypes.RIG
-                Case 1 'SO2RDirect
+                Case RadioCodes.kNormalRadio 'SO2RDirect
                     Select Case Port.RadioType
                         Case 210, 215, 220, 225, 230, 233, 235, 242, 245, 255, 256
                             'for VFOB == A, K3 only answers on the command queried.
@@ -142,7 +142,7 @@ Namespace AlleRel.Net
                                 Frequency = VFOBFrequency
                             End If
                     End Select
-                Case 3
+                Case RadioCodes.kVFORadio
                     'in all SO2R modes:
                     'ElecraftK3, YaesuFT2000 always set VFOB mode.
                     'K3 K3S vfoB mode set at initialization. (Yaesu FT2000 can not by done)
@@ -168,7 +168,7 @@ Namespace AlleRel.Net
 
             Select Case RadioInterfaceType
                 Case RadioInterfaceTypes.RIG
-                Case 1 'SO2RDirect
+                Case RadioCodes.kNormalRadio 'SO2RDirect
                     Select Case Port.RadioType
                         Case 210, 215, 220, 225, 230, 233, 235, 242, 245, 255, 256
                             'for VFOB == A, K3 only answers on the command queried.
@@ -191,7 +191,7 @@ Namespace AlleRel.Net
                                 End If
                             End If
                     End Select
-                Case 3
+                Case RadioCodes.kVFORadio
                     ' in all SO2R modes:
                     'ElecraftK3, YaesuFT2000 always set VFOB mode.
                     'K3 K3S vfoB mode set at initialization. (Yaesu FT2000 can not by done)
@@ -213,7 +213,7 @@ Namespace AlleRel.Net
             ' See similar code in VFOForXmit();
             SplitFrequency = 0
 
-            If RadioInterfaceType = 3 Then
+            If RadioInterfaceType = RadioCodes.kVFORadio Then
                 SplitFrequency = VFOBFrequency
             Else
                 SplitFrequency = VFOAFrequency
@@ -228,9 +228,9 @@ Namespace AlleRel.Net
                         If IsVFOA Then
                             SplitFrequency = VFOBFrequency
                         End If
-                    Case 2
+                    Case RadioCodes.kRelayRadio
                         SplitFrequency = VFOBFrequency
-                    Case 3
+                    Case RadioCodes.kVFORadio
                         SplitFrequency = VFOAFrequency
                 End Select
             End If

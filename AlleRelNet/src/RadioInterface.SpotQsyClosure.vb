@@ -45,7 +45,7 @@ Partial Public Class RadioInterface
                         End If
                     End If
 
-                    If Radio.RadioInterfaceType = 0 Then
+                    If Radio.RadioInterfaceType = RadioCodes.kNoRadio Then
                         Radio.SetFrequency(.Freq, False, False, False, True)
                         ' Split is used only when a QSX frequency is given and differs from the
                         ' spot frequency. Otherwise split is cleared, and only if it was already

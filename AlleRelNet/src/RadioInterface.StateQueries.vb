@@ -120,7 +120,7 @@ Partial Public Class RadioInterface
 
     Public Function IsIcom() As Boolean
         Dim mIsIcom As Boolean
-        If RadioInterfaceType = 0 OrElse IsNotObject(Me.Port) Then
+        If RadioInterfaceType = RadioCodes.kNoRadio OrElse IsNotObject(Me.Port) Then
             mIsIcom = False
             Return mIsIcom
         End If
@@ -135,7 +135,7 @@ Partial Public Class RadioInterface
     End Function
     Public Function IsIcomWithDigitalFilterCommand() As Boolean
         Dim mIsIcomWithDigitalFilter = False
-        If RadioInterfaceType = 0 OrElse IsNotObject(Me.Port) Then
+        If RadioInterfaceType = RadioCodes.kNoRadio OrElse IsNotObject(Me.Port) Then
             mIsIcomWithDigitalFilter = False
             Return mIsIcomWithDigitalFilter
         End If
@@ -149,7 +149,7 @@ Partial Public Class RadioInterface
     End Function
     Public Function IsYaesu() As Boolean
         Dim mIsYaesu As Boolean
-        If RadioInterfaceType = 0 OrElse IsNotObject(Me.Port) Then
+        If RadioInterfaceType = RadioCodes.kNoRadio OrElse IsNotObject(Me.Port) Then
             mIsYaesu = False
             Return mIsYaesu
         End If
@@ -163,7 +163,7 @@ Partial Public Class RadioInterface
     End Function
     Public Function IsYaesuMX() As Boolean
         Dim mIsYaesu As Boolean
-        If RadioInterfaceType = 0 OrElse IsNotObject(Me.Port) Then
+        If RadioInterfaceType = RadioCodes.kNoRadio OrElse IsNotObject(Me.Port) Then
             mIsYaesu = False
             Return mIsYaesu
         End If
@@ -187,13 +187,13 @@ Partial Public Class RadioInterface
     End Function
     Public Function IsNoRadio() As Boolean
         Dim mIsNoRadio As Boolean
-        mIsNoRadio = RadioInterfaceType = 0
+        mIsNoRadio = RadioInterfaceType = RadioCodes.kNoRadio
         Return mIsNoRadio
     End Function
     Public Function TXFreq() As Double
         TXFreq = 0
         ' Interface type 3 always transmits on VFO B, as does split operation.
-        If (IsSplit OrElse (RadioInterfaceType = 3)) Then
+        If (IsSplit OrElse (RadioInterfaceType = RadioCodes.kVFORadio)) Then
             TXFreq = VFOBFrequency
         Else
             TXFreq = VFOAFrequency
@@ -293,7 +293,7 @@ Partial Public Class RadioInterface
 
     Public Function IsConnected() As Boolean
         Dim mIsConnected As Boolean
-        mIsConnected = Not (RadioInterfaceType = 0)
+        mIsConnected = Not (RadioInterfaceType = RadioCodes.kNoRadio)
         Return mIsConnected
     End Function
 

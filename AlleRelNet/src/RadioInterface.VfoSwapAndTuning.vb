@@ -10,7 +10,7 @@ Partial Public Class RadioInterface
     Public Function IgnoreRadioInterruptTimeValue() As Integer
         'convert the number of polls to be ignored by the radio interrupt (frequency dialog) to timer ticks
 
-        If RadioInterfaceType = 0 OrElse IsNotObject(Port) Then
+        If RadioInterfaceType = RadioCodes.kNoRadio OrElse IsNotObject(Port) Then
             ' 400 is the fallback whenever no timer interval can be read.
             Return 400
         End If
@@ -154,7 +154,7 @@ Partial Public Class RadioInterface
             Case IsSO2V, IsSO1V
 
                 ' Interface type 3 runs the same sequence with the roles of VFO A and B exchanged.
-                If RadioInterfaceType <> 3 Then
+                If RadioInterfaceType <> RadioCodes.kVFORadio Then
                     SetMode(OtherRadio.Mode, False, False)
 
 
@@ -364,7 +364,7 @@ Partial Public Class RadioInterface
             Case 203
                 Dim a As String = "0"
                 y = Math.Abs(RITFrequency + incr) * 1000
-                If RadioInterfaceType = 3 Then
+                If RadioInterfaceType = RadioCodes.kVFORadio Then
                     a = "1"
                 End If
                 ' The sign comes from the resulting offset, not from incr. Case 206 below signs by
@@ -389,7 +389,7 @@ Partial Public Class RadioInterface
 
             Case 206
                 y = Math.Abs(incr) * 1000
-                If RadioInterfaceType = 3 Then
+                If RadioInterfaceType = RadioCodes.kVFORadio Then
                     If incr >= 0 Then
                         s = "CF101+" + Format(y, "0000") + ";"
                     Else

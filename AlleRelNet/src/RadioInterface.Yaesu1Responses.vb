@@ -44,7 +44,7 @@ Partial Public Class RadioInterface
                         Exit Sub
                     End If
                     ' Interface type 3 ignores AF gain replies.
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
                     If IsNumeric(Mid(aStr2, 4, 3)) Then
@@ -106,7 +106,7 @@ Partial Public Class RadioInterface
 
                         ' Interface type 1 does not copy its dual-receive state to the other
                         ' radio.
-                        If RadioInterfaceType <> 1 Then
+                        If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                             OtherRadio.IsDualReceive = IsDualReceive
                         End If
                     End If
@@ -119,12 +119,12 @@ Partial Public Class RadioInterface
 
                     ' Interface type 3 ignores split replies, and type 2 copies split to the other
                     ' radio.
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     ' Split is set when the split flag disagrees with the active VFO. With VFO A
                     ' active, "FT1" gives split; with VFO B active, "FT0" gives split. This relies
                     ' on IsVFOA from an earlier FR reply.
                     IsSplit = (IsVFOA = (Mid(aStr2, 3, 1) <> "0"))
-                    If RadioInterfaceType = 2 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Then
                         OtherRadio.IsSplit = IsSplit
                     End If
                 Case "OI"
@@ -157,7 +157,7 @@ Partial Public Class RadioInterface
                     ' For interface types other than 3, OI supplies only the VFO B frequency, and
                     ' RIT, XIT and mode come from IF instead. Exiting here also skips
                     ' So2vVfoCheck.
-                    If RadioInterfaceType <> 3 Then
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 
@@ -244,7 +244,7 @@ Partial Public Class RadioInterface
 
                     ' This mirrors the OI rule: interface type 3 takes only the VFO A frequency
                     ' from IF and reads RIT, XIT and mode from OI.
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 

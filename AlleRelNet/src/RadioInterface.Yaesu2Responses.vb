@@ -53,7 +53,7 @@ Partial Public Class RadioInterface
                             IsVFOA = False
                     End Select
 
-                    If RadioInterfaceType <> 1 Then
+                    If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                         OtherRadio.IsDualReceive = IsDualReceive
                     End If
                     Exit Sub
@@ -65,7 +65,7 @@ Partial Public Class RadioInterface
                         Exit Sub
                     End If
                     ' Interface type 3 takes no split state from FT.
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub ' if in simplex both Rx and Tx VFOs return FT2 or FT3!!!!
                     End If
                     If IsSO2V Then
@@ -78,7 +78,7 @@ Partial Public Class RadioInterface
                         ' False, "FT0;" gives True. This relies on IsVFOA already set from an
                         ' earlier FR reply.
                         IsSplit = Not (IsVFOA = (Mid$(command, 3, 1) = "0"))
-                        If RadioInterfaceType = 2 Then
+                        If RadioInterfaceType = RadioCodes.kRelayRadio Then
                             OtherRadio.IsSplit = IsSplit
                         End If
                     End If
@@ -115,7 +115,7 @@ Partial Public Class RadioInterface
 
 
                     ' For type 3, RIT, XIT and mode come from the OI reply, not from IF.
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 
@@ -198,7 +198,7 @@ Partial Public Class RadioInterface
 
                     ' Only type 3 takes mode from OI, and it forces RIT and XIT off because OI
                     ' does not fill them in for this setup.
-                    If RadioInterfaceType <> 3 Then Exit Sub
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then Exit Sub
 
                     IsRITOn = False
                     IsXITOn = False
@@ -247,7 +247,7 @@ Partial Public Class RadioInterface
 
                     ' Only the main receiver's gain (P1 = 0) is kept; type 3 ignores AG entirely.
                     If Mid$(command, 3, 1) <> "0" Then Exit Sub
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     If IsNumeric(Mid$(command, 4, 3)) Then
                         AFGain = CShort(Mid$(command, 4, 3))
                     Else

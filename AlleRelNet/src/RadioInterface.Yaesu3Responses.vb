@@ -30,7 +30,7 @@ Partial Public Class RadioInterface
             Select Case SubCommand
                 Case "VS"
                     ' Type 3 ignores VS, and likewise FT, AG, MG, VX, SY and TX below.
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     If Len(msg) <> 4 Then
                         ShowStatus("Radio sent invalid CAT data!")
                         LogError("InterpretYaesu3Response - VS string length error: " & msg)
@@ -38,7 +38,7 @@ Partial Public Class RadioInterface
                     End If
                     ' A "0" in the third character means VFO A is selected.
                     IsVFOA = Mid(msg, 3, 1) = "0"
-                    If RadioInterfaceType = 2 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Then
                         OtherRadio.IsVFOA = IsVFOA
                     End If
                 Case "FR"
@@ -69,11 +69,11 @@ Partial Public Class RadioInterface
                     End Select
 
                     ' Types 2 and 3 share the dual-receive flag with OtherRadio.
-                    If RadioInterfaceType <> 1 Then
+                    If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                         OtherRadio.IsDualReceive = IsDualReceive
                     End If
                 Case "FT"
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     If Len(msg) <> 4 Then
                         ShowStatus("Radio sent invalid CAT data!")
                         LogError("InterpretYaesu3Response - FT string length error: " & msg)
@@ -101,7 +101,7 @@ Partial Public Class RadioInterface
                             ' split; IsVFOA False with "FT1" gives no split.
                             IsSplit = IsVFOA <> (Mid(msg, 3, 1) = "0")
                         End If
-                        If RadioInterfaceType = 2 Then
+                        If RadioInterfaceType = RadioCodes.kRelayRadio Then
                             OtherRadio.IsSplit = IsSplit
                         End If
                         TraceRadioLog("FT SO1V: IsVFOA = " & IsVFOA & "  IsSplit = " & IsSplit, True)
@@ -116,7 +116,7 @@ Partial Public Class RadioInterface
                     'If this rig is in diversity stereo mode from an earlier split command, fix it here.
                     If IsDiversity AndAlso IsDualReceive AndAlso Port.RadioType = RadioTypes.YaesuFT5000 Then
                         'Split has to be set off before the frequency is set.
-                        If RadioInterfaceType = 2 OrElse RadioInterfaceType = 1 Then
+                        If RadioInterfaceType = RadioCodes.kRelayRadio OrElse RadioInterfaceType = RadioCodes.kNormalRadio Then
                             ' Copying A into B, locally as well, means the FB command is sent only
                             ' while the two still differ at two decimals. For example, 14025.5 is
                             ' sent as "FB014025500;".
@@ -144,7 +144,7 @@ Partial Public Class RadioInterface
                     VFOBFrequency = NewFrequency + TrvrOffset + DigiOffset
                     TraceRadioLog("InterpretYaesu3Response FB VFOB= " & VFOBFrequency, True)
                 Case "AG"
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     If Len(msg) <> 7 Then
                         ShowStatus("Radio sent invalid CAT data!")
                         LogError("InterpretYaesu3Response - AG string length error: " & msg)
@@ -155,7 +155,7 @@ Partial Public Class RadioInterface
                     If Mid(msg, 3, 1) <> "0" Then Exit Select    'Sub receiver info.
                     AFGain = CShort(Mid(msg, 4, 3))
                 Case "MG"
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     If Len(msg) <> 6 Then
                         ShowStatus("Radio sent invalid CAT data!")
                         LogError("InterpretYaesu3Response - MG string length error: " & msg)
@@ -168,7 +168,7 @@ Partial Public Class RadioInterface
                     MicLevel = CShort(Mid(msg, 3, 3))
 
                 Case "VX"
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     If CShort(Mid(msg, 3, 1)) = 1 Then      'Vox is sometime an CYRETEC controlled variable in our CW/SSG programs
                         Vox = True
                     Else
@@ -177,7 +177,7 @@ Partial Public Class RadioInterface
                         Vox = False   'need this for some radio's that don't answer the MX command
                     End If
                 Case "SY"
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     ' A wrong-length SY or TX reply is dropped without a status message or log
                     ' entry.
                     If Len(msg) <> 4 Then Exit Sub
@@ -187,7 +187,7 @@ Partial Public Class RadioInterface
                         IsDiversity = False
                     End If
                 Case "TX"
-                    If RadioInterfaceType = 3 Then Exit Sub
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                     If Len(msg) <> 4 Then Exit Sub
                     ' A "0" in the third character means the radio is receiving.
                     isRX = CShort(Mid(msg, 3, 1)) = 0
@@ -209,7 +209,7 @@ Partial Public Class RadioInterface
                         End If
                         ' Type 3 takes only the VFO-mode check from IF. OI below does the reverse
                         ' and reads RIT, XIT and mode only for type 3.
-                        If RadioInterfaceType = 3 Then Exit Sub
+                        If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
 
                         ' Four digits divided by 1000 with a sign in the preceding character. For
                         ' example, "-0150" gives -0.15.
@@ -264,7 +264,7 @@ Partial Public Class RadioInterface
                             TraceRadioLog("InterpretYaesu3Response IF VFOA= " & VFOAFrequency, True)
                         End If
 
-                        If RadioInterfaceType = 3 Then Exit Sub
+                        If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
                         RITFrequency = Val(CStr(Mid(msg, 18, 4))) / 1000
                         If CStr(Mid(msg, 17, 1)) = "-" Then RITFrequency = RITFrequency * -1
                         IsRITOn = Mid(msg, 22, 1) = "1"
@@ -313,7 +313,7 @@ Partial Public Class RadioInterface
                         End If
 
                         ' Only type 3 takes RIT, XIT and mode from OI.
-                        If RadioInterfaceType <> 3 Then Exit Sub
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then Exit Sub
                         RITFrequency = Val(CStr(Mid(msg, 16, 4))) / 1000
                         If CStr(Mid(msg, 15, 1)) = "-" Then RITFrequency = RITFrequency * -1
                         IsRITOn = Mid(msg, 20, 1) = "1"
@@ -355,7 +355,7 @@ Partial Public Class RadioInterface
                             TraceRadioLog("InterpretYaesu3Response OI VFOB= " & VFOBFrequency, True)
                         End If
 
-                        If RadioInterfaceType <> 3 Then Exit Sub
+                        If RadioInterfaceType <> RadioCodes.kVFORadio Then Exit Sub
                         RITFrequency = Val(CStr(Mid(msg, 18, 4))) / 1000
                         If CStr(Mid(msg, 17, 1)) = "-" Then RITFrequency = RITFrequency * -1
                         IsRITOn = Mid(msg, 22, 1) = "1"

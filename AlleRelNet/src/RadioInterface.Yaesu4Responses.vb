@@ -31,7 +31,7 @@ Partial Public Class RadioInterface
                         Exit Sub
                     End If
 
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 
@@ -41,7 +41,7 @@ Partial Public Class RadioInterface
                         Me.IsVFOA = False
                     End If
 
-                    If RadioInterfaceType = 2 Then
+                    If RadioInterfaceType = RadioCodes.kRelayRadio Then
                         OtherRadio.IsVFOA = Me.IsVFOA
                     End If
 
@@ -52,7 +52,7 @@ Partial Public Class RadioInterface
                         Exit Sub
                     End If
 
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 
@@ -67,7 +67,7 @@ Partial Public Class RadioInterface
                     End If
 
                 Case "AG"
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 
@@ -83,7 +83,7 @@ Partial Public Class RadioInterface
                     End If
 
                 Case "MG"
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 
@@ -98,7 +98,7 @@ Partial Public Class RadioInterface
                         Me.MicLevel = CShort(Mid(astr1, 3, 3))
                     End If
                 Case "VX"
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 
@@ -141,7 +141,7 @@ Partial Public Class RadioInterface
 
                     ' When RadioInterfaceType is 3, IF supplies only the VFO-A frequency. RIT, XIT
                     ' and mode for that type come from the OI reply.
-                    If RadioInterfaceType = 3 Then
+                    If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 
@@ -210,7 +210,7 @@ Partial Public Class RadioInterface
 
                     ' This is the reverse of the IF branch. RIT, XIT and mode are taken from OI
                     ' only when RadioInterfaceType is 3.
-                    If RadioInterfaceType <> 3 Then
+                    If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
 
@@ -313,10 +313,10 @@ Partial Public Class RadioInterface
         Me.IsXITOn = (Mid(aString, 25, 1) = "1")
 
         If Port.RadioType <> RadioType.Elecraft_K2 Then
-            If RadioInterfaceType = 2 AndAlso Me.IsVFOA = False Then Exit Sub 'NOTE: WE ARE NOT CHECKING RADIO NR. IF THERE IS A PROBLEM, THIS IS IT
+            If RadioInterfaceType = RadioCodes.kRelayRadio AndAlso Me.IsVFOA = False Then Exit Sub 'NOTE: WE ARE NOT CHECKING RADIO NR. IF THERE IS A PROBLEM, THIS IS IT
             ' These exits come before the mode parse and before LastKenwoodIF is updated, so a
             ' reply for the other VFO leaves both unchanged.
-            If RadioInterfaceType = 3 AndAlso Me.IsVFOA = True Then Exit Sub
+            If RadioInterfaceType = RadioCodes.kVFORadio AndAlso Me.IsVFOA = True Then Exit Sub
 
             Select Case Mid(aString, 30, 1)
                 Case "1"
@@ -356,7 +356,7 @@ Partial Public Class RadioInterface
                         Me.Mode = "RTTY-R"
                     End If
             End Select
-            If RadioInterfaceType = 2 AndAlso Port.RadioType = RadioType.FT_100 Then
+            If RadioInterfaceType = RadioCodes.kRelayRadio AndAlso Port.RadioType = RadioType.FT_100 Then
                 OtherRadio.Mode = Me.Mode
             End If
             ' Everything from character 19 onward is compared, which covers RIT, XIT and mode. Any
