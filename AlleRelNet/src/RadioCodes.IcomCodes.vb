@@ -17,10 +17,10 @@ Partial Module RadioCodes
         ' when it is built, so a later change to either only reaches the radio after this method
         ' runs again. CByte throws if the address cannot be converted to a value from 0 to 255.
         Select Case rCode
-            Case 390, 395                         ' IC-7600, IC-7610
+            Case kIC775, kIC781                         ' IC-7600, IC-7610
                 ' IsSo2VRadio is a single flag, not indexed by RadioNR. In this case only rCode
                 ' 395 sets it, and nothing in this method sets it back to False.
-                If IsSO2V = True And rCode = 395 Then IsSo2VRadio = True        ' THis is special for the SO2R radio which is an 7610
+                If IsSO2V = True And rCode = kIC781 Then IsSo2VRadio = True        ' THis is special for the SO2R radio which is an 7610
 
                 sGetInfo(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 3, 253}
                 sGetMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 4, 253}
@@ -52,7 +52,7 @@ Partial Module RadioCodes
                 ' below, and sVFOATx, sVFOBTx, sSelectMain and sSelectSub are not written. Only
                 ' 395 gets the separate 7, 0 / 7, 1 selections and the 208 / 209 main/sub
                 ' selections.
-                If rCode = 390 Then
+                If rCode = kIC775 Then
                     sVFOARx(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 7, 176, 253}
                     sVFOBRx(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 7, 176, 253}
                 Else
@@ -78,7 +78,7 @@ Partial Module RadioCodes
 
                 ' Only 390 gets antenna frames in this case, and they end right after the antenna
                 ' number. For 395 the sAnt1 and sAnt2 slots keep what they held.
-                If rCode = 390 Then
+                If rCode = kIC775 Then
                     sAnt1(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 0, 253}
                     sAnt2(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 1, 253}
                 End If
@@ -86,18 +86,18 @@ Partial Module RadioCodes
             ' This case first sets the frames shared by all seven codes, then layers per-model If
             ' blocks on top. Where a later block assigns a slot an earlier line already set, the
             ' later assignment wins, as with sUSBMode and sLSBMode further down.
-            Case 344, 345, 396, 392, 393, 346, 381      ' IC-7800, IC-7851, IC-7700, IC-785x, IC-7610
+            Case kIC746, kIC746Pro, kIC7000, kIC7100, kIC7200, kIC7410, kIC7700      ' IC-7800, IC-7851, IC-7700, IC-785x, IC-7610
                 sInitRadio(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 0, 253}
                 sGetInfo(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 3, 253}
                 sGetMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 4, 253}
                 ' The digital-mode query must use the same subcommand as that model's data-mode
                 ' frames further down. That is 26, 6 for 345, 346, 381 and 392, but 26, 4 for 393.
-                If rCode = 345 Then sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 253}
-                If rCode = 393 Then
+                If rCode = kIC746Pro Then sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 253}
+                If rCode = kIC7200 Then
                     sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 4, 253}
                     sGetAFGain(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 20, 1, 253}
                 End If
-                If rCode = 381 Then
+                If rCode = kIC7700 Then
                     sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 253}
                     sGetSplit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 253}
                     ' kGetAFGain is sent here as the raw command byte of the RIT and XIT frames,
@@ -117,14 +117,14 @@ Partial Module RadioCodes
                 End If
                 ' 392 gets RIT frames but no XIT frames. Its digital-mode, split and AF-gain
                 ' queries come from the 346/392 block just below.
-                If rCode = 392 Then
+                If rCode = kIC7100 Then
                     sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 253}
                     sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 253}
                     sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 0, 0, 0, 253}
                     sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 1, 253}
                     sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 0, 253}
                 End If
-                If rCode = 346 Or rCode = 392 Then
+                If rCode = kIC7410 Or rCode = kIC7100 Then
                     sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 253}
                     sGetSplit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 253}
                     sGetAFGain(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 20, 1, 253}
@@ -157,14 +157,14 @@ Partial Module RadioCodes
                 sAMMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 2, 253}
                 sFMMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 5, 253}
 
-                If rCode = 381 Then
+                If rCode = kIC7700 Then
                     ' PSK and reversed PSK use mode bytes 18 and 19. Only 381 gets them in this
                     ' case.
                     sPSKMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 18, 1, 253}
                     sPSKrMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 19, 1, 253}
                 End If
 
-                If rCode = 381 Or rCode = 345 Then
+                If rCode = kIC7700 Or rCode = kIC746Pro Then
                     ' Each of these arrays holds two complete frames back to back, split at the
                     ' 253 that ends the first. The first frame sets the sideband with filter 1.
                     ' The second sets the 26, 6 data flag: 0 for plain USB or LSB, 1 for the AFSK
@@ -179,13 +179,13 @@ Partial Module RadioCodes
 
                 ' 346 and 392 use the same two-frame layout and the same 26, 6 data subcommand as
                 ' 381 and 345.
-                If rCode = 346 Or rCode = 392 Then
+                If rCode = kIC7410 Or rCode = kIC7100 Then
                     sUSBMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 1, 1, 253, 254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 0, 253}
                     sAFSKrMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 1, 1, 253, 254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 1, 253}
                     sLSBMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 0, 1, 253, 254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 0, 253}
                     sAFSKMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 0, 1, 253, 254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 1, 253}
                 End If
-                If rCode = 393 Then
+                If rCode = kIC7200 Then
                     ' 393 sets the data flag with 26, 4, matching its sGetDigMode query above. The
                     ' rest of the two-frame layout is unchanged.
                     sUSBMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 1, 1, 253, 254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 4, 0, 253}
@@ -206,11 +206,11 @@ Partial Module RadioCodes
                 sSwapVfos(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 7, 176, 253}
                 sAEqualB(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 7, 160, 253}
 
-                If rCode = 344 Or rCode = 345 Or rCode = 346 Then
+                If rCode = kIC746 Or rCode = kIC746Pro Or rCode = kIC7410 Then
                     sAnt1(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 0, 253}
                     sAnt2(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 1, 253}
                 End If
-                If rCode = 381 Then
+                If rCode = kIC7700 Then
                     ' With four antennas, each frame carries one more byte after the antenna
                     ' number (0 to 3). That byte is 0 for sAntN and 1 for the matching sAntNRx
                     ' frame. The 344/345/346 antenna frames above end without it.
@@ -223,7 +223,7 @@ Partial Module RadioCodes
                     sAnt4(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 3, 0, 253}
                     sAnt4Rx(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 3, 1, 253}
                 End If
-                If rCode = 392 Then
+                If rCode = kIC7100 Then
                     ' Codec frames are 26, 5, a two-byte setting number, then the value. Setting
                     ' numbers and on/off values differ per model, so never copy them from one
                     ' model to another. Here 392 uses setting 0, 144 for the voice keyer and 0,
@@ -234,7 +234,7 @@ Partial Module RadioCodes
                     sDataCodecOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 145, 1, 253}
 
                 End If
-                If rCode = 393 Then
+                If rCode = kIC7200 Then
                     ' 393 uses 26, 3 with a single setting byte taken from kGetRit and
                     ' kGetFrequency. Those constants supply only their byte value here, so
                     ' changing them for their own use also changes these frames.
@@ -243,7 +243,7 @@ Partial Module RadioCodes
                     sDataCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 3, kGetFrequency, 3, 253}
                     sDataCodecOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 3, kGetFrequency, 1, 253}
                 End If
-                If rCode = 346 Then
+                If rCode = kIC7410 Then
                     ' 346 uses settings 0, 56 and 0, 57, with the same 3 on / 2 or 1 off values as
                     ' 392.
                     sDvkCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 56, 3, 253}
@@ -253,7 +253,7 @@ Partial Module RadioCodes
                 End If
 
 
-            Case 335, 336, 311, 351                     'Icom 746Pro, IC7400, IC7410
+            Case kIC7300, kIC7300MK2, kIC705, kIC905                     'Icom 746Pro, IC7400, IC7410
                 ' Both capability flags are only ever set to True for this slot. No case in this
                 ' method sets them back to False.
                 IsIcomPollingRadio(RadioNR) = True
@@ -364,7 +364,7 @@ Partial Module RadioCodes
                 ' 2 or 1 for off. 336 uses 1 on / 0 off for the voice keyer but 1 on / 2 off for
                 ' data. 311 and 351 use 1 on / 0 off for both.
                 Select Case rCode
-                    Case 335
+                    Case kIC7300
                         sDvkCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 102, 3, 253}
                         sDvkCodecOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 102, 2, 253}
                         sDataCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 103, 3, 253}
@@ -373,19 +373,19 @@ Partial Module RadioCodes
                         ' stop-keyer frame, followed by two zero data bytes. All four models in
                         ' this case share this frame.
                         sStopDvk(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetFrequencyVfoB, 0, 0, 253}
-                    Case 336
+                    Case kIC7300MK2
                         sDvkCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 132, 1, 253}
                         sDvkCodecOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 132, 0, 253}
                         sDataCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 133, 1, 253}
                         sDataCodecOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 133, 2, 253}
                         sStopDvk(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetFrequencyVfoB, 0, 0, 253}
-                    Case 311
+                    Case kIC705
                         sDvkCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 1, 24, 1, 253}
                         sDvkCodecOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 1, 24, 0, 253}
                         sDataCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 1, 25, 1, 253}
                         sDataCodecOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 1, 25, 0, 253}
                         sStopDvk(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetFrequencyVfoB, 0, 0, 253}
-                    Case 351
+                    Case kIC905
                         ' 351 takes its setting bytes from kGetRitStatus and kGetFrequencyVfoA, so
                         ' those constants' values are part of these frames.
                         sDvkCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 1, kGetRitStatus, 1, 253}
@@ -395,7 +395,7 @@ Partial Module RadioCodes
                         sStopDvk(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetFrequencyVfoB, 0, 0, 253}
                 End Select
 
-            Case 399, 400                             ' IC-7300, IC-9700
+            Case kIC7610, kIC7760                             ' IC-7300, IC-9700
                 ' Unlike the 7600/7610 case, this sets IsSo2VRadio for both 399 and 400 without
                 ' checking rCode.
                 If IsSO2V = True Then IsSo2VRadio = True ' Contest all in one key on BAND 2
@@ -500,14 +500,14 @@ Partial Module RadioCodes
                 sAnt2Rx(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 1, 1, 253}
 
                 Select Case rCode
-                    Case 399
+                    Case kIC7610
                         ' 399 uses setting 0, 145 for the voice keyer (3 on, 2 off) and 0, 146 for
                         ' data (3 on, 1 off).
                         sDvkCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 145, 3, 253}
                         sDvkCodecOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 145, 2, 253}
                         sDataCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 146, 3, 253}
                         sDataCodecOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 146, 1, 253}
-                    Case 400
+                    Case kIC7760
                         ' 400 takes the voice-keyer setting byte from kGetModeVfoA, while its data
                         ' setting is the literal 48. Its on/off values are 1 / 0 for the keyer,
                         ' but 1 / 3 for data.
@@ -525,7 +525,7 @@ Partial Module RadioCodes
 
             ' This case builds its mode frames in the plain 6, mode, filter form rather than the
             ' per-VFO selector layout.
-            Case 360, 370, 373, 374
+            Case kIC756, kIC756Pro, kIC756Pro2, kIC756Pro3
                 If IsSO2V = True Then IsSo2VRadio = True
                 sInitRadio(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 0, 253}
                 sGetInfo(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 3, 253}
@@ -533,7 +533,7 @@ Partial Module RadioCodes
                 sGetAFGain(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 20, 1, 253}
                 ' Only 373 and 374 get the digital-mode query, matching the two-frame data-mode
                 ' frames they get below.
-                If rCode = 373 Or rCode = 374 Then sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 253}
+                If rCode = kIC756Pro2 Or rCode = kIC756Pro3 Then sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 253}
 
                 sSSBNarrow(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 1, 2, 253}
                 sSSBWide(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 1, 1, 253}
@@ -543,7 +543,7 @@ Partial Module RadioCodes
                 sDigiWide(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 4, 1, 253}
                 ' Reverse CW frames in the 6, 7, filter form are built for 370, 373 and 374.
                 If IsReverseCw(RadioNR) Then
-                    If rCode <> 360 Then
+                    If rCode <> kIC756 Then
                         sCWMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 7, 1, 253}
                         sCWNarrow(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 7, 2, 253}
                         sCWWide(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 7, 1, 253}
@@ -566,7 +566,7 @@ Partial Module RadioCodes
 
                 ' These overwrite the single-frame sUSBMode and sLSBMode just above with the
                 ' two-frame form (mode, then 26, 6 data flag), so they must stay after them.
-                If rCode = 373 Or rCode = 374 Then
+                If rCode = kIC756Pro2 Or rCode = kIC756Pro3 Then
                     sUSBMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 1, 1, 253, 254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 0, 253}
                     sAFSKrMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 1, 1, 253, 254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 1, 253}
                     sLSBMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 0, 1, 253, 254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 0, 253}
@@ -594,11 +594,11 @@ Partial Module RadioCodes
                 sAnt2(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 1, 0, 253}
                 sAnt2Rx(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 1, 1, 253}
 
-            Case 394, 397, 410                 ' IC-7200, IC7000 and IC-7100
+            Case kIC7600, kIC7800, kIC7850_51                 ' IC-7200, IC7000 and IC-7100
                 If IsSO2V = True Then IsSo2VRadio = True ' Contest all in one key on BAND 2
                 ' Only 410 is marked as a spectrum-scope radio, while all three codes are marked
                 ' as polling radios.
-                If rCode = 410 Then IsIcomSpectrumScopeRadio(RadioNR) = True
+                If rCode = kIC7850_51 Then IsIcomSpectrumScopeRadio(RadioNR) = True
                 IsIcomPollingRadio(RadioNR) = True
                 sGetInfo(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 3, 253}
                 sGetVfoAFreq(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetMode, 0, 253}
@@ -688,7 +688,7 @@ Partial Module RadioCodes
                 sAnt2Rx(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 1, 1, 253}
                 ' Antennas 3 and 4 are built only for 397 and 410. For 394 those slots keep what
                 ' they held.
-                If rCode = 397 Or rCode = 410 Then
+                If rCode = kIC7800 Or rCode = kIC7850_51 Then
                     sAnt3(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 2, 0, 253}
                     sAnt3Rx(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 2, 1, 253}
                     sAnt4(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 3, 0, 253}
@@ -696,7 +696,7 @@ Partial Module RadioCodes
                     sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 0, 0, 0, 253}
                 End If
 
-                If rCode = 394 Then
+                If rCode = kIC7600 Then
                     ' 394 uses setting 0, 48 for the voice keyer and 0, 49 for data, with 3 for
                     ' on, and 2 or 1 for off.
                     sDvkCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 48, 3, 253}
@@ -706,7 +706,7 @@ Partial Module RadioCodes
                 End If
                 ' 7100 uses different patterns for RX/TX. Codes below are from I7100 manual page 64. 0x05 thru 0x09  
 
-                If rCode = 410 Then
+                If rCode = kIC7850_51 Then
                     ' 410 switches these settings with &H8 for on and 0 for off, unlike the 3 / 2
                     ' / 1 values of the other models.
                     sDvkCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, &H63, &H8, 253}
@@ -722,13 +722,13 @@ Partial Module RadioCodes
             ' 331 and 391 get only the basic frames. 325 additionally gets the digital-mode and
             ' split queries, the reverse-CW frames, AM and RTTY, the two-frame data-mode frames
             ' and the codec frames.
-            Case 331, 391, 325                       ' IC-706MK2G, IC-7200/7600 , IC-7410 (856, 275) 7800(0355), 7850(Active1) 7300 (03a1)
+            Case kIC821, kIC910, kIC9100                       ' IC-706MK2G, IC-7200/7600 , IC-7410 (856, 275) 7800(0355), 7850(Active1) 7300 (03a1)
                 sInitRadio(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 0, 253}
                 sDeInitRadio(RadioNR) = ""
                 sGetInfo(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 3, 253}
                 sGetMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 4, 253}
 
-                If rCode = 325 Then
+                If rCode = kIC9100 Then
                     sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 253}
                     sGetSplit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 253}
                 End If
@@ -740,7 +740,7 @@ Partial Module RadioCodes
                 sDigiNarrow(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 4, 2, 253}
                 sDigiWide(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 4, 1, 253}
                 If IsReverseCw(RadioNR) Then
-                    If rCode = 325 Then
+                    If rCode = kIC9100 Then
                         sCWMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 7, 1, 253}
                         sCWNarrow(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 7, 2, 253}
                         sCWWide(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 7, 1, 253}
@@ -756,9 +756,9 @@ Partial Module RadioCodes
                 End If
 
                 ' FM is built for 331 and 325 only, and without a filter byte.
-                If rCode <> 391 Then sFMMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 5, 253}
+                If rCode <> kIC910 Then sFMMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 5, 253}
 
-                If rCode = 325 Then
+                If rCode = kIC9100 Then
                     sAMMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 2, 1, 253}
                     sRTTYMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 4, 1, 253}
                     sRTTYrMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 8, 1, 253}
@@ -792,7 +792,7 @@ Partial Module RadioCodes
                 ' sSelectMain here uses 7, 176, the bytes every other case in this method sends as
                 ' sSwapVfos.
                 sSelectMain(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 7, 176, 253}
-                If rCode = 325 Then
+                If rCode = kIC9100 Then
                     ' 325 uses setting 0, 86 for the voice keyer and 0, 87 for data, with 3 for
                     ' on, and 2 or 1 for off.
                     sDvkCodecOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 5, 0, 86, 3, 253}
@@ -804,7 +804,7 @@ Partial Module RadioCodes
             ' 320 gets only query, mode and VFO frames, and its mode frames carry no filter byte.
             ' No Narrow/Wide, transmit, split or RIT slots are written here, so they keep their
             ' earlier content.
-            Case 320                              ' IC-7700
+            Case kIC735                              ' IC-7700
                 sGetInfo(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 3, 253}
                 sGetMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 4, 253}
                 sCWMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 6, 3, 253}
@@ -820,7 +820,7 @@ Partial Module RadioCodes
             ' 460 uses the selector layout like 335 and 399, but its plain mode frames stop right
             ' after the mode byte, with no data flag and no filter. Only the Narrow/Wide and AFSK
             ' frames carry the extra bytes. It gets RIT frames but no XIT frames.
-            Case 460
+            Case kIC9700
                 IsIcomPollingRadio(RadioNR) = True
                 IsIcomSpectrumScopeRadio(RadioNR) = True
                 sInitRadio(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 0, 253}
@@ -902,7 +902,7 @@ Partial Module RadioCodes
                 sStopDvk(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetFrequencyVfoB, 0, 0, 253}
 
             ' 498 falls inside 300 To 499, so this case must stay above that range to take effect.
-            Case 498                   ' SDR-IQ
+            Case kXiegu_G90                   ' SDR-IQ
                 sInitRadio(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 0, 253}
                 sGetInfo(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 3, 253}
                 sGetMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 4, 253}
@@ -940,7 +940,7 @@ Partial Module RadioCodes
             ' Catch-all for any code from 300 to 499 not matched above. Its RIT clear frame
             ' further down uses command 13 with three zero bytes, not the kGetAFGain command of
             ' the other cases.
-            Case 300 To 499                     ' Other Icom Transceivers
+            Case kMinIcom To kMaxIcom                     ' Other Icom Transceivers
                 sInitRadio(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 0, 253}
                 sDeInitRadio(RadioNR) = ""
                 sGetInfo(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 3, 253}

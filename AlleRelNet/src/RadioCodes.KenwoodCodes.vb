@@ -15,7 +15,7 @@ Partial Module RadioCodes
     ''' </summary>
     Private Sub SetUpKenwoodCodes(ByRef rCode As Short, ByRef RadioNR As Short)
         Select Case rCode
-            Case 125 'Kenwood TS-590S
+            Case kTS890 'Kenwood TS-590S
                 ' IsSo2VRadio is only ever set to True in this routine, never cleared, and it is
                 ' not indexed by slot.
                 If IsSO2V Then IsSo2VRadio = True
@@ -107,7 +107,7 @@ Partial Module RadioCodes
                 sAfskInputEnable(RadioNR) = "TX1;"
             ' Cases 145 and 183 carry the same model comment but build different command sets.
             ' Changes must go under the rCode actually in use.
-            Case 145 'Kenwood TS-890S
+            Case kTS990 'Kenwood TS-890S
                 If IsSO2V Then IsSo2VRadio = True
 
                 sInitRadio(RadioNR) = "AI0;"
@@ -205,14 +205,14 @@ Partial Module RadioCodes
             ' Code 0 shares this branch with the listed models. The nested Select Case blocks
             ' below pick the per-code differences, and any string not set for a given code keeps
             ' its previous value.
-            Case 0, 100, 101, 118, 120, 130, 190
+            Case kNone, kKenwood, kKenwoodSlow, kTS480, kTS590, kTS2000, kExpertSDR
                 ' Init sends FR1, queries IF, returns to FR0, and sends AI0 last.
                 sInitRadio(RadioNR) = "FR1;IF;FR0;AI0;"
                 sDeInitRadio(RadioNR) = ""
                 Select Case rCode
-                    Case 118, 130
+                    Case kTS480, kTS2000
                         sGetInfo(RadioNR) = "IF;FA;FB;AG0;"
-                    Case 120
+                    Case kTS590
                         ' Only code 120 polls DA, since its USB, LSB, FM and AFSK strings set DA0
                         ' or DA1 alongside MD. For example, AFSK is MD1 with DA1 and reverse AFSK
                         ' is MD2 with DA1.
@@ -220,7 +220,7 @@ Partial Module RadioCodes
                     Case Else
                         sGetInfo(RadioNR) = "IF;FA;FB;"
                 End Select
-                If rCode = 120 Then
+                If rCode = kTS590 Then
                     ' Code 120 uses a single-digit FL form. The other codes in this branch send FL
                     ' with two three-digit fields, such as FL009009.
                     sSSBNarrow(RadioNR) = "FL2;"
@@ -278,12 +278,12 @@ Partial Module RadioCodes
                 sSplitOn(RadioNR) = ""
                 sSplitOff(RadioNR) = ""
                 Select Case rCode
-                    Case 120
+                    Case kTS590
                         sAnt1(RadioNR) = "AN109;"
                         sAnt1Rx(RadioNR) = "AN119;"
                         sAnt2(RadioNR) = "AN209;"
                         sAnt2Rx(RadioNR) = "AN219;"
-                    Case 130
+                    Case kTS2000
                         ' Code 130 follows each AN command with an EX command in the same string.
                         ' The receive-antenna variant differs only in the last digit of the EX
                         ' value.
@@ -302,7 +302,7 @@ Partial Module RadioCodes
                 ' The DVK, data codec and stop strings are set only for code 120. Codes 118 and
                 ' 190 get just the DVK pair below, and the other codes in this branch leave all of
                 ' them unchanged.
-                If rCode = 120 Then
+                If rCode = kTS590 Then
                     sDvkCodecOn(RadioNR) = "TX1;"
                     sDvkCodecOff(RadioNR) = "RX;"
                     sDataCodecOn(RadioNR) = "TX1;"
@@ -310,15 +310,15 @@ Partial Module RadioCodes
                     sStopDvk(RadioNR) = "PB0;"
                 End If
                 Select Case rCode
-                    Case 118, 190
+                    Case kTS480, kExpertSDR
                         sDvkCodecOn(RadioNR) = "TX1;"
                         sDvkCodecOff(RadioNR) = "RX;"
                 End Select
                 Select Case rCode
-                    Case 118, 120
+                    Case kTS480, kTS590
                         sAfskInputEnable(RadioNR) = "TX1;"
                 End Select
-            Case 180 'Kenwood TS-480
+            Case kK2 'Kenwood TS-480
                 ' Every filter command and the A=B string below are prefixed with K22, which init
                 ' also sends. RTTY and PSK strings are not assigned. AFSK here uses MD6 and MD9,
                 ' the values other codes use for RTTY.
@@ -362,7 +362,7 @@ Partial Module RadioCodes
                 sAnt2(RadioNR) = "AN2;"
                 sAnt2Rx(RadioNR) = ""
 
-            Case 181 ' Kenwood TS-990
+            Case kK3 ' Kenwood TS-990
                 If IsSO2V Then IsSo2VRadio = True
                 sInitRadio(RadioNR) = "AI0;K31;IF;"
                 sDeInitRadio(RadioNR) = ""
@@ -442,7 +442,7 @@ Partial Module RadioCodes
                 sDiversityOff(RadioNR) = "DV0;"
                 sDiversityOn(RadioNR) = "DV1;"
                 sStopDvk(RadioNR) = "RX;"
-            Case 183 ' Kenwood TS-890S
+            Case kK4 ' Kenwood TS-890S
                 If IsSO2V Then IsSo2VRadio = True
                 sInitRadio(RadioNR) = "AI0;K41;IF;"
                 sDeInitRadio(RadioNR) = ""
@@ -535,7 +535,7 @@ Partial Module RadioCodes
 
             ' Same layout as code 181, but without diversity or antenna strings, and the poll
             ' drops DV.
-            Case 182 ' Kenwood TS-2000
+            Case kKX3 ' Kenwood TS-2000
                 If IsSO2V Then IsSo2VRadio = True
                 sInitRadio(RadioNR) = "AI0;K31;IF;"
                 sDeInitRadio(RadioNR) = ""
@@ -601,7 +601,7 @@ Partial Module RadioCodes
             ' This is the only code here with split commands. Receive and transmit VFO selection
             ' share FN, so choosing the receive VFO sends the same command as choosing the
             ' transmit VFO.
-            Case 140
+            Case kTS940
                 sInitRadio(RadioNR) = "FR1;IF;FR0;AI0;"
                 sDeInitRadio(RadioNR) = ""
                 sGetInfo(RadioNR) = "IF;FA;FB;"

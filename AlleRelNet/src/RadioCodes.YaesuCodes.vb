@@ -19,7 +19,7 @@ Partial Module RadioCodes
         ' for that radio stays as it was.
         Select Case rCode
 
-            Case 200
+            Case kFT100
                 ' In the byte cases each command is an Integer array, while the text cases further
                 ' down store strings in the same tables. Each table element therefore has to
                 ' accept either kind.
@@ -56,7 +56,7 @@ Partial Module RadioCodes
                 sSplitOn(RadioNR) = {0, 0, 0, 1, 1}
                 sSplitOff(RadioNR) = {0, 0, 0, 0, 1}
 
-            Case 204
+            Case kFT80c
                 sInitRadio(RadioNR) = {0, 0, 0, 0, 14}
                 sGetInfo(RadioNR) = {0, 0, 0, 0, &H10}
                 sCWNarrow(RadioNR) = {0, 0, 0, 3, &HC}
@@ -81,7 +81,7 @@ Partial Module RadioCodes
 
             ' These are the same codes as 204, except that no transmit on or off codes are set, so
             ' sXMITOn and sXMITOff keep their earlier contents.
-            Case 205
+            Case kFT757gxii
                 ' &HE is 14, the same value that case 204 writes in decimal.
                 sInitRadio(RadioNR) = {0, 0, 0, 0, &HE}
                 sGetInfo(RadioNR) = {0, 0, 0, 0, &H10}
@@ -105,8 +105,8 @@ Partial Module RadioCodes
 
             ' In this group the varying value sits in the first byte rather than the fourth. Every
             ' mode code ends in 7.
-            Case 210, 225, 233
-                If rCode = 210 Then
+            Case kFT817, kFT857, kFT897
+                If rCode = kFT817 Then
                     sGetInfo(RadioNR) = {0, 0, 0, 0, 3, 0, &H7A, 0, 0, &HBB}
                 Else
                     sGetInfo(RadioNR) = {0, 0, 0, 0, 3, 0, &H8D, 0, 0, &HBB}
@@ -114,18 +114,18 @@ Partial Module RadioCodes
 
                 ' Only 225 gets the narrow digital and narrow CW codes. For 210 and 233 those
                 ' entries keep their earlier values.
-                If rCode = 225 Then sDigiNarrow(RadioNR) = {&H8A, 0, 0, 0, 7}
+                If rCode = kFT857 Then sDigiNarrow(RadioNR) = {&H8A, 0, 0, 0, 7}
                 sDigiWide(RadioNR) = {10, 0, 0, 0, 7}
 
                 If IsReverseCw(RadioNR) = True Then
                     sCWMode(RadioNR) = {3, 0, 0, 0, 7}
                     ' Narrow CW is the CW mode byte with 128 added: &H83 = 3 + 128 and &H82 = 2 +
                     ' 128.
-                    If rCode = 225 Then sCWNarrow(RadioNR) = {&H83, 0, 0, 0, 7}
+                    If rCode = kFT857 Then sCWNarrow(RadioNR) = {&H83, 0, 0, 0, 7}
                     sCWWide(RadioNR) = {3, 0, 0, 0, 7}
                 Else
                     sCWMode(RadioNR) = {2, 0, 0, 0, 7}
-                    If rCode = 225 Then sCWNarrow(RadioNR) = {&H82, 0, 0, 0, 7}
+                    If rCode = kFT857 Then sCWNarrow(RadioNR) = {&H82, 0, 0, 0, 7}
                     sCWWide(RadioNR) = {2, 0, 0, 0, 7}
                 End If
 
@@ -148,7 +148,7 @@ Partial Module RadioCodes
                 sSwapVfos(RadioNR) = {0, 0, 0, 0, &H81}
 
             ' In this group sCWMode is always 3 and IsReverseCw is not consulted.
-            Case 215, 230, 235
+            Case kFT840, kFT890, kFT900
                 sInitRadio(RadioNR) = {0, 0, 0, 0, &HE}
                 sGetInfo(RadioNR) = {0, 0, 0, 3, &H10}
                 sGetFlags(RadioNR) = {0, 0, 0, 0, &HFA}
@@ -161,7 +161,7 @@ Partial Module RadioCodes
                 sFMMode(RadioNR) = {0, 0, 0, 6, &HC}
                 ' Only 230 and 235 get the RIT codes. For 215 those entries keep their earlier
                 ' values.
-                If rCode = 235 Or rCode = 230 Then
+                If rCode = kFT900 Or rCode = kFT890 Then
                     ' 255 is &HFF, the same clear byte that other cases write in hex.
                     sClearRIT(RadioNR) = {0, 0, 0, 255, 9}
                     sRITOn(RadioNR) = {0, 0, 0, 1, 9}
@@ -176,10 +176,10 @@ Partial Module RadioCodes
                 sSplitOn(RadioNR) = {0, 0, 0, 1, 1}
                 sSplitOff(RadioNR) = {0, 0, 0, 0, 1}
 
-            Case 242, 245
+            Case kFT990, kFT990_1p2
                 sInitRadio(RadioNR) = {0, 0, 0, 0, 5}
                 ' Only 242 sets sGetFlags. For 245 it keeps its earlier value.
-                If rCode = 245 Then
+                If rCode = kFT990_1p2 Then
                     sGetInfo(RadioNR) = {0, 0, 0, 0, &H10}
                 Else
                     sGetInfo(RadioNR) = {0, 0, 0, 3, &H10}
@@ -216,7 +216,7 @@ Partial Module RadioCodes
                 sSplitOn(RadioNR) = {0, 0, 0, 1, 1}
                 sSplitOff(RadioNR) = {0, 0, 0, 0, 1}
 
-            Case 255, 256, 257
+            Case kFT1000, kFT1000MP, kFT1000MPSteppIR
                 ' IsSo2VRadio is only ever set to True in this sub and never back to False. Once a
                 ' model with this line is configured while IsSO2V is on, it stays True for later
                 ' calls.
@@ -228,13 +228,13 @@ Partial Module RadioCodes
                 sCWNarrow(RadioNR) = {0, 0, 0, 2, &H8C}
                 sDigiNarrow(RadioNR) = {0, 0, 0, 2, &H8C}
                 Select Case rCode
-                    Case 255
+                    Case kFT1000
                         ' Model 255 always uses 3 for CW and 0 for the wide filters. Models 256
                         ' and 257 follow IsReverseCw and use 1 for the wide filters.
                         sCWMode(RadioNR) = {0, 0, 0, 3, &HC}
                         sCWWide(RadioNR) = {0, 0, 0, 0, &H8C}
                         sDigiWide(RadioNR) = {0, 0, 0, 0, &H8C}
-                    Case 256, 257
+                    Case kFT1000MP, kFT1000MPSteppIR
                         If IsReverseCw(RadioNR) = True Then
                             sCWMode(RadioNR) = {0, 0, 0, 3, &HC}
                         Else
@@ -264,7 +264,7 @@ Partial Module RadioCodes
                 sDualRxOff(RadioNR) = {0, 0, 0, 0, &H83}
 
             ' This case sets no sInitRadio, so that entry keeps its earlier contents.
-            Case 237
+            Case kFT920
                 sGetInfo(RadioNR) = {0, 0, 0, 3, &H10}
                 ' The fourth byte is 1 here, where 215 and 242 send 0.
                 sGetFlags(RadioNR) = {0, 0, 0, 1, &HFA}
@@ -312,7 +312,7 @@ Partial Module RadioCodes
                 sAMMode(RadioNR) = {0, 0, 0, 4 + DigitalMMTYIo.Offset, 12}
                 sFMMode(RadioNR) = {0, 0, 0, 6 + DigitalMMTYIo.Offset, 12}
 
-            Case 220
+            Case kFT847
                 ' Unlike the other byte cases, sInitRadio here is five zero bytes.
                 sInitRadio(RadioNR) = {0, 0, 0, 0, 0}
                 sGetInfo(RadioNR) = {0, 0, 0, 0, 3}
@@ -335,7 +335,7 @@ Partial Module RadioCodes
                 sXMITOn(RadioNR) = {0, 0, 0, 0, 8}
                 sXMITOff(RadioNR) = {0, 0, 0, 0, &H88}
 
-            Case 202
+            Case kFT450
                 ' A string may hold several commands, each ending in ';'. This case sets no
                 ' sInitRadio.
                 sDeInitRadio(RadioNR) = ""
@@ -377,7 +377,7 @@ Partial Module RadioCodes
                 sAEqualB(RadioNR) = "VV;"
                 sClearRIT(RadioNR) = "RC;"
                 sStopDvk(RadioNR) = "PB0;"
-            Case 231
+            Case kFT891
                 ' Two commands share this one string.
                 sInitRadio(RadioNR) = "AI0;EX05072;"
                 sGetInfo(RadioNR) = "IF;OI;RIC;EX0518;"
@@ -417,7 +417,7 @@ Partial Module RadioCodes
                 sSwapVfos(RadioNR) = "SV;"
                 sAEqualB(RadioNR) = "AB;"
                 sStopDvk(RadioNR) = "PB00;"
-            Case 240
+            Case kFT950
                 sInitRadio(RadioNR) = ""
                 sDeInitRadio(RadioNR) = ""
                 sGetInfo(RadioNR) = "IF;FR;OI;FT;AG0;"
@@ -464,7 +464,7 @@ Partial Module RadioCodes
                 sAnt2(RadioNR) = "AN02;"
                 sStopDvk(RadioNR) = "PB00;"
 
-            Case 243, 244
+            Case kFT991, kFT991a
                 sInitRadio(RadioNR) = "AI0;"
                 sDeInitRadio(RadioNR) = ""
                 sGetInfo(RadioNR) = "IF;OI;FT;AG0;"
@@ -505,7 +505,7 @@ Partial Module RadioCodes
                 sSwapVfos(RadioNR) = "SV;"
                 sStopDvk(RadioNR) = "PB00;"
                 ' Only 244 gets the codec strings. For 243 they keep their earlier values.
-                If rCode = 244 Then
+                If rCode = kFT991a Then
                     ' Each off string sends the same two menu commands as its on string, in
                     ' reverse order and with the final digits changed.
                     sDvkCodecOn(RadioNR) = "EX1061;EX1091;"
@@ -513,7 +513,7 @@ Partial Module RadioCodes
                     sDataCodecOn(RadioNR) = "EX0701;EX0722;"
                     sDataCodecOff(RadioNR) = "EX0721;EX0700;"
                 End If
-            Case 203
+            Case kFTX1
                 If IsSO2V = True Then IsSo2VRadio = True
                 sDeInitRadio(RadioNR) = "AI0;"
                 sGetInfo(RadioNR) = "IF;OI;FT;VS;AG0;MG;"
@@ -597,7 +597,7 @@ Partial Module RadioCodes
                 sDataCodecOn(RadioNR) = "EX0104131;"
                 sDataCodecOff(RadioNR) = "EX0104130;"
 
-            Case 201
+            Case kFTDX10
                 sDeInitRadio(RadioNR) = "AI0;"
                 ' This query also reads FA and FB, which 203 and 206 do not.
                 sGetInfo(RadioNR) = "IF;OI;FA;FB;FT;VS;AG0;MG;VX;"
@@ -661,7 +661,7 @@ Partial Module RadioCodes
                 sDataCodecOn(RadioNR) = "EX0104161;EX0104151;"
                 sDataCodecOff(RadioNR) = "EX0104160;EX0104150;"
 
-            Case 250
+            Case kFTDX101D
 
                 If IsSO2V = True Then IsSo2VRadio = True
                 sDeInitRadio(RadioNR) = "AI0;"
@@ -763,7 +763,7 @@ Partial Module RadioCodes
                 sDiversityOff(RadioNR) = "SY0;"
                 sDiversityOn(RadioNR) = "SY2;"
 
-            Case 206
+            Case kFT710
                 sDeInitRadio(RadioNR) = "AI0;"
                 sGetInfo(RadioNR) = "IF;OI;FT;VS;AG0;MG;VX;"
                 If RadioNR = 2 And Station.RadioFor(2).RadioInterfaceType = kVFORadio Then
@@ -830,7 +830,7 @@ Partial Module RadioCodes
                 sDataCodecOn(RadioNR) = "EX0104141;"
                 sDataCodecOff(RadioNR) = "EX0104143;"
 
-            Case 270, 283
+            Case kFTDX1200, kFTDX3000
                 sInitRadio(RadioNR) = ""
                 sDeInitRadio(RadioNR) = ""
                 sGetInfo(RadioNR) = "IF;FR;OI;FT;AG0;"
@@ -871,14 +871,14 @@ Partial Module RadioCodes
                 sSwapVfos(RadioNR) = "SV;"
                 sStopDvk(RadioNR) = "PB00;"
                 ' Only 283 gets the codec strings. For 270 they keep their earlier values.
-                If rCode = 283 Then
+                If rCode = kFTDX3000 Then
                     sDvkCodecOn(RadioNR) = "EX1032;"
                     sDvkCodecOff(RadioNR) = "EX1030;"
                     sDataCodecOn(RadioNR) = "EX0751;"
                     sDataCodecOff(RadioNR) = "EX0750;"
                 End If
 
-            Case 272, 285
+            Case kFT2000, kFTDX5000
                 If IsSO2V = True Then IsSo2VRadio = True
                 sInitRadio(RadioNR) = "AI0;"
                 sDeInitRadio(RadioNR) = ""
@@ -887,14 +887,14 @@ Partial Module RadioCodes
                     ' The filter codes depend on both model and branch. Model 272 on this branch
                     ' sends only NA, while 285 sends both NA and SH.
                     Select Case rCode
-                        Case 272
+                        Case kFT2000
                             sSSBNarrow(RadioNR) = "NA11;"
                             sSSBWide(RadioNR) = "NA10;"
                             sCWNarrow(RadioNR) = "NA11;"
                             sCWWide(RadioNR) = "NA10;"
                             sDigiNarrow(RadioNR) = "NA11;"
                             sDigiWide(RadioNR) = "NA10;"
-                        Case 285
+                        Case kFTDX5000
                             sSSBNarrow(RadioNR) = "NA10;SH111;"
                             sSSBWide(RadioNR) = "NA10;SH113;"
                             sCWNarrow(RadioNR) = "NA11;SH108;"
@@ -917,14 +917,14 @@ Partial Module RadioCodes
                     sFMMode(RadioNR) = "MD14;"
                 Else
                     Select Case rCode
-                        Case 272
+                        Case kFT2000
                             sSSBNarrow(RadioNR) = "SH007;"
                             sSSBWide(RadioNR) = "SH012;"
                             sCWNarrow(RadioNR) = "SH007;"
                             sCWWide(RadioNR) = "SH016;"
                             sDigiNarrow(RadioNR) = "SH007;"
                             sDigiWide(RadioNR) = "SH016;"
-                        Case 285
+                        Case kFTDX5000
                             sSSBNarrow(RadioNR) = "NA00;SH011;"
                             sSSBWide(RadioNR) = "NA00;SH013;"
                             sCWNarrow(RadioNR) = "NA01;SH008;"
@@ -973,7 +973,7 @@ Partial Module RadioCodes
                 sDualRxOn(RadioNR) = "FR2;"
                 sStopDvk(RadioNR) = "PB00;"
 
-            Case 290
+            Case kFTDX9000
 
                 If IsSO2V = True Then IsSo2VRadio = True
                 sInitRadio(RadioNR) = ""

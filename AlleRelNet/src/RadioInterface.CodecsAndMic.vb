@@ -30,7 +30,7 @@ Partial Public Class RadioInterface
             ' Text commands are written straight to the port. Non-text commands for Icom radios go
             ' through the command manager queue, which gets them only when it exists.
             If TypeName(sMacroCmd(RadioNr)) = "String" Then
-                If RadioType() = 55 Then
+                If RadioType() = kHamlib Then
                     ' Radio type 55 needs a line feed after each text command.
                     Output(sMacroCmd(RadioNr) & vbLf)
                 Else
@@ -283,7 +283,7 @@ Partial Public Class RadioInterface
 
             Select Case Me.Port.RadioType
 
-                Case 125, 181, 183, 201, 203, 206, 250, 283,
+                Case kTS890, kK3, kK4, kFTDX10, kFTX1, kFT710, kFTDX101D, kFTDX3000,
                      311, 325, 335, 336, 346, 351,
                      394, 399, 400, 410, 460
 
@@ -310,7 +310,7 @@ Partial Public Class RadioInterface
 
             Select Case Me.Port.RadioType
 
-                Case 125, 181, 183, 201, 203, 206, 250, 283,
+                Case kTS890, kK3, kK4, kFTDX10, kFTX1, kFT710, kFTDX101D, kFTDX3000,
                      311, 325, 335, 336, 346, 351,
                      394, 399, 400, 410, 460
 
@@ -338,27 +338,27 @@ Partial Public Class RadioInterface
             RadioCodecEnabled = True
             Select Case Me.Port.RadioType
             ' New type radio's using Cat Manager
-                Case 311, 325, 335, 336, 346, 351,
+                Case kIC705, kIC9100, kIC7300, kIC7300MK2, kIC7410, kIC905,
                      392, 393, 394, 399, 400, 410, 460
 
                     If Not IsNothing(CmdManager) Then
                         CmdManager.Add(6, sDvkCodecOn(RadioNr), "")
                     End If
 
-                Case 552
+                Case kFlex6000
 
                     ' Type 552 sends the DAX query before switching the codec on. When disabling,
                     ' IsDaxOn then decides whether the codec-off command is sent.
                     Me.Output(sGetDax(RadioNr))
                     Me.Output(sDvkCodecOn(RadioNr))
 
-                Case 201, 203, 206, 244, 250, 283
+                Case kFTDX10, kFTX1, kFT710, kFT991a, kFTDX101D, kFTDX3000
 
                     Me.Output(sDvkCodecOn(RadioNr))
 
                 ' Type 183 queries the mic selection first. A MicSelection of 0 to 4 is later
                 ' restored with "MI<n>;" instead of the codec-off command.
-                Case 183
+                Case kK4
                     'Audio routing using Menu setting
                     Me.Output(sGetMicSelection(RadioNr))
                     Me.Output(sDvkCodecOn(RadioNr))
@@ -384,24 +384,24 @@ Partial Public Class RadioInterface
 
             Select Case Me.Port.RadioType
 
-                Case 311, 325, 335, 336, 346, 351,
+                Case kIC705, kIC9100, kIC7300, kIC7300MK2, kIC7410, kIC905,
                      392, 393, 394, 399, 400, 410, 460
 
                     If Not IsNothing(CmdManager) Then
                         CmdManager.Add(6, sDvkCodecOff(RadioNr), "")
                     End If
 
-                Case 552
+                Case kFlex6000
 
                     If IsDaxOn = False Then
                         Output(sDvkCodecOff(RadioNr))
                     End If
 
-                Case 201, 203, 206, 244, 250, 283
+                Case kFTDX10, kFTX1, kFT710, kFT991a, kFTDX101D, kFTDX3000
 
                     Output(sDvkCodecOff(RadioNr))
 
-                Case 183
+                Case kK4
 
                     ' Only selections 0 to 4 are restored. Any other value, including a negative
                     ' one, falls back to the plain codec-off command.
@@ -432,7 +432,7 @@ Partial Public Class RadioInterface
 
             Select Case Me.Port.RadioType
 
-                Case 311, 325, 335, 336, 346, 351,
+                Case kIC705, kIC9100, kIC7300, kIC7300MK2, kIC7410, kIC905,
                      392, 393, 394, 399, 400, 410, 460
 
                     'New type radio's using Cat Manager
@@ -440,16 +440,16 @@ Partial Public Class RadioInterface
                         CmdManager.Add(6, sDataCodecOn(RadioNr), "")
                     End If
 
-                Case 552
+                Case kFlex6000
 
                     Me.Output(sGetDax(RadioNr))
                     Me.Output(sDataCodecOn(RadioNr))
 
-                Case 201, 203, 206, 244, 250, 283
+                Case kFTDX10, kFTX1, kFT710, kFT991a, kFTDX101D, kFTDX3000
 
                     Me.Output(sDataCodecOn(RadioNr))
 
-                Case 183
+                Case kK4
 
                     Me.Output(sGetMicSelection(RadioNr))
                     Me.Output(sDataCodecOn(RadioNr))
@@ -476,7 +476,7 @@ Partial Public Class RadioInterface
 
             Select Case Me.Port.RadioType
 
-                Case 311, 325, 335, 336, 346, 351,
+                Case kIC705, kIC9100, kIC7300, kIC7300MK2, kIC7410, kIC905,
                      392, 393, 394, 399, 400, 410, 460
 
                     'New type radio's using Cat Manager
@@ -484,16 +484,16 @@ Partial Public Class RadioInterface
                         CmdManager.Add(6, sDataCodecOff(RadioNr), "")
                     End If
 
-                Case 552
+                Case kFlex6000
                     If IsDaxOn = False Then
                         Output(sDataCodecOff(RadioNr))
                     End If
 
-                Case 201, 203, 206, 244, 250, 283
+                Case kFTDX10, kFTX1, kFT710, kFT991a, kFTDX101D, kFTDX3000
 
                     Output(sDataCodecOff(RadioNr))
 
-                Case 183
+                Case kK4
 
                     If MicSelection > -1 AndAlso MicSelection < 5 Then
                         Me.Output("MI" & CStr(MicSelection) & ";")
@@ -519,20 +519,20 @@ Partial Public Class RadioInterface
 
             Select Case Me.Port.RadioType
 
-                Case 500
+                Case kOrion
                     Output("?TM" & vbCr & "*TM0" & vbCr)
 
-                Case 181, 182, 183
+                Case kK3, kKX3, kK4
                     ' The gain query goes out before the zero setting, so any reply reflects the
                     ' level before muting.
                     Output("MG;")
                     Output("MG000;")
 
-                Case 550, 551, 552
+                Case kFlexRX2, kFlex, kFlex6000
                     Output("ZZMG;")
                     Output("ZZMG000;")
 
-                Case 201, 203, 206, 250
+                Case kFTDX10, kFTX1, kFT710, kFTDX101D
                     ' These types do not query the gain first, and they also switch VOX off.
                     ' ResetMic turns VOX back on only for 201, 206 and 250, and only when Vox is
                     ' True.
@@ -561,23 +561,23 @@ Partial Public Class RadioInterface
 
                 Select Case Me.Port.RadioType
 
-                    Case 500
+                    Case kOrion
                         ' Type 500 takes the level unpadded, ends it with CR and sends it twice.
                         Output("*TM" & MicLevel & Chr(13))
                         Output("*TM" & MicLevel & Chr(13))
 
-                    Case 181, 182, 183
+                    Case kK3, kKX3, kK4
                         ' The level is padded to three digits, e.g. 5 becomes "005" and 45 becomes
                         ' "045". Values above 999 keep only their last three digits.
                         Output("MG" + Microsoft.VisualBasic.Right$("00" & CStr(MicLevel), 3) & ";")
 
-                    Case 550, 551, 552
+                    Case kFlexRX2, kFlex, kFlex6000
                         Output("ZZMG" & Microsoft.VisualBasic.Right$("00" & CStr(MicLevel), 3) & ";")
 
-                    Case 203
+                    Case kFTX1
                         Output("MG" & Microsoft.VisualBasic.Right$("00" & CStr(MicLevel), 3) & ";")
 
-                    Case 201, 206, 250
+                    Case kFTDX10, kFT710, kFTDX101D
                         Output("MG" & Microsoft.VisualBasic.Right$("00" & CStr(MicLevel), 3) & ";")
                         If Vox = True Then Output("VX1" & ";")
 

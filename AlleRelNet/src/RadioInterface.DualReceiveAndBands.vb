@@ -18,7 +18,7 @@ Partial Public Class RadioInterface
 
         Select Case Port.RadioType
 
-            Case 255, 256
+            Case kFT1000, kFT1000MP
 
                 If IsDualReceive Then
                     IsDualReceive = False
@@ -30,7 +30,7 @@ Partial Public Class RadioInterface
                     Output({0, 0, 0, 1, &H83})
                 End If
 
-            Case 250, 272, 285, 290
+            Case kFTDX101D, kFT2000, kFTDX5000, kFTDX9000
 
                 If IsDualReceive Then
                     ' When dual receive is already on, VFO A's receiver is chosen if radio 1 is
@@ -44,7 +44,7 @@ Partial Public Class RadioInterface
                     Output(sDualRxOn(RadioNr))
                 End If
 
-            Case 399, 400
+            Case kIC7610, kIC7760
 
                 If IsDualReceive Then
                     If IsDiversity Then
@@ -71,7 +71,7 @@ Partial Public Class RadioInterface
                     End If
                 End If
 
-            Case 360, 370, 373, 374, 390, 394, 395, 397, 410
+            Case kIC756, kIC756Pro, kIC756Pro2, kIC756Pro3, kIC775, kIC7600, kIC781, kIC7800, kIC7850_51
 
                 If IsDualReceive Then
                     IsDualReceive = False
@@ -85,14 +85,14 @@ Partial Public Class RadioInterface
                     End If
                 End If
 
-            Case 325, 331, 391
+            Case kIC9100, kIC821, kIC910
 
                 ' These types only select the main receiver, and IsDualReceive stays as it is.
                 If Not IsNothing(CmdManager) Then
                     CmdManager.Add(3, sSelectMain(RadioNr), "")
                 End If
 
-            Case 181, 182, 183, 550, 551, 552
+            Case kK3, kKX3, kK4, kFlexRX2, kFlex, kFlex6000
 
                 ' Leaving diversity goes to dual receive, not single. The cycle is diversity,
                 ' dual, single, dual.
@@ -114,7 +114,7 @@ Partial Public Class RadioInterface
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
 
-            Case 500
+            Case kOrion
 
                 If IsDiversity Then
                     Output(sDiversityOff(RadioNr))
@@ -180,7 +180,7 @@ Partial Public Class RadioInterface
         F1M = Chr(16 * CShort(Mid$(Format(E, "00"), 1, 1)) + CShort(Mid$(Format(E, "00"), 2, 1)))
 
         Select Case Port.RadioType
-            Case 320
+            Case kIC735
 
                 ' Pairs go lowest first. This type takes four bytes and drops the top pair, so
                 ' 14025.5 gives &H00 &H55 &H02 &H14.
@@ -234,17 +234,17 @@ Partial Public Class RadioInterface
         F10 = CByte(16 * CShort(Mid(Format(F, "00"), 1, 1)) + CShort(Mid(Format(F, "00"), 2, 1)))
 
         Select Case Port.RadioType
-            Case 320
+            Case kIC735
 
                 ' 254,254 open a CI-V frame, CIVCode addresses the radio, 224 is the controller
                 ' and 253 ends it. Frequency bytes run lowest pair first.
                 Result = New Byte() {254, 254, CIVCode, 224, Cmd, F10, F1M, F10M, F100M, 253}
 
-            Case 311, 335, 336, 394, 397, 399, 400, 410, 460
+            Case kIC705, kIC7300, kIC7300MK2, kIC7600, kIC7800, kIC7610, kIC7760, kIC7850_51, kIC9700
                 ' Only these types carry SubCmd between Cmd and the frequency bytes.
                 Result = New Byte() {254, 254, CIVCode, 224, Cmd, SubCmd, F10, F1M, F10M, F100M, F10G, 253}
 
-            Case 351
+            Case kIC905
 
                 ' This type sends the top pair only from AFreq*1000 = 6000000000 upwards, that is
                 ' AFreq 6000000 and above.
@@ -292,10 +292,10 @@ Partial Public Class RadioInterface
         F10M = CByte(16 * CShort(Mid(Format(D, "00"), 1, 1)) + CShort(Mid(Format(D, "00"), 2, 1)))
         F1M = CByte(16 * CShort(Mid(Format(E, "00"), 1, 1)) + CShort(Mid(Format(E, "00"), 2, 1)))
         Select Case Port.RadioType
-            Case 320
+            Case kIC735
                 Result = New Byte() {254, 254, CIVCode, 224, Cmd, F1M, F10M, F100M, F10G, 253}
             ' Only these types carry SubCmd between Cmd and the frequency bytes.
-            Case 311, 335, 336, 394, 397, 399, 400, 410, 460
+            Case kIC705, kIC7300, kIC7300MK2, kIC7600, kIC7800, kIC7610, kIC7760, kIC7850_51, kIC9700
                 Result = New Byte() {254, 254, CIVCode, 224, Cmd, SubCmd, F1M, F10M, F100M, F10G, F1G, 253}
             Case Else
                 Result = New Byte() {254, 254, CIVCode, 224, Cmd, F1M, F10M, F100M, F10G, F1G, 253}
@@ -432,7 +432,7 @@ Partial Public Class RadioInterface
                 End If
             Case RadioCodes.kNormalRadio
                 ' Type 552 radios name their receivers slices.
-                If Port.RadioType = 552 Then RadioStr = "Slice "
+                If Port.RadioType = kFlex6000 Then RadioStr = "Slice "
                 If RadioNr = 1 Then
                     D = Me.name & " " & RadioStr & "1"
                 Else
@@ -440,11 +440,11 @@ Partial Public Class RadioInterface
                 End If
             Case RadioCodes.kRelayRadio
                 RadioStr = " VFO A"
-                If Port.RadioType = 552 Then RadioStr = " Slice 1"
+                If Port.RadioType = kFlex6000 Then RadioStr = " Slice 1"
                 D = Me.name & RadioStr
             Case RadioCodes.kVFORadio
                 RadioStr = " VFO B"
-                If Port.RadioType = 552 Then RadioStr = " Slice 2"
+                If Port.RadioType = kFlex6000 Then RadioStr = " Slice 2"
                 D = Me.name & RadioStr
         End Select
 

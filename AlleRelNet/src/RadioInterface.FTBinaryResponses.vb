@@ -540,7 +540,7 @@ Partial Public Class RadioInterface
             If Not Port.CYRETECCommPort.PortOpen Then Exit Sub 'Just leave
 
             Select Case Port.RadioType
-                Case 500
+                Case kOrion
                     If Port.CYRETECCommPort.Handshaking Then
                         If Not Port.CYRETECCommPort.CTSHolding Then
                             ShowStatus("Hardware flow control, COM port CTS is False", True, False, 1, False)
@@ -572,7 +572,7 @@ Partial Public Class RadioInterface
             End If
 
             Select Case Port.RadioType
-                Case 510
+                Case kEagle
                     If Left(aRadioCmd, 1) = "*" Then
                         ' The delay is set after the wait above and after LastOutput is stamped,
                         ' so it sets the gap before the next command, not this one.
@@ -593,7 +593,7 @@ Partial Public Class RadioInterface
                     IcomLastCmdSentTime = TimeGetTime()
                 Else
                     Select Case Port.RadioType
-                        Case 255
+                        Case kFT1000
                             ParseFT1000Output(aRadioCmd)
 
                         Case Else
@@ -611,10 +611,10 @@ Partial Public Class RadioInterface
             Else
 
                 Select Case Port.RadioType
-                    Case 203
+                    Case kFTX1
                         FTX1Output(aRadioCmd)
 
-                    Case 290
+                    Case kFTDX9000
                         FTDX9000Output(aRadioCmd)
 
                     Case Else
@@ -701,7 +701,7 @@ Partial Public Class RadioInterface
 
         Select Case Port.RadioType
             ' Types 255 and 272 count as no-poll radios for the CW sending check.
-            Case 255, 272
+            Case kFT1000, kFT2000
                 IsNoPollRadio = True
             Case Else
                 IsNoPollRadio = False
@@ -766,7 +766,7 @@ Partial Public Class RadioInterface
             End If
 
             Select Case Port.RadioType
-                Case 300 To 499
+                Case kMinIcom To kMaxIcom
 
                     ' With interface type 3 an Icom radio is never polled here.
                     If RadioInterfaceType = RadioCodes.kVFORadio Then
@@ -778,31 +778,31 @@ Partial Public Class RadioInterface
                         IcomGetInformation()
                     End If
 
-                Case 215, 230, 235, 237, 242
+                Case kFT840, kFT890, kFT900, kFT920, kFT990
 
                     FT840_990GetInformation(False, False)
 
-                Case 245
+                Case kFT990_1p2
 
                     FT840_990GetInformation(False, True)
 
-                Case 206
+                Case kFT710
                     ParseB4Output(sGetInfo(RadioNr), ";")
 
-                Case 290
+                Case kFTDX9000
 
                     ParseGetInformation()
 
-                Case 101
+                Case kKenwoodSlow
                     ParseB4Output(sGetInfo(RadioNr), ";")
 
-                Case 55
+                Case kHamlib
                     ParseB4Output(sGetInfo(RadioNr), vbLf)
 
-                Case 540, 90, 510, 520, 525, 500
+                Case kArgonaut, kDx77, kEagle, kJupiter, kOmniVII, kOrion
                     TentecGetInformation()
 
-                Case 203
+                Case kFTX1
                     ParseB4Output(sGetInfo(RadioNr), ";")
 
                 Case Else

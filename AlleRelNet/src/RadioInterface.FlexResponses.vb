@@ -68,7 +68,7 @@ Partial Public Class RadioInterface
 
             Select Case Mid(thestring, 1, 4)
                 Case "ZZIF"
-                    If Port.RadioType <> 552 Then
+                    If Port.RadioType <> kFlex6000 Then
                         IsRadioTimeout(RadioNr, False, False)
                         ' The six-character RIT field divided by 1000, so "+00150" gives 0.15.
                         RITFrequency = Val(Mid(thestring, 20, 6)) / 1000
@@ -153,7 +153,7 @@ Partial Public Class RadioInterface
                         End If
                     End If
 
-                    If Port.RadioType <> 552 Then
+                    If Port.RadioType <> kFlex6000 Then
                         ' Eleven digits divided by 1000, so "00014025000" gives 14025. The
                         ' transverter and digital offsets are added before the value is checked.
                         ' VFOAFrequency changes only when IsConfirmedVFOAFrequency accepts it.
@@ -187,7 +187,7 @@ Partial Public Class RadioInterface
                         End Select
                         ' On radio type 551 without SO2R, the other radio follows this radio's
                         ' mode.
-                        If Port.RadioType = 551 Then
+                        If Port.RadioType = kFlex Then
                             If AlleRelCommon.IsSO2R = False Then
                                 OtherRadio.Mode = Mode
                             End If
@@ -266,7 +266,7 @@ Partial Public Class RadioInterface
                 Case "ZZAG"
                     AFGain = CShort(Val(Mid(thestring, 5, 3)))
                 Case "ZZDE"
-                    If Port.RadioType = 552 Then
+                    If Port.RadioType = kFlex6000 Then
                         IsDiversity = Mid(thestring, 5, 1) = "1"
                     Else
                         ' On radios other than 552, diversity is not read from ZZDE. It is derived
@@ -276,25 +276,25 @@ Partial Public Class RadioInterface
                     End If
 
                 Case "ZZSY"
-                    If Port.RadioType <> 552 Then
+                    If Port.RadioType <> kFlex6000 Then
                         LastZZSYFlag = Mid(thestring, 5, 1) = "1"
                     End If
 
                 Case "ZZSW"
                     LastZZSWFlag = Mid(thestring, 5, 1) = "1"
                 Case "ZZRS"
-                    If Port.RadioType <> 552 Then
+                    If Port.RadioType <> kFlex6000 Then
                         LastDualReceiveFlag = Mid(thestring, 5, 1) = "1"
                         IsDualReceive = LastDualReceiveFlag
                     End If
 
                 Case "ZZMB"
-                    If Port.RadioType = 552 Then
+                    If Port.RadioType = kFlex6000 Then
                         ' On radio type 552 the flag is inverted: a "0" means dual receive is on.
                         IsDualReceive = Mid(thestring, 5, 1) = "0"
                     End If
                 Case "ZZMU"
-                    If Port.RadioType <> 552 Then
+                    If Port.RadioType <> kFlex6000 Then
                         LastDualReceiveFlag = Mid(thestring, 5, 1) = "1"
                         IsDualReceive = LastDualReceiveFlag
                     End If

@@ -161,8 +161,8 @@ FixUpRadioTypes:
                 ' Applied again because Port may have just been replaced by the left radio's port.
                 Port.SetPortSettings()
                 If RadioInterfaceType <> RadioCodes.kVFORadio Then
-                    If Port.RadioType = 242 OrElse Port.RadioType = 245 OrElse Port.RadioType = 200 OrElse Port.RadioType = 205 _
-                         OrElse Port.RadioType = 204 Then
+                    If Port.RadioType = kFT990 OrElse Port.RadioType = kFT990_1p2 OrElse Port.RadioType = kFT100 OrElse Port.RadioType = kFT757gxii _
+                         OrElse Port.RadioType = kFT80c Then
                         IsVFOA = True
                     End If
                 End If
@@ -175,7 +175,7 @@ FixUpRadioTypes:
             ' 392 and 399 sit above 300 To 499. Moving a range up would give those radios the
             ' generic timing.
             Select Case Port.RadioType
-                Case 181, 182
+                Case kK3, kKX3
                     ' Poll intervals scale with PollingRateOffset, so an offset of 2 turns 400
                     ' into 800. For non-Icom types OutputMinDelay is a fixed value. Only in the
                     ' Icom cases further down is OutputMinDelay scaled by the offset as well.
@@ -184,91 +184,91 @@ FixUpRadioTypes:
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 40
                     Port.CYRETECCommPort.InputMode = 1
-                Case 183
+                Case kK4
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 30
                     Port.CYRETECCommPort.InputMode = 1
-                Case 101
+                Case kKenwoodSlow
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 500 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 100
                     Port.CYRETECCommPort.InputMode = 0
-                Case 120
+                Case kTS590
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 500 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 20
                     Port.CYRETECCommPort.InputMode = 0
-                Case 145, 125
+                Case kTS990, kTS890
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 400 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 20
                     Port.CYRETECCommPort.InputMode = 0
-                Case 100 To 199
+                Case kMinKenwood To kMaxKenwood
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 500 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 75
                     Port.CYRETECCommPort.InputMode = 0
-                Case 204
+                Case kFT80c
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 2000 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 345
                     OutputMinDelay = 300
                     Port.CYRETECCommPort.InputMode = 1
-                Case 200
+                Case kFT100
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 400 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 40
                     OutputMinDelay = 150
                     Port.CYRETECCommPort.InputMode = 1
-                Case 220
+                Case kFT847
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 400 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 5
                     OutputMinDelay = 150
                     Port.CYRETECCommPort.InputMode = 1
-                Case 210
+                Case kFT817
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 500 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 7
                     OutputMinDelay = 200
                     Port.CYRETECCommPort.InputMode = 1
-                Case 225, 233
+                Case kFT857, kFT897
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 400 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 7
                     OutputMinDelay = 150
                     Port.CYRETECCommPort.InputMode = 1
-                Case 215, 235, 230
+                Case kFT840, kFT900, kFT890
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 23
                     OutputMinDelay = 150
                     Port.CYRETECCommPort.InputMode = 1
-                Case 242
+                Case kFT990
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 37
                     OutputMinDelay = 150
                     Port.CYRETECCommPort.InputMode = 1
-                Case 245
+                Case kFT990_1p2
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 4000 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1492
                     OutputMinDelay = 150
                     Port.CYRETECCommPort.InputMode = 1
-                Case 237
+                Case kFT920
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 36
                     OutputMinDelay = 150
                     Port.CYRETECCommPort.InputMode = 1
-                Case 205
+                Case kFT757gxii
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 500 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 75
@@ -280,49 +280,49 @@ FixUpRadioTypes:
                     Port.CYRETECCommPort.RThreshold = 37
                     Port.CYRETECCommPort.InputMode = 1
                     OutputMinDelay = 80
-                Case 201
+                Case kFTDX10
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 250 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 0
                     OutputMinDelay = 40
-                Case 203
+                Case kFTX1
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 0
                     OutputMinDelay = 15
-                Case 206
+                Case kFT710
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 400 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 0
                     OutputMinDelay = 25
-                Case 250
+                Case kFTDX101D
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 250 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 0
                     OutputMinDelay = 35
-                Case 272, 285
+                Case kFT2000, kFTDX5000
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 250 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 0
                     OutputMinDelay = 10
-                Case 290, 283, 270, 240, 243, 244, 231
+                Case kFTDX9000, kFTDX3000, kFTDX1200, kFT950, kFT991, kFT991a, kFT891
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 0
                     OutputMinDelay = 150
-                Case 202
+                Case kFT450
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 400 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 0
                     OutputMinDelay = 200
-                Case 410
+                Case kIC7850_51
                     ' The baud rate is the text of Settings up to the first comma. For 9600,N,8,1,
                     ' Left gives "9600," and Val stops at the comma, giving 9600. If there is no
                     ' comma, InStr returns 0, Left returns "", Val gives 0, and the slow
@@ -338,7 +338,7 @@ FixUpRadioTypes:
                     Port.CYRETECCommPort.InputLen = 1
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 1
-                Case 335, 336, 394, 460, 311, 351
+                Case kIC7300, kIC7300MK2, kIC7600, kIC9700, kIC705, kIC905
                     If Val(Left(Port.CYRETECCommPort.Settings, InStr(1, Port.CYRETECCommPort.Settings, ",", vbTextCompare))) < 9600 Then
                         IcomNormalTimer = 250 * Port.PollingRateOffset
                         OutputMinDelay = 125 * Port.PollingRateOffset
@@ -350,7 +350,7 @@ FixUpRadioTypes:
                     Port.CYRETECCommPort.InputLen = 1
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 1
-                Case 399, 400
+                Case kIC7610, kIC7760
                     ' These two types have three tiers: below 9600, exactly 115200, and every
                     ' other rate. Any rate other than exactly 115200, even a faster one, gets the
                     ' 90/30 timing.
@@ -368,7 +368,7 @@ FixUpRadioTypes:
                     Port.CYRETECCommPort.InputLen = 1
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 1
-                Case 392
+                Case kIC7100
                     If Val(Left(Port.CYRETECCommPort.Settings, InStr(1, Port.CYRETECCommPort.Settings, ",", vbTextCompare))) < 9600 Then
                         IcomNormalTimer = 250 * Port.PollingRateOffset
                         OutputMinDelay = 120 * Port.PollingRateOffset
@@ -382,7 +382,7 @@ FixUpRadioTypes:
                     Port.CYRETECCommPort.InputMode = 1
                 ' The generic Icom range polls at 250 times the offset at any baud rate. Only
                 ' OutputMinDelay depends on the rate.
-                Case 300 To 499
+                Case kMinIcom To kMaxIcom
                     If Val(Left(Port.CYRETECCommPort.Settings, InStr(1, Port.CYRETECCommPort.Settings, ",", vbTextCompare))) < 9600 Then
                         IcomNormalTimer = 250 * Port.PollingRateOffset
                         OutputMinDelay = 120 * Port.PollingRateOffset
@@ -394,49 +394,49 @@ FixUpRadioTypes:
                     Port.CYRETECCommPort.InputLen = 1
                     Port.CYRETECCommPort.RThreshold = 1
                     Port.CYRETECCommPort.InputMode = 1
-                Case 500
+                Case kOrion
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 80 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 80
                     Port.CYRETECCommPort.InputMode = 0
-                Case 540
+                Case kArgonaut
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 250 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 80
                     Port.CYRETECCommPort.InputMode = 1
-                Case 510
+                Case kEagle
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 200
                     Port.CYRETECCommPort.InputMode = 0
-                Case 520, 525
+                Case kJupiter, kOmniVII
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 150 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 50
                     Port.CYRETECCommPort.InputMode = 1
-                Case 90
+                Case kDx77
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 150
                     Port.CYRETECCommPort.InputMode = 0
-                Case 550, 551, 552
+                Case kFlexRX2, kFlex, kFlex6000
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 5
                     Port.CYRETECCommPort.InputMode = 0
-                Case 50
+                Case kRs2000
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
                     OutputMinDelay = 150
                     Port.CYRETECCommPort.InputMode = 0
-                Case 55
+                Case kHamlib
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 50 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 1
@@ -459,7 +459,7 @@ FixUpRadioTypes:
             ' get split off only when they are not polling radios.
             If IsIcom() Then
                 Select Case Port.RadioType
-                    Case 311, 335, 336, 351, 460
+                    Case kIC705, kIC7300, kIC7300MK2, kIC905, kIC9700
                         CmdManager.Add(5, sSplitOff(RadioNr), "")
                         CmdManager.Add(3, sVFOARx(RadioNr), "")
                     Case Else
@@ -476,12 +476,12 @@ FixUpRadioTypes:
                 ' and only calls RxFT8X7Comm.
                 If IsRadioCode(sInitRadio(RadioNr)) Then
                     Select Case Port.RadioType
-                        Case 101
+                        Case kKenwoodSlow
                             ParseB4Output(sInitRadio(RadioNr), ";")
-                        Case 215, 230, 235, 242, 245
+                        Case kFT840, kFT890, kFT900, kFT990, kFT990_1p2
                             Output(sInitRadio(RadioNr))
                             RxFT8X7Comm(True)
-                        Case 237
+                        Case kFT920
                             RxFT8X7Comm(True)
                         Case Else
                             Output(sInitRadio(RadioNr))

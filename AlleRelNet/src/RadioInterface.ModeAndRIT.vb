@@ -210,15 +210,15 @@ Partial Public Class RadioInterface
                 ' plain mode command. Reordering these cases changes what those types send.
                 Case "CW"
                     Select Case Port.RadioType
-                        Case 320, 499
+                        Case kIC735, kOmniVI
                             mycmd = RadioCodes.sCWMode(RadioNr)
-                        Case 500
+                        Case kOrion
                             If IsBandwidthNarrow Then
                                 mycmd = RadioCodes.sCWMode(RadioNr) & vbCr & RadioCodes.sCWNarrow(RadioNr)
                             Else
                                 mycmd = RadioCodes.sCWMode(RadioNr) & vbCr & RadioCodes.sCWWide(RadioNr)
                             End If
-                        Case 300 To 499
+                        Case kMinIcom To kMaxIcom
                             If IsBandwidthNarrow Then
                                 mycmd = RadioCodes.sCWNarrow(RadioNr)
                             Else
@@ -231,15 +231,15 @@ Partial Public Class RadioInterface
                 ' in Mode.
                 Case "CW-R"
                     Select Case Port.RadioType
-                        Case 320, 499
+                        Case kIC735, kOmniVI
                             mycmd = RadioCodes.sCWMode(RadioNr)
-                        Case 500
+                        Case kOrion
                             If IsBandwidthNarrow Then
                                 mycmd = RadioCodes.sCWMode(RadioNr) & vbCr & RadioCodes.sCWNarrow(RadioNr)
                             Else
                                 mycmd = RadioCodes.sCWMode(RadioNr) & vbCr & RadioCodes.sCWWide(RadioNr)
                             End If
-                        Case 300 To 499
+                        Case kMinIcom To kMaxIcom
                             If IsBandwidthNarrow Then
                                 mycmd = RadioCodes.sCWNarrow(RadioNr)
                             Else
@@ -250,15 +250,15 @@ Partial Public Class RadioInterface
                     End Select
                 Case "USB"
                     Select Case Port.RadioType
-                        Case 320, 499
+                        Case kIC735, kOmniVI
                             mycmd = RadioCodes.sUSBMode(RadioNr)
-                        Case 500
+                        Case kOrion
                             If IsBandwidthNarrow Then
                                 mycmd = RadioCodes.sUSBMode(RadioNr) & vbCr & RadioCodes.sSSBNarrow(RadioNr)
                             Else
                                 mycmd = RadioCodes.sUSBMode(RadioNr) & vbCr & RadioCodes.sSSBWide(RadioNr)
                             End If
-                        Case 300 To 499
+                        Case kMinIcom To kMaxIcom
                             If IsBandwidthNarrow Then
                                 mycmd = RadioCodes.sSSBNarrow(RadioNr)
                             Else
@@ -269,15 +269,15 @@ Partial Public Class RadioInterface
                     End Select
                 Case "LSB"
                     Select Case Port.RadioType
-                        Case 320, 499
+                        Case kIC735, kOmniVI
                             mycmd = RadioCodes.sLSBMode(RadioNr)
-                        Case 500
+                        Case kOrion
                             If IsBandwidthNarrow Then
                                 mycmd = RadioCodes.sLSBMode(RadioNr) & vbCr & RadioCodes.sLSBNarrow(RadioNr)
                             Else
                                 mycmd = RadioCodes.sLSBMode(RadioNr) & vbCr & RadioCodes.sLSBWide(RadioNr)
                             End If
-                        Case 300 To 499
+                        Case kMinIcom To kMaxIcom
                             If IsBandwidthNarrow Then
                                 mycmd = RadioCodes.sLSBNarrow(RadioNr)
                             Else
@@ -309,14 +309,14 @@ Partial Public Class RadioInterface
             ' For an Elecraft K3 / K3s the compmand format is identical to the format for USB or LSB
             ' So when we send a MM command we retrurn a SM command.
 
-            If Port.RadioType = 500 AndAlso RadioInterfaceType = RadioCodes.kVFORadio Then
+            If Port.RadioType = kOrion AndAlso RadioInterfaceType = RadioCodes.kVFORadio Then
                 mycmd = Replace(mycmd, "MM", "SM")
             End If
 
 
             ' If the port is a LPT port, then we want an array instead of string
             Select Case Port.RadioType
-                Case 200 To 299
+                Case kMinYaesu To kMaxYaesu
 
                     If RadioInterfaceType = RadioCodes.kVFORadio AndAlso TypeName(mycmd) <> "String" Then
 
@@ -339,7 +339,7 @@ Partial Public Class RadioInterface
                     ' If the port is a Yaesu, then we want to send the mode to the command manager
                     ' unless there isn't one.  This is used by something like the K3 that outputs
                     ' multiple commands for the mode change.
-                Case 300 To 499
+                Case kMinIcom To kMaxIcom
                     ' Without a command manager these radio types leave through Exit Try. Mode is
                     ' not updated and ModeChange is not raised.
                     If IsNothing(CmdManager) Then
@@ -357,7 +357,7 @@ Partial Public Class RadioInterface
                     End If
 
 
-                Case 55
+                Case kHamlib
                     ' This radio type needs each command ended with a line feed.
                     Output(mycmd & vbLf)
                 Case Else   ' Send everything else out unchanged.
@@ -433,7 +433,7 @@ Partial Public Class RadioInterface
             GetInformation()
             ' Only for type 500 is IsXITOn flipped here, after GetInformation has run. For other
             ' types the flag is left unchanged by this method.
-            If Port.RadioType = 500 Then
+            If Port.RadioType = kOrion Then
                 IsXITOn = Not IsXITOn
 
             End If

@@ -56,8 +56,8 @@ Partial Public Class RadioInterface
             Case 7
                 ' These radio types jump from step 7 to step 10, skipping the dual-watch and
                 ' VFO-selected queries.
-                If Port.RadioType = 335 OrElse Port.RadioType = 336 OrElse
-                    Port.RadioType = 460 OrElse Port.RadioType = 311 OrElse Port.RadioType = 351 Then
+                If Port.RadioType = kIC7300 OrElse Port.RadioType = kIC7300MK2 OrElse
+                    Port.RadioType = kIC9700 OrElse Port.RadioType = kIC705 OrElse Port.RadioType = kIC905 Then
                     sIcomCtrPR += 3
                 Else
                     sIcomCtrPR += 1
@@ -66,7 +66,7 @@ Partial Public Class RadioInterface
             Case 8
                 sIcomCtrPR += 1
                 CmdManager.AddNoDupe(43, RadioCodes.sGetDualWatch(RadioNr)) ' Slot 5.
-                If Port.RadioType = 399 OrElse Port.RadioType = 400 Then
+                If Port.RadioType = kIC7610 OrElse Port.RadioType = kIC7760 Then
                     ' The diversity query is added only for types 399 and 400.
                     CmdManager.AddNoDupe(46, RadioCodes.sGetDiversity(RadioNr)) ' Extra check for IC-7610 diversity mode.
                 End If
@@ -78,7 +78,7 @@ Partial Public Class RadioInterface
                 CmdManager.AddNoDupe(38, RadioCodes.sGetRitStatus(RadioNr)) ' Slot 4.
                 ' The RIT offset is re-read only when diversity, dual receive and RIT are all on.
                 If IsDiversity AndAlso IsDualReceive AndAlso IsRITOn AndAlso
-                    (Port.RadioType = 399 OrElse Port.RadioType = 400) Then
+                    (Port.RadioType = kIC7610 OrElse Port.RadioType = kIC7760) Then
                     CmdManager.AddNoDupe(35, RadioCodes.sGetRit(RadioNr))   'slot 8. Extra check for IC-7610 diversity mode.
                 End If
             Case 11
@@ -319,7 +319,7 @@ Partial Public Class RadioInterface
                     Select Case Port.RadioType
                         ' Type 500 sends no transmit command and leaves isRX alone, so keying
                         ' falls to the port step below.
-                        Case 500
+                        Case kOrion
                         Case Else
                             If IsYaesuMX() Then
                                 If aBoolean Then
@@ -345,7 +345,7 @@ Partial Public Class RadioInterface
                 If RMode = "USB" OrElse RMode = "LSB" OrElse RMode = "AM" OrElse RMode = "FM" Then
                     If Port.IsPTTviaRadioSsb = True Then
                         Select Case Port.RadioType
-                            Case 118, 120, 125, 145, 190
+                            Case kTS480, kTS590, kTS890, kTS990, kExpertSDR
                                 If IsRadioCodec Then
                                     If aBoolean Then
                                         senttoradioEvent.Reset()
@@ -387,7 +387,7 @@ Partial Public Class RadioInterface
                     Else
                         If Port.IsPTTviaRadioDigital Then
                             Select Case Port.RadioType
-                                Case 120, 125, 145
+                                Case kTS590, kTS890, kTS990
                                     If IsRadioCodec Then
                                         If aBoolean Then
                                             senttoradioEvent.Reset()
@@ -407,7 +407,7 @@ Partial Public Class RadioInterface
                     If isRX = aBoolean Then
                         If Port.IsPTTviaRadioDigital = True Then
                             Select Case Port.RadioType
-                                Case 500
+                                Case kOrion
                                 Case Else
                                     If aBoolean Then
                                         Output(RadioCodes.sXMITOn(RadioNr))

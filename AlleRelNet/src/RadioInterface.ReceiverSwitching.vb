@@ -14,13 +14,13 @@ Partial Public Class RadioInterface
         End If
         ' Types 395, 396, 398 and any type not listed send nothing and change no state.
         Select Case Port.RadioType
-            Case 395
+            Case kIC781
                 'Nothing here.
-            Case 396
+            Case kIC7000
                 'Nothing here.
-            Case 398
+            Case kIC1275
                 'Nothing here.
-            Case 272, 285, 290
+            Case kFT2000, kFTDX5000, kFTDX9000
                 ' Polls are held off for 550 TimeGetTime units on both interfaces sharing this rig
                 ' while it switches. It is set before the command goes out so the hold covers the
                 ' whole change.
@@ -37,7 +37,7 @@ Partial Public Class RadioInterface
                 If IsRadioCode(sSelectSub(RadioNr)) Then
                     Output(sSelectSub(RadioNr))
                 End If
-            Case 203, 250 ' ICOM Class III
+            Case kFTX1, kFTDX101D ' ICOM Class III
                 ' Same as Class I,
                 ' Sub receiver on right
                 If IsDiversity Then
@@ -56,7 +56,7 @@ Partial Public Class RadioInterface
                 If IsRadioCode(sSelectSub(RadioNr)) Then
                     Output(sSelectSub(RadioNr))
                 End If
-            Case 360, 370, 373, 374, 394, 397, 399, 400, 410 ' ElecraftKX3
+            Case kIC756, kIC756Pro, kIC756Pro2, kIC756Pro3, kIC7600, kIC7800, kIC7610, kIC7760, kIC7850_51 ' ElecraftKX3
                 ' These rigs take commands through CmdManager's queue. Without one, nothing is
                 ' sent and no flag changes.
                 If IsNothing(CmdManager) = True Then Exit Sub
@@ -76,7 +76,7 @@ Partial Public Class RadioInterface
                 If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
-            Case 145, 181, 182, 183, 550, 551, 552 ' ICOM CI-V
+            Case kTS990, kK3, kKX3, kK4, kFlexRX2, kFlex, kFlex6000 ' ICOM CI-V
                 ' Data is on left, so the goal is to
                 ' set receive to both VFO A and B
                 ' and move the sub receiver to VFO B
@@ -90,7 +90,7 @@ Partial Public Class RadioInterface
                 ' effect.
                 CW.sSleep(300L)
                 IsDualReceive = True   ' Now in dual receive mode
-            Case 500 ' Thetis
+            Case kOrion ' Thetis
                 Output("*KVABA" & vbCr) 'set both vfo to same freq
                 IsVFOA = True
                 If RadioInterfaceType <> RadioCodes.kNormalRadio Then
@@ -101,7 +101,7 @@ Partial Public Class RadioInterface
                 If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
-            Case 255, 256 ' VB Command set
+            Case kFT1000, kFT1000MP ' VB Command set
                 Output(sDualRxOn(RadioNr))
                 IsDualReceive = True
         End Select
@@ -113,13 +113,13 @@ Partial Public Class RadioInterface
             Exit Sub
         End If
         Select Case Port.RadioType
-            Case 395
+            Case kIC781
                 'Nothing here.
-            Case 396
+            Case kIC7000
                 'Nothing here.
-            Case 398
+            Case kIC1275
                 'Nothing here.
-            Case 203, 250, 272, 285, 290 ' ICOM Class III
+            Case kFTX1, kFTDX101D, kFT2000, kFTDX5000, kFTDX9000 ' ICOM Class III
                 'Same as Class I
                 ' Data on VFO A, so set both VFO A
                 ' and B to VFO A freq and single RX
@@ -139,7 +139,7 @@ Partial Public Class RadioInterface
                     ' The main select is sent whether or not dual receive was turned off above.
                     Output(sSelectMain(RadioNr))
                 End If
-            Case 360, 370, 373, 374, 394, 397, 399, 400, 410 ' ElecraftKX3 manual extension
+            Case kIC756, kIC756Pro, kIC756Pro2, kIC756Pro3, kIC7600, kIC7800, kIC7610, kIC7760, kIC7850_51 ' ElecraftKX3 manual extension
                 If IsNothing(CmdManager) = True Then Exit Sub
                 OtherRadio.IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
                 IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
@@ -157,7 +157,7 @@ Partial Public Class RadioInterface
                     OtherRadio.IsVFOA = IsVFOA
                 End If
 
-            Case 145, 181, 182, 183, 550, 551, 552 ' ICOM CI-V
+            Case kTS990, kK3, kKX3, kK4, kFlexRX2, kFlex, kFlex6000 ' ICOM CI-V
                 ' Data on VFO A, so set VFO A
                 ' and B to VFO A freq and single RX
                 If Not IsDualRx Then ' N+1 controlled Transmit/receive Dual Watch - dual receiver switching of vfos
@@ -179,7 +179,7 @@ Partial Public Class RadioInterface
                     CW.sSleep(300L)
                     IsDualReceive = True
                 End If
-            Case 500 ' Thetis
+            Case kOrion ' Thetis
                 'Now to disable dual-RX so both VFOA and VFOB are
                 'set to the current VFOA frequency/mode
                 Output("*KVABA" & vbCr)
@@ -196,7 +196,7 @@ Partial Public Class RadioInterface
                 If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
-            Case 255, 256 ' VB Command set
+            Case kFT1000, kFT1000MP ' VB Command set
                 ' Together with the test below, exactly one of dual off or dual on is sent on
                 ' every call.
                 If Not AlleRelCommon.IsDualRx Then
@@ -219,13 +219,13 @@ Partial Public Class RadioInterface
             Exit Sub
         End If
         Select Case Port.RadioType
-            Case 395
+            Case kIC781
                 'Nothing here.
-            Case 396
+            Case kIC7000
                 'Nothing here.
-            Case 398
+            Case kIC1275
                 'Nothing here.
-            Case 272, 285, 290 ' Same as ICOM Class III
+            Case kFT2000, kFTDX5000, kFTDX9000 ' Same as ICOM Class III
                 'Data is on the right, swap so that
                 'SUB goes to VFOB and the rx goes to very left
                 OtherRadio.IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
@@ -236,7 +236,7 @@ Partial Public Class RadioInterface
                 If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
-            Case 203, 250 ' ICOM Class III
+            Case kFTX1, kFTDX101D ' ICOM Class III
                 ' Data is on right
                 ' Set mode to SUB (VFO B) as data
                 ' and receiver to VFO B only
@@ -254,7 +254,7 @@ Partial Public Class RadioInterface
                     OtherRadio.IsDualReceive = IsDualReceive
                 End If
 
-            Case 360, 370, 373, 374, 394, 397, 399, 400, 410 ' ElecraftKX3 manual extension
+            Case kIC756, kIC756Pro, kIC756Pro2, kIC756Pro3, kIC7600, kIC7800, kIC7610, kIC7760, kIC7850_51 ' ElecraftKX3 manual extension
                 If IsNothing(CmdManager) = True Then Exit Sub
                 OtherRadio.IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
                 IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
@@ -271,7 +271,7 @@ Partial Public Class RadioInterface
                     OtherRadio.IsVFOA = IsVFOA
                 End If
 
-            Case 145, 181, 182, 183, 550, 551, 552 ' ICOM CI-V
+            Case kTS990, kK3, kKX3, kK4, kFlexRX2, kFlex, kFlex6000 ' ICOM CI-V
                 If IsDiversity Then   'turn off diversity
                     Output(sDiversityOff(RadioNr))
                     IsDiversity = False
@@ -284,14 +284,14 @@ Partial Public Class RadioInterface
                     CW.sSleep(300L)
                     IsDualReceive = True    ' Now in dual receive mode
                 End If
-            Case 500 ' Thetis
+            Case kOrion ' Thetis
                 ' Left side keeps IsVFOA true; RxLeftOff sends the same command but sets it false.
                 Output("*KVABB" & vbCr) 'just copy the frequency from vfoA to vfoB
                 IsVFOA = True
                 If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
-            Case 255, 256 ' VB Command set
+            Case kFT1000, kFT1000MP ' VB Command set
                 If IsDualReceive = False Then
                     Output(sDualRxOn(RadioNr))
                     IsDualReceive = True
@@ -305,13 +305,13 @@ Partial Public Class RadioInterface
             Exit Sub
         End If
         Select Case Port.RadioType
-            Case 395
+            Case kIC781
                 'Nothing here.
-            Case 396
+            Case kIC7000
                 'Nothing here.
-            Case 398
+            Case kIC1275
                 'Nothing here.
-            Case 272, 285, 290 ' Same as ICOM CI-V, Data on right
+            Case kFT2000, kFTDX5000, kFTDX9000 ' Same as ICOM CI-V, Data on right
                 If Not IsDualRx Then    ' N+1 controlled Transmit/receive Dual Watch - dual receiver switching of vfos
                     ' Now VFO B (Tx) becomes Rx only monitor
                     OtherRadio.IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
@@ -324,7 +324,7 @@ Partial Public Class RadioInterface
                         OtherRadio.IsDualReceive = IsDualReceive
                     End If
                 End If
-            Case 203, 250 ' ICOM Class III
+            Case kFTX1, kFTDX101D ' ICOM Class III
                 If IsDiversity Then   'turn off diversity
                     Output(sDiversityOff(RadioNr))
                     IsDiversity = False
@@ -341,7 +341,7 @@ Partial Public Class RadioInterface
 
                     End If
                 End If
-            Case 360, 370, 373, 374, 394, 397, 399, 400, 410 ' ElecraftKX3 manual extension
+            Case kIC756, kIC756Pro, kIC756Pro2, kIC756Pro3, kIC7600, kIC7800, kIC7610, kIC7760, kIC7850_51 ' ElecraftKX3 manual extension
                 If IsNothing(CmdManager) = True Then Exit Sub
                 OtherRadio.IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
                 IgnorePollsUntil = AlleRelCommon.TimeGetTime + 550
@@ -356,7 +356,7 @@ Partial Public Class RadioInterface
                 If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
-            Case 145, 181, 182, 183, 550, 551, 552 ' ICOM CI-V
+            Case kTS990, kK3, kKX3, kK4, kFlexRX2, kFlex, kFlex6000 ' ICOM CI-V
                 If IsDiversity Then   'turn off diversity
                     Output(sDiversityOff(RadioNr))
                     IsDiversity = False
@@ -367,13 +367,13 @@ Partial Public Class RadioInterface
                     CW.sSleep(300L)
                     IsDualReceive = True   ' Now in dual receive mode
                 End If
-            Case 500 ' Thetis
+            Case kOrion ' Thetis
                 Output("*KVABB" & vbCr)
                 IsVFOA = False
                 If RadioInterfaceType <> RadioCodes.kNormalRadio Then
                     OtherRadio.IsVFOA = IsVFOA
                 End If
-            Case 255, 256 ' VB Command set
+            Case kFT1000, kFT1000MP ' VB Command set
                 If IsDualReceive = False Then
                     Output(sDualRxOn(RadioNr))
                     IsDualReceive = True
@@ -529,39 +529,39 @@ Partial Public Class RadioInterface
         If IsNothing(Port) OrElse IsNothing(Port.RadioType) Then Exit Function
         Select Case Port.RadioType
             ' Types listed here return True; every other type returns False.
-            Case 120
+            Case kTS590
                 Return True
-            Case 125
+            Case kTS890
                 Return True
-            Case 145
+            Case kTS990
                 Return True
-            Case 201
+            Case kFTDX10
                 Return True
-            Case 203
+            Case kFTX1
                 Return True
-            Case 206
+            Case kFT710
                 Return True
-            Case 243, 244
+            Case kFT991, kFT991a
                 Return True
-            Case 250
+            Case kFTDX101D
                 Return True
-            Case 256
+            Case kFT1000MP
                 Return True
-            Case 272
+            Case kFT2000
                 Return True
-            Case 285
+            Case kFTDX5000
                 Return True
-            Case 311
+            Case kIC705
                 Return True
-            Case 335, 336
+            Case kIC7300, kIC7300MK2
                 Return True
-            Case 351
+            Case kIC905
                 Return True
-            Case 394
+            Case kIC7600
                 Return True
-            Case 399, 400
+            Case kIC7610, kIC7760
                 Return True
-            Case 460
+            Case kIC9700
                 Return True
         End Select
     End Function

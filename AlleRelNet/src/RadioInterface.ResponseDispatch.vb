@@ -27,7 +27,7 @@ Partial Public Class RadioInterface
 
         ' For radio type 390, split is turned on before switching to VFO B. GetIcomVFOAFreq turns
         ' it off again only after VFO A has been read.
-        If Port.RadioType = 390 Then
+        If Port.RadioType = kIC775 Then
             CmdManager.Add(5, RadioCodes.sSplitOn(RadioNr), "")
         End If
         IcomCnt = 0
@@ -55,7 +55,7 @@ Partial Public Class RadioInterface
         AlleRelCommon.Station.rightRadio.IsVFOA = True
         CmdManager.Add(36, RadioCodes.sGetInfo(RadioNr), "")
         ' Split is turned off after the info request, mirroring the order in GetIcomVFOBFreq.
-        If Port.RadioType = 390 Then
+        If Port.RadioType = kIC775 Then
             CmdManager.Add(5, RadioCodes.sSplitOff(RadioNr), "")
         End If
     End Sub
@@ -83,40 +83,40 @@ Partial Public Class RadioInterface
                 Select Case Port.RadioType
                     ' Select Case takes the first match, so 181 to 183 must stay ahead of the 100
                     ' To 199 range or those radios would get the Kenwood parser.
-                    Case 181, 183, 182
+                    Case kK3, kK4, kKX3
                         RxK3Comm()
-                    Case 100 To 199
+                    Case kMinKenwood To kMaxKenwood
                         RxKenwoodComm()
-                    Case 204
+                    Case kFT80c
                         RxFt80cComm()
-                    Case 205
+                    Case kFT757gxii
                         RxFt757GXIIComm()
 
-                    Case 200, 210, 220, 225, 233, 215, 230, 235, 237, 242
+                    Case kFT100, kFT817, kFT847, kFT857, kFT897, kFT840, kFT890, kFT900, kFT920, kFT990
                         RxFT8X7Comm(False)
 
-                    Case 245
+                    Case kFT990_1p2
                         RXFT990_1p2Comm(False)
 
 
-                    Case 255, 256
+                    Case kFT1000, kFT1000MP
                         RxFT1000Comm()
-                    Case 290, 285, 283, 272, 270, 240, 243, 244, 231, 202, 206, 250, 201, 203
+                    Case kFTDX9000, kFTDX5000, kFTDX3000, kFT2000, kFTDX1200, kFT950, kFT991, kFT991a, kFT891, kFT450, kFT710, kFTDX101D, kFTDX10, kFTX1
                         RxYaesu1Comm()
 
-                    Case 300 To 499
+                    Case kMinIcom To kMaxIcom
                         RxIcomComm()
-                    Case 500, 510
+                    Case kOrion, kEagle
                         RxOrion()
-                    Case 090
+                    Case kDx77
                         RxDx77()
-                    Case 520, 540, 525
+                    Case kJupiter, kArgonaut, kOmniVII
                         RxJupiter()
-                    Case 550, 551, 552
+                    Case kFlexRX2, kFlex, kFlex6000
                         RxFlexComm()
-                    Case 50
+                    Case kRs2000
                         RxRsComm()
-                    Case 55
+                    Case kHamlib
                         RxHamlibComm()
 
                 End Select
@@ -159,67 +159,67 @@ Partial Public Class RadioInterface
             Static lastVFOBFrequency As Double
             Dim currentMode As String
             Select Case Port.RadioType
-                Case 181, 183, 182
+                Case kK3, kK4, kKX3
                     InterpretK3Response(commbuffer)
 
-                Case 100 To 199
+                Case kMinKenwood To kMaxKenwood
                     InterpretKenwoodResponse(commbuffer)
-                Case 200
+                Case kFT100
                     InterpretFT100Response(commbuffer)
-                Case 202
+                Case kFT450
                     InterpretFT450Response(commbuffer)
-                Case 204
+                Case kFT80c
                     InterpretFT80cResponse(commbuffer)
-                Case 205
+                Case kFT757gxii
                     InterpretFT757GXIIResponse(commbuffer)
-                Case 220
+                Case kFT847
                     InterpretFT847Response(commbuffer)
-                Case 210, 225, 233
+                Case kFT817, kFT857, kFT897
                     InterpretFT8X7Response(commbuffer)
 
-                Case 215, 230, 235
+                Case kFT840, kFT890, kFT900
                     InterpretFT8X0_900Response(commbuffer)
 
-                Case 237
+                Case kFT920
                     InterpretFT920Response(commbuffer)
-                Case 242
+                Case kFT990
                     InterpretFT990Response(commbuffer)
-                Case 245
+                Case kFT990_1p2
                     InterpretFT990_1p2Response(commbuffer)
-                Case 243, 244
+                Case kFT991, kFT991a
                     InterpretFT991Response(commbuffer)
 
-                Case 250, 201, 203
+                Case kFTDX101D, kFTDX10, kFTX1
                     InterpretYaesu3Response(commbuffer)
-                Case 206
+                Case kFT710
                     InterpretYaesu4Response(commbuffer)
-                Case 255
+                Case kFT1000
                     InterpretFT1000Response(commbuffer)
-                Case 256
+                Case kFT1000MP
                     InterpretFT1000MPResponse(commbuffer)
-                Case 231
+                Case kFT891
                     InterpretFT891Response(commbuffer)
-                Case 290, 283, 270, 240
+                Case kFTDX9000, kFTDX3000, kFTDX1200, kFT950
                     InterpretYaesu1Response(commbuffer)
-                Case 285, 272
+                Case kFTDX5000, kFT2000
                     InterpretYaesu2Response(commbuffer)
-                Case 300 To 499
+                Case kMinIcom To kMaxIcom
                     InterpretIcomResponse(commbuffer)
-                Case 510
+                Case kEagle
                     InterpretEagleResponse(commbuffer)
-                Case 500
+                Case kOrion
                     InterpretOrionResponse(commbuffer)
-                Case 520, 525
+                Case kJupiter, kOmniVII
                     InterpretJupiterResponse(commbuffer)
-                Case 540
+                Case kArgonaut
                     InterpretArgonautResponse(commbuffer)
-                Case 090
+                Case kDx77
                     InterpretDx77(commbuffer)
-                Case 550, 551, 552
+                Case kFlexRX2, kFlex, kFlex6000
                     InterpretFlexResponse(commbuffer)
-                Case 50
+                Case kRs2000
                     InterpretRSResponse(commbuffer)
-                Case 55
+                Case kHamlib
                     InterpretHamlibResponse(commbuffer)
 
             End Select
@@ -360,7 +360,7 @@ Partial Public Class RadioInterface
 
                 Case "AG"
                     Select Case Port.RadioType
-                        Case 125
+                        Case kTS890
                             If Len(reply) = 6 Then
                                 InterpretResponse(reply)
                             End If
@@ -371,7 +371,7 @@ Partial Public Class RadioInterface
                     End Select
                 Case "DA"
                     If Len(reply) = 4 Then
-                        If Port.RadioType = 120 Then
+                        If Port.RadioType = kTS590 Then
                             InterpretResponse(reply)
                         End If
                     End If

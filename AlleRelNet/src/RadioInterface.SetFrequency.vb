@@ -63,7 +63,7 @@ Partial Public Class RadioInterface
             If Not RadioInterfaceType = Modes.InterfaceNone Then
                 If IsIcom() Then
                     Select Case Port.RadioType
-                        Case 351
+                        Case kIC905
                             If lcAFreq >= 10999999 Then
                                 ShowStatus("Freq Error, exceeds defined radio", True, False, 1, False)
                                 Exit Sub
@@ -120,7 +120,7 @@ Partial Public Class RadioInterface
             ' 410, 335, 336, 311, 351 and 460 sit above 300 To 499. Moving a range above them
             ' would send those radios down the generic branch.
             Select Case Port.RadioType
-                Case 399, 400
+                Case kIC7610, kIC7760
 
                     ' If there is no command queue, nothing is sent. The stored values set above
                     ' are kept.
@@ -271,7 +271,7 @@ Partial Public Class RadioInterface
 
                 ' This branch is the 399/400 branch with a 150 poll hold instead of 80 and without
                 ' the diversity handling.
-                Case 394, 397, 410
+                Case kIC7600, kIC7800, kIC7850_51
                     If IsNothing(CmdManager) Then
                         Exit Sub
                     End If
@@ -372,7 +372,7 @@ Partial Public Class RadioInterface
 
                 ' These types switch receive with sVFOARx and sVFOBRx rather than main/sub select.
                 ' They have no PTT or focus-dependent dual-receive step.
-                Case 335, 336, 460, 311, 351
+                Case kIC7300, kIC7300MK2, kIC9700, kIC705, kIC905
                     If IsNothing(CmdManager) Then
                         Exit Sub
                     End If
@@ -389,7 +389,7 @@ Partial Public Class RadioInterface
                         Select Case Port.RadioType
                             ' 351 is the Icom type allowed up to 10999999 above, and it uses the
                             ' Long encoder.
-                            Case 351
+                            Case kIC905
                                 CmdManager.Add(1, IcomBCDByteLong(lcAFreq, 37, Port.IcomCode, 1), "")
                             Case Else
                                 CmdManager.Add(1, IcomBCDByte(lcAFreq, 37, Port.IcomCode, 1), "")
@@ -412,7 +412,7 @@ Partial Public Class RadioInterface
                     Else
                         IgnorePollsUntil = TimeGetTime() + 150
                         Select Case Port.RadioType
-                            Case 351
+                            Case kIC905
                                 CmdManager.Add(1, IcomBCDByteLong(lcAFreq, 37, Port.IcomCode, 0), "")
                             Case Else
                                 CmdManager.Add(1, IcomBCDByte(lcAFreq, 37, Port.IcomCode, 0), "")
@@ -442,7 +442,7 @@ Partial Public Class RadioInterface
                         Station.SwapRadiosWithoutSettingFrequency()
                     End If
 
-                Case 181, 183, 182
+                Case kK3, kK4, kKX3
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                                 RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
                                 Not IsVFOA Then
@@ -524,7 +524,7 @@ Partial Public Class RadioInterface
 
                 ' Type 145 follows the 181 to 183 branch without the waits. When diversity is on,
                 ' it also sends VV; after the VFO A write.
-                Case 145
+                Case kTS990
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                             RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
                             Not IsVFOA Then
@@ -592,7 +592,7 @@ Partial Public Class RadioInterface
 
                 ' This covers the remaining types in 100 to 199. A one-shot IgnoreNextPoll flag
                 ' for the VFO being written replaces the timed poll hold.
-                Case 100 To 199
+                Case kMinKenwood To kMaxKenwood
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                             RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
                             Not IsVFOA Then
@@ -639,7 +639,7 @@ Partial Public Class RadioInterface
 
                 ' Type 55 sends nothing on the Icom two-port link. On the Kenwood two-port link it
                 ' sends only while VFO A is selected. The swap below still runs in every case.
-                Case 55
+                Case kHamlib
                     If Not RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts Then
                         If RadioInterfaceType <> Modes.InterfaceTypeKenwoodTwoVirtualComPorts OrElse
                                 IsVFOA Then
@@ -671,7 +671,7 @@ Partial Public Class RadioInterface
                 ' Same text layout as above with the ZZ prefix. On the VFO B path dual receive is
                 ' turned on before the split and transmit handling, which is the reverse of the
                 ' 181 to 183 order.
-                Case 550, 551, 552
+                Case kFlexRX2, kFlex, kFlex6000
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                         RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
                             Not IsVFOA Then
@@ -736,7 +736,7 @@ Partial Public Class RadioInterface
                     End If
 
 
-                Case 200
+                Case kFT100
                     If IsSO2R Then
                         lcIsDualRx = True
                     Else
@@ -811,7 +811,7 @@ Partial Public Class RadioInterface
                 ' For these types the radio number alone picks the VFO: radio 2 writes VFO B and
                 ' radio 1 writes VFO A. There is no split, dual-receive or swap handling.
                 ' GetInformation reads the radio back afterwards.
-                Case 204, 205
+                Case kFT80c, kFT757gxii
                     If RadioNr = 2 Then
                         Output(sVFOBRx(RadioNr))
                         VFOBFrequency = lcAFreq + TrvrOffset + DigiOffset
@@ -823,7 +823,7 @@ Partial Public Class RadioInterface
                     Output(FreqToByteArray(lcAFreq, 10, True))
                     GetInformation()
 
-                Case 215, 230, 235
+                Case kFT840, kFT890, kFT900
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts Then
 
                         Output(sVFOBRx(RadioNr))
@@ -862,7 +862,7 @@ Partial Public Class RadioInterface
                         End If
                     End If
 
-                Case 242, 245
+                Case kFT990, kFT990_1p2
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts Then
                         If MakeActive OrElse
                             IsSplit Then
@@ -915,7 +915,7 @@ Partial Public Class RadioInterface
 
                     GetInformation()
 
-                Case 256, 255
+                Case kFT1000MP, kFT1000
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts Then
                         ' The second argument is 138 for the VFO B write and 10 for the VFO A
                         ' write.
@@ -974,7 +974,7 @@ Partial Public Class RadioInterface
                         Station.SwapRadiosWithoutSettingFrequency()
                     End If
 
-                Case 237
+                Case kFT920
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts Then
                         Output(FreqToByteArray(lcAFreq, 138, True))
                         VFOBFrequency = lcAFreq + TrvrOffset + DigiOffset
@@ -997,22 +997,22 @@ Partial Public Class RadioInterface
 
                 ' These types get only the frequency write and the stored VFO A value. There is no
                 ' VFO, split or swap handling.
-                Case 210, 225, 233
+                Case kFT817, kFT857, kFT897
                     Output(FreqToByteArray(lcAFreq, 1, False))
                     VFOAFrequency = lcAFreq + TrvrOffset + DigiOffset
 
-                Case 220
+                Case kFT847
                     Output(FreqToByteArray(lcAFreq, 1, False))
                     VFOAFrequency = lcAFreq + TrvrOffset + DigiOffset
 
-                Case 290, 285, 283, 272, 270, 240, 250
+                Case kFTDX9000, kFTDX5000, kFTDX3000, kFT2000, kFTDX1200, kFT950, kFTDX101D
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                             RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
                                Not IsVFOA Then
 
                         ' Type 250 uses nine digits and the others eight. For 14025, type 250
                         ' sends FA014025000; and the others send FA14025000;.
-                        If Port.RadioType = 250 Then
+                        If Port.RadioType = kFTDX101D Then
                             Output(Format(lcAFreq * 1000, "FB000000000") & ";")
                         Else
                             Output(Format(lcAFreq * 1000, "FB00000000") & ";")
@@ -1029,9 +1029,9 @@ Partial Public Class RadioInterface
                                 ' is off, type 250 sends FR10; instead of the VFO B receive
                                 ' select.
                                 If IsDualRx AndAlso
-                                    Not Port.RadioType = 240 Then
+                                    Not Port.RadioType = kFT950 Then
                                     Output(sDualRxOn(RadioNr))
-                                ElseIf Port.RadioType = 250 Then
+                                ElseIf Port.RadioType = kFTDX101D Then
                                     Output("FR10;")
                                 Else
                                     Output(sVFOBRx(RadioNr))
@@ -1051,7 +1051,7 @@ Partial Public Class RadioInterface
                             End If
                         End If
                     Else
-                        If Port.RadioType = 250 Then
+                        If Port.RadioType = kFTDX101D Then
                             Output(Format(lcAFreq * 1000, "FA000000000") & ";")
                         Else
                             Output(Format(lcAFreq * 1000, "FA00000000") & ";")
@@ -1065,7 +1065,7 @@ Partial Public Class RadioInterface
                                     OtherRadio.IsVFOA = True
                                 End If
                                 If IsDualRx AndAlso
-                                    Not Port.RadioType = 240 Then
+                                    Not Port.RadioType = kFT950 Then
                                     Output(sDualRxOn(RadioNr))
                                 Else
                                     Output(sVFOARx(RadioNr))
@@ -1082,7 +1082,7 @@ Partial Public Class RadioInterface
                         End If
                     End If
 
-                Case 243, 244, 231, 203
+                Case kFT991, kFT991a, kFT891, kFTX1
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                             RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
                                 Not IsVFOA Then
@@ -1119,7 +1119,7 @@ Partial Public Class RadioInterface
                         Output(sVFOATx(RadioNr))
                     End If
 
-                Case 201
+                Case kFTDX10
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                             RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
                                Not IsVFOA Then
@@ -1156,7 +1156,7 @@ Partial Public Class RadioInterface
 
                 ' Type 206 changes the selected VFO on every call, whatever MakeActive and
                 ' IsLeaveSplit hold.
-                Case 206
+                Case kFT710
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                             RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
                                 Not IsVFOA Then
@@ -1178,7 +1178,7 @@ Partial Public Class RadioInterface
                         Output(sVFOARx(RadioNr))
                     End If
 
-                Case 202
+                Case kFT450
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts Then
                         ' The VFO select is sent only when the other VFO is selected. YaesuBSCmd
                         ' is sent before the frequency write.
@@ -1219,7 +1219,7 @@ Partial Public Class RadioInterface
                         End If
                     End If
 
-                Case 390
+                Case kIC775
                     If IsNothing(CmdManager) Then
                         Exit Sub
                     End If
@@ -1327,7 +1327,7 @@ Partial Public Class RadioInterface
                 ' This is the fallback for Icom types in 300 to 499 that are not listed above.
                 ' When IsRadioCode accepts the dual-receive command, main/sub select is used.
                 ' Otherwise VFO A/B receive select is used.
-                Case 300 To 499
+                Case kMinIcom To kMaxIcom
                     If IsNothing(CmdManager) Then
                         Exit Sub
                     End If
@@ -1474,7 +1474,7 @@ Partial Public Class RadioInterface
                         Station.SwapRadiosWithoutSettingFrequency()
                     End If
 
-                Case 500
+                Case kOrion
                     ' This type is rejected above 30000. On VFO A a request is also rejected when
                     ' BandTop for its band is above 30000.
                     If lcAFreq > 30000 Then
@@ -1552,7 +1552,7 @@ Partial Public Class RadioInterface
                         IsSplit = False
                     End If
 
-                Case 510
+                Case kEagle
                     If lcAFreq > 30000 Then
                         Exit Sub
                     End If
@@ -1597,7 +1597,7 @@ Partial Public Class RadioInterface
                 ' The frame is seven bytes: '*', 'A' or 'B', four bytes of lcAFreq * 1000 with the
                 ' most significant first, then CR. For 14025 the value is 14025000, which is sent
                 ' as 0, 214, 1, 40, because 214 * 65536 + 1 * 256 + 40 = 14025000.
-                Case 520, 540, 525
+                Case kJupiter, kArgonaut, kOmniVII
                     Dim byFreq(6) As Byte
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                             RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
@@ -1639,7 +1639,7 @@ Partial Public Class RadioInterface
                     End If
                     GetInformation()
 
-                Case 50
+                Case kRs2000
                     If Not RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts Then
                         ' A line feed, A00F, then lcAFreq * 1000 padded to eight digits, then CR.
                         ' For 7025 this is A00F07025000.
@@ -1648,7 +1648,7 @@ Partial Public Class RadioInterface
                         VFOAFrequency = lcAFreq + TrvrOffset + DigiOffset
                     End If
 
-                Case 90
+                Case kDx77
                     If RadioInterfaceType = Modes.InterfaceIcomTwoVirtualComPorts OrElse
                             RadioInterfaceType = Modes.InterfaceTypeKenwoodTwoVirtualComPorts AndAlso
                                 Not IsVFOA Then

@@ -56,7 +56,7 @@ Partial Public Class RadioInterface
         ' "300 To 499", or the range branch takes them. A RadioType that matches no Case sends
         ' nothing and leaves IsSplit unchanged.
         Select Case port.RadioType
-            Case 394, 399, 400, 397, 410 '"TS590SG", "FT1000MP", "MP + Diversity", "FT-2000", "FT-991"
+            Case kIC7600, kIC7610, kIC7760, kIC7800, kIC7850_51 '"TS590SG", "FT1000MP", "MP + Diversity", "FT-2000", "FT-991"
                 ' Without a command manager this branch returns and sends nothing, but the
                 ' announcement has already started.
                 If IsNothing(CmdManager) Then Return
@@ -66,7 +66,7 @@ Partial Public Class RadioInterface
                     CmdManager.Add(1, IcomBCDByte(Freq, 37, port.IcomCode, 0), "")
                     VFOAFrequency = Freq + TrvrOffset + DigiOffset
                 Else
-                    If port.RadioType = 399 OrElse port.RadioType = 400 Then ' MP or Diversity
+                    If port.RadioType = kIC7610 OrElse port.RadioType = kIC7760 Then ' MP or Diversity
                         If IsDiversity = True Then
                             ' Diversity is switched off before VFO B is written. The flag on the
                             ' other radio is cleared too, unless IsSO2R.
@@ -106,17 +106,17 @@ Partial Public Class RadioInterface
                     CmdManager.Add(5, RadioCodes.sSplitOn(RadioNr), "")
                 End If
 
-            Case 335, 336, 460, 311, 351 '"TS-850", "TS-450", "TS-590", "TS-2000", "TS-590S"
+            Case kIC7300, kIC7300MK2, kIC9700, kIC705, kIC905 '"TS-850", "TS-450", "TS-590", "TS-2000", "TS-590S"
                 If IsNothing(CmdManager) Then Exit Sub
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
-                    If port.RadioType = 351 Then
+                    If port.RadioType = kIC905 Then
                         CmdManager.Add(1, IcomBCDByteLong(Freq, 37, port.IcomCode, 0), "")
                     Else
                         CmdManager.Add(1, IcomBCDByte(Freq, 37, port.IcomCode, 0), "")
                     End If
                     VFOAFrequency = Freq + TrvrOffset + DigiOffset
                 Else
-                    If port.RadioType = 351 Then
+                    If port.RadioType = kIC905 Then
                         CmdManager.Add(1, IcomBCDByteLong(Freq, 37, port.IcomCode, 1), "")
                     Else
                         CmdManager.Add(1, IcomBCDByte(Freq, 37, port.IcomCode, 1), "")
@@ -145,7 +145,7 @@ Partial Public Class RadioInterface
                     CmdManager.Add(5, RadioCodes.sSplitOn(RadioNr), "")
                 End If
 
-            Case 181, 183, 182, 145 '"TS-B2000", "TS-B2000a", "TS-590SG", "TS-480"
+            Case kK3, kK4, kKX3, kTS990 '"TS-B2000", "TS-B2000a", "TS-590SG", "TS-480"
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     ' The FA command carries 11 digits of Hz. Example: 14025.5 kHz gives
                     ' "FA00014025500;".
@@ -164,7 +164,7 @@ Partial Public Class RadioInterface
 
                 End If
 
-            Case 100 To 199 ' Kenwoods.  '"TS-940"
+            Case kMinKenwood To kMaxKenwood ' Kenwoods.  '"TS-940"
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     Output(Format(Freq * 1000, "FA00000000000") + ";")
                     If Mode <> OtherRadio.Mode Then
@@ -176,7 +176,7 @@ Partial Public Class RadioInterface
 
                     End If
                     ' Model 140 gets the split-on code here instead of a transmit-VFO select.
-                    If port.RadioType = 140 Then
+                    If port.RadioType = kTS940 Then
                         Output(RadioCodes.sSplitOn(RadioNr))
                     Else
                         Output(RadioCodes.sVFOATx(RadioNr))
@@ -191,7 +191,7 @@ Partial Public Class RadioInterface
                             Output(RadioCodes.sVFOARx(RadioNr))
                         End If
                     End If
-                    If port.RadioType = 140 Then
+                    If port.RadioType = kTS940 Then
                         Output(RadioCodes.sSplitOn(RadioNr))
                     Else
                         Output(RadioCodes.sVFOBTx(RadioNr))
@@ -216,7 +216,7 @@ Partial Public Class RadioInterface
 
                 End If
 
-            Case 210, 225, 233 '"FT-900", "FT-450D", "FT-2000D"
+            Case kFT817, kFT857, kFT897 '"FT-900", "FT-450D", "FT-2000D"
 
                 ' VFO B is selected before SetMode and SetFrequency, so both act on it. Receive
                 ' goes back to VFO A before split is switched on.
@@ -229,7 +229,7 @@ Partial Public Class RadioInterface
                 End If
                 Output(RadioCodes.sVFOARx(RadioNr))
                 Output(RadioCodes.sSplitOn(RadioNr))
-            Case 200 '"IC-756" 
+            Case kFT100 '"IC-756" 
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     Output(RadioCodes.sVFOARx(RadioNr))
                     SetMode(Mode, True, True)
@@ -242,7 +242,7 @@ Partial Public Class RadioInterface
                     Output(RadioCodes.sVFOARx(RadioNr))
                 End If
                 Output(RadioCodes.sSplitOn(RadioNr))
-            Case 204, 205 ' IC-7400, IC-7100
+            Case kFT80c, kFT757gxii ' IC-7400, IC-7100
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     Output(RadioCodes.sVFOARx(RadioNr))
                     SetMode(Mode, True, True)
@@ -256,7 +256,7 @@ Partial Public Class RadioInterface
                 End If
                 Output(RadioCodes.sSplitOn(RadioNr))
 
-            Case 242, 245 ' icom ID-5100, IC-7610
+            Case kFT990, kFT990_1p2 ' icom ID-5100, IC-7610
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     Output(RadioCodes.sVFOARx(RadioNr))
                     SetMode(Mode, True, True)
@@ -276,7 +276,7 @@ Partial Public Class RadioInterface
                     Station.SecondRadio.SetMode(Mode, False, True)
                 End If
 
-            Case 255, 256 ' IC-910
+            Case kFT1000, kFT1000MP ' IC-910
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     Output(FreqToByteArray(Freq, 10, True))
                     If Mode <> OtherRadio.Mode Then
@@ -300,7 +300,7 @@ Partial Public Class RadioInterface
                     OtherRadio.IsSplit = True
                     Exit Sub
                 End If
-            Case 237 '"IC-7200"
+            Case kFT920 '"IC-7200"
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     Output(FreqToByteArray(Freq, 10, True))
                 Else
@@ -311,7 +311,7 @@ Partial Public Class RadioInterface
                     Station.SecondRadio.SetMode(Mode, False, True)
                 End If
 
-            Case 215, 230, 235 ' FT-990, FT-817, FT8500
+            Case kFT840, kFT890, kFT900 ' FT-990, FT-817, FT8500
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     Output(RadioCodes.sVFOARx(RadioNr))
                     SetMode(Mode, True, True)
@@ -326,7 +326,7 @@ Partial Public Class RadioInterface
                     Output(RadioCodes.sSplitOn(RadioNr))
                 End If
 
-            Case 290, 285, 283, 272, 270, 240 'FT-817, FT-857, FT-897, FT-1000, FT-1000d, FT8900
+            Case kFTDX9000, kFTDX5000, kFTDX3000, kFT2000, kFTDX1200, kFT950 'FT-817, FT-857, FT-897, FT-1000, FT-1000d, FT8900
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     ' This family takes 8 digits of Hz. Example: 14025.5 gives "FA14025500;".
                     Output(Format(Freq * 1000, "FA00000000") + ";")
@@ -342,7 +342,7 @@ Partial Public Class RadioInterface
 
                 End If
 
-            Case 243, 244, 231, 250, 201, 206, 203
+            Case kFT991, kFT991a, kFT891, kFTDX101D, kFTDX10, kFT710, kFTX1
                 '"FT-950" , "FT-2000", "FT-9000", "FT-5000", "FTdx-5000", "FTdx-1200", "FTdx-9000"
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     ' This family takes 9 digits of Hz. Example: 14025.5 gives "FA014025500;".
@@ -353,7 +353,7 @@ Partial Public Class RadioInterface
                     Output(RadioCodes.sVFOATx(RadioNr))
                     ' Only model 201 also needs an explicit split-on after the transmit-VFO
                     ' select.
-                    If port.RadioType = 201 Then
+                    If port.RadioType = kFTDX10 Then
                         Output(RadioCodes.sSplitOn(RadioNr))
                     End If
                 Else
@@ -367,7 +367,7 @@ Partial Public Class RadioInterface
                     Output(RadioCodes.sVFOBTx(RadioNr))
 
                 End If
-            Case 202 '"FT-847"
+            Case kFT450 '"FT-847"
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     Output(RadioCodes.sVFOARx(RadioNr))
                     ' The command built by YaesuBSCmd goes out before the frequency text while the
@@ -389,7 +389,7 @@ Partial Public Class RadioInterface
                     Output(RadioCodes.sVFOBTx(RadioNr))
 
                 End If
-            Case 390 '"FT-DX5000MP" Yaesu
+            Case kIC775 '"FT-DX5000MP" Yaesu
 
                 If IsNothing(CmdManager) Then Exit Sub
                 If Me.RadioInterfaceType <> RadioInterfaceTypes.Dual_Rx Then
@@ -415,7 +415,7 @@ Partial Public Class RadioInterface
                         OtherRadio.VFOAFrequency = VFOAFrequency
                     End If
                 End If
-            Case 300 To 499
+            Case kMinIcom To kMaxIcom
                 If IsNothing(CmdManager) Then Exit Sub
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     ' The receive VFO is selected first, so the frequency written at the end of
@@ -451,7 +451,7 @@ Partial Public Class RadioInterface
                 Else
                     CmdManager.Add(5, RadioCodes.sSplitOn(RadioNr), "")
                 End If
-            Case 510, 500
+            Case kEagle, kOrion
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     ' Freq / 1000 gives MHz with five decimals. Format uses the current culture's
                     ' decimal separator, so a comma is replaced by a point. Example: 14025.5 gives
@@ -471,7 +471,7 @@ Partial Public Class RadioInterface
                     IsSplit = True
                 End If
                 GetInformation()
-            Case 520, 540, 525 ' binary * commands
+            Case kJupiter, kArgonaut, kOmniVII ' binary * commands
                 Dim freqarray(6) As Byte
 
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
@@ -503,7 +503,7 @@ Partial Public Class RadioInterface
                     IsSplit = True
                 End If
 
-            Case 50 '"Omni-V / F1"
+            Case kRs2000 '"Omni-V / F1"
 
                 If Me.RadioInterfaceType <> RadioInterfaceTypes.Dual_Rx Then
                     ' The VFO A value is read into the command before the next line overwrites it.
@@ -512,14 +512,14 @@ Partial Public Class RadioInterface
                     VFOAFrequency = Freq + TrvrOffset + DigiOffset
                     Exit Sub
                 End If
-            Case 55 'Omni7 & F1
+            Case kHamlib 'Omni7 & F1
                 ' For this model outside Dual_Rx only the stored VFO A changes, and no command is
                 ' sent. In Dual_Rx nothing happens at all.
                 If Me.RadioInterfaceType <> RadioInterfaceTypes.Dual_Rx Then
                     VFOAFrequency = Freq + TrvrOffset + DigiOffset
                     Exit Sub
                 End If
-            Case 90 ' UBITX
+            Case kDx77 ' UBITX
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     ' Six zeros only set a minimum width. Longer Hz values print in full, so
                     ' 14025.5 gives "AL0A14025500".

@@ -51,8 +51,8 @@ Namespace AlleRel.Net
                             AndAlso IsRadioCode(sDualRxOn(CInt(RadioNr))) Then
                             If Not IsNothing(CmdManager) Then CmdManager.Add(5, sSplitOff(CInt(RadioNr)), "")
                         Else
-                            If Port.RadioType = 399 _
-                                OrElse Port.RadioType = 400 Then
+                            If Port.RadioType = kIC7610 _
+                                OrElse Port.RadioType = kIC7760 Then
                                 ' For these two radio types, diversity is switched off before
                                 ' split is queued. The flag is mirrored to OtherRadio unless the
                                 ' station is SO2R.
@@ -133,7 +133,7 @@ Namespace AlleRel.Net
                 Case RadioInterfaceTypes.RIG
                 Case RadioCodes.kNormalRadio 'SO2RDirect
                     Select Case Port.RadioType
-                        Case 210, 215, 220, 225, 230, 233, 235, 242, 245, 255, 256
+                        Case kFT817, kFT840, kFT847, kFT857, kFT890, kFT897, kFT900, kFT990, kFT990_1p2, kFT1000, kFT1000MP
                             'for VFOB == A, K3 only answers on the command queried.
                         Case Else
                             If Not (IsVFOA) Then
@@ -170,7 +170,7 @@ Namespace AlleRel.Net
                 Case RadioInterfaceTypes.RIG
                 Case RadioCodes.kNormalRadio 'SO2RDirect
                     Select Case Port.RadioType
-                        Case 210, 215, 220, 225, 230, 233, 235, 242, 245, 255, 256
+                        Case kFT817, kFT840, kFT847, kFT857, kFT890, kFT897, kFT900, kFT990, kFT990_1p2, kFT1000, kFT1000MP
                             'for VFOB == A, K3 only answers on the command queried.
                         Case Else
                             ' On the second VFO the same offset rules are applied to

@@ -126,7 +126,7 @@ Partial Public Class RadioInterface
         End If
         ' Types 300 to 499 are Icom. With no interface or no port, every make test returns False.
         Select Case Me.Port.RadioType
-            Case 300 To 499
+            Case kMinIcom To kMaxIcom
                 mIsIcom = True
             Case Else
                 mIsIcom = False
@@ -140,7 +140,7 @@ Partial Public Class RadioInterface
             Return mIsIcomWithDigitalFilter
         End If
         Select Case Me.Port.RadioType
-            Case 311, 335, 336, 351, 394, 397, 399, 400, 410, 460
+            Case kIC705, kIC7300, kIC7300MK2, kIC905, kIC7600, kIC7800, kIC7610, kIC7760, kIC7850_51, kIC9700
                 mIsIcomWithDigitalFilter = True
             Case Else
                 mIsIcomWithDigitalFilter = False
@@ -154,7 +154,7 @@ Partial Public Class RadioInterface
             Return mIsYaesu
         End If
         Select Case Me.Port.RadioType
-            Case 200 To 299
+            Case kMinYaesu To kMaxYaesu
                 mIsYaesu = True
             Case Else
                 mIsYaesu = False
@@ -168,7 +168,7 @@ Partial Public Class RadioInterface
             Return mIsYaesu
         End If
         Select Case Me.Port.RadioType
-            Case 201, 203, 231, 243, 244, 250, 270, 272, 283, 285
+            Case kFTDX10, kFTX1, kFT891, kFT991, kFT991a, kFTDX101D, kFTDX1200, kFT2000, kFTDX3000, kFTDX5000
                 mIsYaesu = True
             Case Else
                 mIsYaesu = False
@@ -387,7 +387,7 @@ Partial Public Class RadioInterface
             If SetAudio = 1 Then Me.Mute = True
             If SetAudio = 2 Then Me.Mute = False
             Select Case Me.Port.RadioType
-                Case 550 To 569
+                Case kMinFlex To kMaxFlex
                     If Mute = True Then
                         s = "ZZAG" & Format(AFGain, "000") & ";"
                     Else
@@ -395,7 +395,7 @@ Partial Public Class RadioInterface
                     End If
                     Output(s)
                     Mute = Not Mute
-                Case 300 To 499
+                Case kMinIcom To kMaxIcom
                     ' CI-V frame: preamble, radio address, controller address, command 14 01, two
                     ' level bytes, end byte.
                     ReDim b(8)
@@ -425,7 +425,7 @@ Partial Public Class RadioInterface
                         End If
                     End If
                     Mute = Not Mute
-                Case 118, 120, 125, 130, 145, 201, 202, 203, 206, 240, 243, 244, 250, 270, 272, 283, 285, 290
+                Case kTS480, kTS590, kTS890, kTS2000, kTS990, kFTDX10, kFT450, kFTX1, kFT710, kFT950, kFT991, kFT991a, kFTDX101D, kFTDX1200, kFT2000, kFTDX3000, kFTDX5000, kFTDX9000
                     If Mute = True Then
                         s = "AG0" & Format(AFGain, "000") & ";"
                     Else
@@ -433,7 +433,7 @@ Partial Public Class RadioInterface
                     End If
                     Output(s)
                     Mute = Not Mute
-                Case 181, 182, 183
+                Case kK3, kKX3, kK4
                     If Mute = True Then
                         s = "AG" & Format(AFGain, "000") & ";"
                     Else
@@ -441,7 +441,7 @@ Partial Public Class RadioInterface
                     End If
                     Output(s)
                     Mute = Not Mute
-                Case 525
+                Case kOmniVII
                     ReDim b(4)
                     b(0) = 42
                     b(1) = 85
@@ -455,7 +455,7 @@ Partial Public Class RadioInterface
                     b(3) = 13
                     Output(b)
                     Mute = Not Mute
-                Case 500
+                Case kOrion
                     s = "*UM"
                     If Mute = True Then
                         s = s & CStr(AFGain) & vbCr
@@ -477,7 +477,7 @@ Partial Public Class RadioInterface
         Try
             If Me.IsNoRadio OrElse IsSending OrElse (Me.isRX = False) Then Return
             Select Case Me.Port.RadioType
-                Case 550, 551, 552
+                Case kFlexRX2, kFlex, kFlex6000
                     Select Case AntennaPort
                         Case 1
                             If lastAntennaPort <> AntennaPort Then ant1Rx = Not ant1Rx
@@ -504,7 +504,7 @@ Partial Public Class RadioInterface
                             End If
                             ant3Rx = Not (ant3Rx)
                     End Select
-                Case 360, 370, 373, 374, 381, 394, 397, 399, 400, 410
+                Case kIC756, kIC756Pro, kIC756Pro2, kIC756Pro3, kIC7700, kIC7600, kIC7800, kIC7610, kIC7760, kIC7850_51
                     If IsNothing(CmdManager) Then Return
                     Select Case AntennaPort
                         Case 1
@@ -524,7 +524,7 @@ Partial Public Class RadioInterface
                             End If
                             ant2Rx = Not (ant2Rx)
                         Case 3
-                            If Me.Port.RadioType = 381 OrElse Me.Port.RadioType = 397 OrElse Me.Port.RadioType = 410 Then
+                            If Me.Port.RadioType = kIC7700 OrElse Me.Port.RadioType = kIC7800 OrElse Me.Port.RadioType = kIC7850_51 Then
                                 If lastAntennaPort <> AntennaPort Then ant3Rx = Not (ant3Rx)
                                 If ant3Rx Then
                                     CmdManager.Add(&H3, RadioCodes.sAnt3Rx(RadioNr), "")
@@ -534,7 +534,7 @@ Partial Public Class RadioInterface
                                 ant3Rx = Not (ant3Rx)
                             End If
                         Case 4
-                            If Me.Port.RadioType = 381 OrElse Me.Port.RadioType = 397 OrElse Me.Port.RadioType = 410 Then
+                            If Me.Port.RadioType = kIC7700 OrElse Me.Port.RadioType = kIC7800 OrElse Me.Port.RadioType = kIC7850_51 Then
                                 If lastAntennaPort <> AntennaPort Then ant4Rx = Not (ant4Rx)
                                 If ant4Rx Then
                                     CmdManager.Add(&H3, RadioCodes.sAnt4Rx(RadioNr), "")
@@ -544,7 +544,7 @@ Partial Public Class RadioInterface
                                 ant4Rx = Not (ant4Rx)
                             End If
                     End Select
-                Case 344, 345, 390
+                Case kIC746, kIC746Pro, kIC775
                     If IsNothing(CmdManager) Then Return
                     Select Case AntennaPort
                         Case 1
@@ -552,21 +552,21 @@ Partial Public Class RadioInterface
                         Case 2
                             CmdManager.Add(&H3, RadioCodes.sAnt2(RadioNr), "")
                     End Select
-                Case 100, 101, 180, 240
+                Case kKenwood, kKenwoodSlow, kK2, kFT950
                     Select Case AntennaPort
                         Case 1
                             Output(RadioCodes.sAnt1(RadioNr))
                         Case 2
                             Output(RadioCodes.sAnt2(RadioNr))
                     End Select
-                Case 181, 183
+                Case kK3, kK4
                     Select Case AntennaPort
                         Case 1
                             Output(RadioCodes.sAnt1(RadioNr) & RadioCodes.sAnt1Rx(RadioNr))
                         Case 2
                             Output(RadioCodes.sAnt2(RadioNr) & RadioCodes.sAnt2Rx(RadioNr))
                     End Select
-                Case 120, 125, 130, 145, 250, 272, 285, 290, 500
+                Case kTS590, kTS890, kTS2000, kTS990, kFTDX101D, kFT2000, kFTDX5000, kFTDX9000, kOrion
                     Select Case AntennaPort
                         Case 1
                             If lastAntennaPort <> AntennaPort Then ant1Rx = Not (ant1Rx)
@@ -585,7 +585,7 @@ Partial Public Class RadioInterface
                             End If
                             ant2Rx = Not (ant2Rx)
                         Case 3
-                            If Me.Port.RadioType = 290 Then
+                            If Me.Port.RadioType = kFTDX9000 Then
                                 If lastAntennaPort <> AntennaPort Then ant3Rx = Not (ant3Rx)
                                 If ant3Rx Then
                                     Output(RadioCodes.sAnt3Rx(RadioNr))
@@ -595,7 +595,7 @@ Partial Public Class RadioInterface
                                 ant3Rx = Not (ant3Rx)
                             End If
                         Case 4
-                            If Me.Port.RadioType = 290 Then
+                            If Me.Port.RadioType = kFTDX9000 Then
                                 If lastAntennaPort <> AntennaPort Then ant4Rx = Not (ant4Rx)
                                 If ant4Rx Then
                                     Output(RadioCodes.sAnt4Rx(RadioNr))
@@ -605,8 +605,8 @@ Partial Public Class RadioInterface
                                 ant4Rx = Not (ant4Rx)
                             End If
                     End Select
-                Case 270
-                Case 283
+                Case kFTDX1200
+                Case kFTDX3000
             End Select
             ' This is recorded for every radio type, including those that send nothing, so the
             ' next press on any port compares against the last requested port.

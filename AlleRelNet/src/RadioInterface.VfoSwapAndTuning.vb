@@ -20,7 +20,7 @@ Partial Public Class RadioInterface
             Dim nmbrPollsToIgnore As Integer
 
             Select Case Port.RadioType
-                Case 300 To 499
+                Case kMinIcom To kMaxIcom
                     'Icoms produce a lot of unsolicited messages from myriad knob twiddling, otherwise it messes up the poll statemachine
                     nmbrPollsToIgnore = 5
                 Case Else
@@ -64,14 +64,14 @@ Partial Public Class RadioInterface
     Public Sub SwapVFOFreqs()
         If IsNotObject(Port) Then Exit Sub
         Select Case Port.RadioType
-            Case 100 To 199
+            Case kMinKenwood To kMaxKenwood
                 If IsRadioCode(RadioCodes.sSwapVfos(RadioNr)) Then
                     Output(RadioCodes.sSwapVfos(RadioNr))
 
                 Else
                     SwapVFOsManual()
                 End If
-            Case 300 To 499
+            Case kMinIcom To kMaxIcom
                 If IsRadioCode(RadioCodes.sSwapVfos(RadioNr)) Then
                     ' Icom swaps are queued through CmdManager, and nothing is sent when it is
                     ' Nothing.
@@ -80,30 +80,30 @@ Partial Public Class RadioInterface
                     SwapVFOsManualIcom()
                 End If
 
-            Case 210, 225, 233
+            Case kFT817, kFT857, kFT897
                 SwapVFOsManualNoVfoSelect()
-            Case 204, 205
+            Case kFT80c, kFT757gxii
                 If IsVFOA Then
                     Output(RadioCodes.sVFOBRx(RadioNr))
                 Else
                     Output(RadioCodes.sVFOARx(RadioNr))
                 End If
-            Case 242, 245, 237
+            Case kFT990, kFT990_1p2, kFT920
                 Output(RadioCodes.sVFOBRx(RadioNr))
-            Case 201, 206
+            Case kFTDX10, kFT710
                 'K3 code
                 SwapVFOsManual()
 
             ' This must stay after the single-model 2xx cases. Select Case takes the first match,
             ' so 201-206, 210, 225, 233, 237, 242 and 245 never reach this range.
-            Case 200 To 299
+            Case kMinYaesu To kMaxYaesu
                 If IsRadioCode(RadioCodes.sSwapVfos(RadioNr)) Then
                     Output(RadioCodes.sSwapVfos(RadioNr))
                 Else
                     SwapVFOsManual()
                 End If
 
-            Case 500, 550, 551, 552
+            Case kOrion, kFlexRX2, kFlex, kFlex6000
                 Output(RadioCodes.sSwapVfos(RadioNr))
 
             Case Else
@@ -264,7 +264,7 @@ Partial Public Class RadioInterface
         Dim b(9) As Byte
 
         Select Case Port.RadioType
-            Case 397, 410, 392, 381, 394, 399, 400, 335, 336, 460, 311, 351
+            Case kIC7800, kIC7850_51, kIC7100, kIC7700, kIC7600, kIC7610, kIC7760, kIC7300, kIC7300MK2, kIC9700, kIC705, kIC905
                 'Icom 756, 736, 7410, Elecraft K4 
                 y = (RITFrequency + incr) * 1000
                 ' Past four digits nothing is sent and RITFrequency stays unchanged, because this
@@ -297,7 +297,7 @@ Partial Public Class RadioInterface
                 ' Polls are ignored for 1100 TimeGetTime ticks after the RIT command is queued.
                 IgnorePollsUntil = TimeGetTime() + 1100
                 If Not IsNothing(CmdManager) Then CmdManager.Add(4, b, "")
-            Case 181, 183, 182
+            Case kK3, kK4, kKX3
                 'TS590, TS990, TS890
                 y = (RITFrequency + incr) * 1000
                 If y < 0 Then
@@ -309,7 +309,7 @@ Partial Public Class RadioInterface
                 End If
                 Output(s)
 
-            Case 118, 120, 125, 145, 130, 190
+            Case kTS480, kTS590, kTS890, kTS990, kTS2000, kExpertSDR
                 ' This family takes a relative step. Only the magnitude is formatted, and RU or RD
                 ' carries the direction.
                 y = Math.Abs(incr) * 1000
@@ -319,7 +319,7 @@ Partial Public Class RadioInterface
                     s = "RD" + Format(y, "00000") + ";"
                 End If
                 Output(s)
-            Case 100 To 199
+            Case kMinKenwood To kMaxKenwood
                 If incr > 0 Then
                     ' Magnitudes below 30 send two step commands, larger ones ten.
                     If Math.Abs(incr) < 30 Then
@@ -335,7 +335,7 @@ Partial Public Class RadioInterface
                     End If
                 End If
 
-            Case 550, 551
+            Case kFlexRX2, kFlex
                 y = (RITFrequency + incr) * 1000
                 If y < 0 Then
                     s = "ZZRF" + Format(y, "0000") + ";"
@@ -343,7 +343,7 @@ Partial Public Class RadioInterface
                     s = "ZZRF" + Format(y, "+0000") + ";"
                 End If
                 Output(s)
-            Case 552
+            Case kFlex6000
                 y = (RITFrequency + incr) * 1000
                 If y < 0 Then
                     s = "ZZRG" + Format(y, "00000") + ";"
@@ -351,17 +351,17 @@ Partial Public Class RadioInterface
                     s = "ZZRG" + Format(y, "+00000") + ";"
                 End If
                 Output(s)
-            Case 500
+            Case kOrion
                 If IsVFOA Then
                     ' The value is joined without a fixed-width format or a leading plus.
                     Output("*RMR" & (RITFrequency + incr) * 1000 & vbCr)
                 Else
                     Output("*RMS" & (RITFrequency + incr) * 1000 & vbCr)
                 End If
-            Case 255, 230, 237, 242, 245, 256
+            Case kFT1000, kFT890, kFT920, kFT990, kFT990_1p2, kFT1000MP
                 Output(YaesuClarifierCmd(RITFrequency + incr))
 
-            Case 203
+            Case kFTX1
                 Dim a As String = "0"
                 y = Math.Abs(RITFrequency + incr) * 1000
                 If RadioInterfaceType = RadioCodes.kVFORadio Then
@@ -375,7 +375,7 @@ Partial Public Class RadioInterface
                     s = "CF" + a & "01-" + Format(y, "0000") + ";"
                 End If
                 Output(s)
-            Case 290, 285, 283, 272, 270, 240, 231, 250, 201, 202, 243, 244
+            Case kFTDX9000, kFTDX5000, kFTDX3000, kFT2000, kFTDX1200, kFT950, kFT891, kFTDX101D, kFTDX10, kFT450, kFT991, kFT991a
                 '231 FT991
                 '272 FTdx101D
                 '270 FT710
@@ -387,7 +387,7 @@ Partial Public Class RadioInterface
                 End If
                 Output(s)
 
-            Case 206
+            Case kFT710
                 y = Math.Abs(incr) * 1000
                 If RadioInterfaceType = RadioCodes.kVFORadio Then
                     If incr >= 0 Then
@@ -425,7 +425,7 @@ Partial Public Class RadioInterface
         Dim timestamp As Long = TimeGetTime()
         ' An event within OutputMinDelay of the last one is dropped, but only while the radio is
         ' alive and its type is nonzero.
-        If (lastmousewheelevent + OutputMinDelay) > TimeGetTime() And Not IsDead() And RadioType() <> 0 Then
+        If (lastmousewheelevent + OutputMinDelay) > TimeGetTime() And Not IsDead() And RadioType() <> RadioType.None Then
             Exit Sub
         End If
 
