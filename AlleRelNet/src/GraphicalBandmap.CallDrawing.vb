@@ -73,7 +73,7 @@ Partial Public Class GraphicalBandmap
                         ' The out-of-band test comes first, so its colour wins over the digi and
                         ' CW colours.
                         If IsOutOfBand(TickInterval) Then
-                            If 0 = BandBottom(CDbl(TickInterval), "") Then
+                            If 0 = BandBottom(TickInterval, "") Then
                                 Freqlbl(LabelIndex).ForeColor = Appstyler.OutOfBandColor
                                 Freqlbl(LabelIndex).BackColor = CWPanel.BackColor
                             Else

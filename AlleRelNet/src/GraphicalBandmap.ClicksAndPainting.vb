@@ -203,7 +203,7 @@ Partial Public Class GraphicalBandmap
 
                 ' A picked spot sitting on the CQ frequency itself is ignored.
                 If Not IsNotObject(spot) AndAlso spot.Freq <> LastCQFrequency Then
-                    BandmapRadio.QsyMainReceiver(CType(spot, PacketSpot), True)
+                    BandmapRadio.QsyMainReceiver(spot, True)
 
                     Exit Sub
 

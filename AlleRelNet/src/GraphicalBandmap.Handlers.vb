@@ -353,7 +353,7 @@ Partial Public Class GraphicalBandmap
     Private Function ClickedScaleFrequency(ByRef row As Integer) As Double
         Dim src As Control = FrequencyContextMenu.SourceControl
         If src Is Nothing OrElse Not IsNumeric(src.Text) Then Return 0
-        Dim f As Double = CDbl(Val(src.Text))
+        Dim f As Double = Val(src.Text)
         row = BandIndexFor(f)
         Return f
     End Function
@@ -464,7 +464,7 @@ Partial Public Class GraphicalBandmap
             Dim sql As String = "SELECT TS, Freq, Spotter, Comment from PacketSpots where Call = @call order by TS desc limit 50"
             Using reader As SQLiteDataReader = PacketDb.ExecuteQuery(sql, New List(Of SQLiteParameter) From {New SQLiteParameter("@call", aCall)})
                 While reader.Read()
-                    text.AppendLine(CStr(NullsOk(reader(0))) & "  " & Format(CDbl(Val(NullsOk(reader(1)))), "0.0") & "  " & CStr(NullsOk(reader(2))) & "  " & CStr(NullsOk(reader(3))))
+                    text.AppendLine(NullsOk(reader(0)) & "  " & Format(Val(NullsOk(reader(1))), "0.0") & "  " & NullsOk(reader(2)) & "  " & NullsOk(reader(3)))
                 End While
             End Using
             If text.Length = 0 Then text.Append("No spots of " & aCall)

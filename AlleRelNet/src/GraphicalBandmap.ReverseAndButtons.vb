@@ -600,17 +600,17 @@ Partial Public Class GraphicalBandmap
             End If
 
             If IsSO2R Then
-                BandmapRadio.SetFrequency(CDbl(Val(Freqlbl.Item(Index).Text)), False, False, False, True)
+                BandmapRadio.SetFrequency(Val(Freqlbl.Item(Index).Text), False, False, False, True)
             Else
 
 
-                BandmapRadio.SetFrequency(CDbl(Val(Freqlbl.Item(Index).Text)), True, False, False, True)
+                BandmapRadio.SetFrequency(Val(Freqlbl.Item(Index).Text), True, False, False, True)
 
             End If
             ' Tuning from the scale always clears split.
             If BandmapRadio.IsSplit Then BandmapRadio.SetSplit(False)
 
-            AlleRelCommon.Station.CurrentContest.SetMode(CDbl(Val(Freqlbl.Item(Index).Text)), RadioNR())
+            AlleRelCommon.Station.CurrentContest.SetMode(Val(Freqlbl.Item(Index).Text), RadioNR())
 
             If shiftOn Then
                 Exit Try

@@ -237,7 +237,7 @@ Partial Public Class RadioInterface
             ' This protocol gives no receiver selection, so VFO A is always taken as the active
             ' one.
             IsVFOA = True
-            s1 = Strings.Left(CStr(s), 1)
+            s1 = Strings.Left(s, 1)
 
             Select Case s1
                 Case "I"

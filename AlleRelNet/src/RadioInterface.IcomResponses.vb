@@ -878,7 +878,7 @@ Partial Public Class RadioInterface
                             ' The IC-705 answers with sub code 04 and others with 06. The value
                             ' from character 13 becomes the data-mode value that the next mode
                             ' decode uses.
-                            If 4 <> CDbl(Val(Mid$(TempString, 11, 2))) Then Exit Sub
+                            If 4 <> Val(Mid$(TempString, 11, 2)) Then Exit Sub
                             ' Set the variable to the BW indication.
                             icomLastMode2 = CShort(Val(Mid$(TempString, 13, 2)))
                         Case Else
@@ -886,7 +886,7 @@ Partial Public Class RadioInterface
                                 If RadioInterfaceType <> RadioCodes.kVFORadio Then CmdManager.GotBadResponse()
                                 Exit Sub
                             End If
-                            If 6 <> CDbl(Val(Mid$(TempString, 11, 2))) Then Exit Sub
+                            If 6 <> Val(Mid$(TempString, 11, 2)) Then Exit Sub
                             ' Set the variable to the BW indication.
                             icomLastMode2 = CShort(Val(Mid$(TempString, 13, 2)))
                     End Select

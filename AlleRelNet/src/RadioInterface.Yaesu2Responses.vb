@@ -122,7 +122,7 @@ Partial Public Class RadioInterface
                     If IsNumeric(Mid$(command, 15, 4)) Then
                         ' Characters 15 to 18 are the size and character 14 the sign: "-0150"
                         ' gives 150 / 1000 = 0.15, negated to -0.15.
-                        RITFrequency = CDbl(Val(Mid$(command, 15, 4))) / 1000
+                        RITFrequency = Val(Mid$(command, 15, 4)) / 1000
                     Else
                         ShowStatus("Radio sent invalid CAT data!", True, False, 1, False)
                         LogError("InterpretYaesu2Response - IF string error: " & command, "", False)

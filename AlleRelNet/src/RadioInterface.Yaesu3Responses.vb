@@ -213,8 +213,8 @@ Partial Public Class RadioInterface
 
                         ' Four digits divided by 1000 with a sign in the preceding character. For
                         ' example, "-0150" gives -0.15.
-                        RITFrequency = Val(CStr(Mid(msg, 16, 4))) / 1000
-                        If CStr(Mid(msg, 15, 1)) = "-" Then RITFrequency = RITFrequency * -1
+                        RITFrequency = Val(Mid(msg, 16, 4)) / 1000
+                        If Mid(msg, 15, 1) = "-" Then RITFrequency = RITFrequency * -1
                         IsRITOn = Mid(msg, 20, 1) = "1"
                         IsXITOn = Mid(msg, 21, 1) = "1"
 
@@ -265,8 +265,8 @@ Partial Public Class RadioInterface
                         End If
 
                         If RadioInterfaceType = RadioCodes.kVFORadio Then Exit Sub
-                        RITFrequency = Val(CStr(Mid(msg, 18, 4))) / 1000
-                        If CStr(Mid(msg, 17, 1)) = "-" Then RITFrequency = RITFrequency * -1
+                        RITFrequency = Val(Mid(msg, 18, 4)) / 1000
+                        If Mid(msg, 17, 1) = "-" Then RITFrequency = RITFrequency * -1
                         IsRITOn = Mid(msg, 22, 1) = "1"
                         IsXITOn = Mid(msg, 23, 1) = "1"
                         Select Case Mid(msg, 24, 1)
@@ -314,8 +314,8 @@ Partial Public Class RadioInterface
 
                         ' Only type 3 takes RIT, XIT and mode from OI.
                         If RadioInterfaceType <> RadioCodes.kVFORadio Then Exit Sub
-                        RITFrequency = Val(CStr(Mid(msg, 16, 4))) / 1000
-                        If CStr(Mid(msg, 15, 1)) = "-" Then RITFrequency = RITFrequency * -1
+                        RITFrequency = Val(Mid(msg, 16, 4)) / 1000
+                        If Mid(msg, 15, 1) = "-" Then RITFrequency = RITFrequency * -1
                         IsRITOn = Mid(msg, 20, 1) = "1"
                         IsXITOn = Mid(msg, 21, 1) = "1"
 
@@ -356,8 +356,8 @@ Partial Public Class RadioInterface
                         End If
 
                         If RadioInterfaceType <> RadioCodes.kVFORadio Then Exit Sub
-                        RITFrequency = Val(CStr(Mid(msg, 18, 4))) / 1000
-                        If CStr(Mid(msg, 17, 1)) = "-" Then RITFrequency = RITFrequency * -1
+                        RITFrequency = Val(Mid(msg, 18, 4)) / 1000
+                        If Mid(msg, 17, 1) = "-" Then RITFrequency = RITFrequency * -1
                         IsRITOn = Mid(msg, 22, 1) = "1"
                         IsXITOn = Mid(msg, 23, 1) = "1"
                         Select Case Mid(msg, 24, 1)

@@ -147,7 +147,7 @@ Partial Public Class RadioInterface
 
                     ' Character 15 holds the sign and characters 16 to 19 the digits. For example,
                     ' "-0250" gives -0.25.
-                    Me.RITFrequency = CDbl(Val(Mid(astr1, 16, 4))) / 1000
+                    Me.RITFrequency = Val(Mid(astr1, 16, 4)) / 1000
 
                     If Mid(astr1, 15, 1) = "-" Then
                         Me.RITFrequency = Me.RITFrequency * -1
@@ -215,7 +215,7 @@ Partial Public Class RadioInterface
                     End If
 
 
-                    Me.RITFrequency = CDbl(Val(Mid(astr1, 16, 4))) / 1000
+                    Me.RITFrequency = Val(Mid(astr1, 16, 4)) / 1000
 
                     If Mid(astr1, 15, 1) = "-" Then
                         Me.RITFrequency = Me.RITFrequency * -1
@@ -302,11 +302,11 @@ Partial Public Class RadioInterface
         End If
 
         If Port.RadioType <> RadioType.Kenwood_TS590SG Then
-            Me.RITFrequency = CDbl(Val(Mid(aString, 19, 5))) / 1000
+            Me.RITFrequency = Val(Mid(aString, 19, 5)) / 1000
         Else
             ' The TS-590SG reply holds the RIT value in six characters starting at 18 instead of
             ' five starting at 19. Val reads a leading sign, so "+0150" gives 150 / 1000 = 0.15.
-            Me.RITFrequency = CDbl(Val(Mid(aString, 18, 6))) / 1000
+            Me.RITFrequency = Val(Mid(aString, 18, 6)) / 1000
         End If
 
         Me.IsRITOn = (Mid(aString, 24, 1) = "1")
