@@ -267,8 +267,7 @@ Partial Public Class GraphicalBandmap
                 Return
             End If
 
-            Dim cpm = PacketManager
-            Dim fullRadioList As List(Of PacketSpot) = cpm.GetAllSpotsForFrequencyRange(baseFreq, MaxFreq, Nothing)
+            Dim fullRadioList As List(Of PacketSpot) = PacketManager.GetAllSpotsForFrequencyRange(baseFreq, MaxFreq, Nothing)
 
             ' make all remote station arrow labels invisible
             For Each kvp As KeyValuePair(Of String, Label) In dictRemoteStationArrowLabel
@@ -617,8 +616,7 @@ Partial Public Class GraphicalBandmap
             End If
 
 
-            Dim cpm = PacketManager
-            Dim fullRadioList As List(Of PacketSpot) = cpm.GetAllSpotsForFrequencyRange(baseFreq, MaxFreq, Nothing)
+            Dim fullRadioList As List(Of PacketSpot) = PacketManager.GetAllSpotsForFrequencyRange(baseFreq, MaxFreq, Nothing)
 
             ' make all remote station arrow labels invisible
             For Each kvp As KeyValuePair(Of String, Label) In dictRemoteStationArrowLabel

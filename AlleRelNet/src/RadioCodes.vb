@@ -374,9 +374,7 @@ Partial Module RadioCodes
     ''' </summary>
     Private Function FilterMsg() As String
 
-        Dim x = "Input the filter radio command for the radio in the displayed format." & vbCrLf & vbCrLf & "To reset to the default radio command, enter a space then click OK."
-
-        Return x
+        Return "Input the filter radio command for the radio in the displayed format." & vbCrLf & vbCrLf & "To reset to the default radio command, enter a space then click OK."
     End Function
 
     ''' <summary>

@@ -367,8 +367,7 @@ Namespace AlleRel.Net
                 If Frequency() = 0 Then Exit Sub
                 If TXFreq() = 0 Then Exit Sub
 
-                Dim XMLData = XMLDescription()
-                N1MMIF.BroadcastRadioIfEnabled(XMLData)
+                N1MMIF.BroadcastRadioIfEnabled(XMLDescription())
                 ' 2019-07-08 update radio UI to reflect operational state, SO2V on SO1V is excepted
                 InvokeIfRequired(ew, Sub()
                                      End Sub)

@@ -660,8 +660,7 @@ Partial Public Class RadioInterface
             ' when the frequency has not changed.
             mvarVFOAFrequency = Value
 
-            Dim temp As Boolean = False
-            setLPTPort(temp)
+            setLPTPort(False)
 
             SetRotorForms()
 
