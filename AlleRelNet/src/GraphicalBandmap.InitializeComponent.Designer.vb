@@ -472,7 +472,7 @@ Partial Class GraphicalBandmap
         Me.GoCQFrequency.Margin = New System.Windows.Forms.Padding(0)
         Me.GoCQFrequency.Name = "GoCQFrequency"
         Me.GoCQFrequency.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.GoCQFrequency.Size = New System.Drawing.Size(Maxbuttons, 23)
+        Me.GoCQFrequency.Size = New System.Drawing.Size(36, 23)
         Me.GoCQFrequency.TabIndex = 32
         Me.GoCQFrequency.TabStop = False
         Me.GoCQFrequency.Text = "CQ"
@@ -918,7 +918,7 @@ Partial Class GraphicalBandmap
         Me.CWPanel.Location = New System.Drawing.Point(0, 267)
         Me.CWPanel.Name = "CWPanel"
         Me.CWPanel.Size = New System.Drawing.Size(68, 50)
-        Me.CWPanel.TabIndex = Maxbuttons
+        Me.CWPanel.TabIndex = 36
         '
         'CWLabel
         '
