@@ -332,7 +332,7 @@ Partial Public Class EntryWindow
                ((Station.ActiveRadio.RadioNr <> RadioNr And Not IsDuelingCQs) Or
                 (Station.ActiveRadio.RadioNr <> RadioNr And IsDuelingCQs And LastMessageNumber = CQButton)) AndAlso
                (IsSending Or IsSSBSending Or RTTYIsSending) AndAlso
-               CurrentIndex <> CQButton AndAlso CurrentIndex <> 13 Then
+               CurrentIndex <> CQButton AndAlso CurrentIndex <> NoButton Then
 
                 ' The request is kept in Index_Wait and aStr_Wait while the current transmission
                 ' is stopped.

@@ -259,7 +259,7 @@ Partial Public Class EntryWindow
 
     Public Sub BumpTimeValueOnQsoEdit()
         ' Each QSO edit resets this counter to 30.
-        NoRadioSerialNumberTimer = 30
+        NoRadioSerialNumberTimer = SN_Long_Time_Value
     End Sub
 
     Public Sub QuickEdit(Optional ByVal IsForward As Boolean = False)

@@ -173,7 +173,7 @@ End Sub
         ' Only run mode or a fill-exchange sends the cursor forward, and only for calls of at
         ' least 2 characters.
         If RunBox.CheckState = CheckState.Unchecked And Not IsFillExchange Then Exit Sub
-        If Len(CallSign.Text) < 2 Then Exit Sub
+        If Len(CallSign.Text) < MinCallSignLen Then Exit Sub
 
         ' The corrected-call flag is consumed here, so it skips the auto-advance exactly once.
         If sendingQTCcorrectedcall Then

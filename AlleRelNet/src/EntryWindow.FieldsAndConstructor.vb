@@ -103,7 +103,7 @@ Partial Public Class EntryWindow
     Private ProcessKeyMapLock As New Object
     Public TTSCallSent As String = ""
 
-    Private NoRadioSerialNumberTimer As Integer = 10
+    Private NoRadioSerialNumberTimer As Integer = SN_Normal_Time_Value
 
     ''' <summary>
     ''' Each entry is added when the form instance is created, and Dictionary.Add throws on a

@@ -526,7 +526,7 @@ Partial Public Class EntryWindow
     Protected Overrides Sub WndProc(ByRef m As Message)
         ' This check runs before the custom handler and before the base handler, so the delay
         ' applies even if the message is consumed below.
-        If m.Msg = &H11 Then '&H11 is WM_QUERYENDSESSION.  Slow down shutdown by 4 seconds to prevent corrupt database 
+        If m.Msg = WM_QUERYENDSESSION Then 'Slow down shutdown by 4 seconds to prevent corrupt database 
             sSleep(4000)
         End If
 

@@ -532,14 +532,14 @@ aLRG:
                         Case CallFieldFilled And Not IsTUAlreadySent
                             NextButtonToSend = ExchangeButton
                         Case Len(CallSign.Text) > 0 And CallFieldFilled And IsExchangeAlreadySent And IsTUAlreadySent
-                            NextButtonToSend = 13
+                            NextButtonToSend = NoButton
                     End Select
 
 
                 Case CheckState.Unchecked
                     Select Case True
                         Case Len(CallSign.Text) > 0 And lbl_Dupe.Visible = True And CallFieldFilled = True
-                            NextButtonToSend = 13
+                            NextButtonToSend = NoButton
                         Case LastControl.name <> CallSign.Name And CallFieldFilled = False
                             If (AgainButton <> 12) Then
                                 NextButtonToSend = AgainButton
@@ -547,12 +547,12 @@ aLRG:
                                 NextButtonToSend = ExchangeButton
                             End If
                         Case LastControl.name = CallSign.Name And lbl_Dupe.Visible = True
-                            NextButtonToSend = 13
+                            NextButtonToSend = NoButton
                         Case LastControl.name = CallSign.Name
                             NextButtonToSend = MyCallButton
                         ' Matches when both are True or both are False.
                         Case CallFieldFilled = IsExchangeAlreadySent
-                            NextButtonToSend = 13
+                            NextButtonToSend = NoButton
                         Case Else
                             NextButtonToSend = ExchangeButton
                     End Select

@@ -37,7 +37,7 @@ Partial Public Class EntryWindow
             ' In split with Run unchecked, next-button value 13 wipes the entry. Otherwise the
             ' entry is wiped only when not split, when Run is checked, or when the My-Call button
             ' is next.
-            If AlleRelCommon.Station.FocusRadio.IsSplit = True AndAlso RunBox.CheckState = System.Windows.Forms.CheckState.Unchecked AndAlso NextButtonToSend() = 13 Then
+            If AlleRelCommon.Station.FocusRadio.IsSplit = True AndAlso RunBox.CheckState = System.Windows.Forms.CheckState.Unchecked AndAlso NextButtonToSend() = NoButton Then
                 mnu_EditWipe_Click(mnu_EditWipe, New System.EventArgs())
             Else
                 If AlleRelCommon.Station.FocusRadio.IsSplit = False OrElse Me.RunBox.CheckState <> System.Windows.Forms.CheckState.Unchecked OrElse Me.NextButtonToSend() = AlleRelCommon.MyCallButton Then

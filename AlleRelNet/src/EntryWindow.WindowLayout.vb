@@ -469,7 +469,7 @@ Partial Public Class EntryWindow
                     ' Without a radio, a gap of more than 30 s since the last QSO sets the "old"
                     ' window to 10 s. Otherwise the previous value stays, starting from 0.
                     If Not HasRadio AndAlso (DateDiff(DateInterval.Second, LastQSOTimestamp, GMTNow) > 30) Then
-                        NoRadioSerialNumberTimer = 10
+                        NoRadioSerialNumberTimer = SN_Normal_Time_Value
                     End If
 
                     ' Within 0.1 in the units of MyRadio.Frequency counts as the same frequency.
