@@ -25,38 +25,38 @@ Partial Public Class EntryWindow
 
     Private Sub TestQSOEntryToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TestQSOEntryToolStripMenuItem.Click
 
-        Dim bb As SQLiteDataReader = Nothing
+        Dim replayReader As SQLiteDataReader = Nothing
         '-------------------------------------------------------------------------------------------------
         'Speed Test
         '-------------------------------------------------------------------------------------------------
         Dim timer As New Stopwatch
         timer.Start()
 
-        Dim iii As Integer = 0
+        Dim replayedCount As Integer = 0
         ' The replay runs only for CQWPXSSB when the current instance is not contest 1, and it
         ' reads contest 1's contacts in timestamp order.
         If Station.CurrentContest.Name = "CQWPXSSB" Then
             If Station.CurrentContestInstance.ContestNR <> 1 Then
 
                 Try
-                    bb = DXLogDb.ExecuteQuery("Select Call, Nr from dxlog where contestnr = 1 order by ts")
-                    Do While bb.Read()
-                        SendKeys.Send(CStr(bb("Call") & " " & bb("Nr")))
+                    replayReader = DXLogDb.ExecuteQuery("Select Call, Nr from dxlog where contestnr = 1 order by ts")
+                    Do While replayReader.Read()
+                        SendKeys.Send(CStr(replayReader("Call") & " " & replayReader("Nr")))
                         Application.DoEvents()
 
-                        CallSign.Text = bb("Call")
-                        RcvNrText.Text = bb("Nr")
+                        CallSign.Text = replayReader("Call")
+                        RcvNrText.Text = replayReader("Nr")
                         LogContact(False, True)
-                        iii = iii + 1
+                        replayedCount = replayedCount + 1
                         ' The replay stops after 100 contacts. Exit Sub still runs the Finally
                         ' block, so the reader is closed.
-                        If iii = 100 Then
+                        If replayedCount = 100 Then
                             Exit Sub
                         End If
 
                     Loop
                 Finally
-                    CloseSQLiteDataReader(bb)
+                    CloseSQLiteDataReader(replayReader)
                 End Try
 
             End If
@@ -152,12 +152,12 @@ Partial Public Class EntryWindow
     Delegate Sub FocusInvokerDelegate()
 
     Friend Sub FocusInvoker()
-        Dim xxx As FocusInvokerDelegate
+        Dim callback As FocusInvokerDelegate
         If IsReadyToProcessInvokeCalls Then
-            xxx = New FocusInvokerDelegate(AddressOf SetFocus)
+            callback = New FocusInvokerDelegate(AddressOf SetFocus)
             ' BeginInvoke queues SetFocus behind the messages already pending, so focus is set
             ' after the current event finishes.
-            Me.BeginInvoke(xxx)
+            Me.BeginInvoke(callback)
         End If
     End Sub
 
@@ -165,11 +165,11 @@ Partial Public Class EntryWindow
 
     Friend Sub SpotsRefreshedInvoke()
 
-        Dim xxx As SpotsRefreshedDelegate
+        Dim callback As SpotsRefreshedDelegate
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New SpotsRefreshedDelegate(AddressOf RaiseSpotsRefreshed)
-            BeginInvoke(xxx)
+            callback = New SpotsRefreshedDelegate(AddressOf RaiseSpotsRefreshed)
+            BeginInvoke(callback)
         End If
     End Sub
 
@@ -177,11 +177,11 @@ Partial Public Class EntryWindow
 
     Friend Sub SkedsRefreshedInvoke()
 
-        Dim xxx As SkedsRefreshedDelegate
+        Dim callback As SkedsRefreshedDelegate
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New SkedsRefreshedDelegate(AddressOf RaiseSkedsRefreshed)
-            BeginInvoke(xxx)
+            callback = New SkedsRefreshedDelegate(AddressOf RaiseSkedsRefreshed)
+            BeginInvoke(callback)
         End If
     End Sub
 
@@ -197,11 +197,11 @@ Partial Public Class EntryWindow
 
     Friend Sub KillTheRadioInvoke()
 
-        Dim xxx As KillTheRadio
+        Dim callback As KillTheRadio
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New KillTheRadio(AddressOf KillTheRadioNr)
-            BeginInvoke(xxx)
+            callback = New KillTheRadio(AddressOf KillTheRadioNr)
+            BeginInvoke(callback)
         End If
     End Sub
 
@@ -215,11 +215,11 @@ Partial Public Class EntryWindow
 
     Friend Sub CLoseEntryWindowInvoke()
 
-        Dim xxx As CloseEntryWindow
+        Dim callback As CloseEntryWindow
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New CloseEntryWindow(AddressOf CloseThisWindow)
-            BeginInvoke(xxx)
+            callback = New CloseEntryWindow(AddressOf CloseThisWindow)
+            BeginInvoke(callback)
         End If
     End Sub
 
@@ -231,11 +231,11 @@ Partial Public Class EntryWindow
 
     Friend Sub ShowStatusInvoke(ByVal aStr As String, ByVal IsWarning As Boolean, ByVal ShowInUserInfo As Boolean)
 
-        Dim xxx As ShowStat
+        Dim callback As ShowStat
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New ShowStat(AddressOf ShowInStatusBar)
-            BeginInvoke(xxx, aStr, IsWarning, ShowInUserInfo)
+            callback = New ShowStat(AddressOf ShowInStatusBar)
+            BeginInvoke(callback, aStr, IsWarning, ShowInUserInfo)
         End If
     End Sub
 
@@ -252,9 +252,9 @@ Partial Public Class EntryWindow
     Delegate Sub ContestScoreInvoker()
     Friend Sub ContestScoreUpdatedInvoke()
         If IsReadyToProcessInvokeCalls Then
-            Dim xxx As ContestScoreInvoker
-            xxx = New ContestScoreInvoker(AddressOf ContestScoreUpdated)
-            BeginInvoke(xxx)
+            Dim callback As ContestScoreInvoker
+            callback = New ContestScoreInvoker(AddressOf ContestScoreUpdated)
+            BeginInvoke(callback)
         End If
     End Sub
 
@@ -268,8 +268,8 @@ Partial Public Class EntryWindow
                 Score.init(sr)
             End Using
         End If
-        Dim aa As Contact = Nothing
-        UpdateContactCounts(aa)
+        Dim noContact As Contact = Nothing
+        UpdateContactCounts(noContact)
     End Sub
 
     Friend Sub ShowInStatusBar(ByVal astr As String, ByVal IsWarning As Boolean, ByVal ShowInUserText As Boolean)
@@ -321,14 +321,14 @@ Partial Public Class EntryWindow
     End Property
 
     Friend Sub DataArrivalProcessingInvoke(ByVal stn As MultiStation, ByVal dataType As String, ByVal dataStr As String)
-        Dim xxx As DataArrival
+        Dim callback As DataArrival
 
         If IsReadyToProcessInvokeCalls Then
             ' Invoke blocks the calling thread until processing finishes on the UI thread. When
             ' already on the UI thread, the method is called directly.
             If Me.InvokeRequired Then
-                xxx = New DataArrival(AddressOf DoDataArrivalProcessing)
-                Invoke(xxx, stn, dataType, dataStr)
+                callback = New DataArrival(AddressOf DoDataArrivalProcessing)
+                Invoke(callback, stn, dataType, dataStr)
             Else
                 DoDataArrivalProcessing(stn, dataType, dataStr)
             End If
@@ -360,25 +360,25 @@ Partial Public Class EntryWindow
                                   Optional ByRef RemoveIcomCmds As Boolean = True,
                                   Optional ByVal UseFocusInvoker As Boolean = True)
 
-        Dim xxx As SetFreq
+        Dim callback As SetFreq
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New SetFreq(AddressOf DoSetFrequency)
+            callback = New SetFreq(AddressOf DoSetFrequency)
             ' Changes DoSetFrequency makes to the ByRef arguments never reach the caller, because
             ' the values travel in the BeginInvoke argument array, not as references to the
             ' caller's variables.
-            Me.BeginInvoke(xxx, AFreq, radionr, MakeActive, IsLeaveSplit, SwitchVFOB4SettingFreq, RemoveIcomCmds, UseFocusInvoker)
+            Me.BeginInvoke(callback, AFreq, radionr, MakeActive, IsLeaveSplit, SwitchVFOB4SettingFreq, RemoveIcomCmds, UseFocusInvoker)
         End If
     End Sub
 
     Friend Sub RadiocommandInvoke(ByRef aStr As String)
-        Dim xxx As RadioCommand
+        Dim callback As RadioCommand
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New RadioCommand(AddressOf DoRadioCommand)
+            callback = New RadioCommand(AddressOf DoRadioCommand)
             ' aStr is ByRef, but the caller's variable is not updated, since BeginInvoke passes
             ' the value in its argument array.
-            BeginInvoke(xxx, aStr)
+            BeginInvoke(callback, aStr)
         End If
     End Sub
 
@@ -525,11 +525,11 @@ Partial Public Class EntryWindow
     End Sub
 
     Friend Sub SetModeInvoke(ByVal aMode As String)
-        Dim xxx As SetMode
+        Dim callback As SetMode
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New SetMode(AddressOf DoSetMode)
-            BeginInvoke(xxx, aMode)
+            callback = New SetMode(AddressOf DoSetMode)
+            BeginInvoke(callback, aMode)
         End If
     End Sub
 
@@ -541,25 +541,25 @@ Partial Public Class EntryWindow
     End Sub
 
     Friend Sub StringsubstitutionsInvoke(ByVal astring As String)
-        Dim xxx As StringSubstitute
+        Dim callback As StringSubstitute
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New StringSubstitute(AddressOf DoStringSubstitutions)
+            callback = New StringSubstitute(AddressOf DoStringSubstitutions)
             ' don't do a begin invoke here. There must be only one entry into the what goes into the 
             ' rig variable for SendCW command
-            Me.Invoke(xxx, astring)
+            Me.Invoke(callback, astring)
         End If
     End Sub
 
     Friend Sub OnCommInvoker()
-        Dim xxx As Ocomm
+        Dim callback As Ocomm
 
         If IsReadyToProcessInvokeCalls Then
             ' AddressOf binds to the radio that MyRadio returns now, on the calling thread. The
             ' call goes to that radio even if another one becomes active before the UI thread runs
             ' it.
-            xxx = New Ocomm(AddressOf MyRadio.OnComm)
-            Me.Invoke(xxx)
+            callback = New Ocomm(AddressOf MyRadio.OnComm)
+            Me.Invoke(callback)
         End If
     End Sub
 
@@ -572,9 +572,9 @@ Partial Public Class EntryWindow
         If IsReadyToProcessInvokeCalls Then
             ' This runs on the NIMB thread
             If Me.InvokeRequired Then
-                Dim xxx As NIMBAppendText = New NIMBAppendText(AddressOf NIMBDisplay)
+                Dim callback As NIMBAppendText = New NIMBAppendText(AddressOf NIMBDisplay)
                 ' Invoke blocks this thread until the text has been appended on the UI thread.
-                Invoke(xxx, aString, aColor, Clear)
+                Invoke(callback, aString, aColor, Clear)
             Else
                 NIMBDisplay(aString, aColor, Clear)
             End If
@@ -625,21 +625,21 @@ Partial Public Class EntryWindow
     End Sub
 
     Friend Sub DoMultiLogInvoke(ByVal aFunc As String, ByVal aStr As String)
-        Dim xxx As MultiLogDelegate
+        Dim callback As MultiLogDelegate
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New MultiLogDelegate(AddressOf AlleRelCommon.MultiLogInvoked)
-            Me.BeginInvoke(xxx, aFunc, aStr)
+            callback = New MultiLogDelegate(AddressOf AlleRelCommon.MultiLogInvoked)
+            Me.BeginInvoke(callback, aFunc, aStr)
         End If
     End Sub
 
     Friend Sub RaiseMessageArrivedInvoke(ByVal aStr As String, ByVal aColor As System.Drawing.Color)
 
-        Dim xxx As MessageArrived
+        Dim callback As MessageArrived
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New MessageArrived(AddressOf RaiseMessageArr)
-            Me.BeginInvoke(xxx, aStr, aColor)
+            callback = New MessageArrived(AddressOf RaiseMessageArr)
+            Me.BeginInvoke(callback, aStr, aColor)
         End If
     End Sub
 
@@ -652,11 +652,11 @@ Partial Public Class EntryWindow
 
     Friend Sub RaiseStationSpottedInvoke(ByVal spots As IEnumerable(Of PacketSpot))
 
-        Dim xxx As StationSpottedArrived
+        Dim callback As StationSpottedArrived
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New StationSpottedArrived(AddressOf RaiseStationSpotted)
-            Me.BeginInvoke(xxx, spots)
+            callback = New StationSpottedArrived(AddressOf RaiseStationSpotted)
+            Me.BeginInvoke(callback, spots)
         End If
     End Sub
 
@@ -721,11 +721,11 @@ Partial Public Class EntryWindow
     Delegate Sub SpotStation(ByRef ps As PacketSpot)
 
     Friend Sub SpotStationInvoke(ByRef ps As PacketSpot)
-        Dim xxx As SpotStation
+        Dim callback As SpotStation
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New SpotStation(AddressOf DoSpotStation)
-            Me.BeginInvoke(xxx, ps)
+            callback = New SpotStation(AddressOf DoSpotStation)
+            Me.BeginInvoke(callback, ps)
         End If
     End Sub
 
@@ -740,11 +740,11 @@ Partial Public Class EntryWindow
     Delegate Sub WWVArrived(ByVal aStr As String)
 
     Friend Sub RaiseWWVArrivedInvoke(ByVal aStr As String)
-        Dim xxx As WWVArrived
+        Dim callback As WWVArrived
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New WWVArrived(AddressOf RaiseWWVArr)
-            Me.BeginInvoke(xxx, aStr)
+            callback = New WWVArrived(AddressOf RaiseWWVArr)
+            Me.BeginInvoke(callback, aStr)
         End If
     End Sub
 
@@ -758,14 +758,14 @@ Partial Public Class EntryWindow
     Delegate Sub HandleSerial(ByVal arr() As Byte)
 
     Friend Sub HandleMessage(ByVal arr() As Byte)
-        Dim xxx As HandleSerial
+        Dim callback As HandleSerial
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New HandleSerial(AddressOf HandleSerialMessage)
+            callback = New HandleSerial(AddressOf HandleSerialMessage)
             ' Only the window with RadioNr 0 or 1 forwards serial messages. In any other window
             ' they are dropped.
             If RadioNr <= 1 Then
-                Me.BeginInvoke(xxx, arr)
+                Me.BeginInvoke(callback, arr)
             End If
 
         End If
@@ -781,11 +781,11 @@ Partial Public Class EntryWindow
     Delegate Sub WSJTData(ByVal arr() As Byte)
 
     Friend Sub WSJTHandleData(ByVal arr() As Byte)
-        Dim xxx As WSJTData
+        Dim callback As WSJTData
 
         If IsReadyToProcessInvokeCalls Then
-            xxx = New WSJTData(AddressOf WSJTHandleDataMessage)
-            Me.BeginInvoke(xxx, arr)
+            callback = New WSJTData(AddressOf WSJTHandleDataMessage)
+            Me.BeginInvoke(callback, arr)
         End If
     End Sub
 
@@ -827,15 +827,15 @@ Partial Public Class EntryWindow
     Delegate Sub CreateStationSub(ByVal anIPAddress As String, ByVal aNetBiosName As String)
 
     Friend Sub CreateStationInvoke(ByVal anIPAddress As String, ByVal aNetBiosName As String)
-        Dim xxx As CreateStationSub
+        Dim callback As CreateStationSub
 
         ' Requests that arrive before form load completes are dropped, not deferred.
         If IsReadyToProcessInvokeCalls AndAlso IsFormloadComplete Then
             If Me.InvokeRequired Then
-                xxx = New CreateStationSub(AddressOf CreateStation)
+                callback = New CreateStationSub(AddressOf CreateStation)
                 ' Invoke is synchronous, so the caller waits until the station is created and
                 ' added.
-                Invoke(xxx, anIPAddress, aNetBiosName)
+                Invoke(callback, anIPAddress, aNetBiosName)
             Else
                 CreateStation(anIPAddress, aNetBiosName)
             End If

@@ -228,10 +228,10 @@ End Sub
     Private Sub CWPrt_WinkeyManualSpeed(ByRef Speed As Short) Handles CWIFInt.WinkeyManualSpeed
         If Station.FocusWindowNr = RadioNr Then
 
-            ' Speed changes of 1 wpm or less are ignored. acf keeps the last speed applied, and
-            ' anything below 8 is raised to 8.
-            If Not Math.Abs(acf - Speed) > 1 Then Exit Sub
-            acf = Speed
+            ' Speed changes of 1 wpm or less are ignored. LastWinkeyManualSpeed keeps the last speed
+            ' applied, and anything below 8 is raised to 8.
+            If Not Math.Abs(LastWinkeyManualSpeed - Speed) > 1 Then Exit Sub
+            LastWinkeyManualSpeed = Speed
             SetActiveCWSpeed(Max(Speed, 8), False)
         End If
     End Sub

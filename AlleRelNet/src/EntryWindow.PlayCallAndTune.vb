@@ -17,11 +17,11 @@ Partial Public Class EntryWindow
     ''' <summary>
     ''' Mode saved when tune is turned on.
     ''' </summary>
-    Private ack As String
+    Private ModeBeforeTune As String
     ''' <summary>
     ''' Time when tune was last toggled.
     ''' </summary>
-    Private acl As Date
+    Private LastTuneToggleTime As Date
 
     Sub LoadFunctionKeysAndFiles(Optional ByRef LoadMasterFile As Boolean = True)
         Dim path As String
@@ -147,8 +147,8 @@ Partial Public Class EntryWindow
 
         If mnuToolTune.Checked Then   ' toggles tune on
             IsTune = True
-            ' The mode before tuning is kept in ack so it can be set back when tune is turned off.
-            ack = Station.ActiveRadio.Mode
+            ' The mode before tuning is kept in ModeBeforeTune so it can be set back when tune is turned off.
+            ModeBeforeTune = Station.ActiveRadio.Mode
 
             If Station.ActiveRadio.IsCWMode = False Then
                 Station.ActiveRadio.SetMode("CW", True, True)
@@ -186,17 +186,17 @@ Partial Public Class EntryWindow
 
             ' The mode is only set back if the saved mode did not start with "CW". TuneStop and
             ' unkeying come first, then a 700 ms wait, then the mode change.
-            If Strings.Left(ack, 2) <> "CW" Then
+            If Strings.Left(ModeBeforeTune, 2) <> "CW" Then
                 KillTime(700)
-                Station.ActiveRadio.SetMode(ack, True, True)
-                Station.ActiveRadio.Mode = ack
+                Station.ActiveRadio.SetMode(ModeBeforeTune, True, True)
+                Station.ActiveRadio.Mode = ModeBeforeTune
             End If
             IsTune = False
         End If
 
         SetDotColors(False)
         ' Save the time when we last toggled tune.
-        acl = Now
+        LastTuneToggleTime = Now
 
     End Sub
 

@@ -919,7 +919,7 @@ Partial Public Class EntryWindow
         End Sub
     End Class
 
-    Private acf As Short
+    Private LastWinkeyManualSpeed As Short
 
     Private IsTune As Boolean
 

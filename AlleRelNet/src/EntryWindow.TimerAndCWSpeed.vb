@@ -19,16 +19,16 @@ Partial Public Class EntryWindow
             ' the windows are open.
             If Format(DateTime.Now, "ss") = "00" And AreWindowsLoaded Then SkedCheck()
 
-            Static adu As Integer
+            Static WorkableCheckTicks As Integer
             ' Only the window for radio 1 shows the last spot, opens windows and runs the delayed
             ' executors.
             If RadioNr = 1 Then
                 ShowLastSpot()
 
-                ' adu counts up to 30 and is reset on the following tick, so this block runs once
-                ' every 31 ticks. Static keeps the count between ticks.
-                If adu > 29 Then
-                    adu = 0
+                ' WorkableCheckTicks counts up to 30 and is reset on the following tick, so this
+                ' block runs once every 31 ticks. Static keeps the count between ticks.
+                If WorkableCheckTicks > 29 Then
+                    WorkableCheckTicks = 0
                     Select Case Station.CurrentContest.Name
                         Case "LZOPEN", "LZFIELD60", "LZDOMESTIC", "ECLIPSE", "LZBALCHIK"
                             Dim tempcontact As New Contact()
@@ -39,7 +39,7 @@ Partial Public Class EntryWindow
                     End Select
 
                 Else
-                    adu += 1
+                    WorkableCheckTicks += 1
                 End If
                 If AreWindowsLoaded = False Then
                     If AreWindowsLoading = False Then

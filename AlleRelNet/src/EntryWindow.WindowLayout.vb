@@ -12,7 +12,7 @@ Namespace AlleRel.Net
 Partial Public Class EntryWindow
     Inherits CYRETECBaseForm
 
-    Private ade As Boolean
+    Private AreOtherWindowsMinimized As Boolean
 
     Private Sub UpdateWindowLayout()
         Try
@@ -46,8 +46,8 @@ Partial Public Class EntryWindow
                 UserInfo.Text = Me("CALLHISTHERE")
             End If
 
-            ' Only the radio 1 window minimizes the companion windows. ade records that it did, so
-            ' the next non-minimized pass restores them and then clears ade.
+            ' Only the radio 1 window minimizes the companion windows. AreOtherWindowsMinimized
+            ' records that it did, so the next non-minimized pass restores them and then clears it.
             If RadioNr = 1 And WindowState = FormWindowState.Minimized Then
                 Dim tempSpectrumWindow As KeyValuePair(Of String, SpectrumWindow)
                 For Each tempSpectrumWindow In SpectrumWindowDictionary
@@ -82,13 +82,13 @@ Partial Public Class EntryWindow
                     End If
                 Next
 
-                ade = True
+                AreOtherWindowsMinimized = True
 
                 ' Leaving here skips all resizing while minimized.
                 Exit Sub
             End If
 
-            If ade Then
+            If AreOtherWindowsMinimized Then
                 For FormIndex As Integer = My.Application.OpenForms.Count - 1 To 0 Step -1
                     Dim frm As Form = My.Application.OpenForms(FormIndex)
 
@@ -192,7 +192,7 @@ Partial Public Class EntryWindow
 
             BearingInfo.Width = Width - 25
             UserInfo.Width = Width - 25
-            ade = False
+            AreOtherWindowsMinimized = False
             ShowEntryControls()
             RedrawBandLabels()
             SetToolTipStyle(ToolTip1)
