@@ -18,12 +18,12 @@ Partial Public Class EntryWindow
     Friend Sub Label_Click(ByRef BandFreq As Single, ByRef ModeStr As String, ByRef radio As RadioInterface, Optional bmf As BandModeFrequency = Nothing)
 
         Dim bmf2 As BandModeFrequency = Nothing
-        Dim rt As Short
+        Dim radioType As Short
 
         If Not IsNotObject(Station.FocusRadio.Port) Then
-            rt = Station.FocusRadio.Port.RadioType
+            radioType = Station.FocusRadio.Port.RadioType
         Else
-            rt = 0
+            radioType = 0
         End If
 
         ModeStr = Trim(ModeStr)
@@ -79,7 +79,7 @@ Partial Public Class EntryWindow
 
                 ' For these two radio types a pause is made between the frequency command and the
                 ' mode command.
-                If rt = 181 Or rt = 182 Then CW.sSleep(300)
+                If radioType = 181 Or radioType = 182 Then CW.sSleep(300)
 
                 Select Case bmf2.Mode
                     Case "CW", "USB", "LSB"
@@ -168,7 +168,7 @@ Partial Public Class EntryWindow
                         End If
                 End Select
 
-                If rt = 181 Or rt = 182 Then CW.sSleep(300)
+                If radioType = 181 Or radioType = 182 Then CW.sSleep(300)
 
                 Select Case ModeStr
                     Case "", "CW", "SSB"

@@ -266,93 +266,93 @@ Partial Public Class EntryWindow
         Try
             ' Static so the path chosen when recording starts is still known on the next call that
             ' stops it, and the "saved" status names the same file.
-            Static ff As String
+            Static wavFileName As String
             ' Calling this again while a recording is running stops and saves it.
             ' IsRecordingMessage holds the one-based button index while recording and 0 when idle.
             If IsRecordingMessage > 0 Then
                 NAudioPlayer.Stop_RecordingWaveMessage()
                 IsRecordingMessage = 0
-                ShowStatus(Me("RECORDSAVED") & ReplaceWithStringComparison(ff, FilePathMgr.FolderPathUserWav & "\", "", StringComparison.InvariantCultureIgnoreCase), False, , 1)
+                ShowStatus(Me("RECORDSAVED") & ReplaceWithStringComparison(wavFileName, FilePathMgr.FolderPathUserWav & "\", "", StringComparison.InvariantCultureIgnoreCase), False, , 1)
                 ErrorMsgDisplayedClearIt = True
                 Station.ActiveRadio.VoiceCodecEndRecording()
             Else
                 ' SendBtn is zero-based and Index is one-based.
-                ff = CStr(SendBtn(Index - 1).Tag)
+                wavFileName = CStr(SendBtn(Index - 1).Tag)
                 ' Macros that speak text, stack another message or log then pop do not map to a
                 ' single wave file, so they cannot be recorded.
-                If ff.Contains("{TTS") OrElse ff.Contains("{StackAnother") OrElse ff.Contains("{LogThenPop") Then
+                If wavFileName.Contains("{TTS") OrElse wavFileName.Contains("{StackAnother") OrElse wavFileName.Contains("{LogThenPop") Then
                     ShowStatus(Me("INVALIDRECORDFNAME"), False, , 1)
                     Exit Sub
                 End If
 
-                ff = Replace(ff, "{OPERATOR}", OpOrStationCall, , , CompareMethod.Text)
-                ff = Replace(ff, "{WAVDIR}", WavDir, , , CompareMethod.Text)
+                wavFileName = Replace(wavFileName, "{OPERATOR}", OpOrStationCall, , , CompareMethod.Text)
+                wavFileName = Replace(wavFileName, "{WAVDIR}", WavDir, , , CompareMethod.Text)
                 ' Playback names the message file in capitals (SendSSB), so the recording
                 ' is named the same way; "tu.wav" records TU.WAV.
-                ff = UCase(ff)
-                ff = ReplaceAll(ff, "#", "")
-                ff = ReplaceAll(ff, "@", "")
-                ff = ReplaceAll(ff, "*", "")
-                ff = ReplaceAll(ff, "!", "")
+                wavFileName = UCase(wavFileName)
+                wavFileName = ReplaceAll(wavFileName, "#", "")
+                wavFileName = ReplaceAll(wavFileName, "@", "")
+                wavFileName = ReplaceAll(wavFileName, "*", "")
+                wavFileName = ReplaceAll(wavFileName, "!", "")
                 ' Removes every {...} token. Example: "cq{MYCALL}.wav" becomes "cq.wav". The loop
                 ' stops when no "{" is left, or when the first "}" comes before the first "{".
-                Dim CQLen As Short = InStr(ff, "{", CompareMethod.Text)
+                Dim CQLen As Short = InStr(wavFileName, "{", CompareMethod.Text)
                 Dim DxLen As Short
                 If CQLen > 0 Then
-                    DxLen = InStr(ff, "}", CompareMethod.Text)
+                    DxLen = InStr(wavFileName, "}", CompareMethod.Text)
                     Do Until CQLen <= 0 Or DxLen - CQLen <= 0
-                        ff = ff.Remove(CQLen - 1, DxLen - CQLen + 1)
-                        CQLen = InStr(ff, "{", CompareMethod.Text)
-                        DxLen = InStr(ff, "}", CompareMethod.Text)
+                        wavFileName = wavFileName.Remove(CQLen - 1, DxLen - CQLen + 1)
+                        CQLen = InStr(wavFileName, "{", CompareMethod.Text)
+                        DxLen = InStr(wavFileName, "}", CompareMethod.Text)
                     Loop
                 End If
                 ' Nothing but tokens or blanks was left, so there is no file name to record to.
-                If Trim(ff).Length = 0 Then
+                If Trim(wavFileName).Length = 0 Then
                     ShowStatus(Me("INVALIDRECORDFNAME"), False, , 1)
                     Exit Sub
                 End If
                 ' Only the text before the first comma is the file name. Example: "cq.wav,x" gives
                 ' "cq.wav".
-                If InStr(ff, ",", CompareMethod.Text) > 0 Then ff = Strings.Left(ff, InStr(ff, ",", CompareMethod.Text) - 1)
+                If InStr(wavFileName, ",", CompareMethod.Text) > 0 Then wavFileName = Strings.Left(wavFileName, InStr(wavFileName, ",", CompareMethod.Text) - 1)
                 ' After this, the path checks below only need to look for backslashes.
-                ff = ReplaceAll(ff, "/", "\")
-                ff = ff.Trim
+                wavFileName = ReplaceAll(wavFileName, "/", "\")
+                wavFileName = wavFileName.Trim
                 Select Case True
                     ' The path already points inside the user wav folder, so only its directory,
                     ' up to the last backslash, needs creating.
-                    Case InStr(ff, FilePathMgr.FolderPathUserWav, CompareMethod.Text) > 0
-                        MkDirErrCk(Strings.Left(ff, InStrRev(ff, "\", Len(ff)) - 1))
+                    Case InStr(wavFileName, FilePathMgr.FolderPathUserWav, CompareMethod.Text) > 0
+                        MkDirErrCk(Strings.Left(wavFileName, InStrRev(wavFileName, "\", Len(wavFileName)) - 1))
                     ' The path is relative to the user wav folder. Example: ".\sub\cq.wav" creates
                     ' the folder "sub" and becomes FolderPathUserWav & "\sub\cq.wav".
-                    Case Strings.Left(ff, 2) = ".\"
+                    Case Strings.Left(wavFileName, 2) = ".\"
                         'Allow a relative path starting at the directory where CYRETEC is installed
-                        ff = Mid(ff, 2, Len(ff))
+                        wavFileName = Mid(wavFileName, 2, Len(wavFileName))
 
-                        If Len(ff) > 1 Then
-                            If InStr(Mid(ff, 2, Len(ff)), "\", CompareMethod.Text) > 0 Then
-                                MkDirErrCk(FilePathMgr.FolderPathUserWav & "\" & Mid(ff, 2, InStrRev(ff, "\", Len(ff)) - 2))
+                        If Len(wavFileName) > 1 Then
+                            If InStr(Mid(wavFileName, 2, Len(wavFileName)), "\", CompareMethod.Text) > 0 Then
+                                MkDirErrCk(FilePathMgr.FolderPathUserWav & "\" & Mid(wavFileName, 2, InStrRev(wavFileName, "\", Len(wavFileName)) - 2))
                             End If
-                            ff = FilePathMgr.FolderPathUserWav & Mid(ff, 1, Len(ff))
+                            wavFileName = FilePathMgr.FolderPathUserWav & Mid(wavFileName, 1, Len(wavFileName))
                         End If
                     ' Example: "\cq.wav" becomes FolderPathUserWav & "\cq.wav" and creates no
                     ' folder.
-                    Case Strings.Left(ff, 1) = "\"
+                    Case Strings.Left(wavFileName, 1) = "\"
                         'Allow paths that start with a backslash - if path is only a filename place it in the user wav folder
-                        If Len(ff) > 1 Then
-                            If InStr(Mid(ff, 2, Len(ff)), "\", CompareMethod.Text) > 0 Then
-                                MkDirErrCk(FilePathMgr.FolderPathUserWav & "\" & Mid(ff, 2, InStrRev(ff, "\", Len(ff)) - 2))
+                        If Len(wavFileName) > 1 Then
+                            If InStr(Mid(wavFileName, 2, Len(wavFileName)), "\", CompareMethod.Text) > 0 Then
+                                MkDirErrCk(FilePathMgr.FolderPathUserWav & "\" & Mid(wavFileName, 2, InStrRev(wavFileName, "\", Len(wavFileName)) - 2))
                             End If
-                            ff = FilePathMgr.FolderPathUserWav & Mid(ff, 1, Len(ff))
+                            wavFileName = FilePathMgr.FolderPathUserWav & Mid(wavFileName, 1, Len(wavFileName))
                         End If
                     ' Example: "sub\cq.wav" creates "sub" under the user wav folder and records to
                     ' that folder.
-                    Case InStr(ff, "\", CompareMethod.Text) > 0
-                        If Len(ff) > 1 Then
-                            MkDirErrCk(FilePathMgr.FolderPathUserWav & "\" & Mid(ff, 1, InStrRev(ff, "\", Len(ff)) - 1))
-                            ff = FilePathMgr.FolderPathUserWav & "\" & Mid(ff, 1, Len(ff))
+                    Case InStr(wavFileName, "\", CompareMethod.Text) > 0
+                        If Len(wavFileName) > 1 Then
+                            MkDirErrCk(FilePathMgr.FolderPathUserWav & "\" & Mid(wavFileName, 1, InStrRev(wavFileName, "\", Len(wavFileName)) - 1))
+                            wavFileName = FilePathMgr.FolderPathUserWav & "\" & Mid(wavFileName, 1, Len(wavFileName))
                         End If
                     Case Else
-                        ff = FilePathMgr.FolderPathUserWav & "\" & ff
+                        wavFileName = FilePathMgr.FolderPathUserWav & "\" & wavFileName
                 End Select
                 ' Playback is stopped, with a short wait, before the recording starts.
                 If NAudioPlayer.IsNAudioPlaying Then
@@ -362,13 +362,13 @@ Partial Public Class EntryWindow
                 ' The radio's codec recording is started here and is ended in the stop branch
                 ' above.
                 Station.ActiveRadio.VoiceCodecStartRecording()
-                NAudioPlayer.RecordWaveMessage(ff)
+                NAudioPlayer.RecordWaveMessage(wavFileName)
                 ' Set only after RecordWaveMessage returns, so an exception there leaves the state
                 ' as not recording.
                 IsRecordingMessage = Index
                 ' An error already on the status bar is not overwritten by the recording message.
                 If Strings.Left(ToolStripStatusLabel1.Text, 3) <> "Err" Then
-                    ShowStatus(Me("RECORDINGSTARTED") & ReplaceWithStringComparison(ff, FilePathMgr.FolderPathUserWav & "\", "", StringComparison.InvariantCultureIgnoreCase), False, , 1)
+                    ShowStatus(Me("RECORDINGSTARTED") & ReplaceWithStringComparison(wavFileName, FilePathMgr.FolderPathUserWav & "\", "", StringComparison.InvariantCultureIgnoreCase), False, , 1)
                     ErrorMsgDisplayedClearIt = True
                 End If
             End If

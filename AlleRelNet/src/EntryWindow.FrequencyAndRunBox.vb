@@ -427,20 +427,20 @@ aLRG:
 
     Public Function TrySetUniqueProspectiveCall(ByVal aString As String) As Boolean
         Static lastMatchLength As Short
-        Dim cp As String
-        Dim cl As Short
-        cp = ""
-        cl = aString.Length
+        Dim prospectiveCall As String
+        Dim typedLength As Short
+        prospectiveCall = ""
+        typedLength = aString.Length
         ' When the text is shorter than the last completion, as after deleting characters, only
         ' the length is recorded and no completion is tried. This keeps backspacing from refilling
         ' the call.
-        If lastMatchLength > cl Then
-            lastMatchLength = cl
-            cp = aString
+        If lastMatchLength > typedLength Then
+            lastMatchLength = typedLength
+            prospectiveCall = aString
             Return False
         Else
-            ' cp is reset to "" on every call, so this returns False only for an empty string.
-            If aString = cp Then
+            ' prospectiveCall is reset to "" on every call, so this returns False only for an empty string.
+            If aString = prospectiveCall Then
                 Return False
             End If
         End If
@@ -452,12 +452,12 @@ aLRG:
             ' clears it even if the handler throws.
             IsIgnoreCallsignChange = True
             Try
-                cp = arr(0)
+                prospectiveCall = arr(0)
                 lastMatchLength = arr(0).Length
                 CallSign.Text = arr(0)
                 ' The selection begins after the typed characters, so the completed tail is
                 ' highlighted and the next keystroke replaces it.
-                CallSign.SelectionStart = cl
+                CallSign.SelectionStart = typedLength
                 CallSign.SelectionLength = arr(0).Length
                 ' Setting Text from code is followed by an explicit call to the handler, with the
                 ' flag still set.

@@ -30,7 +30,7 @@ Partial Public Class EntryWindow
     Private Sub HighlightCallsignParts()
         ' Static, so each call moves to the next highlight step: 1 prefix, 2 letters before the
         ' call's digit run, 3 the digit run, 4 letters after it, 5 the portable suffix.
-        Static hi As Integer = 1
+        Static highlightStep As Integer = 1
         Dim pos As Integer = 0
         Dim pos2 As Integer = 0
         Dim call1 As String = ""
@@ -49,15 +49,15 @@ Partial Public Class EntryWindow
                 Case 1
                     call1 = cs(0)
                     ' With no prefix to show, step 1 is skipped and the cycle starts at step 2.
-                    If hi = 1 Then
-                        hi = 2
+                    If highlightStep = 1 Then
+                        highlightStep = 2
                     End If
                 Case 2
                     If cs(0).Length > cs(1).Length Then
                         call1 = cs(0)
                         call2 = cs(1)
-                        If hi = 1 Then
-                            hi = 2
+                        If highlightStep = 1 Then
+                            highlightStep = 2
                         End If
                     Else
                         cty = cs(0)
@@ -71,7 +71,7 @@ Partial Public Class EntryWindow
                     offset = cty.Length + 1
             End Select
 
-            Select Case hi
+            Select Case highlightStep
                 Case 1
                     CallSign.Select(0, cty.Length)
                 Case 2
@@ -156,14 +156,14 @@ Partial Public Class EntryWindow
                         CallSign.Select(offset + call1.Length + 1 + pos, 2000)
                     End If
             End Select
-            hi = hi + 1
-            If hi > 5 Then
-                hi = 1
+            highlightStep = highlightStep + 1
+            If highlightStep > 5 Then
+                highlightStep = 1
             End If
 
             ' Without a suffix, step 5 is skipped and the cycle returns to 1.
-            If hi > 4 And call2.Length = 0 Then
-                hi = 1
+            If highlightStep > 4 And call2.Length = 0 Then
+                highlightStep = 1
             End If
         Catch ex As Exception
             HandleError(ex, "", "", "")

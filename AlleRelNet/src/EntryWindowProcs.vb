@@ -52,15 +52,15 @@ Partial Public Class EntryWindow
         End If
 
         If InStr(1, aString, "{ALT-Q}", CompareMethod.Text) > 0 Then
-            Dim od As PacketSpot
-            od = PacketManager.FindspotOnThisBand("CQ-Frequency", MyRadio.Frequency, ct.Mode)
-            If TypeName(od) = "PacketSpot" Then
+            Dim cqSpot As PacketSpot
+            cqSpot = PacketManager.FindspotOnThisBand("CQ-Frequency", MyRadio.Frequency, ct.Mode)
+            If TypeName(cqSpot) = "PacketSpot" Then
                 ' The spot table gets the current call before the wipe clears the entry. TypeName
                 ' rejects Nothing, so nothing happens when this band has no CQ-Frequency spot.
                 UpdateSpotTable(CallSign.Text, ct.Freq, ct.XmitFrequency, ct, False)
                 mnu_EditWipe_Click(mnu_EditWipe, New System.EventArgs())
                 IsAltQPressed = True
-                MyRadio.QsyMainReceiver(od, True)
+                MyRadio.QsyMainReceiver(cqSpot, True)
             End If
             aString = Replace(aString, "{ALT-Q}", "", 1, -1, CompareMethod.Text)
         End If
