@@ -23,7 +23,7 @@ Partial Public Class EntryWindow
         If Not IsNotObject(Station.FocusRadio.Port) Then
             radioType = Station.FocusRadio.Port.RadioType
         Else
-            radioType = 0
+            radioType = RadioCodes.kNone
         End If
 
         ModeStr = Trim(ModeStr)
@@ -79,7 +79,7 @@ Partial Public Class EntryWindow
 
                 ' For these two radio types a pause is made between the frequency command and the
                 ' mode command.
-                If radioType = 181 Or radioType = 182 Then CW.sSleep(300)
+                If radioType = RadioCodes.kK3 Or radioType = RadioCodes.kKX3 Then CW.sSleep(300)
 
                 Select Case bmf2.Mode
                     Case "CW", "USB", "LSB"
@@ -168,7 +168,7 @@ Partial Public Class EntryWindow
                         End If
                 End Select
 
-                If radioType = 181 Or radioType = 182 Then CW.sSleep(300)
+                If radioType = RadioCodes.kK3 Or radioType = RadioCodes.kKX3 Then CW.sSleep(300)
 
                 Select Case ModeStr
                     Case "", "CW", "SSB"
@@ -294,7 +294,7 @@ Partial Public Class EntryWindow
         If Not IsNotObject(Station.FocusRadio.Port) Then
             RadioType = Station.FocusRadio.Port.RadioType
         Else
-            RadioType = 0
+            RadioType = RadioCodes.kNone
         End If
 
         Dim SaveMode = Station.FocusRadio.Mode

@@ -2077,7 +2077,7 @@ Partial Public Class EntryWindow
                                     ' sending and it is not a WinKey, focus is swapped with the
                                     ' first argument False and the method stops. In other modes
                                     ' without dual receive, any sending blocks the swap.
-                                    If MyRadio.Port.RadioType = 181 OrElse MyRadio.Port.RadioType = 183 OrElse MyRadio.Port.RadioType = 182 Then
+                                    If MyRadio.Port.RadioType = RadioCodes.kK3 OrElse MyRadio.Port.RadioType = RadioCodes.kK4 OrElse MyRadio.Port.RadioType = RadioCodes.kKX3 Then
                                         If ActiveRadio.IsCWMode() Then
                                             If Not Station.ActiveRadio.IsDualReceive Then
                                                 ' Normal mode - can change radio focus when not sending.
