@@ -49,18 +49,18 @@ Partial Public Class EntryWindow
                 RunnShift = 12
             End If
 
-            Dim tmp As String = AlleRelCommon.ModeClass.ContactMode(RadioNr)
+            Dim buttonsMode As String = AlleRelCommon.ModeClass.ContactMode(RadioNr)
 
             'This check will save time if we have tried to re-draw buttons in the same mode over and over
-            If RunnShift = LastRunnShift And force = False And LastMode = tmp Then
+            If RunnShift = LastRunnShift And force = False And LastMode = buttonsMode Then
                 Exit Sub
             Else
                 LastRunnShift = RunnShift
-                LastMode = tmp
+                LastMode = buttonsMode
             End If
             ' CW and CW-R use the CW macros. The listed digital modes share the RTTY macros, and
             ' every other mode uses the SSB set.
-            Select Case tmp
+            Select Case buttonsMode
 
                 Case "CW", "CW-R"
                     Reader = AlleRelCommon.AdminDb.LookupTable.GetReaderByMacroButtonName("CWBUTTON")

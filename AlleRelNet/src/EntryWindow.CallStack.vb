@@ -26,7 +26,7 @@ Partial Public Class EntryWindow
     End Sub
 
     Private Sub BandLockOut(obj)
-        Dim temp As Boolean = obj
+        Dim footSwitchOn As Boolean = obj
 
         Dim stopdelegate As New StopSendingDelegate(AddressOf StopSending)
         Dim dotcolordelegate As New SetDotColorsDelegate(AddressOf SetDotColors)
@@ -38,7 +38,7 @@ Partial Public Class EntryWindow
         ' Transmitting in an SB mode returns early, so FootSwitch_OnOff keeps its old value and
         ' AltTRoutine is not run. Releasing the footswitch (False) skips straight to recording the
         ' state.
-        If temp Then
+        If footSwitchOn Then
             AlleRelCommon.FSBandLockout = True
             If Not ActiveRadio.isRX Then
                 If Strings.Right(ActiveRadio.Mode, 2) = "SB" Then
@@ -62,7 +62,7 @@ Partial Public Class EntryWindow
 
         End If
 
-        FootSwitch_OnOff = temp
+        FootSwitch_OnOff = footSwitchOn
         Dim AltT As New EntryWindow.AltT(AddressOf AltTRoutine)
         Invoke(AltT)
 

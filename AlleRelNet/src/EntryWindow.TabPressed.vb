@@ -21,7 +21,7 @@ Partial Public Class EntryWindow
         Dim temprst As String
         Dim contact As Contact
         Dim partialcallsign As String
-        Dim temp As String = ""
+        Dim historyLocator As String = ""
         Dim spot As PacketSpot
         Dim m As String
 
@@ -226,14 +226,14 @@ Partial Public Class EntryWindow
                         End If
                     Case "SSCW", "SSSSB"
                         If Len(SSExchange.Text) = 0 AndAlso Len(GetColumn(CallSign.Text, "Sect")) > 0 Then
-                            Dim temp1 As String = GetColumn(CallSign.Text, "CK")
-                            If temp1.Length > 0 Then
+                            Dim checkYear As String = GetColumn(CallSign.Text, "CK")
+                            If checkYear.Length > 0 Then
                                 ' A one-digit check is padded to two digits with no space before
                                 ' the section, e.g. prec "A", CK "5", sect "CT" give "A 05CT".
-                                If temp1.Length = 1 Then
-                                    SSExchange.Text = GetColumn(CallSign.Text, "Prec") & " 0" & temp1 & GetColumn(CallSign.Text, "Sect")
+                                If checkYear.Length = 1 Then
+                                    SSExchange.Text = GetColumn(CallSign.Text, "Prec") & " 0" & checkYear & GetColumn(CallSign.Text, "Sect")
                                 Else
-                                    SSExchange.Text = GetColumn(CallSign.Text, "Prec") & " " & temp1 & GetColumn(CallSign.Text, "Sect")
+                                    SSExchange.Text = GetColumn(CallSign.Text, "Prec") & " " & checkYear & GetColumn(CallSign.Text, "Sect")
                                 End If
                                 UpdateContactInfoFromContact(ct)
                             End If
@@ -343,10 +343,10 @@ Partial Public Class EntryWindow
                         End If
 
                         'GridSquare
-                        temp = ct.CallHist.Locator1.Trim()
-                        If GridSquareText.Visible AndAlso GridSquareText.Text.Length = 0 AndAlso temp.Length > 0 Then
-                            ct.GridSquare = temp
-                            GridSquareText.Text = temp
+                        historyLocator = ct.CallHist.Locator1.Trim()
+                        If GridSquareText.Visible AndAlso GridSquareText.Text.Length = 0 AndAlso historyLocator.Length > 0 Then
+                            ct.GridSquare = historyLocator
+                            GridSquareText.Text = historyLocator
                             SetForOverwrite(GridSquareText)
                         End If
 
@@ -486,9 +486,9 @@ Partial Public Class EntryWindow
                 End If
 
                 If GridSquareText.Visible = False Then
-                    ' temp holds the history locator only when the history lookup ran and was
+                    ' historyLocator is filled only when the history lookup ran and was
                     ' valid. Otherwise it is still empty.
-                    SetBearingText(temp, False)
+                    SetBearingText(historyLocator, False)
                 End If
 
                 If UserInfo.Visible Then
