@@ -627,9 +627,7 @@ Partial Public Class EntryWindow
     ''' </summary>
     Public ReadOnly Property GetMsgDict() As Dictionary(Of String, String)
         Get
-            Dim d As Dictionary(Of String, String)
-            d = dict
-            Return d
+            Return dict
         End Get
     End Property
 End Class
