@@ -503,7 +503,7 @@ aLRG:
                         ' With calls stacked, a next-call button whose tag contains LOGTHENPOP, in
                         ' any case, is chosen. Otherwise TU is sent.
                         Case CallsStacked = True And IsSOCallStackError = False _
-                            And NextCallButton < 12 And Len(CallSign.Text) > 0 _
+                            And NextCallButton < DisableButton And Len(CallSign.Text) > 0 _
                             And CallFieldFilled And (IsExchangeAlreadySent Or Len(Trim(SendBtn.Item(HisCallButton).Tag)) = 0)
                             If InStr(1, SendBtn.Item(NextCallButton).Tag, "LOGTHENPOP", CompareMethod.Text) Then
                                 NextButtonToSend = NextCallButton
@@ -517,13 +517,13 @@ aLRG:
                             NextButtonToSend = TUButton
                         ' This is reached only when the exchange cases above fail, so a shown dupe
                         ' without work-dupes lands here.
-                        Case Len(CallSign.Text) > 0 And lbl_Dupe.Visible = True And (IsWorkDupes = False) And DupeButton <> 12
+                        Case Len(CallSign.Text) > 0 And lbl_Dupe.Visible = True And (IsWorkDupes = False) And DupeButton <> DisableButton
                             NextButtonToSend = DupeButton
                         Case Not CallFieldFilled
                             If (LastControl.Name = "CallSign") Then
                                 NextButtonToSend = HisCallButton + (ExchangeButton + 1) * 10
                             Else
-                                If (AgainButton <> 12) Then
+                                If (AgainButton <> DisableButton) Then
                                     NextButtonToSend = AgainButton
                                 Else
                                     NextButtonToSend = HisCallButton + (ExchangeButton + 1) * 10
@@ -541,7 +541,7 @@ aLRG:
                         Case Len(CallSign.Text) > 0 And lbl_Dupe.Visible = True And CallFieldFilled = True
                             NextButtonToSend = NoButton
                         Case LastControl.name <> CallSign.Name And CallFieldFilled = False
-                            If (AgainButton <> 12) Then
+                            If (AgainButton <> DisableButton) Then
                                 NextButtonToSend = AgainButton
                             Else
                                 NextButtonToSend = ExchangeButton

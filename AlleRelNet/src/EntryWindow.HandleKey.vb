@@ -1773,7 +1773,7 @@ Partial Public Class EntryWindow
                                                         End If
                                                     Case DupeButton
                                                         'this prevents the duplication of messages when a dupe sequence is completed and logged.
-                                                        If Len(CallSign.Text) > 2 And Not (DupeButton = 12) Then SpacePressed(False)
+                                                        If Len(CallSign.Text) > 2 And Not (DupeButton = DisableButton) Then SpacePressed(False)
                                                     Case Else
                                                         If IsExchangeAlreadySent Then
                                                             ' The local CQ spot is added only when the TU
