@@ -178,7 +178,7 @@ Partial Public Class EntryWindow
     End Sub
 
 
-    Sub mnuStereoMode_Toggle_Toggle_Click(eventSender As Object, eventArgs As EventArgs) Handles mnuStereoMode_Toggle.Click
+    Sub mnuStereoMode_Toggle_Click(eventSender As Object, eventArgs As EventArgs) Handles mnuStereoMode_Toggle.Click
         mnuStereoMode_Toggle.Checked = Not mnuStereoMode_Toggle.Checked
         IsStereoToggleMode = mnuStereoMode_Toggle.Checked
         If IsStereoToggleMode Then

@@ -137,7 +137,7 @@ Partial Public Class EntryWindow
             RemoveHandler mnuLoadWSJT_JTDX.Click, AddressOf mnuLoadWSJT_JTDX_Click
         End If
         If mnuStereoMode_Toggle IsNot Nothing Then
-            RemoveHandler mnuStereoMode_Toggle.Click, AddressOf mnuStereoMode_Toggle_Toggle_Click
+            RemoveHandler mnuStereoMode_Toggle.Click, AddressOf mnuStereoMode_Toggle_Click
         End If
         If MorseRunnerStartTimer IsNot Nothing Then
             RemoveHandler MorseRunnerStartTimer.Tick, AddressOf MorseRunnerStartTimer_Timer

@@ -1275,7 +1275,7 @@ Partial Public Class EntryWindow
                             End If
 
                         Case Keys.Oemtilde
-                            mnuStereoMode_Toggle_Toggle_Click(mnuStereoMode_Toggle, New System.EventArgs())
+                            mnuStereoMode_Toggle_Click(mnuStereoMode_Toggle, New System.EventArgs())
                             Exit Sub
 
                         Case Else
