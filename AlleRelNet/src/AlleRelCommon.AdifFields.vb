@@ -41,7 +41,7 @@ Partial Module AlleRelCommon
                 End If
                 ct.Timestamp = ct.Timestamp.Add(TempTS)
                 agy = 0
-                agz = ct.Timestamp
+                ImportedTimestamp = ct.Timestamp
             Case "TIME_ON"
                 ' TIME_OFF takes priority over TIME_ON.
                 If TimeOffFound Then Exit Function
@@ -54,7 +54,7 @@ Partial Module AlleRelCommon
                 End If
                 ct.Timestamp = ct.Timestamp.Add(TempTS)
                 agy = 0
-                agz = ct.Timestamp
+                ImportedTimestamp = ct.Timestamp
             Case "CONTEST_ID"
                 ' Any name longer than 11 characters that ends in QSO-PARTY becomes plain
                 ' "QSO-PARTY". For example, "AB-QSO-PARTY" (12 characters) becomes "QSO-PARTY".

@@ -10,7 +10,7 @@ Partial Module AlleRelCommon
 
     ' Values the ADIF import reads from a record but that the contact does not keep.
     Private agy As Integer
-    Private agz As Date
+    Private ImportedTimestamp As Date
     Private SPowe As String
 
 #Region "Calls and text"

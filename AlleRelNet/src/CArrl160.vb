@@ -308,10 +308,10 @@ Friend Class CArrl160
     End Function
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
-        Dim abc As LogItems = CType(CObj_Renamed, LogItems)
-        abc.Add(LogItem.LogItemNameType.SNTText, 600s)
-        abc.Add(LogItem.LogItemNameType.RCVText, 600s)
-        abc.Add(LogItem.LogItemNameType.Exchange1Text, 700s)
+        Dim items As LogItems = CType(CObj_Renamed, LogItems)
+        items.Add(LogItem.LogItemNameType.SNTText, 600s)
+        items.Add(LogItem.LogItemNameType.RCVText, 600s)
+        items.Add(LogItem.LogItemNameType.Exchange1Text, 700s)
     End Sub
 
     ''' <summary>

@@ -197,13 +197,13 @@ Class CRSGB2128
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
 
-        Dim awi As LogItems = CObj_Renamed
+        Dim items As LogItems = CObj_Renamed
 
-        awi.Add(LogItem.LogItemNameType.SNTText, 500)
-        awi.Add(LogItem.LogItemNameType.SntNrText, 600)
-        awi.Add(LogItem.LogItemNameType.RCVText, 500)
-        awi.Add(LogItem.LogItemNameType.RcvNrText, 600)
-        awi.Add(LogItem.LogItemNameType.Exchange1Text, 800)
+        items.Add(LogItem.LogItemNameType.SNTText, 500)
+        items.Add(LogItem.LogItemNameType.SntNrText, 600)
+        items.Add(LogItem.LogItemNameType.RCVText, 500)
+        items.Add(LogItem.LogItemNameType.RcvNrText, 600)
+        items.Add(LogItem.LogItemNameType.Exchange1Text, 800)
 
     End Sub
 

@@ -6,12 +6,12 @@ Imports NorveNix
 Namespace AlleRel.Net
 Partial Module DBSupport
 
-    Private afv As String
-    Private afw As String
-    Private afx As String
-    Private afy As String
-    Private afz As String
-    Private aga As String
+    Private PriorNR As String
+    Private PriorExchange1 As String
+    Private PriorSect As String
+    Private PriorMiscText As String
+    Private PriorComment As String
+    Private PriorPower As String
 
     ''' <summary>
     ''' Merges one logged QSO into that call's history record and writes it back. Non-empty log
@@ -268,7 +268,7 @@ Partial Module DBSupport
                     ' back to the value this function returned last time.
                     If Station.EntryWindowFor(1).RcvNrText.Visible Then
                         If Len(rdr1.Item("NR")) = 0 Then
-                            LastQSOExchange = afv
+                            LastQSOExchange = PriorNR
                         Else
                             LastQSOExchange = CStr(rdr1.Item("NR"))
                         End If
@@ -276,7 +276,7 @@ Partial Module DBSupport
 
                     If Station.EntryWindowFor(1).Exchange1Text.Visible Then
                         If Len(rdr1.Item("Exchange1")) = 0 Then
-                            LastQSOExchange = afw
+                            LastQSOExchange = PriorExchange1
                         Else
                             LastQSOExchange = CStr(rdr1.Item("Exchange1"))
                         End If
@@ -284,7 +284,7 @@ Partial Module DBSupport
 
                     If Station.EntryWindowFor(1).SectionText.Visible Then
                         If Len(rdr1.Item("Sect")) = 0 Then
-                            LastQSOExchange = afx
+                            LastQSOExchange = PriorSect
                         Else
                             LastQSOExchange = CStr(rdr1.Item("Sect"))
                         End If
@@ -293,7 +293,7 @@ Partial Module DBSupport
 
                     If Station.EntryWindowFor(1).MiscText.Visible Then
                         If Len(rdr1.Item("MiscText")) = 0 Then
-                            LastQSOExchange = afy
+                            LastQSOExchange = PriorMiscText
                         Else
                             LastQSOExchange = CStr(rdr1.Item("MiscText"))
                         End If
@@ -325,7 +325,7 @@ Partial Module DBSupport
 
                     If Station.EntryWindowFor(1).CommentText.Visible Then
                         If Len(rdr1.Item("Comment")) = 0 Then
-                            LastQSOExchange = afz
+                            LastQSOExchange = PriorComment
                         Else
                             LastQSOExchange = CStr(rdr1.Item("Comment"))
                         End If
@@ -333,7 +333,7 @@ Partial Module DBSupport
 
                     If Station.EntryWindowFor(1).PowerText.Visible Then
                         If Len(rdr1.Item("Power")) = 0 Then
-                            LastQSOExchange = aga
+                            LastQSOExchange = PriorPower
                         Else
                             LastQSOExchange = CStr(rdr1.Item("Power"))
                         End If
@@ -344,12 +344,12 @@ Partial Module DBSupport
 
             ' The fallbacks all share the latest result. They are not updated when the lookup
             ' fails.
-            afv = LastQSOExchange
-            afw = LastQSOExchange
-            afx = LastQSOExchange
-            afy = LastQSOExchange
-            afz = LastQSOExchange
-            aga = LastQSOExchange
+            PriorNR = LastQSOExchange
+            PriorExchange1 = LastQSOExchange
+            PriorSect = LastQSOExchange
+            PriorMiscText = LastQSOExchange
+            PriorComment = LastQSOExchange
+            PriorPower = LastQSOExchange
 
         Catch ex As Exception
             HandleError(ex, "", "", "")
