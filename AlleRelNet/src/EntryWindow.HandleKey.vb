@@ -123,7 +123,7 @@ Partial Public Class EntryWindow
                             End If
                             Exit Sub
 
-                        Case TopOfUsableWindowConst
+                        Case Keys.Home
                             MeasurePerformance()
                             Exit Sub
 
@@ -345,7 +345,7 @@ Partial Public Class EntryWindow
                                 MRInstance(RadioNr).SetVolumeDown()
                             End If
 
-                        Case TopOfUsableWindowConst
+                        Case Keys.Home
                             CallSign.Focus()
                             LastControl = CallSign
 
@@ -974,7 +974,7 @@ Partial Public Class EntryWindow
                         Case 0 To 1000
                             ' The status message appears only when not running as the installed
                             ' program. The key is consumed either way.
-                            If Not IsRuntime() And (Not (KeyCode = Keys.Menu) And Not (KeyCode = WM_QUERYENDSESSION) And Not (KeyCode = Keys.ShiftKey)) Then
+                            If Not IsRuntime() And (Not (KeyCode = Keys.Menu) And Not (KeyCode = Keys.ControlKey) And Not (KeyCode = Keys.ShiftKey)) Then
                                 ShowStatus("Unhandled key " & TimeOfDay & " " & KeyCode & " " & Chr(KeyCode), False, False, RadioNr, False)
                             End If
 
@@ -1244,7 +1244,7 @@ Partial Public Class EntryWindow
                                 End If
                             End If
 
-                        Case TopOfUsableWindowConst
+                        Case Keys.Home
                             SelectEntireCallsign = True
                             NextTab(CallSign, False)
                             CallSign.Focus()
