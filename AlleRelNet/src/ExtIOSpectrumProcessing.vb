@@ -637,8 +637,8 @@ Friend Class ExtIOSpectrumProcessing
 
             If DLLFileName.Contains("IC7610") Then
                 Dim aHandle As IntPtr = FindWindowContaining("ExtIO_IC7610", False)
-                ' &H10 is WM_CLOSE. It asks the IC7610 driver window to close itself.
-                If aHandle <> 0 Then SafeNativeMethods.SendMessage(aHandle, &H10, 0, 0)
+                ' WM_CLOSE asks the IC7610 driver window to close itself.
+                If aHandle <> 0 Then SafeNativeMethods.SendMessage(aHandle, WM_CLOSE, 0, 0)
             End If
 
             With anExtIO
