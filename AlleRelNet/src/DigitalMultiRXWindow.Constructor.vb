@@ -26,7 +26,7 @@ Partial Public Class DigitalMultiRXWindow
         RtClicked = False
         GiveMMTTYHelp = False
         MMTTYConnected = False
-        IAmKicking = False
+        IsRetryingMMTTY = False
         OnTop = False
         ' VB array bounds are upper indices, so this holds 25 colors, indexed 0 to 24; it should
         ' stay in step with the rtfRX and ChannelPause arrays.

@@ -251,9 +251,9 @@ Partial Public Class DigitalMultiRXWindow
                 Text = "RX Window " & MyRXid & " - MMTTY closed"
             Case XMMR.sOnHide
                 If Unloaded Then Exit Select
-                If GiveMMTTYHelp AndAlso Kickinbuttcounter < 10 Then
-                    Kickinbuttcounter += 1
-                    Text = "RX Window " & MyRXid & " - MMTTY retrying #" & Kickinbuttcounter
+                If GiveMMTTYHelp AndAlso MMTTYRetryCount < 10 Then
+                    MMTTYRetryCount += 1
+                    Text = "RX Window " & MyRXid & " - MMTTY retrying #" & MMTTYRetryCount
                     XMMR.bActive = True
                     XMMR.PostMmttyMessage(XMMR.kickHello, 0, XMMR.hwnd)
                 ElseIf Not GiveMMTTYHelp Then

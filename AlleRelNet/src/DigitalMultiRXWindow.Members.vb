@@ -146,7 +146,7 @@ Partial Public Class DigitalMultiRXWindow
         XMMR.InvokeCommand = Chr(34) & MMTTYPath & Chr(34) & flags
         XMMR.Title = "RX Engine " & MyRXid
         MMTTYConnected = False
-        Kickinbuttcounter = 0
+        MMTTYRetryCount = 0
         XMMR.bActive = True
         XMMR.PostMmttyMessage(RXM_HANDLE, XMMR.hwnd)
     End Sub

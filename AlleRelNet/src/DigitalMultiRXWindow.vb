@@ -104,8 +104,8 @@ Namespace AlleRel.Net
         Private RtClicked As Boolean
         Private GiveMMTTYHelp As Boolean
         Private MMTTYConnected As Boolean
-        Private Kickinbuttcounter As Integer
-        Private IAmKicking As Boolean
+        Private MMTTYRetryCount As Integer
+        Private IsRetryingMMTTY As Boolean
         Private OnTop As Boolean
         ''' <summary>
         ''' Inside this class the name Color refers to this array field, so the drawing type has to

@@ -289,19 +289,19 @@ Partial Public Class EntryWindow
                         ' stripped and the remaining text is keyed before LogContact runs. The
                         ' note editor opens before logging.
                         If Not ReEditRadioNr = RadioNr Then
-                            Dim doLogtheBeast As Boolean = False
-                            Dim NoteTheBeast As Boolean = False
+                            Dim ForceLog As Boolean = False
+                            Dim ForceLogNote As Boolean = False
                             If Not InStr(1, tempstring, "{FORCELOG}", vbTextCompare) = 0 Then
-                                doLogtheBeast = True
+                                ForceLog = True
                             End If
                             If Not InStr(1, tempstring, "{FORCELOGNOTE}", vbTextCompare) = 0 Then
-                                NoteTheBeast = True
+                                ForceLogNote = True
                             End If
                             tempstring = Replace(tempstring, "{LOG}", "", 1, -1, 1)
-                            If doLogtheBeast Then
+                            If ForceLog Then
                                 tempstring = Replace(tempstring, "{FORCELOG}", "", 1, -1, 1)
                             End If
-                            If NoteTheBeast Then
+                            If ForceLogNote Then
                                 tempstring = Replace(tempstring, "{FORCELOGNOTE}", "", 1, -1, 1)
                             End If
                             If Len(tempstring) <> 0 Then
@@ -311,19 +311,19 @@ Partial Public Class EntryWindow
                                 CW.SetCWToSend(tempstring)
                                 .sendstr(tempstring, "CW", ActiveRadio.PTTDelay)
                             End If
-                            If NoteTheBeast Then
+                            If ForceLogNote Then
                                 If Len(ct.Comment) = 0 Then
                                     ct.Comment = "Forced logging with macro"
                                 End If
                                 mnu_EditNote_Click(mnu_EditNote, New EventArgs())
                                 LogContact(True, True)
                             Else
-                                If doLogtheBeast Then
+                                If ForceLog Then
                                     If Len(ct.Comment) = 0 Then
                                         ct.Comment = "Forced logging with macro"
                                     End If
                                 End If
-                                LogContact(doLogtheBeast, True)
+                                LogContact(ForceLog, True)
                             End If
                         End If
                     End If

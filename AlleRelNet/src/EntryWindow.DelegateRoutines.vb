@@ -243,7 +243,7 @@ Partial Public Class EntryWindow
 
 #Region "ShowInStatusBar Delegate"
 
-    Private Delegate Sub ShowInSbar(ByVal astr As String, ByVal IsWarnning As Boolean, ByVal ShowInUserText As Boolean)
+    Private Delegate Sub ShowInSbar(ByVal astr As String, ByVal IsWarning As Boolean, ByVal ShowInUserText As Boolean)
 
     Private Sub stn_ContestScoreUpdated(ByVal sender As Object) Handles stn.ContestScoreUpdated
         ContestScoreUpdatedInvoke()

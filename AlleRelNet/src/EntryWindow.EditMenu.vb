@@ -124,10 +124,10 @@ Partial Public Class EntryWindow
                 ' focus-other choices when dueling CQs is switched on, so the off branch can
                 ' restore them later. They are only written when dueling turns on, so after that
                 ' they hold the values from the last time it was turned on.
-                Static IsFcousOtherSelected As Boolean
+                Static WasFocusOtherSelected As Boolean
                 Static WasFocusOtherAlwaysSwap As Boolean
                 If IsDuelingCQs Then
-                    IsFcousOtherSelected = IsFocusOther
+                    WasFocusOtherSelected = IsFocusOther
                     WasFocusOtherAlwaysSwap = IsFocusOtherAlwaysSwap
                 End If
                 If IsDuelingCQs AndAlso IsFocusOther Then
@@ -151,7 +151,7 @@ Partial Public Class EntryWindow
                     ShowStatusBoth(ResString("DUELCQOFF"), False, False)
                     ' Focus-other is restored only if it was selected when dueling started and is
                     ' off now. The always-swap option is handled the same way below.
-                    If IsFcousOtherSelected And (Not IsFocusOther) Then
+                    If WasFocusOtherSelected And (Not IsFocusOther) Then
                         mnu_ConfigFocusOther_Click(mnu_ConfigFocusOther, New EventArgs())
                     End If
                     If WasFocusOtherAlwaysSwap And (Not IsFocusOtherAlwaysSwap) Then

@@ -9,24 +9,23 @@ Partial Public Class EntryWindow
     Sub SetDotColors(Optional ByRef isRX As Boolean = False)
 
 
-        Dim Tr As Byte
-        Dim Tg As Byte
-        Dim Tb As Byte
-        Dim Sg As Byte
+        Dim sourceAlpha As Byte
+        Dim sourceBlue As Byte
+        Dim sourceGreen As Byte
+        Dim sourceRed As Byte
         Dim BaseColor As Color
         Dim Temp As Color
 
-        Tr = AppStyles.MultiMultColor.A
-        Tg = AppStyles.MultiMultColor.B
-        Tb = AppStyles.MultiMultColor.G
-        Sg = AppStyles.MultiMultColor.R
+        sourceAlpha = AppStyles.MultiMultColor.A
+        sourceBlue = AppStyles.MultiMultColor.B
+        sourceGreen = AppStyles.MultiMultColor.G
+        sourceRed = AppStyles.MultiMultColor.R
 
         Try
 
             ' Red is always 0. Green is the source green less 100, kept within 1 to 255, so 60
-            ' gives 1 and 200 gives 100. Blue and alpha are the source's. Tb holds G and Tg holds
-            ' B.
-            BaseColor = Color.FromArgb(Tr, Min(255, 0), Max(1, Min(255, Tb - 100)), Min(255, Tg))
+            ' gives 1 and 200 gives 100. Blue and alpha are the source's.
+            BaseColor = Color.FromArgb(sourceAlpha, Min(255, 0), Max(1, Min(255, sourceGreen - 100)), Min(255, sourceBlue))
 
             ' Transmitting overrides the RX/TX colour. In two-window mode the colour goes to the
             ' focused window, which need not be this one.

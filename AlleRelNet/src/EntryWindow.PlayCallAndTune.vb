@@ -29,7 +29,7 @@ Partial Public Class EntryWindow
         Dim i As Integer = 0
         Dim IsBigFile As Boolean = False
         ' Size limit in KB for a call history file before the user is asked.
-        Dim SomeNumber As Integer = 20000
+        Dim BigFileLimitKB As Integer = 20000
 
         Try
 
@@ -82,7 +82,7 @@ Partial Public Class EntryWindow
                             ' GetSizeKB is compared with 20000 KB, and only the first large file
                             ' asks. Any answer but No carries on with the loop. No leaves the
                             ' whole routine, so none of the files are imported.
-                            If GetSizeKB(CallHistFiles(i)) > SomeNumber And IsBigFile = False Then
+                            If GetSizeKB(CallHistFiles(i)) > BigFileLimitKB And IsBigFile = False Then
                                 IsBigFile = True
                                 If MsgBox(vbNewLine & Me.Item("IMPORTCALLHIST") & vbNewLine & CallHistFiles(i) & vbNewLine & vbNewLine, MsgBoxStyle.YesNo, "Load Associated Call History File") <> MsgBoxResult.No Then
                                     Continue For
@@ -101,7 +101,7 @@ Partial Public Class EntryWindow
                 Else
                     path = FilePathMgr.FolderPathUserCallHistoryFiles & "\" & path
                     If AlleRelCommon.IsFilePathValid(path) Then
-                        If GetSizeKB(path) > SomeNumber Then
+                        If GetSizeKB(path) > BigFileLimitKB Then
                             If MsgBox(vbNewLine & Me.Item("IMPORTCALLHIST") & vbNewLine & path & vbNewLine & vbNewLine, MsgBoxStyle.YesNo, "Load Associated Call History File") = MsgBoxResult.No Then
                                 Exit Sub
                             End If

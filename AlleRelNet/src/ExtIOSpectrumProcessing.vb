@@ -167,11 +167,11 @@ Friend Class ExtIOSpectrumProcessing
 
             Dim HiSignal = 0
             adder = 255
-            Dim aTwig As Double
+            Dim binLevel As Double
             For i As Integer = 0 To datacount - 1
-                aTwig = FFTdata(i)
-                If aTwig = 0 Then aTwig = 1.0E-10 'To avoid <log error>
-                thespectrum(i) = CInt(aTwig + 0)
+                binLevel = FFTdata(i)
+                If binLevel = 0 Then binLevel = 1.0E-10 'To avoid <log error>
+                thespectrum(i) = CInt(binLevel + 0)
                 adder += thespectrum(i)
                 If thespectrum(i) > HiSignal Then HiSignal = thespectrum(i)
             Next
