@@ -292,15 +292,15 @@ Partial Public Class EntryWindow
                         'SectionText
 
                         If Len(ct.Sect) = 0 Then
-                            Dim ok1 As Boolean = True
-                            ' ok1 is always True, so each test just checks its own condition. The
+                            Dim IsTrue As Boolean = True
+                            ' IsTrue is always True, so each test just checks its own condition. The
                             ' first match decides which state or section source is used.
-                            If ok1 = (InStr(UCase(Station.CurrentContest.contestobj.MultWindowType), "STATE") > 0) Then   'multtype is state
+                            If IsTrue = (InStr(UCase(Station.CurrentContest.contestobj.MultWindowType), "STATE") > 0) Then   'multtype is state
                                 ct.Sect = ct.CallHist.State
-                            ElseIf ok1 = (InStr(Station.CurrentContest.MultWindowType(), "50") > 0) Then
+                            ElseIf IsTrue = (InStr(Station.CurrentContest.MultWindowType(), "50") > 0) Then
                                 'code added for ARRLDX Multtype is /DX where slash represents 50 states. Trigger from string search on "50" - caused sect to return error below
                                 ct.Sect = ct.CallHist.State
-                            ElseIf ok1 = (Station.CurrentContest.SectionADIFName = "STATE") Then
+                            ElseIf IsTrue = (Station.CurrentContest.SectionADIFName = "STATE") Then
                                 If Station.CurrentContest.Name = "CQWWRTTY" Then 'WAS
                                     temprst = ct.CallHist.State
                                     ' For CQWWRTTY the state goes straight into SectionText, but
