@@ -562,9 +562,9 @@ leave3:
                         ' use 3, so 57 shows as "057".
                         If ct.SentNR > 0 And Len(Exchange1Text.Text) = 1 And Not IsSending Then
                             If ct.SentNR > 999 Then
-                                ShowStatus(Me("SENTEXCHWILLB") & Station.CurrentContestInstance.SentExchange & CStr(Format(CInt(SntNrText.Text), ("0000"))), False, False, RadioNr, False)
+                                ShowStatus(Me("SENTEXCHWILLB") & Station.CurrentContestInstance.SentExchange & Format(CInt(SntNrText.Text), ("0000")), False, False, RadioNr, False)
                             Else
-                                ShowStatus(Me("SENTEXCHWILLB") & Station.CurrentContestInstance.SentExchange & CStr(Format(CInt(SntNrText.Text), ("000"))), False, False, RadioNr, False)
+                                ShowStatus(Me("SENTEXCHWILLB") & Station.CurrentContestInstance.SentExchange & Format(CInt(SntNrText.Text), ("000")), False, False, RadioNr, False)
                             End If
                         End If
                 End Select
