@@ -15,7 +15,7 @@ Partial Public Class DigitalSetupWindow
     ''' <summary>
     ''' Saves a setting from this window and notes that the digital windows must reload.
     ''' </summary>
-    Private Sub SaveCYRETECSettingS(ByVal key As String, ByVal value As Object)
+    Private Sub SaveSetupSetting(ByVal key As String, ByVal value As Object)
         SaveCYRETECSetting(key, value)
         If Not LOADING Then SettingsHaveChanged = True
     End Sub
@@ -139,7 +139,7 @@ Partial Public Class DigitalSetupWindow
         ColorDialog.Color = box.BackColor
         If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
         box.BackColor = ColorDialog.Color
-        SaveCYRETECSettingS(key, ColorTranslator.ToWin32(ColorDialog.Color))
+        SaveSetupSetting(key, ColorTranslator.ToWin32(ColorDialog.Color))
         pictlevel.Invalidate()
     End Sub
 
@@ -172,79 +172,79 @@ Partial Public Class DigitalSetupWindow
     ''' Saves every setting this window shows, including those without a handler of their own.
     ''' </summary>
     Private Sub SaveAll()
-        SaveCYRETECSettingS("PSKSquelchlevel", SquelchLev.Value)
-        SaveCYRETECSettingS("PSKAFCSearch", AFCSlider.Value)
-        SaveCYRETECSettingS("PSKDigitalOutput", Slider1.Value)
-        SaveCYRETECSettingS("PSKAFCLevel", HScrollBar1.Value)
-        SaveCYRETECSettingS("PSKCWIDString", If(Check1.Checked, Text1.Text, "None"))
-        SaveCYRETECSettingS("PSKSHPFStatus", HPF.Checked)
-        SaveCYRETECSettingS("PSKNumberofChannels", Combo4.Text)
-        SaveCYRETECSettingS("DigitalSendSpaceonCallClick", Check2.Checked)
-        SaveCYRETECSettingS("DigitalSendSpaceonGrab", Check13.Checked)
-        SaveCYRETECSettingS("DigitalGrabnoDupes", Check14.Checked)
-        SaveCYRETECSettingS("ClearGrabOnCQ", chkClearGrabonCQ.Checked)
-        SaveCYRETECSettingS("MMTTYSendHamDefault", Check3.Checked)
-        SaveCYRETECSettingS("MMTTYTurnAFCoffWithSP", Check4.Checked)
-        SaveCYRETECSettingS("SendAltOwithAltG", Check6.Checked)
-        SaveCYRETECSettingS("FindCallsinGarbage", Check16.Checked)
-        SaveCYRETECSettingS("GrabMasterandPrevCalls", chkGrabMasterandPrevCalls.Checked)
-        SaveCYRETECSettingS("DigitalTextHighlighting", If(HighlightSelection2.Checked, "Background", "Foreground"))
-        SaveCYRETECSettingS("UseGreyInsertion", chkHighlighInsertion.Checked)
-        SaveCYRETECSettingS("PSKMFSKHandelCenter", Check8.Checked)
-        SaveCYRETECSettingS("PSKMFSKMetricSquelch", Check9.Checked)
-        SaveCYRETECSettingS("PSKTNCSoftwareControl", Check7.Checked)
-        SaveCYRETECSettingS("StackAnotherGrabs", chkStackAnotherGrabs.Checked)
-        SaveCYRETECSettingS("DigitalSFCEnabled1", SFC1Enabled.Checked)
-        SaveCYRETECSettingS("DigitalSFCEnabled2", SFC2Enabled.Checked)
-        SaveCYRETECSettingS("DigitalSFCFrequency1", SignedOffset(SFCFrequency1.Text))
-        SaveCYRETECSettingS("DigitalSFCFrequency2", SignedOffset(SFCFrequency2.Text))
-        SaveCYRETECSettingS("PSKRTTYSpectrumLowerFrq", RTTYSpectLowerFrq.Text)
-        SaveCYRETECSettingS("PSKRTTYSpectrumUpperFrq", RTTYSpectUpperFrq.Text)
-        SaveCYRETECSettingS("PSKOtherSpectrumLowerFrq", OtherSpectLowerFrq.Text)
-        SaveCYRETECSettingS("PSKOtherSpectrumUpperFrq", OtherSpectUpperFrq.Text)
-        SaveCYRETECSettingS("DigitalMMTTYAlignFreq", RTTYAlignfreq.Text)
-        SaveCYRETECSettingS("DigitalMMVARIAlignFreqRTTY", MMVARIAlignFreqRtty.Text)
-        SaveCYRETECSettingS("DigitalMMVARIAlignFreqOther", MMVARIAlignFreqOther.Text)
-        SaveCYRETECSettingS("DigitalFLDIGIAlignFreqRTTY", FldigiAlignFreqRtty.Text)
-        SaveCYRETECSettingS("DigitalFLDIGIAlignFreqOther", FldigiAlignFreqOther.Text)
-        SaveCYRETECSettingS("UseMasterDTAFile", If(Option42.Checked, 2, If(Option41.Checked, 1, 0)))
-        SaveCYRETECSettingS("UseTelnetMatch", UseTelnet.Checked)
-        SaveCYRETECSettingS("UseCallHistoryMatch", UseCallHistory.Checked)
-        SaveCYRETECSettingS("UseMasterMatch", UseMasterscp.Checked)
-        SaveCYRETECSettingS("UseLogMatch", UseLoggedCalls.Checked)
-        SaveCYRETECSettingS("ClearGrabWindowonQSY", chkIfQSYwipesthenClear.Checked)
-        SaveCYRETECSettingS("ClearGrabWindowonQSYALWAYS", chkQSYWillAlwaysClear.Checked)
-        SaveCYRETECSettingS("MMTTY On Top", MMTTYTOP.Checked)
-        SaveCYRETECSettingS("MMVARI On Top", MMVARITOP.Checked)
-        SaveCYRETECSettingS("FLDIGI On Top", FLDIGITOP.Checked)
-        SaveCYRETECSettingS("PreferredRTTYInterface", DefaultRTTYInt.Text)
-        SaveCYRETECSettingS("PreferredPSKInterface", DefaultPSKInt.Text)
-        SaveCYRETECSettingS("DigitalWindowScroll", DefaultWindowScroll.Text)
-        SaveCYRETECSettingS("DisplayCaptionFreq", If(Check12.Checked, "Radio", "Exact"))
-        SaveCYRETECSettingS("RXWindowaddtoGrab", chkRXWindowtoGrab.Checked)
-        SaveCYRETECSettingS("DigitalDuelingCQStop", chkDuelingCQStop.Checked)
-        SaveCYRETECSettingS("DXP38FilterWidth", cmbFilterWidth.SelectedIndex)
-        SaveCYRETECSettingS("DXP38PTTDelay", txtPTTDelay.Text)
-        SaveCYRETECSettingS("DXP38PTToffDelay", txtPTTOffDelay.Text)
-        SaveCYRETECSettingS("DXP38SquelchLevel", txtSquelchLevel.Text)
-        SaveCYRETECSettingS("DXP38BaudRate", cmbDXP38BaudRate.SelectedIndex)
-        SaveCYRETECSettingS("DXP38USOS", cmbDXP38USOS.SelectedIndex)
-        SaveCYRETECSettingS("DXP38RFGain", cmbDXP38RFGain.SelectedIndex)
-        SaveCYRETECSettingS("DXP38MarkFreq", DXP38MarkFreq.Text)
-        SaveCYRETECSettingS("DXP38SpaceFreq", DXP38SpaceFreq.Text)
-        SaveCYRETECSettingS("DXP38Shift", DXP38Shift.Text)
-        SaveCYRETECSettingS("DXP38TuningInd", cmbDXP38TuningInd.SelectedIndex)
-        SaveCYRETECSettingS("DXP38TuningIndCenter", cmbDXP38TuningindCenter.Text)
-        SaveCYRETECSettingS("DXP38NorInvTones", If(DXP38NorInvTones1.Checked, 1, 0))
-        SaveCYRETECSettingS("DXP38FSKPolarity", cmbDXP38FSKPolarity.SelectedIndex)
-        SaveCYRETECSettingS("DXP38Echo", cmbDXP38Echo.SelectedIndex)
+        SaveSetupSetting("PSKSquelchlevel", SquelchLev.Value)
+        SaveSetupSetting("PSKAFCSearch", AFCSlider.Value)
+        SaveSetupSetting("PSKDigitalOutput", Slider1.Value)
+        SaveSetupSetting("PSKAFCLevel", HScrollBar1.Value)
+        SaveSetupSetting("PSKCWIDString", If(Check1.Checked, Text1.Text, "None"))
+        SaveSetupSetting("PSKSHPFStatus", HPF.Checked)
+        SaveSetupSetting("PSKNumberofChannels", Combo4.Text)
+        SaveSetupSetting("DigitalSendSpaceonCallClick", Check2.Checked)
+        SaveSetupSetting("DigitalSendSpaceonGrab", Check13.Checked)
+        SaveSetupSetting("DigitalGrabnoDupes", Check14.Checked)
+        SaveSetupSetting("ClearGrabOnCQ", chkClearGrabonCQ.Checked)
+        SaveSetupSetting("MMTTYSendHamDefault", Check3.Checked)
+        SaveSetupSetting("MMTTYTurnAFCoffWithSP", Check4.Checked)
+        SaveSetupSetting("SendAltOwithAltG", Check6.Checked)
+        SaveSetupSetting("FindCallsinGarbage", Check16.Checked)
+        SaveSetupSetting("GrabMasterandPrevCalls", chkGrabMasterandPrevCalls.Checked)
+        SaveSetupSetting("DigitalTextHighlighting", If(HighlightSelection2.Checked, "Background", "Foreground"))
+        SaveSetupSetting("UseGreyInsertion", chkHighlighInsertion.Checked)
+        SaveSetupSetting("PSKMFSKHandelCenter", Check8.Checked)
+        SaveSetupSetting("PSKMFSKMetricSquelch", Check9.Checked)
+        SaveSetupSetting("PSKTNCSoftwareControl", Check7.Checked)
+        SaveSetupSetting("StackAnotherGrabs", chkStackAnotherGrabs.Checked)
+        SaveSetupSetting("DigitalSFCEnabled1", SFC1Enabled.Checked)
+        SaveSetupSetting("DigitalSFCEnabled2", SFC2Enabled.Checked)
+        SaveSetupSetting("DigitalSFCFrequency1", SignedOffset(SFCFrequency1.Text))
+        SaveSetupSetting("DigitalSFCFrequency2", SignedOffset(SFCFrequency2.Text))
+        SaveSetupSetting("PSKRTTYSpectrumLowerFrq", RTTYSpectLowerFrq.Text)
+        SaveSetupSetting("PSKRTTYSpectrumUpperFrq", RTTYSpectUpperFrq.Text)
+        SaveSetupSetting("PSKOtherSpectrumLowerFrq", OtherSpectLowerFrq.Text)
+        SaveSetupSetting("PSKOtherSpectrumUpperFrq", OtherSpectUpperFrq.Text)
+        SaveSetupSetting("DigitalMMTTYAlignFreq", RTTYAlignfreq.Text)
+        SaveSetupSetting("DigitalMMVARIAlignFreqRTTY", MMVARIAlignFreqRtty.Text)
+        SaveSetupSetting("DigitalMMVARIAlignFreqOther", MMVARIAlignFreqOther.Text)
+        SaveSetupSetting("DigitalFLDIGIAlignFreqRTTY", FldigiAlignFreqRtty.Text)
+        SaveSetupSetting("DigitalFLDIGIAlignFreqOther", FldigiAlignFreqOther.Text)
+        SaveSetupSetting("UseMasterDTAFile", If(Option42.Checked, 2, If(Option41.Checked, 1, 0)))
+        SaveSetupSetting("UseTelnetMatch", UseTelnet.Checked)
+        SaveSetupSetting("UseCallHistoryMatch", UseCallHistory.Checked)
+        SaveSetupSetting("UseMasterMatch", UseMasterscp.Checked)
+        SaveSetupSetting("UseLogMatch", UseLoggedCalls.Checked)
+        SaveSetupSetting("ClearGrabWindowonQSY", chkIfQSYwipesthenClear.Checked)
+        SaveSetupSetting("ClearGrabWindowonQSYALWAYS", chkQSYWillAlwaysClear.Checked)
+        SaveSetupSetting("MMTTY On Top", MMTTYTOP.Checked)
+        SaveSetupSetting("MMVARI On Top", MMVARITOP.Checked)
+        SaveSetupSetting("FLDIGI On Top", FLDIGITOP.Checked)
+        SaveSetupSetting("PreferredRTTYInterface", DefaultRTTYInt.Text)
+        SaveSetupSetting("PreferredPSKInterface", DefaultPSKInt.Text)
+        SaveSetupSetting("DigitalWindowScroll", DefaultWindowScroll.Text)
+        SaveSetupSetting("DisplayCaptionFreq", If(Check12.Checked, "Radio", "Exact"))
+        SaveSetupSetting("RXWindowaddtoGrab", chkRXWindowtoGrab.Checked)
+        SaveSetupSetting("DigitalDuelingCQStop", chkDuelingCQStop.Checked)
+        SaveSetupSetting("DXP38FilterWidth", cmbFilterWidth.SelectedIndex)
+        SaveSetupSetting("DXP38PTTDelay", txtPTTDelay.Text)
+        SaveSetupSetting("DXP38PTToffDelay", txtPTTOffDelay.Text)
+        SaveSetupSetting("DXP38SquelchLevel", txtSquelchLevel.Text)
+        SaveSetupSetting("DXP38BaudRate", cmbDXP38BaudRate.SelectedIndex)
+        SaveSetupSetting("DXP38USOS", cmbDXP38USOS.SelectedIndex)
+        SaveSetupSetting("DXP38RFGain", cmbDXP38RFGain.SelectedIndex)
+        SaveSetupSetting("DXP38MarkFreq", DXP38MarkFreq.Text)
+        SaveSetupSetting("DXP38SpaceFreq", DXP38SpaceFreq.Text)
+        SaveSetupSetting("DXP38Shift", DXP38Shift.Text)
+        SaveSetupSetting("DXP38TuningInd", cmbDXP38TuningInd.SelectedIndex)
+        SaveSetupSetting("DXP38TuningIndCenter", cmbDXP38TuningindCenter.Text)
+        SaveSetupSetting("DXP38NorInvTones", If(DXP38NorInvTones1.Checked, 1, 0))
+        SaveSetupSetting("DXP38FSKPolarity", cmbDXP38FSKPolarity.SelectedIndex)
+        SaveSetupSetting("DXP38Echo", cmbDXP38Echo.SelectedIndex)
         Select Case DefaultMMTTYWindow.Text
             Case "Control Menus"
-                SaveCYRETECSettingS("MMTTY Window Size", "Medium1")
+                SaveSetupSetting("MMTTY Window Size", "Medium1")
             Case "Control Buttons"
-                SaveCYRETECSettingS("MMTTY Window Size", "Medium2")
+                SaveSetupSetting("MMTTY Window Size", "Medium2")
             Case "Normal", "Small"
-                SaveCYRETECSettingS("MMTTY Window Size", DefaultMMTTYWindow.Text)
+                SaveSetupSetting("MMTTY Window Size", DefaultMMTTYWindow.Text)
         End Select
     End Sub
 
@@ -371,35 +371,35 @@ Partial Public Class DigitalSetupWindow
             Case "SFC1Enabled" : key = "DigitalSFCEnabled1"
             Case "SFC2Enabled" : key = "DigitalSFCEnabled2"
         End Select
-        If key <> "" Then SaveCYRETECSettingS(key, box.Checked)
+        If key <> "" Then SaveSetupSetting(key, box.Checked)
     End Sub
 
     Private Sub Check12_Click(sender As Object, e As EventArgs) Handles Check12.Click
-        SaveCYRETECSettingS("DisplayCaptionFreq", If(Check12.Checked, "Radio", "Exact"))
+        SaveSetupSetting("DisplayCaptionFreq", If(Check12.Checked, "Radio", "Exact"))
     End Sub
 
     Private Sub chkRXWindowtoGrab_Click(sender As Object, e As EventArgs) Handles chkRXWindowtoGrab.Click
         RXWindowaddtoGrab = chkRXWindowtoGrab.Checked
-        SaveCYRETECSettingS("RXWindowaddtoGrab", RXWindowaddtoGrab)
+        SaveSetupSetting("RXWindowaddtoGrab", RXWindowaddtoGrab)
     End Sub
 
     ''' <summary>
     ''' The two QSY clear options exclude each other, as Read keeps them.
     ''' </summary>
     Private Sub chkIfQSYwipesthenClear_Click(sender As Object, e As EventArgs) Handles chkIfQSYwipesthenClear.Click
-        SaveCYRETECSettingS("ClearGrabWindowonQSY", chkIfQSYwipesthenClear.Checked)
+        SaveSetupSetting("ClearGrabWindowonQSY", chkIfQSYwipesthenClear.Checked)
         If chkIfQSYwipesthenClear.Checked Then
             chkQSYWillAlwaysClear.Checked = False
-            SaveCYRETECSettingS("ClearGrabWindowonQSYALWAYS", False)
+            SaveSetupSetting("ClearGrabWindowonQSYALWAYS", False)
         End If
         chkQSYWillAlwaysClear.Enabled = Not chkIfQSYwipesthenClear.Checked
     End Sub
 
     Private Sub chkQSYWillAlwaysClear_Click(sender As Object, e As EventArgs) Handles chkQSYWillAlwaysClear.Click
-        SaveCYRETECSettingS("ClearGrabWindowonQSYALWAYS", chkQSYWillAlwaysClear.Checked)
+        SaveSetupSetting("ClearGrabWindowonQSYALWAYS", chkQSYWillAlwaysClear.Checked)
         If chkQSYWillAlwaysClear.Checked Then
             chkIfQSYwipesthenClear.Checked = False
-            SaveCYRETECSettingS("ClearGrabWindowonQSY", False)
+            SaveSetupSetting("ClearGrabWindowonQSY", False)
         End If
         chkIfQSYwipesthenClear.Enabled = Not chkQSYWillAlwaysClear.Checked
     End Sub
@@ -409,45 +409,45 @@ Partial Public Class DigitalSetupWindow
         HighlightSelection1.Checked = (sender Is HighlightSelection1)
         HighlightSelection2.Checked = (sender Is HighlightSelection2)
         TextHighlight = If(HighlightSelection2.Checked, "Background", "Foreground")
-        SaveCYRETECSettingS("DigitalTextHighlighting", TextHighlight)
+        SaveSetupSetting("DigitalTextHighlighting", TextHighlight)
     End Sub
 
     Private Sub cmdMasterDtaHighlightColor_Click(sender As Object, e As EventArgs) Handles cmdMasterDtaHighlightColor.Click
         ColorDialog.Color = MasterDtaHighlightColor
         If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
         MasterDtaHighlightColor = ColorDialog.Color
-        SaveCYRETECSettingS("MasterDtaHighlightColor", ColorTranslator.ToWin32(ColorDialog.Color))
+        SaveSetupSetting("MasterDtaHighlightColor", ColorTranslator.ToWin32(ColorDialog.Color))
     End Sub
 
     Private Sub DefaultMMTTYWindow_SelectedIndexChanged(sender As Object, e As EventArgs) Handles DefaultMMTTYWindow.SelectedIndexChanged
         If LOADING Then Exit Sub
         Dim size() As String = {"Normal", "Small", "Medium1", "Medium2"}
-        If DefaultMMTTYWindow.SelectedIndex >= 0 Then SaveCYRETECSettingS("MMTTY Window Size", size(DefaultMMTTYWindow.SelectedIndex))
+        If DefaultMMTTYWindow.SelectedIndex >= 0 Then SaveSetupSetting("MMTTY Window Size", size(DefaultMMTTYWindow.SelectedIndex))
     End Sub
 
     Private Sub DefaultPSKInt_SelectedIndexChanged(sender As Object, e As EventArgs) Handles DefaultPSKInt.SelectedIndexChanged
-        If Not LOADING Then SaveCYRETECSettingS("PreferredPSKInterface", DefaultPSKInt.Text)
+        If Not LOADING Then SaveSetupSetting("PreferredPSKInterface", DefaultPSKInt.Text)
     End Sub
 
     Private Sub DefaultRTTYInt_SelectedIndexChanged(sender As Object, e As EventArgs) Handles DefaultRTTYInt.SelectedIndexChanged
-        If Not LOADING Then SaveCYRETECSettingS("PreferredRTTYInterface", DefaultRTTYInt.Text)
+        If Not LOADING Then SaveSetupSetting("PreferredRTTYInterface", DefaultRTTYInt.Text)
     End Sub
 
     Private Sub AlignFreq_KeyUp(sender As Object, e As KeyEventArgs) Handles RTTYAlignfreq.KeyUp, MMVARIAlignFreqRtty.KeyUp, MMVARIAlignFreqOther.KeyUp, FldigiAlignFreqRtty.KeyUp, FldigiAlignFreqOther.KeyUp
         Dim box As TextBox = CType(sender, TextBox)
         If Not IsNumeric(box.Text) Then Exit Sub
         Select Case box.Name
-            Case "RTTYAlignfreq" : SaveCYRETECSettingS("DigitalMMTTYAlignFreq", box.Text)
-            Case "MMVARIAlignFreqRtty" : SaveCYRETECSettingS("DigitalMMVARIAlignFreqRTTY", box.Text)
-            Case "MMVARIAlignFreqOther" : SaveCYRETECSettingS("DigitalMMVARIAlignFreqOther", box.Text)
-            Case "FldigiAlignFreqRtty" : SaveCYRETECSettingS("DigitalFLDIGIAlignFreqRTTY", box.Text)
-            Case "FldigiAlignFreqOther" : SaveCYRETECSettingS("DigitalFLDIGIAlignFreqOther", box.Text)
+            Case "RTTYAlignfreq" : SaveSetupSetting("DigitalMMTTYAlignFreq", box.Text)
+            Case "MMVARIAlignFreqRtty" : SaveSetupSetting("DigitalMMVARIAlignFreqRTTY", box.Text)
+            Case "MMVARIAlignFreqOther" : SaveSetupSetting("DigitalMMVARIAlignFreqOther", box.Text)
+            Case "FldigiAlignFreqRtty" : SaveSetupSetting("DigitalFLDIGIAlignFreqRTTY", box.Text)
+            Case "FldigiAlignFreqOther" : SaveSetupSetting("DigitalFLDIGIAlignFreqOther", box.Text)
         End Select
     End Sub
 
     Private Sub SFCFrequency_LostFocus(sender As Object, e As EventArgs) Handles SFCFrequency1.LostFocus, SFCFrequency2.LostFocus
         Dim box As TextBox = CType(sender, TextBox)
-        SaveCYRETECSettingS(If(box Is SFCFrequency2, "DigitalSFCFrequency2", "DigitalSFCFrequency1"), SignedOffset(box.Text))
+        SaveSetupSetting(If(box Is SFCFrequency2, "DigitalSFCFrequency2", "DigitalSFCFrequency1"), SignedOffset(box.Text))
     End Sub
 
 #End Region
@@ -457,23 +457,23 @@ Partial Public Class DigitalSetupWindow
     Private Sub Check1_Click(sender As Object, e As EventArgs) Handles Check1.Click
         Text1.Enabled = Check1.Checked
         If Check1.Checked AndAlso Text1.Text = "Enter CWID String" Then Text1.Text = ""
-        SaveCYRETECSettingS("PSKCWIDString", If(Check1.Checked, Text1.Text, "None"))
+        SaveSetupSetting("PSKCWIDString", If(Check1.Checked, Text1.Text, "None"))
     End Sub
 
     Private Sub Text1_TextChanged(sender As Object, e As EventArgs) Handles Text1.TextChanged
-        If Not LOADING AndAlso Check1.Checked Then SaveCYRETECSettingS("PSKCWIDString", Text1.Text)
+        If Not LOADING AndAlso Check1.Checked Then SaveSetupSetting("PSKCWIDString", Text1.Text)
     End Sub
 
     Private Sub Combo4_TextChanged(sender As Object, e As EventArgs) Handles Combo4.TextChanged
-        If Not LOADING AndAlso IsNumeric(Combo4.Text) Then SaveCYRETECSettingS("PSKNumberofChannels", Combo4.Text)
+        If Not LOADING AndAlso IsNumeric(Combo4.Text) Then SaveSetupSetting("PSKNumberofChannels", Combo4.Text)
     End Sub
 
     Private Sub SquelchLev_ValueChanged(sender As Object, e As EventArgs) Handles SquelchLev.ValueChanged
-        If Not LOADING Then SaveCYRETECSettingS("PSKSquelchlevel", SquelchLev.Value)
+        If Not LOADING Then SaveSetupSetting("PSKSquelchlevel", SquelchLev.Value)
     End Sub
 
     Private Sub AFCSlider_ValueChanged(sender As Object, e As EventArgs) Handles AFCSlider.ValueChanged
-        If Not LOADING Then SaveCYRETECSettingS("PSKAFCSearch", AFCSlider.Value)
+        If Not LOADING Then SaveSetupSetting("PSKAFCSearch", AFCSlider.Value)
     End Sub
 
     Private Sub HScrollBar1_ValueChanged(sender As Object, e As EventArgs) Handles HScrollBar1.ValueChanged
@@ -481,7 +481,7 @@ Partial Public Class DigitalSetupWindow
         Adjusting = True
         Text2.Text = CStr(HScrollBar1.Value)
         Adjusting = False
-        If Not LOADING Then SaveCYRETECSettingS("PSKAFCLevel", HScrollBar1.Value)
+        If Not LOADING Then SaveSetupSetting("PSKAFCLevel", HScrollBar1.Value)
     End Sub
 
     Private Sub Text2_TextChanged(sender As Object, e As EventArgs) Handles Text2.TextChanged
@@ -489,7 +489,7 @@ Partial Public Class DigitalSetupWindow
         Adjusting = True
         HScrollBar1.Value = CInt(Math.Max(HScrollBar1.Minimum, Math.Min(HScrollBar1.Maximum - HScrollBar1.LargeChange + 1, Val(Text2.Text))))
         Adjusting = False
-        If Not LOADING Then SaveCYRETECSettingS("PSKAFCLevel", Text2.Text)
+        If Not LOADING Then SaveSetupSetting("PSKAFCLevel", Text2.Text)
     End Sub
 
     Private Sub Slider1_ValueChanged(sender As Object, e As EventArgs) Handles Slider1.ValueChanged
@@ -497,7 +497,7 @@ Partial Public Class DigitalSetupWindow
         Adjusting = True
         Text3.Text = CStr(Slider1.Value)
         Adjusting = False
-        If Not LOADING Then SaveCYRETECSettingS("PSKDigitalOutput", Slider1.Value)
+        If Not LOADING Then SaveSetupSetting("PSKDigitalOutput", Slider1.Value)
     End Sub
 
     Private Sub Text3_TextChanged(sender As Object, e As EventArgs) Handles Text3.TextChanged
@@ -505,21 +505,21 @@ Partial Public Class DigitalSetupWindow
         Adjusting = True
         Slider1.Value = CInt(Math.Max(Slider1.Minimum, Math.Min(Slider1.Maximum, Val(Text3.Text))))
         Adjusting = False
-        If Not LOADING Then SaveCYRETECSettingS("PSKDigitalOutput", Slider1.Value)
+        If Not LOADING Then SaveSetupSetting("PSKDigitalOutput", Slider1.Value)
     End Sub
 
     Private Sub SoundChannel_Click(sender As Object, e As EventArgs) Handles Option10.Click, Option11.Click, Option12.Click, Option20.Click, Option21.Click, Option22.Click
         ' Option1x are interface 1's channel (0, 1, 2), Option2x interface 2's.
         Dim name As String = CType(sender, RadioButton).Name
-        SaveCYRETECSettingS("PSKwSoundCH" & Mid(name, 7, 1), CInt(Mid(name, 8, 1)))
+        SaveSetupSetting("PSKwSoundCH" & Mid(name, 7, 1), CInt(Mid(name, 8, 1)))
     End Sub
 
     Private Sub SoundCard_SelectedIndexChanged(sender As Object, e As EventArgs) Handles DI1Combo30.SelectedIndexChanged, DI1Combo31.SelectedIndexChanged, DI2Combo30.SelectedIndexChanged, DI2Combo31.SelectedIndexChanged
         If LOADING Then Exit Sub
         If sender Is DI2Combo30 OrElse sender Is DI2Combo31 Then
-            SaveCYRETECSettingS("PSKSoundCardNum2", Math.Max(0, DI2Combo30.SelectedIndex) & "," & Math.Max(0, DI2Combo31.SelectedIndex))
+            SaveSetupSetting("PSKSoundCardNum2", Math.Max(0, DI2Combo30.SelectedIndex) & "," & Math.Max(0, DI2Combo31.SelectedIndex))
         Else
-            SaveCYRETECSettingS("PSKSoundCardNum1", Math.Max(0, DI1Combo30.SelectedIndex) & "," & Math.Max(0, DI1Combo31.SelectedIndex))
+            SaveSetupSetting("PSKSoundCardNum1", Math.Max(0, DI1Combo30.SelectedIndex) & "," & Math.Max(0, DI1Combo31.SelectedIndex))
         End If
     End Sub
 
@@ -537,8 +537,8 @@ Partial Public Class DigitalSetupWindow
         Adjusting = True
         bar.Value = 500
         Adjusting = False
-        SaveCYRETECSettingS("PSKRXClockFq" & nr, box.Text)
-        SaveCYRETECSettingS("PSKRXClockSlVal" & nr, 500)
+        SaveSetupSetting("PSKRXClockFq" & nr, box.Text)
+        SaveSetupSetting("PSKRXClockSlVal" & nr, 500)
     End Sub
 
     Private Sub RXClockBar_ValueChanged(sender As Object, e As EventArgs) Handles HScrollBar10.ValueChanged, HScrollBar11.ValueChanged
@@ -549,8 +549,8 @@ Partial Public Class DigitalSetupWindow
         Adjusting = True
         If two Then List31.Text = clock Else List30.Text = clock
         Adjusting = False
-        SaveCYRETECSettingS("PSKRXClockFq" & If(two, "2", "1"), clock)
-        SaveCYRETECSettingS("PSKRXClockSlVal" & If(two, "2", "1"), bar.Value)
+        SaveSetupSetting("PSKRXClockFq" & If(two, "2", "1"), clock)
+        SaveSetupSetting("PSKRXClockSlVal" & If(two, "2", "1"), bar.Value)
     End Sub
 
     Private Sub TXClockBar_ValueChanged(sender As Object, e As EventArgs) Handles HScrollBar20.ValueChanged, HScrollBar21.ValueChanged
@@ -565,8 +565,8 @@ Partial Public Class DigitalSetupWindow
 
     Private Sub TXOffset1_TextChanged(sender As Object, e As EventArgs) Handles TXOffset1.TextChanged
         If LOADING Then Exit Sub
-        SaveCYRETECSettingS("PSKTXClockFq1", TXOffset1.Text)
-        SaveCYRETECSettingS("PSKTXClockSlVal1", HScrollBar20.Value)
+        SaveSetupSetting("PSKTXClockFq1", TXOffset1.Text)
+        SaveSetupSetting("PSKTXClockSlVal1", HScrollBar20.Value)
     End Sub
 
     Private Sub Fifo_TextChanged(sender As Object, e As EventArgs) Handles List10.TextChanged, List11.TextChanged, List20.TextChanged, List21.TextChanged
@@ -576,8 +576,8 @@ Partial Public Class DigitalSetupWindow
         ' List1x are the RX FIFOs, List2x the TX FIFOs; the last digit is the interface.
         Dim key As String = If(Mid(box.Name, 5, 1) = "1", "PSKRXFifo", "PSKTXFifo")
         Dim nr As String = If(Mid(box.Name, 6, 1) = "0", "1", "2")
-        SaveCYRETECSettingS(key & nr, box.Text)
-        If box.SelectedIndex >= 0 Then SaveCYRETECSettingS(Replace(key, "Fifo", "FifoIndex") & nr, box.SelectedIndex)
+        SaveSetupSetting(key & nr, box.Text)
+        If box.SelectedIndex >= 0 Then SaveSetupSetting(Replace(key, "Fifo", "FifoIndex") & nr, box.SelectedIndex)
     End Sub
 
 #End Region
@@ -606,9 +606,9 @@ Partial Public Class DigitalSetupWindow
         Dim defaults() As String = {"0", "16776960", "16777215", "255", "16776960", "16711680", "65535", "33023", "8388863", "255", "255", "255",
                                     "0", "65280", "16777215", "8421504", "16776960", "16711680"}
         For i As Integer = 0 To defaults.Length - 1
-            SaveCYRETECSettingS("PSKWaterfallColor" & i, defaults(i))
+            SaveSetupSetting("PSKWaterfallColor" & i, defaults(i))
         Next
-        SaveCYRETECSettingS("PSKWaterLevelSettings", "A10A60A134A192A220A240")
+        SaveSetupSetting("PSKWaterLevelSettings", "A10A60A134A192A220A240")
         LoadColors()
         LoadLevels()
         pictlevel.Invalidate()
@@ -665,7 +665,7 @@ Partial Public Class DigitalSetupWindow
         For Each v As Integer In Levels()
             text &= "A" & v
         Next
-        SaveCYRETECSettingS("PSKWaterLevelSettings", text)
+        SaveSetupSetting("PSKWaterLevelSettings", text)
     End Sub
 
 #End Region
@@ -681,7 +681,7 @@ Partial Public Class DigitalSetupWindow
     Private Sub Combo2_TextChanged(sender As Object, e As EventArgs) Handles Combo2.TextChanged
         If Not IsNumeric(Combo2.Text) Then Exit Sub
         ShowMacroRows(CInt(Val(Combo2.Text)))
-        If Not LOADING Then SaveCYRETECSettingS("NumberofMacros", Combo2.Text)
+        If Not LOADING Then SaveSetupSetting("NumberofMacros", Combo2.Text)
     End Sub
 
     ''' <summary>

@@ -12,8 +12,8 @@ Partial Public Class DigitalSetupWindow
     ''' </summary>
     Private Sub TXOffset2_TextChanged(sender As Object, e As EventArgs) Handles TXOffset2.TextChanged
         Try
-            SaveCYRETECSettingS("PSKTXClockFq2", TXOffset2.Text)
-            SaveCYRETECSettingS("PSKTXClockSlVal2", HScrollBar21.Value)
+            SaveSetupSetting("PSKTXClockFq2", TXOffset2.Text)
+            SaveSetupSetting("PSKTXClockSlVal2", HScrollBar21.Value)
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try
@@ -399,7 +399,7 @@ Partial Public Class DigitalSetupWindow
             If Option40.Checked = True Then
                 Label6.Text = "Using Generic Routines will highlight anything that passes the " &
                              " callsign validity check routines. "
-                SaveCYRETECSettingS("UseMasterDTAFile", 0)
+                SaveSetupSetting("UseMasterDTAFile", 0)
                 UseCallHistory.Enabled = False
                 UseTelnet.Enabled = False
                 UseMasterscp.Enabled = False
@@ -409,7 +409,7 @@ Partial Public Class DigitalSetupWindow
                     "Using these resources will highlight only calls that are listed in the checked resources. " &
                     "All other calls will not " &
                     "be highlighted."
-                SaveCYRETECSettingS("UseMasterDTAFile", 1)
+                SaveSetupSetting("UseMasterDTAFile", 1)
                 UseCallHistory.Enabled = True
                 UseTelnet.Enabled = True
                 UseMasterscp.Enabled = True
@@ -419,7 +419,7 @@ Partial Public Class DigitalSetupWindow
                     "Using Combination Routines will highlight calls that are listed in the checked resources in the " &
                     "selected highlight method. Calls that are not in the checked resources will be highlighted Yellow " &
                     "in reverse highlight of what you are using."
-                SaveCYRETECSettingS("UseMasterDTAFile", 2)
+                SaveSetupSetting("UseMasterDTAFile", 2)
                 UseCallHistory.Enabled = True
                 UseTelnet.Enabled = True
                 UseMasterscp.Enabled = True

@@ -212,7 +212,7 @@ Partial Public Class DigitalSetupWindow
                     chkIfQSYwipesthenClear.Checked = True
                     chkQSYWillAlwaysClear.Checked = False
                     chkQSYWillAlwaysClear.Enabled = False
-                    SaveCYRETECSettingS("ClearGrabWindowonQSYALWAYS", False)
+                    SaveSetupSetting("ClearGrabWindowonQSYALWAYS", False)
             End Select
             res = CommonWithPost.GetCYRETECSetting("ClearGrabWindowonQSYALWAYS", CStr(False))
             Select Case res
@@ -223,7 +223,7 @@ Partial Public Class DigitalSetupWindow
                     chkQSYWillAlwaysClear.Checked = True
                     chkIfQSYwipesthenClear.Checked = False
                     chkIfQSYwipesthenClear.Enabled = False
-                    SaveCYRETECSettingS("ClearGrabWindowonQSY", False)
+                    SaveSetupSetting("ClearGrabWindowonQSY", False)
             End Select
 
             ' The RX clock defaults to 11025, and the TX value defaults to 0.
