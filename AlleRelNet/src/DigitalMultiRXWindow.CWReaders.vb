@@ -444,8 +444,8 @@ Partial Public Class DigitalMultiRXWindow
             pos3 = Val(WindowPosition(2))
             pos4 = Val(WindowPosition(3))
 
-            ' -2 is HWND_NOTOPMOST, so the window is placed without staying above other windows.
-            SafeNativeMethods.SetWindowPos(FldigiHwnd, New IntPtr(-2), Pos1, pos2, pos3, pos4, SWP_SHOWWINDOW)
+            ' HWND_NOTOPMOST places the window without keeping it above other windows.
+            SafeNativeMethods.SetWindowPos(FldigiHwnd, New IntPtr(HWND_NOTOPMOST), Pos1, pos2, pos3, pos4, SWP_SHOWWINDOW)
             SafeNativeMethods.ShowWindow(FldigiHwnd, SafeNativeMethods.SHOW_WINDOW.SW_MINIMIZE)
             SafeNativeMethods.ShowWindow(FldigiHwnd, SafeNativeMethods.SHOW_WINDOW.SW_RESTORE)
         End If
