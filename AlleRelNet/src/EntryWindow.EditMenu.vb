@@ -354,7 +354,7 @@ Partial Public Class EntryWindow
                 EntryWindow_Resize(Me, New System.EventArgs)
             End If
 
-            SetTextBoxesBackColor(Color.FromArgb(CInt(&HFFFFC0)))
+            SetTextBoxesBackColor(Color.FromArgb(&HFFFFC0))
             Station.RaiseClearSelectedContacts()
 
         Catch ex As Exception
