@@ -97,11 +97,11 @@ Friend Class GridSquareMap
 
 
     Friend Sub GridCellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim ez As Label = CType(sender, Label)
+        Dim gridLabel As Label = CType(sender, Label)
         Dim normalized As String = ""
         Try
             ' The normalized text is 4 digit grid without a field. like DM13
-            normalized = Microsoft.VisualBasic.Left(ez.Text, 2) & Microsoft.VisualBasic.Right(ez.Text, 2)
+            normalized = Microsoft.VisualBasic.Left(gridLabel.Text, 2) & Microsoft.VisualBasic.Right(gridLabel.Text, 2)
             normalized = normalized.Trim()
             Dim tradioVar As RadioInterface
             Select Case e.Button
@@ -368,7 +368,7 @@ Friend Class GridSquareMap
     Friend Sub SetGridColors()
         If Panels.Count Then
             Dim Count As Integer = 0
-            For Each ez In Panels(0).Controls
+            For Each gridLabel In Panels(0).Controls
                 Count += 1
                 ' Control is released every 150 cells so a large map does not block the UI thread
                 ' for the whole pass.
@@ -378,26 +378,26 @@ Friend Class GridSquareMap
                 End If
                 ' A cell whose tag is not a key is shown in the dupe colour. States of -3 and
                 ' below fall into the Else branch and share the colour of -10.
-                If Mults.ContainsKey(CType(ez.tag, String)) Then
-                    Dim multdata As Object = Mults.Item(ez.tag)(0)
+                If Mults.ContainsKey(CType(gridLabel.tag, String)) Then
+                    Dim multdata As Object = Mults.Item(gridLabel.tag)(0)
 
                     If multdata = 0 Then
-                        ez.backcolor = BackColor
+                        gridLabel.backcolor = BackColor
                     ElseIf multdata = 1 Then
-                        ez.backcolor = AlleRelCommon.AppStyles.QBackColor
+                        gridLabel.backcolor = AlleRelCommon.AppStyles.QBackColor
                     ElseIf multdata = -1 Then
-                        ez.backcolor = AlleRelCommon.AppStyles.MultBackColor
+                        gridLabel.backcolor = AlleRelCommon.AppStyles.MultBackColor
                     ElseIf multdata = -2 Then
-                        ez.backcolor = AlleRelCommon.AppStyles.MultiMultBackColor
+                        gridLabel.backcolor = AlleRelCommon.AppStyles.MultiMultBackColor
                     Else
-                        ez.backcolor = AlleRelCommon.AppStyles.MyCallSignColor
+                        gridLabel.backcolor = AlleRelCommon.AppStyles.MyCallSignColor
                     End If
                 Else
-                    ez.backcolor = AlleRelCommon.AppStyles.DupeBackColor
+                    gridLabel.backcolor = AlleRelCommon.AppStyles.DupeBackColor
                 End If
                 ' The foreground is derived from the background just set so the text stays
                 ' readable in every state.
-                ez.forecolor = AlleRelCommon.ForeColorFor(ez.backcolor)
+                gridLabel.forecolor = AlleRelCommon.ForeColorFor(gridLabel.backcolor)
             Next
             ShowCaption()
         End If
@@ -517,14 +517,14 @@ Friend Class GridSquareMap
                                                                   Return
                                                               End If
 
-                                                              Dim f4 = LegendLayoutPanel.Top + LegendLayoutPanel.Height + 5
+                                                              Dim legendBottom = LegendLayoutPanel.Top + LegendLayoutPanel.Height + 5
                                                               ' Columns and Rows count squares on each side of the
                                                               ' centre. The map is 2*Columns+1 by 2*Rows+1, which
                                                               ' keeps GridCenter in the middle. About 2.1 box
                                                               ' widths, the legend area, 60 px and 1.1 box heights
                                                               ' are held back as margin.
                                                               Dim Columns As Integer = CInt(((Me.Width - 2.1 * GridBoxWidth) / GridBoxWidth) \ 2)
-                                                              Dim Rows As Integer = CInt(((Me.Height - f4 - 60 - 1.1 * GridBoxHeight) / GridBoxHeight) \ 2)
+                                                              Dim Rows As Integer = CInt(((Me.Height - legendBottom - 60 - 1.1 * GridBoxHeight) / GridBoxHeight) \ 2)
                                                               GridMapRows = Rows * 2 + 1
                                                               GridMapColumns = Columns * 2 + 1
 
@@ -560,10 +560,10 @@ Friend Class GridSquareMap
     Friend Sub ResetWorkedCellsToUnworked()
         If Not Panels Is Nothing Then
             If Panels.Count Then
-                For Each ez In Panels(0).Controls
-                    If Mults.ContainsKey(ez.tag) AndAlso Mults.Item(ez.tag)(0) = 1 Then
+                For Each gridLabel In Panels(0).Controls
+                    If Mults.ContainsKey(gridLabel.tag) AndAlso Mults.Item(gridLabel.tag)(0) = 1 Then
 
-                        Mults.Item(ez.tag)(0) = 0
+                        Mults.Item(gridLabel.tag)(0) = 0
                     End If
                 Next
 
@@ -635,9 +635,9 @@ Friend Class GridSquareMap
                     .ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, GridBoxWidth))
                     For sr = 0 To .RowCount - 1
 
-                        Dim ez = New Label
+                        Dim gridLabel = New Label
 
-                        With ez
+                        With gridLabel
                             .Name = Panels(0).Name & "-Desc" & CStr(0)
                             .Text = GridStr
                             If GridSeperator = "" Then
@@ -664,8 +664,8 @@ Friend Class GridSquareMap
                             .ContextMenuStrip = MultMenuStrip
                             AddHandler .MouseDown, AddressOf GridCellMouseDown
                         End With
-                        .Controls.Add(ez, sc, sr)
-                        GridMapLabelsListForCleanup.Add(ez)
+                        .Controls.Add(gridLabel, sc, sr)
+                        GridMapLabelsListForCleanup.Add(gridLabel)
                         .Visible = True
 
                     Next

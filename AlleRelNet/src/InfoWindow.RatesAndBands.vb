@@ -77,7 +77,7 @@ Partial Class InfoWindow
 
         Dim dr As SQLiteDataReader = Nothing
         RateForLastNQs = 0
-        Dim dontattempt As Date
+        Dim LaterDateTime As Date
         Dim bail As Boolean = False
         Dim EarlierDateTime As Date
         Dim QsoCount As Short
@@ -99,7 +99,7 @@ Partial Class InfoWindow
                 Exit Function
             End If
 
-            dontattempt = GraphTime
+            LaterDateTime = GraphTime
 
             MinimumOffTime = Station.CurrentContest.MinimumOffTime()
 
@@ -143,7 +143,7 @@ Partial Class InfoWindow
 
                     ' A row that does not qualify is skipped, but a gap longer than MinimumOffTime
                     ' still ends the inner search.
-                    If DateDiff(DateInterval.Minute, EarlierDateTime, dontattempt) > MinimumOffTime Then
+                    If DateDiff(DateInterval.Minute, EarlierDateTime, LaterDateTime) > MinimumOffTime Then
                         Exit While
                     End If
 
@@ -154,10 +154,10 @@ Partial Class InfoWindow
                     EarlierDateTime = CDate(dr.Item("ts"))
                 End While
                 If Not bail Then
-                    If DateDiff(DateInterval.Minute, EarlierDateTime, dontattempt) > MinimumOffTime Then
+                    If DateDiff(DateInterval.Minute, EarlierDateTime, LaterDateTime) > MinimumOffTime Then
                         Exit For
                     End If
-                    dontattempt = EarlierDateTime
+                    LaterDateTime = EarlierDateTime
                 Else
                     Exit For
                 End If
@@ -169,9 +169,9 @@ Partial Class InfoWindow
             ' With fewer than 10 contacts the elapsed time is floored at 60 seconds. For example,
             ' 3 contacts in the last 20 s give 3/(60/3600) = 180 per hour instead of 540.
             If QsoCount < 10 Then
-                RateForLastNQs = QsoCount / (Max(60, DateDiff(DateInterval.Second, dontattempt, GraphTime)) / 3600)
+                RateForLastNQs = QsoCount / (Max(60, DateDiff(DateInterval.Second, LaterDateTime, GraphTime)) / 3600)
             Else
-                RateForLastNQs = QsoCount / (DateDiff(DateInterval.Second, dontattempt, GraphTime) / 3600)
+                RateForLastNQs = QsoCount / (DateDiff(DateInterval.Second, LaterDateTime, GraphTime) / 3600)
             End If
             Points = accPoints
 

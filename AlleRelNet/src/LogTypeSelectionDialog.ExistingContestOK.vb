@@ -2,7 +2,7 @@ Namespace AlleRel.Net
 Partial Friend Class LogTypeSelectionDialog
     Inherits System.Windows.Forms.Form
 
-    Dim yn As Short
+    Dim lastSectionIndex As Short
 
     ''' <summary>
     ''' Returns True only when the subtype already fits the station's ARRL section. Otherwise it
@@ -258,12 +258,12 @@ Partial Friend Class LogTypeSelectionDialog
         If formload Then
             ci.SubType = CStr(SectionCombo.Items(SectionCombo.SelectedIndex))
 
-            ' yn holds the last applied index. The exchange and the current instance's subtype are
-            ' reset only when the choice really changes in new-contest mode.
-            If NewContestFlag And yn <> SectionCombo.SelectedIndex Then
+            ' lastSectionIndex holds the last applied index. The exchange and the current instance's
+            ' subtype are reset only when the choice really changes in new-contest mode.
+            If NewContestFlag And lastSectionIndex <> SectionCombo.SelectedIndex Then
                 AlleRelCommon.Station.CurrentContestInstance.SubType = CStr(SectionCombo.Items(SectionCombo.SelectedIndex))
                 SentExchange.Text = DefaultContestExchange(SelectedContest)
-                yn = SectionCombo.SelectedIndex
+                lastSectionIndex = SectionCombo.SelectedIndex
 
             End If
 

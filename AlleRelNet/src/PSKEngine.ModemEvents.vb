@@ -249,7 +249,7 @@ Partial Public Class PSKEngine
     ''' </summary>
     Private Sub MMVARI_OnPTT(ByVal sender As Object, ByVal e As _DMMVARIEvents_OnPTTEvent) Handles MMVARI.OnPTT
         'This event is fired whenever Receive or Transmit mode is switched (PTT)
-        Dim foo As Integer
+        Dim callSignLength As Integer
         ' This flag is always True, so the SO2R window's repeat timer is re-armed on every return
         ' to receive in two-window mode.
         Dim FasterRepeat As Boolean = True
@@ -380,20 +380,20 @@ Partial Public Class PSKEngine
                     MyRadio.DigitalXmitStopped_Renamed()
 
 
-                    ' If FocusWindowNr is neither 1 nor 2, foo stays 0, and that counts as an
-                    ' empty callsign below.
+                    ' If FocusWindowNr is neither 1 nor 2, callSignLength stays 0, and that counts as
+                    ' an empty callsign below.
                     Select Case AlleRelCommon.Station.FocusWindowNr
                         Case 1
-                            foo = Len(AlleRelCommon.MainEntryWindow.CallSign.Text)
+                            callSignLength = Len(AlleRelCommon.MainEntryWindow.CallSign.Text)
                         Case 2
-                            foo = Len(AlleRelCommon.SO2RWindow.CallSign.Text)
+                            callSignLength = Len(AlleRelCommon.SO2RWindow.CallSign.Text)
                     End Select
 
                     ' The CQ is handed to the other radio only when every check holds: dueling CQs
                     ' are on, another CQ is allowed, there is no callsign, the last message was
                     ' CQ, the user did not swap focus, and the station is SO2R.
                     If AlleRelCommon.IsDuelingCQs AndAlso (AlleRelCommon.IsDontStartAnotherCQ = False) AndAlso _
-                           (foo = 0) AndAlso (AlleRelCommon.LastMessageNumber = AlleRelCommon.CQButton) AndAlso _
+                           (callSignLength = 0) AndAlso (AlleRelCommon.LastMessageNumber = AlleRelCommon.CQButton) AndAlso _
                            (Not DigitalMMTYIo.DigitalUserSwappedFocus) AndAlso AlleRelCommon.IsSO2R Then
 
                         ' Makes the other radio active, stops this window's repeat, and arms the
