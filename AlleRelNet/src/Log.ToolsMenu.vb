@@ -231,9 +231,9 @@ Partial Public Class Log
                         ' Val reads the leading number and gives 0 when there is none. For
                         ' example, "14025.5 kHz" gives 14025.5, and "abc" stores 0 as both the
                         ' receive and transmit frequency.
-                        entry.Freq = CDbl(Val(aStr))
-                        entry.XmitFrequency = CDbl(Val(aStr))
-                        entry.Band = BandFor(CDbl(Val(aStr)))
+                        entry.Freq = Val(aStr)
+                        entry.XmitFrequency = Val(aStr)
+                        entry.Band = BandFor(Val(aStr))
                     Case 4
                         entry.NetBiosName = Trim(aStr.ToUpperInvariant)
                     Case 5
