@@ -671,9 +671,7 @@ Partial Public Class GraphicalBandmap
     ''' of 0.
     ''' </summary>
     Private Function OtherMultiStationPreviousPaintedFreq(multiStn As MultiStation) As Double
-        Dim retVal As Double
-        retVal = If(Not multiStn.IsMyStation AndAlso dictRemoteStationPreviouslyPaintedAtFreq.ContainsKey(multiStn.ComputerName), dictRemoteStationPreviouslyPaintedAtFreq(multiStn.ComputerName), 0)
-        Return retVal
+        Return If(Not multiStn.IsMyStation AndAlso dictRemoteStationPreviouslyPaintedAtFreq.ContainsKey(multiStn.ComputerName), dictRemoteStationPreviouslyPaintedAtFreq(multiStn.ComputerName), 0)
     End Function
 End Class
 End Namespace

@@ -57,9 +57,7 @@ Friend MustInherit Class IContest
     ''' By default the exchange is returned as given, only converted with CStr.
     ''' </summary>
     Friend Overridable Function SetSentExch(ByRef aStr As Object) As String
-        Dim SentExchResults As String
-        SentExchResults = CStr(aStr)
-        Return SentExchResults
+        Return CStr(aStr)
     End Function
 
 

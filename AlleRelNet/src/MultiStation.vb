@@ -591,7 +591,6 @@ Public Class MultiStation
     '   Combined formatting function for writing the CQ or Pass frequency
     '   ----------------------------
     Public Function PassOrCQFrequencyString() As String
-        Dim result As String = ""
         Dim frequencyString As String
 
         frequencyString = Format(CDbl(PassOrCQFrequency()), "0.0")
@@ -603,8 +602,7 @@ Public Class MultiStation
             frequencyString = CStr(CInt(frequencyString))
         End If
 
-        result = frequencyString
-        Return result
+        Return frequencyString
     End Function
 
     '   ----------------------------
