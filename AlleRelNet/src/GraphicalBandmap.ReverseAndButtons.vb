@@ -97,23 +97,23 @@ Partial Public Class GraphicalBandmap
                     Dim position As Integer = BandwidthPosition(Callsign(Index), length)
                     e.DrawLine(NetworkedStationPen, 0, position, 0, position + length)
 
-                    Dim Nuarrow As Label
+                    Dim arrowLabel As Label
                     ' One arrow label per networked callsign is kept and reused on every repaint.
                     ' This code never removes one.
                     If dictRemoteStationArrowLabel.ContainsKey(ps.CallSign) Then
-                        Nuarrow = dictRemoteStationArrowLabel(ps.CallSign)
+                        arrowLabel = dictRemoteStationArrowLabel(ps.CallSign)
                     Else
-                        Nuarrow = New Label
-                        Controls.Add(Nuarrow)
-                        Nuarrow.Font = New Font("Wingdings 3", 11.25!, FontStyle.Regular, GraphicsUnit.Point, CType(2, Byte))
-                        Nuarrow.Margin = New Padding(0)
-                        Nuarrow.Name = "Arrow3"
-                        Nuarrow.Size = New Size(14, 17)
-                        Nuarrow.Text = "u"
-                        dictRemoteStationArrowLabel(ps.CallSign) = Nuarrow
+                        arrowLabel = New Label
+                        Controls.Add(arrowLabel)
+                        arrowLabel.Font = New Font("Wingdings 3", 11.25!, FontStyle.Regular, GraphicsUnit.Point, CType(2, Byte))
+                        arrowLabel.Margin = New Padding(0)
+                        arrowLabel.Name = "Arrow3"
+                        arrowLabel.Size = New Size(14, 17)
+                        arrowLabel.Text = "u"
+                        dictRemoteStationArrowLabel(ps.CallSign) = arrowLabel
                     End If
 
-                    With Nuarrow
+                    With arrowLabel
                         .SendToBack()
                         .Left = Arrow2.Left
                         .BackColor = Arrow2.BackColor
