@@ -187,9 +187,9 @@ Partial Public Class Log
     End Sub
 
     Friend Sub ChangeData(ByRef Typ As Short, ByRef aStr As String, Optional ByRef bStr As String = "")
-        ' 6 is the value of MsgBoxResult.Yes, so a single selected row goes ahead with no prompt,
-        ' and several rows go ahead only when the operator answers Yes.
-        Dim a As Short = 6
+        ' a starts as MsgBoxResult.Yes, so a single selected row goes ahead with no prompt, and
+        ' several rows go ahead only when the operator answers Yes.
+        Dim a As Short = MsgBoxResult.Yes
 
         '1 = Op
         '2 = Mode
@@ -212,7 +212,7 @@ Partial Public Class Log
             If grd_log.SelectedObjects.Count > 1 Then
                 a = CShort(MsgBox("You are applying this change to " & grd_log.SelectedObjects.Count & " row(s). This operation is not reversible - continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "Change Log Data"))
             End If
-            If a <> 6 Then
+            If a <> MsgBoxResult.Yes Then
                 Exit Sub
             End If
 
