@@ -697,10 +697,10 @@ Namespace AlleRel.Net
         Friend Sub ColorGridFieldMults(gr As Graphics)
             Try
                 ' Cell color determines if Working, etc.
-                Static firstcall As Boolean = False
+                Static alphaApplied As Boolean = False
                 Dim cellRect As Rectangle
 
-                If Not firstcall Then
+                If Not alphaApplied Then
                     ' Alpha 128 lets the world map show through the colored cells. The static flag
                     ' means it is applied only on the first paint.
                     WorkedBrush.Color = Color.FromArgb(128, WorkedBrush.Color)
@@ -708,7 +708,7 @@ Namespace AlleRel.Net
                     expectedMultBrush.Color = Color.FromArgb(128, expectedMultBrush.Color)
                     neededDoubleMultBrush.Color = Color.FromArgb(128, neededDoubleMultBrush.Color)
                 End If
-                firstcall = True
+                alphaApplied = True
 
 
                 cellRect = New Rectangle
