@@ -301,20 +301,20 @@ Mult:
 
     Function OblastFor(ByRef c As Object) As String
         Dim digitpos As Short
-        Dim inti As Boolean = True
+        Dim ItsTrue As Boolean = True
 
-        ' inti is always True, so each branch just tests its own condition.
-        If inti = (c.Country.CountryPrefix = "UA2") Then
+        ' ItsTrue is always True, so each branch just tests its own condition.
+        If ItsTrue = (c.Country.CountryPrefix = "UA2") Then
             Return "KA"
-        ElseIf inti = (c.Country.CountryPrefix = "R1MV") Then
+        ElseIf ItsTrue = (c.Country.CountryPrefix = "R1MV") Then
             Return "MV"
-        ElseIf inti = (c.Country.CountryPrefix = "R1FJ") Then
+        ElseIf ItsTrue = (c.Country.CountryPrefix = "R1FJ") Then
             Return "FJ"
-        ElseIf inti = (Left(c.Callsign, 4) = "R1AN") Then
+        ElseIf ItsTrue = (Left(c.Callsign, 4) = "R1AN") Then
             Return "AN"
-        ElseIf inti = ((Right(c.Callsign, 4) = "/ANT") And (Left(c.Callsign, 1) = "R")) Then
+        ElseIf ItsTrue = ((Right(c.Callsign, 4) = "/ANT") And (Left(c.Callsign, 1) = "R")) Then
             Return "AN"
-        ElseIf inti = (InStr(c.Callsign, "/") > 0) Then
+        ElseIf ItsTrue = (InStr(c.Callsign, "/") > 0) Then
             If Not IsPortable1(c) Then Return ""
             ' A slash fourth from the end means a three-character suffix, which gets no oblast.
             If Mid$(c.Callsign, Len(c.Callsign) - 3, 1) = "/" Then Return ""

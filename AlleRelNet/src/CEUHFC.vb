@@ -247,16 +247,16 @@ Namespace AlleRel.Net
         Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object,
                                           ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object,
                                           ByRef GridSquareTextBox As Object)
-            Dim DoIt As Boolean
+            Dim ItsTrue As Boolean
             Dim sect As String
 
-            DoIt = True
+            ItsTrue = True
             If Len(SectionTextBox.Text) = 0 Then
                 sect = GetColumn(c.Callsign, "Sect")
-                ' DoIt is always True, so this branch runs exactly when IsDupe is True. For a new
+                ' ItsTrue is always True, so this branch runs exactly when IsDupe is True. For a new
                 ' contact a stored numeric year is not prefilled, and only a non-numeric value is
                 ' copied.
-                If DoIt = IsDupe Then
+                If ItsTrue = IsDupe Then
                     SectionTextBox.Text = sect
                 Else
                     If Not IsNumeric(sect) Then SectionTextBox.Text = sect

@@ -172,11 +172,11 @@ Partial Friend Class CPortugal
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
-        Dim bMeCt As Boolean = True
+        Dim ItsTrue As Boolean = True
 
-        ' bMeCt is always True, so this returns "District" only when the operator's prefix is CT,
+        ' ItsTrue is always True, so this returns "District" only when the operator's prefix is CT,
         ' CU or CT3.
-        If bMeCt = IsMeCT() Then
+        If ItsTrue = IsMeCT() Then
             Return "District"
         Else
             Return "#"

@@ -228,15 +228,15 @@ Class CRSGB2128
                                       ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
 
 
-        Dim Completed As Boolean = True
+        Dim ItsTrue As Boolean = True
         If Len(ExchTextBox.Text) = 0 Then
             Dim Tempstring As String
 
             Tempstring = DBSupport.GetColumn(CStr(c.Callsign), "Exchange1")
-            ' Completed is always True here, so this branch runs only for a dupe. A dupe is
+            ' ItsTrue is always True here, so this branch runs only for a dupe. A dupe is
             ' prefilled with whatever was stored, even a number, while a new contact is prefilled
             ' only with a non-numeric stored value.
-            If Completed = IsDupe Then
+            If ItsTrue = IsDupe Then
 
                 ExchTextBox.Text = Tempstring
                 Exit Sub
