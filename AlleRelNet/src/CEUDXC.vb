@@ -246,19 +246,18 @@ Friend Class CEUDXC
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
         Dim logitems1 As LogItems = CObj_Renamed
-        Dim des = logitems1
-        des.Add(LogItem.LogItemNameType.Timestamp, 1500)
-        des.Add(LogItem.LogItemNameType.CallSign, 1200)
-        des.Add(LogItem.LogItemNameType.Frequency, 900)
+        logitems1.Add(LogItem.LogItemNameType.Timestamp, 1500)
+        logitems1.Add(LogItem.LogItemNameType.CallSign, 1200)
+        logitems1.Add(LogItem.LogItemNameType.Frequency, 900)
         ' The Mode column is added only for mixed or digital categories, which shifts the columns
         ' after it.
-        If IsModeCatgryMixedOrDigital() Then des.Add(LogItem.LogItemNameType.Mode, 500)
-        des.Add(LogItem.LogItemNameType.SentReport, 500)
-        des.Add(LogItem.LogItemNameType.ReceiveReport, 500)
-        des.Add(LogItem.LogItemNameType.Exchange1, 600)
-        des.Add(LogItem.LogItemNameType.IsMultiplier1, 500)
-        des.Add(LogItem.LogItemNameType.IsMultiplier2, 500)
-        des.Add(LogItem.LogItemNameType.Points, 600)
+        If IsModeCatgryMixedOrDigital() Then logitems1.Add(LogItem.LogItemNameType.Mode, 500)
+        logitems1.Add(LogItem.LogItemNameType.SentReport, 500)
+        logitems1.Add(LogItem.LogItemNameType.ReceiveReport, 500)
+        logitems1.Add(LogItem.LogItemNameType.Exchange1, 600)
+        logitems1.Add(LogItem.LogItemNameType.IsMultiplier1, 500)
+        logitems1.Add(LogItem.LogItemNameType.IsMultiplier2, 500)
+        logitems1.Add(LogItem.LogItemNameType.Points, 600)
     End Sub
 
     Friend Overrides Sub Exchange1Changed(ByRef c As Object, ByRef ExchTextBox As Object)

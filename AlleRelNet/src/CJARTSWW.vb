@@ -69,8 +69,7 @@ Class CJARTSWW
         ' Stations outside the four countries get an empty area.
         If Len(c.Callsign) > 2 Then
             If IsBARTG(c) Then
-                Dim foo = DBSupport.ValidateInLookup("BARTG", c.WPXPrefix, "", False)
-                c.Sect = foo
+                c.Sect = DBSupport.ValidateInLookup("BARTG", c.WPXPrefix, "", False)
             Else
                 c.Sect = ""
             End If
@@ -256,8 +255,7 @@ Class CJARTSWW
         ' An area already set is kept; the lookup runs only while Sect is empty.
         If Len(c.Sect) = 0 Then
             If IsBARTG(c) Then
-                Dim foo = DBSupport.ValidateInLookup("BARTG", c.WPXPrefix, "", False)
-                c.Sect = foo
+                c.Sect = DBSupport.ValidateInLookup("BARTG", c.WPXPrefix, "", False)
             Else
                 c.Sect = ""
             End If

@@ -117,8 +117,7 @@ Friend Class COKOMDX
             If IsOKOM(c) Then
                 ' The lookup returns the normalized section, which replaces Sect. An empty result
                 ' means the section is not in the OKOMDX lookup.
-                Dim secX = api.ValidateViaLookup("OKOMDX", c.Exchange1)
-                Dim temp = secX
+                Dim temp = api.ValidateViaLookup("OKOMDX", c.Exchange1)
                 If Len(temp) = 0 Then
                     QsoErrorString = "Missing/Invalid Section!!"
                 Else
@@ -130,8 +129,7 @@ Friend Class COKOMDX
             End If
         Else
             If IsOKOM(c) Then
-                Dim secX = api.ValidateViaLookup("OKOMDX", c.Exchange1)
-                Dim temp = secX
+                Dim temp = api.ValidateViaLookup("OKOMDX", c.Exchange1)
                 If Len(temp) = 0 Then
                     QsoErrorString = "Missing/Invalid Section!!"
                 Else
