@@ -141,11 +141,11 @@ Friend Class CIaru
                 ErrStr = "Invalid Exchange"
             Else
                 ' check if 1 digit Zone with leading "0" - if so, add it
-                If Len(.Sect) = 1 And CDbl(Val(.Sect)) < 10 Then
+                If Len(.Sect) = 1 And Val(.Sect) < 10 Then
                     .Sect = "0" & .Sect
                 End If
 
-                If IsNumeric(.Sect) And CDbl(Val(.Sect)) = 0 Then ErrStr = "Invalid Zone"
+                If IsNumeric(.Sect) And Val(.Sect) = 0 Then ErrStr = "Invalid Zone"
                 If ErrStr = "" Then
                     If IsNumeric(.Sect) Then
                         ' ZN is kept equal to a numeric Sect so code still reading ZN sees the
