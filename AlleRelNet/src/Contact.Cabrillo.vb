@@ -293,37 +293,37 @@ Partial Public Class Contact
     Friend Function ConvertCabrilloStructStdToString(ByRef fmt As Short, ByVal cab As CabrilloQSOStd, ByRef len As Integer)
         Dim s As New StringBuilder
 
-        s.Append(cab.QSO.PadRight(7))
-        s.Append(cab.Freq.PadRight(6))
-        s.Append(cab.Mode.PadRight(3))
-        s.Append(cab.aDate.PadRight(11))
-        s.Append(cab.Time.PadRight(5))
-        s.Append(cab.sentCall.PadRight(14))
+        s.Append(cab.QSO.PadRight(PadQso))
+        s.Append(cab.Freq.PadRight(PadFreq))
+        s.Append(cab.Mode.PadRight(PadMode))
+        s.Append(cab.aDate.PadRight(PadDate))
+        s.Append(cab.Time.PadRight(PadTime))
+        s.Append(cab.sentCall.PadRight(PadCall))
         If fmt <> 7 Then
-            s.Append(cab.SentRST.PadRight(4))
+            s.Append(cab.SentRST.PadRight(PadRst))
         End If
 
         If Not cab.SentExch Is Nothing Then
             If cab.SentExch.Length > 6 Then
-                s.Append(cab.SentExch.PadRight(12))
+                s.Append(cab.SentExch.PadRight(PadExch))
             Else
                 s.Append(cab.SentExch.PadRight(7))
             End If
         End If
 
-        s.Append(cab.RcvdCall.PadRight(14))
+        s.Append(cab.RcvdCall.PadRight(PadCall))
         If fmt <> 7 Then
-            s.Append(cab.RcvdRST.PadRight(4))
+            s.Append(cab.RcvdRST.PadRight(PadRst))
         End If
 
         If Not cab.RcvdExch Is Nothing Then
             If cab.RcvdExch.Length > 6 Then
-                s.Append(cab.RcvdExch.PadRight(12))
+                s.Append(cab.RcvdExch.PadRight(PadExch))
             Else
                 s.Append(cab.RcvdExch.PadRight(7))
             End If
         End If
-        s.Append(cab.stationnr.PadRight(2))
+        s.Append(cab.stationnr.PadRight(PadStatNr))
         ' The caller uses this as the record length, so it must be the real built length.
         len = s.Length
         Return s.ToString
@@ -335,20 +335,20 @@ Partial Public Class Contact
     Friend Function ConvertCabrilloStructAlternateToString(ByVal cab As CabrilloAlternate, ByRef len As Integer)
         Dim s As New StringBuilder
 
-        s.Append(cab.QSO.PadRight(7))
-        s.Append(cab.Freq.PadRight(6))
-        s.Append(cab.Mode.PadRight(3))
-        s.Append(cab.aDate.PadRight(11))
-        s.Append(cab.Time.PadRight(5))
-        s.Append(cab.sentCall.PadRight(14))
-        s.Append(cab.SentNR.PadRight(6))
-        s.Append(cab.SentExch1.PadRight(12))
-        s.Append(cab.SentExch2.PadRight(12))
-        s.Append(cab.RcvdCall.PadRight(14))
+        s.Append(cab.QSO.PadRight(PadQso))
+        s.Append(cab.Freq.PadRight(PadFreq))
+        s.Append(cab.Mode.PadRight(PadMode))
+        s.Append(cab.aDate.PadRight(PadDate))
+        s.Append(cab.Time.PadRight(PadTime))
+        s.Append(cab.sentCall.PadRight(PadCall))
+        s.Append(cab.SentNR.PadRight(PadSntNr))
+        s.Append(cab.SentExch1.PadRight(PadExch))
+        s.Append(cab.SentExch2.PadRight(PadExch))
+        s.Append(cab.RcvdCall.PadRight(PadCall))
         s.Append(cab.RcvdNr.PadRight(6))
-        s.Append(cab.RcvdExch1.PadRight(12))
-        s.Append(cab.RcvdExch2.PadRight(12))
-        s.Append(cab.stationnr.PadRight(2))
+        s.Append(cab.RcvdExch1.PadRight(PadExch))
+        s.Append(cab.RcvdExch2.PadRight(PadExch))
+        s.Append(cab.stationnr.PadRight(PadStatNr))
         len = s.Length
         Return s.ToString
     End Function
@@ -359,15 +359,15 @@ Partial Public Class Contact
     Friend Function ConvertCabrilloStructSSToString(ByVal cab As CabrilloQSOSS, ByRef len As Integer)
         Dim s As New StringBuilder
 
-        s.Append(cab.QSO.PadRight(7))
-        s.Append(cab.Freq.PadRight(6))
-        s.Append(cab.Mode.PadRight(3))
-        s.Append(cab.aDate.PadRight(11))
-        s.Append(cab.Time.PadRight(5))
-        s.Append(cab.sentCall.PadRight(14))
-        s.Append(cab.SentExch.PadRight(14))
-        s.Append(cab.RcvdCall.PadRight(14))
-        s.Append(cab.RcvdExch.PadRight(12))
+        s.Append(cab.QSO.PadRight(PadQso))
+        s.Append(cab.Freq.PadRight(PadFreq))
+        s.Append(cab.Mode.PadRight(PadMode))
+        s.Append(cab.aDate.PadRight(PadDate))
+        s.Append(cab.Time.PadRight(PadTime))
+        s.Append(cab.sentCall.PadRight(PadCall))
+        s.Append(cab.SentExch.PadRight(PadExchSS))
+        s.Append(cab.RcvdCall.PadRight(PadCall))
+        s.Append(cab.RcvdExch.PadRight(PadExch))
 
         len = s.Length
         Return s.ToString
