@@ -294,9 +294,9 @@ Friend Class CGCUP
             ' call-area digit. Areas 1-4, 8 and 9 give 8, areas 5 and 0 give 7, and any other last
             ' character gives 6. Example: prefix "K5" gives zone 7.
             If .CountryPrefix = "K" And Not .Country.IsSpecificIARUZone Then
-                Dim xx As String = WpxPrefixFromCall(.Callsign)
-                If Len(xx) > 0 Then
-                    Select Case Mid$(xx, Len(xx))
+                Dim wpx As String = WpxPrefixFromCall(.Callsign)
+                If Len(wpx) > 0 Then
+                    Select Case Mid$(wpx, Len(wpx))
                         Case "1", "2", "3", "4", "8", "9"
                             ConvertZone = 8
                         Case "5", "0"

@@ -175,9 +175,9 @@ Class CJARTSWW
 
             If Len(ExchTextBox.Text) = 0 And AlleRelCommon.IsCallHistoryLookup Then
                 If c.CallHist.CallHistoryValid Then
-                    Dim foo As String = c.CallHist.Exchange1
-                    If Len(foo) > 0 Then
-                        ExchTextBox.Text = foo
+                    Dim historyExchange As String = c.CallHist.Exchange1
+                    If Len(historyExchange) > 0 Then
+                        ExchTextBox.Text = historyExchange
                     End If
                 End If
             End If

@@ -257,7 +257,7 @@ Class CNASprint
         DefaultContestExchange = "001 " & Trim(SharedCode.UCase(bStr)) & " " & api.MyState
     End Function
 
-    Dim callsignist As String
+    Dim WorkableCallsign As String
     Dim WorkableResult As Boolean
     ''' <summary>
     ''' When no rule below matches, the function returns the Boolean default, False.
@@ -276,11 +276,11 @@ Class CNASprint
                 ' In the NS branches the last callsign and its result are cached, so a repeat call
                 ' for the same callsign skips the checks. The SSB and default branches do not use
                 ' this cache.
-                If c.CallSign = callsignist Then
+                If c.CallSign = WorkableCallsign Then
                     Return WorkableResult
                 End If
                 WorkableResult = False
-                callsignist = c.CallSign
+                WorkableCallsign = c.CallSign
                 If api.MyContinent() = "NA" Or api.MyCountryPrefix = "KH6" Or api.MyCountryPrefix = "9Y" Or api.MyCountryPrefix = "PJ4" Or api.MyCountryPrefix = "P4" Or api.MyCountryPrefix = "PJ2" Then
                     IsWorkable = True
                     WorkableResult = True
