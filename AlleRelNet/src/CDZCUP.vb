@@ -286,10 +286,10 @@ Class CDZCUP
     End Function
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
-        Dim LogWindowItems As LogItems = CType(CObj_Renamed, LogItems)
-        LogWindowItems.Add(LogItem.LogItemNameType.SNTText, 600)
-        LogWindowItems.Add(LogItem.LogItemNameType.RCVText, 600)
-        LogWindowItems.Add(LogItem.LogItemNameType.Exchange1Text, 900)
+        Dim EntryWindowItems As LogItems = CType(CObj_Renamed, LogItems)
+        EntryWindowItems.Add(LogItem.LogItemNameType.SNTText, 600)
+        EntryWindowItems.Add(LogItem.LogItemNameType.RCVText, 600)
+        EntryWindowItems.Add(LogItem.LogItemNameType.Exchange1Text, 900)
         Dim cc = New CountryClass
 
         Dim TmpStr As String

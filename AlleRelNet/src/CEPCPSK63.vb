@@ -84,16 +84,16 @@ Friend Class CEPCPSK63
 	End Function
 	
   Friend Overrides Function MultSqlString(ByRef c As Object) As String
-    Dim prefix As String
+    Dim whereClause As String
     ' With no text there is no multiplier query, and this returns the same "EXIT" value as
     ' MultSqlString2 and MultSqlString3.
     If c.MiscText = "" Then
-      prefix = "EXIT"
+      whereClause = "EXIT"
     Else
       ' Single quotes are doubled so the text fits inside the SQL literal, so O'B becomes 'O''B'.
-      prefix = "MiscText = '" & Replace(CStr(c.MiscText), "'", "''") & "'"
+      whereClause = "MiscText = '" & Replace(CStr(c.MiscText), "'", "''") & "'"
     End If
-    Return prefix
+    Return whereClause
   End Function
 
   Friend Overrides Function QsoErrorString(ByRef c As Object) As String

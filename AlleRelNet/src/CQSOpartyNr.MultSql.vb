@@ -99,9 +99,9 @@ Partial Friend Class CQSOpartyNr
                     Dim strFirstExchSql As String = strFirstExch.Replace("'", "''")
                     ' With an empty first exchange the lookup is skipped, which leaves strSql
                     ' empty.
-                    Dim brCall As Boolean = (strFirstExch.Length = 0)
+                    Dim firstExchEmpty As Boolean = (strFirstExch.Length = 0)
 
-                    If Not brCall Then strSql = DBSupport.ValidateInLookup("QSOPARTY", strFirstExch, api.ContestSubType, False)
+                    If Not firstExchEmpty Then strSql = DBSupport.ValidateInLookup("QSOPARTY", strFirstExch, api.ContestSubType, False)
 
                     ' In a county-mult party run from outside the state, an exchange with no
                     ' lookup match builds no filter and returns "EXIT".
@@ -112,7 +112,7 @@ Partial Friend Class CQSOpartyNr
                     Else
                         Select Case api.SubType()
                             Case "AC", "BC", "CA", "CP", "GA", "IA", "IN", "IN7QPNE", "KY", "MT", "ND", "NY", "SC", "WI"
-                                If (Len(strSql) = 0 And Not IsCallUsVeKlKh6(c)) Or brCall Then
+                                If (Len(strSql) = 0 And Not IsCallUsVeKlKh6(c)) Or firstExchEmpty Then
                                     Exit Function
                                 Else
                                     ' For a CA in-state contact, this stops once the rover
@@ -136,7 +136,7 @@ Partial Friend Class CQSOpartyNr
                             Case "AR", "CO", "KS", "MN", "MO", "NC", "NJ", "OH", "MI", "QC"
                                 If Len(strSql) = 0 And Not IsCallUsVeKlKh6(c) Then
                                     strMultSql = "sect = 'DX'"
-                                ElseIf brCall Then
+                                ElseIf firstExchEmpty Then
                                     Exit Function
                                 Else
                                     strMultSql = "Exchange1 = '" & strFirstExchSql & "' and CountryPrefix <> '" & strFirstExchSql & "'"
@@ -146,7 +146,7 @@ Partial Friend Class CQSOpartyNr
                                 ' KP2 and KP4 never fall into the DX filter here.
                                 If Len(strSql) = 0 And Not IsCallUsVeKlKh6(c) And c.CountryPrefix <> "KP2" And c.CountryPrefix <> "KP4" Then
                                     strMultSql = "sect = 'DX'"
-                                ElseIf brCall Then
+                                ElseIf firstExchEmpty Then
                                     Exit Function
                                 Else
                                     strMultSql = "Exchange1 = '" & strFirstExchSql & "' and CountryPrefix <> '" & strFirstExchSql & "'"
@@ -155,7 +155,7 @@ Partial Friend Class CQSOpartyNr
                                 ' CY0 and CY9 never fall into the country filter here.
                                 If Len(strSql) = 0 And Not IsCallUsVeKlKh6(c) And c.CountryPrefix <> "CY0" And c.CountryPrefix <> "CY9" Then
                                     strMultSql = "CountryPrefix = '" & Replace(CStr(c.CountryPrefix), "'", "''") & "'"
-                                ElseIf brCall Then
+                                ElseIf firstExchEmpty Then
                                     Exit Function
                                 Else
                                     strMultSql = "Exchange1 = '" & strFirstExchSql & "' and CountryPrefix <> '" & strFirstExchSql & "'"
@@ -165,7 +165,7 @@ Partial Friend Class CQSOpartyNr
                                 ' exchange from any other station gives "EXIT" and no DX mult.
                                 If Len(strSql) = 0 And Not IsCallUsKlKh6(c) Then
                                     Exit Function
-                                ElseIf brCall Then
+                                ElseIf firstExchEmpty Then
                                     Exit Function
                                 Else
                                     strMultSql = "Exchange1 = '" & strFirstExchSql & "' and CountryPrefix <> '" & strFirstExchSql & "'"
@@ -180,7 +180,7 @@ Partial Friend Class CQSOpartyNr
                                         Exit Function
                                     Else
                                         CorrectCountryPrefix(c)
-                                        If Not brCall Then
+                                        If Not firstExchEmpty Then
                                             strMultSql = "Exchange1 = '" & strFirstExchSql & "' and CountryPrefix <> '" & strFirstExchSql & "'"
                                         Else
                                             Exit Function
@@ -216,7 +216,7 @@ Partial Friend Class CQSOpartyNr
                                 Else
                                     CorrectCountryPrefix(c)
                                     'Allowing two mults from a single exchange splits into CT type couting already so...
-                                    If brCall Then
+                                    If firstExchEmpty Then
                                         Exit Function
                                     ElseIf IsQSOAMult Then
                                         strMultSql = "Exchange1 = '" & strFirstExchSql & "' and CountryPrefix <> '" & strFirstExchSql & "'"
