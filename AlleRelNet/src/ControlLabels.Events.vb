@@ -310,7 +310,7 @@ Partial Public Class ControlLabels
         combo.Items.Add("")
         Using rdr As SQLiteDataReader = AdminDb.ExecuteQuery("SELECT DISTINCT " & column & " FROM Translations ORDER BY " & column)
             While rdr.Read()
-                combo.Items.Add(CStr(NullsOk(rdr(0))))
+                combo.Items.Add(NullsOk(rdr(0)))
             End While
         End Using
     End Sub
@@ -347,7 +347,7 @@ Partial Public Class ControlLabels
         For Each row As DataRow In EditTable.Rows
             If row.RowState = DataRowState.Modified Then
                 AdminDb.ExecuteNonQuery("UPDATE Translations SET TextValue = @text WHERE rowid = @rowid", New List(Of SQLiteParameter) From {
-                                        New SQLiteParameter("@text", CStr(NullsOk(row("TextValue")))), New SQLiteParameter("@rowid", row("RowNr"))})
+                                        New SQLiteParameter("@text", NullsOk(row("TextValue"))), New SQLiteParameter("@rowid", row("RowNr"))})
             End If
         Next
         EditTable.AcceptChanges()
@@ -388,13 +388,13 @@ Partial Public Class ControlLabels
                 Dim parameters As New List(Of SQLiteParameter) From {New SQLiteParameter("@form", lvi.Text), New SQLiteParameter("@lid", If(LID = "", "en", LID))}
                 Using rdr As SQLiteDataReader = AdminDb.ExecuteQuery("SELECT ControlName, ControlType, TextValue FROM Translations WHERE ContainerName = @form AND LanguageID = @lid", parameters)
                     While rdr.Read()
-                        Dim controlName As String = CStr(NullsOk(rdr(0)))
-                        Dim type As String = CStr(NullsOk(rdr(1)))
+                        Dim controlName As String = NullsOk(rdr(0))
+                        Dim type As String = NullsOk(rdr(1))
                         If type = "Form" OrElse type = "dictmsgs" OrElse type = "ColumnHeader" OrElse type.Contains("Item") OrElse type = "ToolStripStatusLabel" OrElse type = "DataGridViewTextBoxColumn" Then Continue While
                         If f.Controls.Find(controlName, True).Length = 0 Then
                             Dim item As ListViewItem = lvIntegrityProbs.Items.Add(lvi.Text & "." & controlName)
                             item.SubItems.Add(type)
-                            item.SubItems.Add(CStr(NullsOk(rdr(2))))
+                            item.SubItems.Add(NullsOk(rdr(2)))
                             item.SubItems.Add("Control not on the form")
                         End If
                     End While
