@@ -498,7 +498,7 @@ Namespace AlleRel.Net
             ' Converts km to miles with 0.621371192237334, so 1000 km shows as 621 mi. The reverse
             ' bearing is (bearing + 180) Mod 360, so 270° gives 90°. It is labelled "Rev" for
             ' VHF/UHF contests and "LP" otherwise.
-            GridBearingDescription = "Bearing = " & Format(GridBearing(Station.GridSquare, GridSquare), "####0") & "°, " & Format(aDistance * 0.621371192237334, "####0") & " mi, " & Format(aDistance, "####0") & If(Station.CurrentContest.IsVhfUhf, " km, Rev = ", " km, LP = ") & Format((GridBearing(Station.GridSquare, GridSquare) + 180) Mod 360, "####0") & "°"
+            GridBearingDescription = "Bearing = " & Format(GridBearing(Station.GridSquare, GridSquare), "####0") & "°, " & Format(aDistance * MilePerKM, "####0") & " mi, " & Format(aDistance, "####0") & If(Station.CurrentContest.IsVhfUhf, " km, Rev = ", " km, LP = ") & Format((GridBearing(Station.GridSquare, GridSquare) + 180) Mod 360, "####0") & "°"
         End Function
 
         Public Function Description() As String
