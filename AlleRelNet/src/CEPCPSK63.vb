@@ -301,7 +301,7 @@ Friend Class CEPCPSK63
 	End Function
 	
 	Friend Overrides Function MultiplierBands() As Short
-		Return 1000
+		Return kAllHFContestBands
 	End Function
 	
 	Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -417,7 +417,7 @@ Friend Class CEQSO
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

@@ -459,7 +459,7 @@ Friend Class CEUDXC
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     ''' <summary>

@@ -432,7 +432,7 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function MultiplierBands() As Short
-            MultiplierBands = 1000
+            MultiplierBands = kAllHFContestBands
         End Function
 
         ''' <summary>

@@ -287,7 +287,7 @@ Friend Class CHBC
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     Friend Function IsMeHBHQ() As Boolean

@@ -324,7 +324,7 @@ Class CHSCCW
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

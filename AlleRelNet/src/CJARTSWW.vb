@@ -350,7 +350,7 @@ Class CJARTSWW
         GenericPrintStringHeader = ""
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -521,7 +521,7 @@ Class CJIDX
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000  'ops have stated this is a HF contest, no WARC bands please.
+        Return kAllHFContestBands  'ops have stated this is a HF contest, no WARC bands please.
 
     End Function
 

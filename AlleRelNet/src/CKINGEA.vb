@@ -326,7 +326,7 @@ Friend Class CKINGEA
         GenericPrintStringHeader = ""
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 #End Region
 

@@ -332,7 +332,7 @@ Friend Class CMAKRORTTY
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000S
+        Return kAllHFContestBands
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
     End Sub

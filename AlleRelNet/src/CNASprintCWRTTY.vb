@@ -285,7 +285,7 @@ Friend Class CNASprintCWRTTY
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

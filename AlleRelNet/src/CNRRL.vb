@@ -560,9 +560,9 @@ Namespace AlleRel.Net
 
         Friend Overrides Function MultiplierBands() As Short
             If IsNRRLVINTER Then
-                MultiplierBands = 1001
+                MultiplierBands = kAllHFBands
             Else
-                MultiplierBands = 1003
+                MultiplierBands = kAllVHFBands
             End If
         End Function
 

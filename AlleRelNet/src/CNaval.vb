@@ -290,7 +290,7 @@ Friend Class CNaval
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     Private Function IsMeClubMember() As Boolean

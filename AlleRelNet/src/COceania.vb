@@ -288,7 +288,7 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function MultiplierBands() As Short
-            Return (1000)
+            Return (kAllHFContestBands)
         End Function
 
 

@@ -256,7 +256,7 @@ ByRef GridSquareTextBox As Object)
         Return "Date     UTC   Band Call             Sent        Received  Mult  Pts"
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
 

@@ -358,7 +358,7 @@ Friend Class CQCWAQSO
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

@@ -334,7 +334,7 @@ Friend Class CRAC
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = &H3EA
+        MultiplierBands = kAllHFContestAnd6And2
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

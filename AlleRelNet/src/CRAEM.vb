@@ -430,7 +430,7 @@ Friend Class CRAEM
         Return "Date     Time Band Mode  MyCall        Exchange       Call             Exchange        Pts"
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
 

@@ -427,7 +427,7 @@ Namespace AlleRel.Net
             GenericPrintStringHeader = ""
         End Function
         Friend Overrides Function MultiplierBands() As Short
-            Return 1000
+            Return kAllHFContestBands
         End Function
 
         ''' <summary>

@@ -329,7 +329,7 @@ Friend Class CREGIOVHF
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1003
+        MultiplierBands = kAllVHFBands
     End Function
 
     Friend Overrides Sub NameChanged(ByRef c As Object, ByRef NameTextBox As Object)

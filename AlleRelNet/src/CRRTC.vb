@@ -518,7 +518,7 @@ Friend Class CRRTC
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

@@ -397,7 +397,7 @@ Class CRSGB160
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
     End Sub

@@ -488,7 +488,7 @@ Class CRSGB2128
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

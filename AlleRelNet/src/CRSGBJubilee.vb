@@ -593,7 +593,7 @@ Friend Class CRSGBJubilee
     Friend Overrides Function MultiplierBands() As Short
         'return the number of band groupings that have separate mults
         'This is used only for the mult line of the score display.
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -291,7 +291,7 @@ Friend Class CJTDx
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Function GetVeZoneFromCall(ByRef szCall As String) As String
