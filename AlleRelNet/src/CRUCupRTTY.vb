@@ -538,12 +538,11 @@ Class CRUCupRTTY
     ''' Russian means one of the listed country prefixes, or a Nenets form of call.
     ''' </summary>
     Private Function IsRus(ByRef c As Object) As Boolean
-        Dim b As Boolean = True
         Select Case c.Country.CountryPrefix
             Case "UA", "UA2", "UA9", "R1MV", "R1FJ"
                 Return True
         End Select
-        Select Case b
+        Select Case True
             ' Select Case on True: the case matches when either the call starts "R1AN", or it ends
             ' "/ANT" and starts "R". The And binds only the second expression, since the comma
             ' separates the two. Any other call outside the listed prefixes returns False.

@@ -137,12 +137,11 @@ Namespace AlleRel.Net
         End Sub
 
         Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
-            Dim ConsiderAss As Boolean = True
             ' The name is filled from the lookup column only when the box is empty, so typed text
             ' is never overwritten.
             If Len(ExchTextBox.Text) = 0 Then
                 Dim Name As String = GetColumn(c.Callsign, "Exchange1")
-                If ConsiderAss = IsDupe Then
+                If IsDupe Then
                     ExchTextBox.Text = GetColumn(c.Callsign, "Exchange1")
                 Else
                     ExchTextBox.Text = GetColumn(c.Callsign, "Exchange1")
@@ -351,8 +350,7 @@ Namespace AlleRel.Net
 
             ' Select Case True takes the first matching case, so multi-multi wins if both flags
             ' are set.
-            Dim condvar = True
-            Select Case condvar
+            Select Case True
                 Case api.IsMultiMulti
                     theString = theString & " " & c.ContactNetworkedCompNr
                 Case api.IsMultiOneOrTwo

@@ -219,11 +219,9 @@ Class CUA2QP
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
 
         Dim result As String
-        Dim FirstOneDone As Boolean = True
 
-        ' FirstOneDone is always True, so this is a plain test of IsMeUA2. UA2 operators get
-        ' "KA00" and everyone else gets "#".
-        If FirstOneDone = IsMeUA2() Then
+        ' UA2 operators get "KA00" and everyone else gets "#".
+        If IsMeUA2() Then
             result = "KA00"
         Else
             result = "#"

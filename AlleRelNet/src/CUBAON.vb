@@ -42,14 +42,12 @@ Class CUBAON
 
     Friend Overrides Function Nummults() As Short
         Dim Res As Short = 0
-        Dim Cont As Boolean = True
 
-        ' Cont is True, so these lines test the contest flags directly. Only an ON station gets
-        ' the second (country) multiplier in UBAWINTER and UBASPRING, and any other contest name
-        ' gives 0.
-        If Cont = IsUBAON() Then
+        ' Only an ON station gets the second (country) multiplier in UBAWINTER and UBASPRING, and
+        ' any other contest name gives 0.
+        If IsUBAON() Then
             Res = 1
-        ElseIf Cont = (IsUBAWINTER() Or IsUBASPRING()) Then
+        ElseIf IsUBAWINTER() Or IsUBASPRING() Then
             If IsMeON() Then
                 Res = 2
             Else
@@ -248,8 +246,6 @@ Class CUBAON
     End Sub
 
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
-        Dim Cont As Boolean = True
-
         ' A foreign station's winter exchange is a number, so Val keeps only the leading digits
         ' (an empty box stays empty).
         If IsUBAWINTER() And IsMeON() And Not IsON(c) Then
@@ -261,7 +257,7 @@ Class CUBAON
             Dim Str As String = DBSupport.GetColumn(c.Callsign, "Sect")
             ' A stored Sect is copied into the box for a dupe; otherwise it is copied only when it
             ' is not numeric, so an old serial number is never offered as a section.
-            If Cont = IsDupe Then
+            If IsDupe Then
                 SectionTextBox.Text = Str
             ElseIf Not IsNumeric(Str) Then
                 SectionTextBox.Text = Str

@@ -147,25 +147,23 @@ Partial Friend Class CUserChoice
     Friend Function OblastFor(ByRef c As Object) As String
         Dim StringFromFile As String
         Dim CharCounter As Short
-        ' Finished is always True, so each test below is just the bracketed condition.
-        Dim Finished As Boolean = True
 
-        If Finished = (c.Country.CountryPrefix = "UA2") Then
+        If c.Country.CountryPrefix = "UA2" Then
             Return "KA"
         End If
-        If Finished = (c.Country.CountryPrefix = "R1MV") Then
+        If c.Country.CountryPrefix = "R1MV" Then
             Return "MV"
         End If
-        If Finished = (c.Country.CountryPrefix = "R1FJ") Then
+        If c.Country.CountryPrefix = "R1FJ" Then
             Return "FJ"
         End If
-        If Finished = (Left$(c.Callsign, 4) = "R1AN") Then
+        If Left$(c.Callsign, 4) = "R1AN" Then
             Return "AN"
         End If
-        If Finished = (Right$(c.Callsign, 4) = "/ANT" And (Left$(c.Callsign, 1) = "R" Or IsRusU(c))) Then
+        If Right$(c.Callsign, 4) = "/ANT" And (Left$(c.Callsign, 1) = "R" Or IsRusU(c)) Then
             Return "AN"
         End If
-        If Finished = (InStr(c.Callsign, "/") > 0) Then
+        If InStr(c.Callsign, "/") > 0 Then
             If IsPortable1(c) = False Then
                 Return ""
             End If

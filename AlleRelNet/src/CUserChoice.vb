@@ -69,9 +69,8 @@ Partial Friend Class CUserChoice
                     ' Only a non-numeric label followed by a numeric value counts as a pair, so
                     ' numeric items are never taken as labels.
                     If (Not IsNumeric(ary(x)) And IsNumeric(ary(x + 1))) Then
-                        Dim si = True
                         ' Select Case True runs the first case whose comparison is True.
-                        Select Case si
+                        Select Case True
                             Case Trim(ary(x)) = "QRPP"
                                 If Station.CurrentContestInstance.PowerCategory = "QRPP" Then
                                     PowerMult = AddBonusPoints(ary(x + 1))

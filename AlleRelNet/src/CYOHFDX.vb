@@ -262,12 +262,10 @@ Class CYOHFDX
     End Sub
 
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
-        Dim ContestDupes As Boolean = True
-
         ' Fills the section from earlier data only when the box is empty, so typed input is never
         ' overwritten.
         If IsYO(c) And Len(ExchTextBox.Text) = 0 Then
-            If ContestDupes = IsDupe Then
+            If IsDupe Then
                 ExchTextBox.Text = DBSupport.GetColumn(c.Callsign, "Sect")
             Else
                 ExchTextBox.Text = DBSupport.GetColumn(c.Callsign, "Sect")

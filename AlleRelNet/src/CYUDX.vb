@@ -58,23 +58,22 @@ Friend Class CYUDX
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
 
         ComputePoints = 0
-        ' Each test below is compared with True, so a branch runs only when its test holds. The
+        ' A branch runs only when its test holds. The
         ' last test is the negation of the one before it, so every contact not caught earlier
         ' scores 4.
-        Dim myCRange As Boolean = True
         ' Any contact with a YU station scores 10 for a non-YU station and 1 for a YU station.
         ' This check comes before the same-country and same-continent checks.
-        If myCRange = (c.Country.CountryPrefix = "YU") Then
+        If c.Country.CountryPrefix = "YU" Then
             If api.MyCountryPrefix <> "YU" Then
                 ComputePoints = 10 ' Yu to world
             Else
                 ComputePoints = 1 ' Yu to Yu
             End If
-        ElseIf myCRange = api.IsSameCountry(c) Then
+        ElseIf api.IsSameCountry(c) Then
             ComputePoints = 1
-        ElseIf myCRange = api.IsSameContinent(c) Then
+        ElseIf api.IsSameContinent(c) Then
             ComputePoints = 2
-        ElseIf myCRange = Not api.IsSameContinent(c) Then
+        ElseIf Not api.IsSameContinent(c) Then
             ComputePoints = 4
         End If
     End Function

@@ -55,14 +55,10 @@ Partial Module DBSupport
     End Sub
 
     Public Sub AddCallAreas()
-        Dim IsTrue As Boolean
-
-        IsTrue = True
-
         ' Select Case True idiom: the cases are tested in order and the first one whose expression
         ' is True runs. The comparisons go through UCase, so any casing of SECTION, STATE,
         ' PROVINCE or CQWWRTTYS matches.
-        Select Case IsTrue
+        Select Case True
 
             Case (SharedCode.UCase(Station.CurrentContest.MultWindowType()) = "SECTION")
                 SetSubTypeCallArea()

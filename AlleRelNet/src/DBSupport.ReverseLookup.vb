@@ -528,7 +528,6 @@ Partial Module DBSupport
     ''' query.
     ''' </summary>
     Friend Function DupeSQL(ByRef aString As String, Optional ByVal AllQSOs As Boolean = False) As String
-        Dim QsoOnly As Boolean = True
         Dim aBuild As String = ""
         Dim aCallString As String = ""
         Dim whereCritTot As String = ""
@@ -581,10 +580,10 @@ Partial Module DBSupport
                 End If
             End If
 
-            ' QsoOnly is never changed from True, so this branch is taken exactly when the contest
-            ' name contains "QSOPARTY" or "VHF". Those contests sort newest first per call,
-            ' without mode and band. Either way at most 50 rows are returned.
-            If QsoOnly = (Station.CurrentContest.Name.Contains("QSOPARTY") Or Station.CurrentContest.Name.Contains("VHF")) Then
+            ' This branch is taken exactly when the contest name contains "QSOPARTY" or "VHF".
+            ' Those contests sort newest first per call, without mode and band. Either way at most
+            ' 50 rows are returned.
+            If Station.CurrentContest.Name.Contains("QSOPARTY") Or Station.CurrentContest.Name.Contains("VHF") Then
                 aBuild = aBuild & " ORDER BY contestnr, call, ts desc " & " limit 50"
             Else
                 aBuild = aBuild & " ORDER BY contestnr, call, mode, band, ts " & " limit 50"

@@ -15,8 +15,6 @@ Partial Public Class DigitalInterface
     ''' choice as the last used interface, titles the window and loads the matching macro set.
     ''' </summary>
     Public Sub InitRTTYInterface()
-        Const VBTrue As Boolean = True
-
         Dim Str As String = ""
         Dim sflowcontroltemp As String = ""
         Dim HookValue As Integer = 0
@@ -216,7 +214,7 @@ Partial Public Class DigitalInterface
 
 
                     ' Activated only after InvokeCommand, ComName and Title are in place.
-                    XMMR.bActive = VBTrue
+                    XMMR.bActive = True
 
                     ShowMMTTYStatus()
                     Kickinbuttcounter = 0
@@ -640,7 +638,7 @@ Partial Public Class DigitalInterface
                             ' In SO2V, interface 2 only records the mode, and only when interface
                             ' 1 has a port. Port 2 is not opened.
                             If IsSO2V Then
-                                If IsSO2V = VBTrue Then
+                                If IsSO2V Then
                                     If TypeName(CYRETECPorts.DigitalPortForDigitalInterface(1)) <> "Nothing" Then
                                         MMTTYLoaded2 = 1
                                         DigitalMode2 = 1
@@ -771,7 +769,7 @@ Partial Public Class DigitalInterface
 
                         Case 2
                             If IsSO2V Then
-                                If IsSO2V = VBTrue Then
+                                If IsSO2V Then
                                     If TypeName(CYRETECPorts.DigitalPortForDigitalInterface(1)) <> "Nothing" Then
                                         MMTTYLoaded2 = 1
                                         DigitalMode2 = 1
@@ -1008,7 +1006,7 @@ Partial Public Class DigitalInterface
                     If Debugging Then DebugLog("DigitalInterface_initRTTY- Start of Routinefor WSJT_JTTY ")
                     ' The cases run in order and the first True flag wins. If IsSO1V, IsSO2V and
                     ' IsSO2R are all False, nothing here runs. Str stays "", so no macros load.
-                    Select Case VBTrue
+                    Select Case True
                         Case IsSO1V, IsSO2V
                             ' SO1V and SO2V always use path 1, isWSJTJTTYMode1, DigitalMode and
                             ' radio 1, whatever MyInterfacenr is.

@@ -14,7 +14,6 @@ Partial Public Class DigitalInterface
 
         Dim parameter As Integer
 
-        Dim DoFast As Boolean = True
         Try
 
             If TypeOf sender Is Button Then
@@ -215,10 +214,9 @@ Partial Public Class DigitalInterface
                                     Station.FocusWindowNr = 1
                                     Station.leftRadio.MakeActiveRadio()
                                     MainEntryWindow.SendRTTY(macrostr(parameter), macrocapstr(parameter), 0)
-                                ' DoFast is never changed from True, so this branch is taken when
-                                ' IsTwoWindow is True. Interface 2 then always drives the right
-                                ' radio and window 2.
-                                Case DoFast
+                                ' This branch is taken when IsTwoWindow is True. Interface 2 then
+                                ' always drives the right radio and window 2.
+                                Case True
                                     Station.FocusWindowNr = 2
                                     Station.rightRadio.MakeActiveRadio()
                                     SO2RWindow.SendRTTY(macrostr(parameter), macrocapstr(parameter), 0)

@@ -692,7 +692,6 @@ Partial Public Class DigitalInterface
         ' You need to click on the window to put it in the backgound.
 
 
-        Dim FldigiTopB As Boolean = True
         Dim FldigiR As New SafeNativeMethods.RECT
 
         ' The current rectangle is read so the window keeps its place and size. For example, Left
@@ -702,7 +701,7 @@ Partial Public Class DigitalInterface
         Select Case State
 
             ' True passes -1, the Win32 topmost position. False passes -2, which removes topmost.
-            Case FldigiTopB
+            Case True
 
                 SafeNativeMethods.SetWindowPos(FldigiHwnd, New IntPtr(-1),
                              FldigiR.Left, FldigiR.Top, FldigiR.Right -
