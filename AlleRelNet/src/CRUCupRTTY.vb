@@ -62,9 +62,8 @@ Class CRUCupRTTY
         ' Stations failing IsRus always score 0.
         If IsRus(c) Then
             Dim mzone As Short
-            Dim myzone = GetZoneFromCall(Station.MyCall)
             'Obtain the operators' own number of zones
-            mzone = myzone
+            mzone = GetZoneFromCall(Station.MyCall)
 
 
             ' The received exchange is the zone digit followed by the serial, so only its first

@@ -357,12 +357,9 @@ Class CVHFCFO
     Friend Overrides Function ComputeScore(ByRef PointTotal As Integer, ByRef Mult1Count As Integer, ByRef mult2Count As Integer, ByRef Mult3Count As Integer) As Decimal
         'this routine gets called in updatetotals
         'and sets the mults and total points.
-        Dim r As Decimal = 0
         ' Score is distance points times worked squares. For example, 5000 points with 12 squares
         ' gives 60000, and no squares gives 0.
-        r = PointTotal * Mult1Count
-
-        Return r
+        Return PointTotal * Mult1Count
     End Function
     '
     Friend Overrides Function ScoreSummaryMultNames() As String

@@ -8,15 +8,13 @@ Friend Class CYUDX
 
     Friend Overrides ReadOnly Property MultWindowType() As String
         Get
-            Const Temp As String = "YUDX"
-            Return Temp
+            Return "YUDX"
         End Get
     End Property
 
     Friend Overrides ReadOnly Property MultType() As String
         Get
-            Const Temp As String = "Exchange1"
-            Return Temp
+            Return "Exchange1"
         End Get
     End Property
 #End Region
@@ -143,10 +141,7 @@ Friend Class CYUDX
     End Function
 
     Friend Overrides Function MultSqlString3(ByRef c As Object) As String
-        Dim Temp As String
-
-        Temp = "EXIT"
-        Return Temp
+        Return "EXIT"
     End Function
 
     Friend Overrides Function CreateKeysSQLString(ByRef c As Object) As String
@@ -252,10 +247,7 @@ Friend Class CYUDX
     End Function
 
     Friend Overrides Function SpotInfo(ByRef c As Object) As String
-        Dim Temp As String
-
-        Temp = ""
-        Return Temp
+        Return ""
     End Function
 #End Region
 
