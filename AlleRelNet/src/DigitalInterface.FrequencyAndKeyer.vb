@@ -137,7 +137,7 @@ Partial Public Class DigitalInterface
                                     ' if there is no leading number). For example, 14080 - (1500 -
                                     ' 170 / 2) / 1000 = 14078.585. Unlike MMTTY, this subtracts in
                                     ' both sideband groups.
-                                    NewFreq = Freq - ((BFO - (CDbl(Val(Mid(Fldigi1.sGetStatus1(), 7))) / 2)) / 1000)
+                                    NewFreq = Freq - ((BFO - (Val(Mid(Fldigi1.sGetStatus1(), 7)) / 2)) / 1000)
                                     Select Case MyInterfacenr
 
                                         Case 1
@@ -204,7 +204,7 @@ Partial Public Class DigitalInterface
                             If Not Fldigi1 Is Nothing Then
                                 If DigitalMMTYIo.DigitalMode = 1 Then
                                     Fldigi1.iSetModemCarrier(AF)
-                                    NewFreq = Freq - ((BFO - (CDbl(Val(Mid(Fldigi1.sGetStatus1(), 7))) / 2)) / 1000)
+                                    NewFreq = Freq - ((BFO - (Val(Mid(Fldigi1.sGetStatus1(), 7)) / 2)) / 1000)
                                     Select Case MyInterfacenr
                                         Case 1
                                             AlleRelCommon.MainEntryWindow.SpotLocalCallFreq = NewFreq
