@@ -395,55 +395,55 @@ Friend Class CRusDx
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
 
-        Dim cfb As LogItems = CType(CObj_Renamed, LogItems)
+        Dim items As LogItems = CType(CObj_Renamed, LogItems)
 
         ' Must match FrameText: Russian operators outside KPC send no serial, so the SntNr column
         ' is left out.
         If IsMeRus() And api.ContestName <> "KPC" Then
-            cfb.Add(LogItem.LogItemNameType.SNTText, 600)
-            cfb.Add(LogItem.LogItemNameType.RCVText, 600)
-            cfb.Add(LogItem.LogItemNameType.Exchange1Text, 600)
+            items.Add(LogItem.LogItemNameType.SNTText, 600)
+            items.Add(LogItem.LogItemNameType.RCVText, 600)
+            items.Add(LogItem.LogItemNameType.Exchange1Text, 600)
         Else
-            cfb.Add(LogItem.LogItemNameType.SNTText, 600)
-            cfb.Add(LogItem.LogItemNameType.SntNrText, 600)
-            cfb.Add(LogItem.LogItemNameType.RCVText, 600)
-            cfb.Add(LogItem.LogItemNameType.Exchange1Text, 600)
+            items.Add(LogItem.LogItemNameType.SNTText, 600)
+            items.Add(LogItem.LogItemNameType.SntNrText, 600)
+            items.Add(LogItem.LogItemNameType.RCVText, 600)
+            items.Add(LogItem.LogItemNameType.Exchange1Text, 600)
         End If
 
     End Sub
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
 
-        Dim cfb As LogItems = CType(CObj_Renamed, LogItems)
+        Dim items As LogItems = CType(CObj_Renamed, LogItems)
         If IsThisRTTY() Then
-            cfb.Add(LogItem.LogItemNameType.Timestamp, 1500)
-            cfb.Add(LogItem.LogItemNameType.CallSign, 1200)
-            cfb.Add(LogItem.LogItemNameType.Frequency, 900)
-            cfb.Add(LogItem.LogItemNameType.SentReport, 500)
-            cfb.Add(LogItem.LogItemNameType.ReceiveReport, 500)
-            cfb.Add(LogItem.LogItemNameType.Exchange1, 500)
-            cfb.Add(LogItem.LogItemNameType.IsMultiplier1, 500)
-            cfb.Add(LogItem.LogItemNameType.IsMultiplier2, 500)
-            cfb.Add(LogItem.LogItemNameType.Points, 600)
+            items.Add(LogItem.LogItemNameType.Timestamp, 1500)
+            items.Add(LogItem.LogItemNameType.CallSign, 1200)
+            items.Add(LogItem.LogItemNameType.Frequency, 900)
+            items.Add(LogItem.LogItemNameType.SentReport, 500)
+            items.Add(LogItem.LogItemNameType.ReceiveReport, 500)
+            items.Add(LogItem.LogItemNameType.Exchange1, 500)
+            items.Add(LogItem.LogItemNameType.IsMultiplier1, 500)
+            items.Add(LogItem.LogItemNameType.IsMultiplier2, 500)
+            items.Add(LogItem.LogItemNameType.Points, 600)
             Exit Sub
         End If
-        cfb.Add(LogItem.LogItemNameType.Timestamp, 1500)
-        cfb.Add(LogItem.LogItemNameType.CallSign, 1200)
-        cfb.Add(LogItem.LogItemNameType.Frequency, 900)
-        cfb.Add(LogItem.LogItemNameType.Mode, 600)
-        cfb.Add(LogItem.LogItemNameType.SentReport, 500)
+        items.Add(LogItem.LogItemNameType.Timestamp, 1500)
+        items.Add(LogItem.LogItemNameType.CallSign, 1200)
+        items.Add(LogItem.LogItemNameType.Frequency, 900)
+        items.Add(LogItem.LogItemNameType.Mode, 600)
+        items.Add(LogItem.LogItemNameType.SentReport, 500)
         If (Not IsMeRus()) Or api.ContestName = "KPC" Then
-            cfb.Add(LogItem.LogItemNameType.SentNR, 600)
+            items.Add(LogItem.LogItemNameType.SentNR, 600)
         End If
-        cfb.Add(LogItem.LogItemNameType.ReceiveReport, 500)
-        cfb.Add(LogItem.LogItemNameType.Exchange1, 500)
+        items.Add(LogItem.LogItemNameType.ReceiveReport, 500)
+        items.Add(LogItem.LogItemNameType.Exchange1, 500)
         ' The KPC score ignores multipliers (see ComputeScore), so no multiplier columns are
         ' shown.
         If api.ContestName <> "KPC" Then
-            cfb.Add(LogItem.LogItemNameType.IsMultiplier2, 500)
-            cfb.Add(LogItem.LogItemNameType.IsMultiplier1, 500)
+            items.Add(LogItem.LogItemNameType.IsMultiplier2, 500)
+            items.Add(LogItem.LogItemNameType.IsMultiplier1, 500)
         End If
-        cfb.Add(LogItem.LogItemNameType.Points, 600)
+        items.Add(LogItem.LogItemNameType.Points, 600)
     End Sub
 
     Friend Overrides Sub Exchange1Changed(ByRef c As Object, ByRef ExchTextBox As Object)

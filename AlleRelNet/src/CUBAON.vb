@@ -179,26 +179,26 @@ Class CUBAON
     End Function
 
     Friend Overrides Sub LogInfo(ByRef CObj_Renamed As Object)
-        Dim Clg As LogItems = CType(CObj_Renamed, LogItems)
-        Clg.Add(LogItem.LogItemNameType.Timestamp, 1500)
-        Clg.Add(LogItem.LogItemNameType.CallSign, 1200)
-        Clg.Add(LogItem.LogItemNameType.Frequency, 900)
+        Dim items As LogItems = CType(CObj_Renamed, LogItems)
+        items.Add(LogItem.LogItemNameType.Timestamp, 1500)
+        items.Add(LogItem.LogItemNameType.CallSign, 1200)
+        items.Add(LogItem.LogItemNameType.Frequency, 900)
         If AlleRelCommon.IsModeCatgryMixedOrDigital Then
-            Clg.Add(LogItem.LogItemNameType.Mode, 500)
+            items.Add(LogItem.LogItemNameType.Mode, 500)
         End If
-        Clg.Add(LogItem.LogItemNameType.SentReport, 500)
-        Clg.Add(LogItem.LogItemNameType.SentNR, 500)
-        Clg.Add(LogItem.LogItemNameType.ReceiveReport, 500)
-        Clg.Add(LogItem.LogItemNameType.NR, 500)
-        Clg.Add(LogItem.LogItemNameType.Section, 500)
-        Clg.Add(LogItem.LogItemNameType.IsMultiplier1, 400)
+        items.Add(LogItem.LogItemNameType.SentReport, 500)
+        items.Add(LogItem.LogItemNameType.SentNR, 500)
+        items.Add(LogItem.LogItemNameType.ReceiveReport, 500)
+        items.Add(LogItem.LogItemNameType.NR, 500)
+        items.Add(LogItem.LogItemNameType.Section, 500)
+        items.Add(LogItem.LogItemNameType.IsMultiplier1, 400)
         ' UBAON has a single multiplier, so the country and second-multiplier columns are left
         ' out.
         If Not IsUBAON() Then
-            Clg.Add(LogItem.LogItemNameType.CountryPrefix, 500)
-            Clg.Add(LogItem.LogItemNameType.IsMultiplier2, 400)
+            items.Add(LogItem.LogItemNameType.CountryPrefix, 500)
+            items.Add(LogItem.LogItemNameType.IsMultiplier2, 400)
         End If
-        Clg.Add(LogItem.LogItemNameType.Points, 500)
+        items.Add(LogItem.LogItemNameType.Points, 500)
     End Sub
     Friend Overrides Function FrameText(ByRef c As Object) As String
         Dim Res As String
@@ -213,33 +213,33 @@ Class CUBAON
     End Function
 
     Friend Overrides Sub EntryWindowInfo(ByRef CObj_Renamed As Object)
-        Dim Clg As LogItems = CType(CObj_Renamed, LogItems)
+        Dim items As LogItems = CType(CObj_Renamed, LogItems)
         ' For an ON operator in UBAWINTER the exchange is only a section, so no serial fields are
         ' shown.
         If IsMeON() Then
             If IsUBAWINTER() Then
-                Clg.Add(LogItem.LogItemNameType.SNTText, 1200)
-                Clg.Add(LogItem.LogItemNameType.RCVText, 1200)
-                Clg.Add(LogItem.LogItemNameType.SectionText, 2100)
+                items.Add(LogItem.LogItemNameType.SNTText, 1200)
+                items.Add(LogItem.LogItemNameType.RCVText, 1200)
+                items.Add(LogItem.LogItemNameType.SectionText, 2100)
                 Exit Sub
             End If
-            Clg.Add(LogItem.LogItemNameType.SNTText, 1200)
-            Clg.Add(LogItem.LogItemNameType.SntNrText, 1200)
-            Clg.Add(LogItem.LogItemNameType.RCVText, 1300)
-            Clg.Add(LogItem.LogItemNameType.RcvNrText, 1300)
-            Clg.Add(LogItem.LogItemNameType.SectionText, 2100)
+            items.Add(LogItem.LogItemNameType.SNTText, 1200)
+            items.Add(LogItem.LogItemNameType.SntNrText, 1200)
+            items.Add(LogItem.LogItemNameType.RCVText, 1300)
+            items.Add(LogItem.LogItemNameType.RcvNrText, 1300)
+            items.Add(LogItem.LogItemNameType.SectionText, 2100)
             Exit Sub
         End If
         'Own station is not ON
-        Clg.Add(LogItem.LogItemNameType.SNTText, 1200)
-        Clg.Add(LogItem.LogItemNameType.SntNrText, 1200)
-        Clg.Add(LogItem.LogItemNameType.RCVText, 1300)
+        items.Add(LogItem.LogItemNameType.SNTText, 1200)
+        items.Add(LogItem.LogItemNameType.SntNrText, 1200)
+        items.Add(LogItem.LogItemNameType.RCVText, 1300)
         ' In UBAWINTER a foreign station's received number is typed into the section box, so no
         ' separate number field is added.
         If Not IsUBAWINTER() Then
-            Clg.Add(LogItem.LogItemNameType.RcvNrText, 1300)
+            items.Add(LogItem.LogItemNameType.RcvNrText, 1300)
         End If
-        Clg.Add(LogItem.LogItemNameType.SectionText, 2100)
+        items.Add(LogItem.LogItemNameType.SectionText, 2100)
 
     End Sub
     Friend Overrides Sub Exchange1Changed(ByRef c As Object, ByRef ExchTextBox As Object)

@@ -414,12 +414,12 @@ Friend Class CUkrainian
         Return 1000
     End Function
     Friend Function ISUKRAINIAN(ByRef c As Object) As Boolean
-        Dim riinternal_result As Boolean = False
+        Dim result As Boolean = False
         ' A station counts as Ukrainian only by its country prefix UR, not by its callsign.
         If c.Country.CountryPrefix = "UR" Then
-            riinternal_result = True
+            result = True
         End If
-        Return riinternal_result
+        Return result
     End Function
     Private Function ISMEUKRAINIAN() As Boolean
         ISMEUKRAINIAN = False

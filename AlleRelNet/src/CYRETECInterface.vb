@@ -486,7 +486,7 @@ Namespace AlleRel.Net
                 If ni.NetworkInterfaceType = NetworkInterfaceType.Ppp Then Return "ppp"
 
                 Dim nm As String = ni.Description
-                Dim hay As String = (ni.Name & " " & nm).ToLowerInvariant()
+                Dim nameAndDescription As String = (ni.Name & " " & nm).ToLowerInvariant()
 
                 ' 1) Filter out known overlay meshes you dont want
                 Dim excluded As String() = {"wireguard", "tailscale"}
@@ -498,11 +498,11 @@ Namespace AlleRel.Net
     }
 
                 For Each ex In excluded
-                    If hay.Contains(ex.ToLowerInvariant()) Then Return ""
+                    If nameAndDescription.Contains(ex.ToLowerInvariant()) Then Return ""
                 Next
 
                 For Each p In patterns
-                    If hay.Contains(p.ToLowerInvariant()) Then Return p.ToLowerInvariant()
+                    If nameAndDescription.Contains(p.ToLowerInvariant()) Then Return p.ToLowerInvariant()
                 Next
             Catch ex As Exception
                 HandleError(ex)

@@ -57,11 +57,11 @@ Partial Module DBSupport
     ''' </summary>
     Public Sub FixZeroGuid()
         Dim DoCommit As Boolean = False
-        Const NUL As String = "id = '"
+        Const IdEquals As String = "id = '"
         Dim result As String, where_clause As String
         Dim NilGuidNotation As Guid = Guid.Empty
         ' The "N" format has no hyphens, so only IDs stored in that form match.
-        where_clause = NUL + NilGuidNotation.ToString("N") + "'"
+        where_clause = IdEquals + NilGuidNotation.ToString("N") + "'"
         result = "Select * from DxLog where " + where_clause
         Try
             DXLogDb.BeginTransaction()

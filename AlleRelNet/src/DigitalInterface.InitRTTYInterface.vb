@@ -217,7 +217,7 @@ Partial Public Class DigitalInterface
                     XMMR.bActive = True
 
                     ShowMMTTYStatus()
-                    Kickinbuttcounter = 0
+                    MMTTYRetryCount = 0
                     XMMR.PostMmttyMessage(0, XMMR.hwnd)
 
                     Select Case MyInterfacenr

@@ -19,7 +19,7 @@ Partial Public Class DigitalInterface
     Public myName As String
     Public TwoTone As Boolean
     Private GiveMMTTYHelp As Boolean
-    Private Kickinbuttcounter As Short
+    Private MMTTYRetryCount As Short
     Private macrocapstr() As String
     Public MMTTYConnected As Boolean
     Private Percentage1 As Single
@@ -124,7 +124,7 @@ Partial Public Class DigitalInterface
                 End Select
                 XMMR.bActive = True
                 ShowMMTTYStatus()
-                Kickinbuttcounter = 0
+                MMTTYRetryCount = 0
                 XMMR.PostMmttyMessage(0, XMMR.hwnd) ' Tell MMTTY to init the connection
 
                 Select Case MyInterfacenr

@@ -460,10 +460,10 @@ Partial Public Class DigitalInterface
                     IAmKicking = True
                     ' At most 10 restart attempts are made. The counter is never reset here, so
                     ' every later hide only shows the failure box.
-                    If Kickinbuttcounter < 10 Then
-                        Kickinbuttcounter = Kickinbuttcounter + 1
+                    If MMTTYRetryCount < 10 Then
+                        MMTTYRetryCount = MMTTYRetryCount + 1
                         Me.Text = " MMTTY FAILED TO INITIALIZE! Retrying...#" &
-                        Kickinbuttcounter
+                        MMTTYRetryCount
                         ' TryCount counts down from 55 to 0 inclusive, so one attempt sends at
                         ' most 56 hello kicks.
                         Dim TryCount As Integer = 55
@@ -473,7 +473,7 @@ Partial Public Class DigitalInterface
                         ' IAmKicking, or when the tries run out.
                         While (IAmKicking And XMMR.bInvoking) AndAlso TryCount >= 0
                             Me.Text = " Retrying... Invoking Kick #" &
-                            Kickinbuttcounter & " Try #" & TryCount
+                            MMTTYRetryCount & " Try #" & TryCount
                             XMMR.PostMmttyMessage(XMMR.kickHello, 0, XMMR.hwnd)
                             TryCount -= 1
                             Application.DoEvents()

@@ -206,7 +206,7 @@ Public Module DigitalLoggerIf
     End Sub
     Public Function DIO_GetContactStatusColor(ByVal SCall As String, ByVal Intf As Integer) As Color
         Dim colorform As New Color
-        Dim istrue As Boolean
+        Dim isOwnCall As Boolean
         Dim aContact As New Contact
         Dim aQSO As RadioInterface = New RadioInterface
         ' Calls shorter than three characters return an empty Color and leave the cache untouched.
@@ -231,7 +231,7 @@ Public Module DigitalLoggerIf
             ' Pregood becomes True only when the country description is not empty.
             Precountry = aContact.Country.CountryDescription(False)
             If Len(Precountry) > 0 Then Pregood = True
-            istrue = False
+            isOwnCall = False
             If Len(Station.MyCall) > 3 Then
                 ' Every prefix of our own call from four characters up to its full length is
                 ' tried, so a six-character call tests lengths 4, 5 and 6. A decoded call
@@ -247,12 +247,12 @@ Public Module DigitalLoggerIf
                             MatchResourceFile(MyNewCall)
                         End If
                         ' A match on any prefix clears an earlier own-call hit and ends the loop.
-                        ' Without a match the loop keeps going and istrue stays True.
+                        ' Without a match the loop keeps going and isOwnCall stays True.
                         If Matchedmaster Then
-                            istrue = False
+                            isOwnCall = False
                             Exit For
                         Else
-                            istrue = True
+                            isOwnCall = True
                         End If
                     End If
                 Next
@@ -260,7 +260,7 @@ Public Module DigitalLoggerIf
 
             ' Own-call status wins over dupe status, and dupe status wins over all the multiplier
             ' checks below.
-            If aContact.CallSign = Station.MyCall Or istrue Then
+            If aContact.CallSign = Station.MyCall Or isOwnCall Then
                 colorform = AppStyles.MyCallSignColor
                 CSCCall(Intf) = aContact.CallSign
                 CSCColor(Intf) = colorform
