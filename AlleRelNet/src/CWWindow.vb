@@ -42,7 +42,7 @@ Friend Class CWWindow
             End If
             ' These keys are swallowed. AlreadyHandled makes the form-level KeyPress turn the
             ' character into 0.
-            If keycode = Keys.Pause OrElse keycode = 220 Then
+            If keycode = Keys.Pause OrElse keycode = Keys.OemPipe Then
                 AlreadyHandled = True
                 Return
             End If
