@@ -22,14 +22,14 @@ Partial Public Class DigitalInterface
     Public Sub SetaDigitalFrequency(TheFrequency As Double)
         Dim Freq As Double
         Dim AF As Integer
-        Dim im As Boolean = False
+        Dim spottingWasOn As Boolean = False
 
         Try
-            ' Local spotting of all calls is switched off while the radio is retuned. im records
-            ' whether it was on, so only a flag this method cleared gets turned back on.
+            ' Local spotting of all calls is switched off while the radio is retuned. spottingWasOn
+            ' records whether it was on, so only a flag this method cleared gets turned back on.
             If IsSpotAllCallsLocally = True Then
                 IsSpotAllCallsLocally = False
-                im = True
+                spottingWasOn = True
             End If
 
             Dim BFO As Double
@@ -228,12 +228,12 @@ Partial Public Class DigitalInterface
                             End If
                     End Select
             End Select
-            If im = True Then
+            If spottingWasOn = True Then
                 IsSpotAllCallsLocally = True
             End If
         Catch ex As Exception
             ' Restored here as well, so an exception does not leave local spotting off.
-            If im = True Then
+            If spottingWasOn = True Then
                 IsSpotAllCallsLocally = True
             End If
             HandleError(ex)

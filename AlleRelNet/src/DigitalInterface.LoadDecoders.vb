@@ -496,7 +496,7 @@ Partial Public Class DigitalInterface
         Dim macroname As String = ""
         Dim i As Short
         Dim loopcount As Integer
-        Dim len1 As String = ""
+        Dim macroKey As String = ""
         Dim abbrev As String = ""
 
         Try
@@ -527,7 +527,7 @@ Partial Public Class DigitalInterface
                 ' The loop bound is inclusive, so 24 rows are seeded for the 23 sets and 27 rows
                 ' for the 26 set. Only the 26 set reaches i = 24 to 26, which get TX, RX and ESC.
                 For i = 0 To CShort(loopcount)
-                    len1 = "*"
+                    macroKey = "*"
                     abbrev = " "
                     ' MaxDbId is read again on each pass, so each seeded row takes the next free
                     ' id.
@@ -535,7 +535,7 @@ Partial Public Class DigitalInterface
                     If i = 24 Then abbrev = "TX"
                     If i = 25 Then abbrev = "RX"
                     If i = 26 Then abbrev = "ESC"
-                    AdminDb.LookupTable.ReplaceInto(dbid, macroname, abbrev, len1, String.Empty)
+                    AdminDb.LookupTable.ReplaceInto(dbid, macroname, abbrev, macroKey, String.Empty)
                 Next
                 ' On an empty table the defaults are only written here. The buttons are not filled
                 ' until the next load.
