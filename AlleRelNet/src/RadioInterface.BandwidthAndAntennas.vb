@@ -89,7 +89,7 @@ Partial Public Class RadioInterface
 #End Region
 
 #Region "RotorAndAntennaProperties"
-    Private OldLPTRadio1BandAddRotor As Single
+    Private OldRotorFormsBand As Single
 
 
     Public Sub SetRotorForms()
@@ -106,8 +106,8 @@ Partial Public Class RadioInterface
         End If
         ' Changing the display-my-rotors option forces a rebuild even when the band has not
         ' changed.
-        If AlleRelCommon.BandFor(radioFreq) <> OldLPTRadio1BandAddRotor OrElse reset = True Then
-            OldLPTRadio1BandAddRotor = AlleRelCommon.BandFor(radioFreq)
+        If AlleRelCommon.BandFor(radioFreq) <> OldRotorFormsBand OrElse reset = True Then
+            OldRotorFormsBand = AlleRelCommon.BandFor(radioFreq)
             ' Removing first hides the old band's forms and saves their positions before the new
             ' set is shown.
             Me.RemoveRotorForms()

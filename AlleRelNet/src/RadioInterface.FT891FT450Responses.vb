@@ -20,7 +20,7 @@ Partial Public Class RadioInterface
     Public Sub InterpretFT891Response(ByRef aStr As Object)
 
 
-        Dim aLen, aDou As Double
+        Dim dialFreq, vfoFreq As Double
         Dim aChar As String
         Dim OldMode As String = Mode
 
@@ -56,11 +56,11 @@ Partial Public Class RadioInterface
                     End If
                     ' Nine digits in Hz become kHz, e.g. "014074000" gives 14074.0, then the
                     ' transverter and digital offsets are added.
-                    aLen = CDbl(Mid(aChar, 6, 9)) / 1000
-                    aDou = aLen + TrvrOffset + DigiOffset
+                    dialFreq = CDbl(Mid(aChar, 6, 9)) / 1000
+                    vfoFreq = dialFreq + TrvrOffset + DigiOffset
                     ' The summed value is stored only when the check accepts it; otherwise the
                     ' previous frequency stays.
-                    If IsConfirmedVFOAFrequency(aDou) Then VFOAFrequency = aLen + TrvrOffset + DigiOffset
+                    If IsConfirmedVFOAFrequency(vfoFreq) Then VFOAFrequency = dialFreq + TrvrOffset + DigiOffset
                     If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
@@ -115,9 +115,9 @@ Partial Public Class RadioInterface
                         ShowStatus("Put the FT-891 VFOB in VFO mode", False, False, 1, False)
                         Exit Sub
                     End If
-                    aLen = CDbl(Mid(aChar, 6, 9)) / 1000
-                    aDou = aLen + TrvrOffset + DigiOffset
-                    If IsConfirmedVFOBFrequency(aDou) Then VFOBFrequency = aLen + TrvrOffset + DigiOffset
+                    dialFreq = CDbl(Mid(aChar, 6, 9)) / 1000
+                    vfoFreq = dialFreq + TrvrOffset + DigiOffset
+                    If IsConfirmedVFOBFrequency(vfoFreq) Then VFOBFrequency = dialFreq + TrvrOffset + DigiOffset
 
                     ' For interface types other than 3, OI updates only the VFO B frequency.
                     If RadioInterfaceType <> RadioCodes.kVFORadio Then
@@ -203,7 +203,7 @@ Partial Public Class RadioInterface
     ''' </summary>
     Public Sub InterpretFT450Response(ByRef aStr As Object)
 
-        Dim aLen, aDou As Double
+        Dim dialFreq, vfoFreq As Double
         Dim aChar As String
         Dim OldMode As String = Mode
 
@@ -279,9 +279,9 @@ Partial Public Class RadioInterface
                         Exit Sub
                     End If
                     ' "14074000" Hz gives 14074.0 kHz before the offsets are added.
-                    aLen = CDbl(Mid(aChar, 6, 8)) / 1000
-                    aDou = aLen + TrvrOffset + DigiOffset
-                    If IsConfirmedVFOAFrequency(aDou) Then VFOAFrequency = aLen + TrvrOffset + DigiOffset
+                    dialFreq = CDbl(Mid(aChar, 6, 8)) / 1000
+                    vfoFreq = dialFreq + TrvrOffset + DigiOffset
+                    If IsConfirmedVFOAFrequency(vfoFreq) Then VFOAFrequency = dialFreq + TrvrOffset + DigiOffset
                     If RadioInterfaceType = RadioCodes.kVFORadio Then
                         Exit Sub
                     End If
@@ -329,9 +329,9 @@ Partial Public Class RadioInterface
                         ShowStatus("Put the FT-450 VFOB in VFO mode", False, False, 1, False)
                         Exit Sub
                     End If
-                    aLen = CDbl(Mid(aChar, 6, 8)) / 1000
-                    aDou = aLen + TrvrOffset + DigiOffset
-                    If IsConfirmedVFOBFrequency(aDou) Then VFOBFrequency = aLen + TrvrOffset + DigiOffset
+                    dialFreq = CDbl(Mid(aChar, 6, 8)) / 1000
+                    vfoFreq = dialFreq + TrvrOffset + DigiOffset
+                    If IsConfirmedVFOBFrequency(vfoFreq) Then VFOBFrequency = dialFreq + TrvrOffset + DigiOffset
                     If RadioInterfaceType <> RadioCodes.kVFORadio Then
                         Exit Sub
                     End If

@@ -6,7 +6,7 @@ Partial Public Class RadioInterface
 
     Function DecodeIcomRitFreq(aString As String) As Double
         Dim sign As String
-        Dim rino As Integer
+        Dim ritHz As Integer
 
         Dim r10 As Integer
         Dim r1 As Integer
@@ -16,15 +16,15 @@ Partial Public Class RadioInterface
         r10 = Val(Mid(aString, 2, 1))
         r1 = Val(Mid(aString, 1, 1))
         r1000 = Val(Mid(aString, 4, 1))
-        rino = Val(Mid(aString, 3, 1))
+        ritHz = Val(Mid(aString, 3, 1))
         ' The digit order is 3, 4, 1, 2: for "5012x1", chars 1-4 are 5, 0, 1, 2, giving 1*1000 +
         ' 2*100 + 5*10 + 0 = 1250. Char 6 = "1" makes it -1250, and the function returns -1.25.
-        rino = rino * 1000 + r1000 * 100 + r1 * 10 + r10
+        ritHz = ritHz * 1000 + r1000 * 100 + r1 * 10 + r10
         sign = Mid(aString, 6, 1)
         If sign = "1" Then
-            rino = -1 * rino
+            ritHz = -1 * ritHz
         End If
-        DecodeIcomRitFreq = rino / 1000
+        DecodeIcomRitFreq = ritHz / 1000
 
     End Function
 

@@ -135,7 +135,7 @@ Class ScoreClass
 
 
     Public Function Description() As String
-        Dim rang As ScoreRow
+        Dim row As ScoreRow
         Dim t As String
         Dim l As Int16
         Dim mList() As String
@@ -178,8 +178,8 @@ Class ScoreClass
 
         t = t & vbCrLf
 
-        For Each rang In ScoreRowByFreq()
-            t = t & rang.Description
+        For Each row In ScoreRowByFreq()
+            t = t & row.Description
             t = t & vbCrLf
         Next
 
@@ -251,7 +251,7 @@ Class ScoreClass
     Function XMLDescription(Optional always_band_breakdowns As Boolean = False) As String
 
         Dim Description As String
-        Dim rang As ScoreRow
+        Dim row As ScoreRow
 
         Dim Operators As String
         Dim StationCategories As String
@@ -302,14 +302,14 @@ Class ScoreClass
         Description = Description & vbTab & "</qth>" & vbNewLine
         Description = Description & vbTab & "<breakdown>" & vbNewLine
 
-        For Each rang In Rows
+        For Each row In Rows
             ' With the totals-only setting, only the total row (band 900000000) is sent unless the
             ' caller asks for breakdowns.
             If IsScoreSumTotalsOnly = False Or always_band_breakdowns = True Then
-                Description = Description & rang.XMLDescription
+                Description = Description & row.XMLDescription
             Else
-                If rang.Band = 900000000 Then
-                    Description = Description & rang.XMLDescription
+                If row.Band = 900000000 Then
+                    Description = Description & row.XMLDescription
                 End If
             End If
 
@@ -393,15 +393,15 @@ Class ScoreClass
     ''' </summary>
     Function PositionFor(ByRef c As Contact) As Int16
         Dim r As Int16
-        Dim rang As ScoreRow
+        Dim row As ScoreRow
         r = 0
-        For Each rang In mCol
+        For Each row In mCol
             r = r + 1
-            If CInt(c.Band) = CInt(rang.Band) And c.Mode < rang.Mode Then
+            If CInt(c.Band) = CInt(row.Band) And c.Mode < row.Mode Then
                 PositionFor = CShort(r - 1)
                 Exit Function
             End If
-            If CInt(c.Band) < CInt(rang.Band) Then
+            If CInt(c.Band) < CInt(row.Band) Then
                 PositionFor = CShort(r - 1)
                 Exit Function
             End If

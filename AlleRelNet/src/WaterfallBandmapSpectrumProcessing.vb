@@ -267,13 +267,13 @@ Class WaterfallBandmapSpectrumProcessing
     End Sub
 
     Public Sub ThreadedBroadcastExtIOParms(ByVal Spectrum As WaterfallBandmapSpectrumProcessing)
-        Static DelayAh12Connect As Boolean = True
+        Static DelayFirstConnect As Boolean = True
 
         With Spectrum
-            If DelayAh12Connect And SDRServerConnectionAddress.Contains("127.0.0.1") Then
+            If DelayFirstConnect And SDRServerConnectionAddress.Contains("127.0.0.1") Then
                 CW.sSleep(1000)
             End If
-            DelayAh12Connect = False
+            DelayFirstConnect = False
 
             ServerIPs = SDRServerConnectionAddress
 
