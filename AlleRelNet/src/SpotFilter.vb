@@ -528,7 +528,6 @@ Friend Class SpotFilter
     ''' "AB1CD".
     ''' </summary>
     Private Function SpotterFor(ByRef aSpotter As String) As String
-        Dim Temp As String
         Dim InWork As String
         InWork = aSpotter
         InWork = Mid(InWork, InStr(InWork, "[") + 1)
@@ -536,8 +535,7 @@ Friend Class SpotFilter
         If InStr(InWork, "-") > 0 Then
             InWork = Left(InWork, InStr(InWork, "-") - 1)
         End If
-        Temp = InWork
-        Return Temp
+        Return InWork
 
     End Function
 
