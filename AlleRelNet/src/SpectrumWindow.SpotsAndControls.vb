@@ -428,7 +428,7 @@ Partial Public Class SpectrumWindow
         SpectrumData.IsAntiSmear = AntiSmearMenuItem.Checked
         SetFocusMainInvoker()
     End Sub
-    Private Sub ShowNonDupeSignals_CheckedChanged(sender As Object, e As EventArgs) Handles ShowOnlyUnknownSignals.CheckedChanged
+    Private Sub ShowOnlyUnknownSignals_CheckedChanged(sender As Object, e As EventArgs) Handles ShowOnlyUnknownSignals.CheckedChanged
         ' With only-unknown off, non-dupe signals are forced back on, so that box cannot be
         ' cleared by hand.
         If ShowOnlyUnknownSignals.Checked Then
@@ -444,7 +444,7 @@ Partial Public Class SpectrumWindow
         SetFocusMainInvoker()
     End Sub
 
-    Private Sub ShowNonDupeSignals_CheckedChanged_1(sender As Object, e As EventArgs) Handles ShowNonDupeSignals.CheckedChanged
+    Private Sub ShowNonDupeSignals_CheckedChanged(sender As Object, e As EventArgs) Handles ShowNonDupeSignals.CheckedChanged
         If ShowNonDupeSignals.Checked Then
             ShowOnlyUnknownSignals.Checked = False
         Else
