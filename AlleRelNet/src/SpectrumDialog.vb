@@ -121,7 +121,7 @@ Public Class SpectrumDialog
     ''' A click on any source button marks the spectrum for restart, even if it is the button
     ''' already checked.
     ''' </summary>
-    Private Sub RadioButton1_MouseDown(sender As Object, e As MouseEventArgs) Handles IC7610Button.MouseDown, AirspyButton.MouseDown, ExtIOButton.MouseDown, Radio1Button.MouseDown, Radio2Button.MouseDown, SDRServerButton.MouseDown, WaterfallBandmapButton.MouseDown
+    Private Sub RadioButton_MouseDown(sender As Object, e As MouseEventArgs) Handles IC7610Button.MouseDown, AirspyButton.MouseDown, ExtIOButton.MouseDown, Radio1Button.MouseDown, Radio2Button.MouseDown, SDRServerButton.MouseDown, WaterfallBandmapButton.MouseDown
         IsRestartSpectrumRequired = True
     End Sub
 
