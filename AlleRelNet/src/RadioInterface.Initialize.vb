@@ -274,7 +274,7 @@ FixUpRadioTypes:
                     Port.CYRETECCommPort.RThreshold = 75
                     OutputMinDelay = 250
                     Port.CYRETECCommPort.InputMode = 1
-                Case 255 To 256 '256 here says CYRETEC does not support this radio v9.9.2
+                Case kFT1000 To kFT1000MP '256 here says CYRETEC does not support this radio v9.9.2
                     If Not IsNotObject(RadioTimer) Then RadioTimer.Interval = 300 * Port.PollingRateOffset
                     Port.CYRETECCommPort.InputLen = 0
                     Port.CYRETECCommPort.RThreshold = 37

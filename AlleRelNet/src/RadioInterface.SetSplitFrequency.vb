@@ -200,7 +200,7 @@ Partial Public Class RadioInterface
 
                 End If
 
-            Case 550 To 552 ' Flex
+            Case kFlexRX2 To kFlex6000 ' Flex
                 If Me.RadioInterfaceType = RadioInterfaceTypes.Dual_Rx Then
                     ' This uses the same 11-digit Hz layout as the FA/FB case, with a ZZ prefix.
                     Output(Format(Freq * 1000, "ZZFA00000000000") + ";")

@@ -692,11 +692,11 @@ Public Class SpectrumDialog
                 ShowIQviaExtIOControls()
 
         End Select
-        ' When neither radio has type 399 or 400, the IC7610 source is unchecked and disabled.
-        If AlleRelCommon.Station.leftRadio.RadioType <> 399 AndAlso
-            AlleRelCommon.Station.leftRadio.RadioType <> 400 AndAlso
-            AlleRelCommon.Station.rightRadio.RadioType <> 399 AndAlso
-            AlleRelCommon.Station.rightRadio.RadioType <> 400 Then
+        ' When neither radio has type kIC7610 or kIC7760, the IC7610 source is unchecked and disabled.
+        If AlleRelCommon.Station.leftRadio.RadioType <> RadioCodes.kIC7610 AndAlso
+            AlleRelCommon.Station.leftRadio.RadioType <> RadioCodes.kIC7760 AndAlso
+            AlleRelCommon.Station.rightRadio.RadioType <> RadioCodes.kIC7610 AndAlso
+            AlleRelCommon.Station.rightRadio.RadioType <> RadioCodes.kIC7760 Then
             ' Unchecking a checked source raises CheckedChanged, which runs this method again. The
             ' second pass finds the button unchecked and stops here.
             IC7610Button.Checked = False

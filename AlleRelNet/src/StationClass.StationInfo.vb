@@ -663,13 +663,13 @@ Partial Friend Class StationClass
     ''' </summary>
     Public Sub SwapRadios()
         If Not ActiveRadio.IsNoRadio Then
-            If (ActiveRadio.Port.RadioType = 237) And Not ActiveRadio.RadioInterfaceType = InterfaceType.OmniRig Then
+            If (ActiveRadio.Port.RadioType = RadioCodes.kFT920) And Not ActiveRadio.RadioInterfaceType = InterfaceType.OmniRig Then
                 SwapVFOFreqs()
                 Return
-            ElseIf ((ActiveRadio.Port.RadioType = 201) OrElse
-                    (ActiveRadio.Port.RadioType = 206) OrElse
-                    (ActiveRadio.Port.RadioType = 225) OrElse
-                    (ActiveRadio.Port.RadioType = 233)) And Not ActiveRadio.RadioInterfaceType = InterfaceType.OmniRig Then   'these rigs swap VFOs rather than frequencies
+            ElseIf ((ActiveRadio.Port.RadioType = RadioCodes.kFTDX10) OrElse
+                    (ActiveRadio.Port.RadioType = RadioCodes.kFT710) OrElse
+                    (ActiveRadio.Port.RadioType = RadioCodes.kFT857) OrElse
+                    (ActiveRadio.Port.RadioType = RadioCodes.kFT897)) And Not ActiveRadio.RadioInterfaceType = InterfaceType.OmniRig Then   'these rigs swap VFOs rather than frequencies
                 Station.ActiveRadio.Output(RadioCodes.sSwapVfos(Station.ActiveRadio.RadioNr))
             End If
         End If
