@@ -401,15 +401,15 @@ Partial Public Class SpectrumWindow
 
             ' The index of the next point in sigs, counting only points added in this loop. The
             ' RTTY recolour assumes sigs holds no points when the loop starts.
-            Dim TempY As Integer = 0
+            Dim pointIndex As Integer = 0
             For i = 0 To SpectrumData.SignalCount - 1
                 If (SpectrumData.IdentifiedSignals(i) > 0) Then
                     sigs.Points.AddXY(SpectrumData.IdentifiedSignals(i), 0)
                     If SpectrumData.IsRTTYSignal(SpectrumData.IdentifiedSignals(i)) Then
-                        sigs.Points(TempY).MarkerColor = Me.InstantColor
+                        sigs.Points(pointIndex).MarkerColor = Me.InstantColor
                     End If
 
-                    TempY += 1
+                    pointIndex += 1
                 End If
             Next
         Catch ex As Exception
