@@ -584,10 +584,10 @@ Public Class Winkey
                     ' Status and speed-pot bytes carry their value in the low six bits, and And 63
                     ' strips the marker bits. Example: 196 (&HC4) gives status 4, and 138 (&H8A)
                     ' gives pot offset 10.
-                    HandleStatus(CType((byt(i) And PUNC_QUE), Byte))
+                    HandleStatus(CType((byt(i) And 63), Byte))
                 Case 128 To 191
 
-                    HandleSpeedPot(CType((byt(i) And PUNC_QUE), Byte))
+                    HandleSpeedPot(CType((byt(i) And 63), Byte))
                 Case Else
 
             End Select
