@@ -497,7 +497,7 @@ Public Class Winkey
             ' log shows the unmapped text.
             If Not CWIntObj.IsWinkeyRTTYEnabled Then
                 Select Case sendStr
-                    Case "_" : useaStr = Chr(8)      'backspace
+                    Case "_" : useaStr = Chr(ASCII_BS) 'backspace
                     Case "]" : useaStr = ">"
                 End Select
             End If
