@@ -370,7 +370,7 @@ Public Class Winkey
         PutInt(50)
         PutInt(50)
         PutInt(0)
-        PutInt(ASCII_DE)
+        PutInt(127)
     End Sub
 
     Public Sub SetLeadTail()
