@@ -113,12 +113,12 @@ Namespace AlleRel.Net
 #Region "Spectrumprocessing"
 
         ''' <summary>
-        ''' Static state keeps a partly received frame across callbacks. data counts the frame bytes
+        ''' Static state keeps a partly received frame across callbacks. bytesGathered counts the frame bytes
         ''' gathered so far, and zero means the next marker is still to be found.
         ''' </summary>
         Private Sub TCPRxFlexData(arr() As Byte, aStr As String, bytesread As Integer)
             Static spectrumdata(4161) As Byte
-            Static data As Integer = 0
+            Static bytesGathered As Integer = 0
             Dim length As Integer
             Dim rx_data As Integer = 0
             Dim sw As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
@@ -126,41 +126,41 @@ Namespace AlleRel.Net
 
             Try
                 Do
-                    If data > 0 Then
-                        length = Min(spectrumdata.Length - data, arr.Length - rx_data)
-                        System.Buffer.BlockCopy(arr, rx_data, spectrumdata, data, length)
+                    If bytesGathered > 0 Then
+                        length = Min(spectrumdata.Length - bytesGathered, arr.Length - rx_data)
+                        System.Buffer.BlockCopy(arr, rx_data, spectrumdata, bytesGathered, length)
                     Else
                         ' Chunks too short to hold a start marker are dropped.
                         If arr.Length < 4 Then
-                            data = 0
+                            bytesGathered = 0
                             rx_data = 0
                             Return
                         End If
                         markerposition = MarkerPos(arr, rx_data)
                         ' With no marker, the rest of the chunk is discarded.
                         If markerposition < 0 Then
-                            data = 0
+                            bytesGathered = 0
                             rx_data = 0
                             Return
                         End If
                         rx_data = markerposition
                         length = Min(Min(spectrumdata.Length, arr.Length), arr.Count() - markerposition)
-                        System.Buffer.BlockCopy(arr, markerposition, spectrumdata, data, length)
+                        System.Buffer.BlockCopy(arr, markerposition, spectrumdata, bytesGathered, length)
                     End If
-                    data = data + length
+                    bytesGathered = bytesGathered + length
                     rx_data += length
                     ' The frame is incomplete, so keep it and wait for the next chunk.
-                    If data < spectrumdata.Length Then
+                    If bytesGathered < spectrumdata.Length Then
                         rx_data = 0
                         Return
                     End If
                     ' After a full frame, loop to look for another marker in the rest of the
                     ' chunk.
-                    If data = spectrumdata.Length Then
+                    If bytesGathered = spectrumdata.Length Then
                         ProcessFlexData(spectrumdata)
-                        data = 0
+                        bytesGathered = 0
                     End If
-                    If data > spectrumdata.Length Then
+                    If bytesGathered > spectrumdata.Length Then
                         MessageBox.Show("Error processing flex data!")
                     End If
                 Loop While rx_data < arr.Length
