@@ -87,7 +87,7 @@ Partial Public Class RadioInterface
                         Else
                             ' The flag is passed along with IsVFOA and IsSplit. Whatever values
                             ' those two hold after the call are what get copied to OtherRadio.
-                            SO2V_Split_VfoA(CBool(Mid(msg, 3, 1) = "1"), IsVFOA, IsSplit)
+                            SO2V_Split_VfoA(Mid(msg, 3, 1) = "1", IsVFOA, IsSplit)
                             OtherRadio.IsVFOA = IsVFOA
                             OtherRadio.IsSplit = IsSplit
                             TraceRadioLog("FT SO2V: IsVFOA = " & IsVFOA & "  IsSplit = " & IsSplit, True)
