@@ -20,7 +20,7 @@ Partial Public Class RadioInterface
 
     ''' <summary>
     ''' Interface kinds the virtual COM port code compares with RadioInterfaceType; only
-    ''' InterfaceNone (0) is ever set in this version.
+    ''' InterfaceNone (0) is ever set.
     ''' </summary>
     Public Enum Modes As Short
         InterfaceNone = RadioCodes.kNoRadio
