@@ -295,7 +295,7 @@ Partial Public Class RadioInterface
                 b(7) = (CByte(t) << 4) Or CByte(h) ' RIT frequency 1 kHz and 100 Hz digits
                 b(9) = &HFD
                 ' Polls are ignored for 1100 TimeGetTime ticks after the RIT command is queued.
-                IgnorePollsUntil = TimeGetTime() + 1100
+                IgnorePollsUntil = TimeGetTime() + RITKeyDelayTime
                 If Not IsNothing(CmdManager) Then CmdManager.Add(4, b, "")
             Case kK3, kK4, kKX3
                 'TS590, TS990, TS890
