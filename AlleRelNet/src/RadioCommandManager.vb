@@ -36,7 +36,7 @@ Friend Class RadioCommandManager
             objNewMember.IsErrorOccurred = False
             objNewMember.IssueTime = TimeGetTime()
             ' Queuing a set command drops every pending get command.
-            If CommandType < 32 Then
+            If CommandType < kSetGetCmdTypeBounds Then
                 objNewMember.RetryCount = SetRetryCount
                 'remove all previous get commands
                 RemoveAllGetCmds()
@@ -122,7 +122,7 @@ Friend Class RadioCommandManager
         End If
 
         With item(1)
-            If .CommandType < 32 Then
+            If .CommandType < kSetGetCmdTypeBounds Then
                 If .RetryCount = SetRetryCount Then Exit Sub
             Else
                 If .RetryCount = GetRetryCount Then Exit Sub
@@ -145,7 +145,7 @@ Friend Class RadioCommandManager
         For i = 1 To count
             ' The loop bound is fixed at entry, but the loop exits right after the first removal,
             ' so shifting indexes do no harm.
-            If item(i).CommandType > 32 Then
+            If item(i).CommandType > kSetGetCmdTypeBounds Then
                 mCol.Remove(i)
                 Exit Sub
             End If
@@ -245,7 +245,7 @@ Friend Class RadioCommandManager
                 Exit Sub
             End If
             For i = count To 1 Step -1
-                If item(i).CommandType > 32 Then
+                If item(i).CommandType > kSetGetCmdTypeBounds Then
                     mCol.Remove(i)
                 End If
             Next
@@ -267,7 +267,7 @@ Friend Class RadioCommandManager
         End If
 
         For i = count To 1 Step -1
-            If item(i).CommandType < 32 Then
+            If item(i).CommandType < kSetGetCmdTypeBounds Then
                 IsIcomSetCmdOnStack = True
                 Exit For
             End If
