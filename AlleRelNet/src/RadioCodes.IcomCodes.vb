@@ -100,29 +100,27 @@ Partial Module RadioCodes
                 If rCode = kIC7700 Then
                     sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 253}
                     sGetSplit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 253}
-                    ' kGetAFGain is sent here as the raw command byte of the RIT and XIT frames,
-                    ' while AF gain itself is read with the literal 20, 1. Changing kGetAFGain's
-                    ' value therefore changes every RIT and XIT frame in this method. sGetRit
-                    ' reads subcommand 0, sGetRitStatus and sRITOn/sRITOff use 1, and
-                    ' sXITOn/sXITOff use 2. The final data byte is 1 for on and 0 for off.
-                    sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 253}
-                    sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 253}
-                    sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 1, 253}
-                    sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 0, 253}
-                    sXITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 2, 1, 253}
-                    sXITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 2, 0, 253}
+                    ' Command 33 is the RIT and XIT command of the frames below, while AF gain is
+                    ' read with 20, 1. sGetRit reads subcommand 0, sGetRitStatus and sRITOn/sRITOff
+                    ' use 1, and sXITOn/sXITOff use 2. The final data byte is 1 for on and 0 for off.
+                    sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 253}
+                    sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 253}
+                    sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 1, 253}
+                    sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 0, 253}
+                    sXITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 2, 1, 253}
+                    sXITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 2, 0, 253}
                     ' sClearRIT writes three zero bytes to subcommand 0, the same subcommand
                     ' sGetRit reads.
-                    sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 0, 0, 0, 253}
+                    sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 0, 0, 0, 253}
                 End If
                 ' 392 gets RIT frames but no XIT frames. Its digital-mode, split and AF-gain
                 ' queries come from the 346/392 block just below.
                 If rCode = kIC7100 Then
-                    sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 253}
-                    sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 253}
-                    sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 0, 0, 0, 253}
-                    sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 1, 253}
-                    sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 0, 253}
+                    sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 253}
+                    sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 253}
+                    sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 0, 0, 0, 253}
+                    sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 1, 253}
+                    sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 0, 253}
                 End If
                 If rCode = kIC7410 Or rCode = kIC7100 Then
                     sGetDigMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 26, 6, 253}
@@ -277,13 +275,13 @@ Partial Module RadioCodes
                 sGetVfoBMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetRitStatus, 1, 253}
                 sGetAFGain(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 20, 1, 253}
                 sGetSplit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 253}
-                sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 253}
-                sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 253}
-                sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 1, 253}
-                sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 0, 253}
-                sXITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 2, 1, 253}
-                sXITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 2, 0, 253}
-                sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 0, 0, 0, 253}
+                sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 253}
+                sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 253}
+                sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 1, 253}
+                sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 0, 253}
+                sXITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 2, 1, 253}
+                sXITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 2, 0, 253}
+                sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 0, 0, 0, 253}
                 ' In an SO2V or SO1V setup, slot 2 builds its mode frames for the second VFO
                 ' (selector 1, the same one sGetVfoBMode reads). Every other slot uses selector 0.
                 ' After kGetRitStatus the layout is selector, mode, data flag, filter. For
@@ -412,16 +410,16 @@ Partial Module RadioCodes
                 sGetVfoSelected(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 7, 210, 253}
                 sGetAFGain(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 20, 1, 253}
                 sGetSplit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 253}
-                sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 253}
-                sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 253}
+                sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 253}
+                sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 253}
                 ' Diversity is read with 22, 94. sDiversityOn and sDiversityOff below send the
                 ' same two bytes followed by 1 or 0.
                 sGetDiversity(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 22, 94, 253}
-                sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 1, 253}
-                sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 0, 253}
-                sXITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 2, 1, 253}
-                sXITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 2, 0, 253}
-                sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 0, 0, 0, 253}
+                sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 1, 253}
+                sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 0, 253}
+                sXITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 2, 1, 253}
+                sXITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 2, 0, 253}
+                sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 0, 0, 0, 253}
                 If (IsSO2V = True Or IsSO1V = True) And RadioNR = 2 Then
                     sSSBNarrow(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetRitStatus, 1, 1, 0, 2, 253}
                     sSSBWide(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetRitStatus, 1, 1, 0, 1, 253}
@@ -609,13 +607,13 @@ Partial Module RadioCodes
                 sGetVfoSelected(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 7, 210, 253}
                 sGetAFGain(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 20, 1, 253}
                 sGetSplit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 253}
-                sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 253}
-                sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 253}
-                sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 1, 253}
-                sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 0, 253}
-                sXITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 2, 1, 253}
-                sXITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 2, 0, 253}
-                sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 0, 0, 0, 253}
+                sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 253}
+                sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 253}
+                sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 1, 253}
+                sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 0, 253}
+                sXITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 2, 1, 253}
+                sXITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 2, 0, 253}
+                sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 0, 0, 0, 253}
                 If (IsSO2V = True Or IsSO1V = True) And RadioNR = 2 Then
                     sSSBNarrow(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetRitStatus, 1, 1, 0, 2, 253}
                     sSSBWide(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetRitStatus, 1, 1, 0, 1, 253}
@@ -693,7 +691,7 @@ Partial Module RadioCodes
                     sAnt3Rx(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 2, 1, 253}
                     sAnt4(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 3, 0, 253}
                     sAnt4Rx(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 18, 3, 1, 253}
-                    sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 0, 0, 0, 253}
+                    sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 0, 0, 0, 253}
                 End If
 
                 If rCode = kIC7600 Then
@@ -831,11 +829,11 @@ Partial Module RadioCodes
                 sGetVfoBMode(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetRitStatus, 1, 253}
                 sGetAFGain(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 20, 1, 253}
                 sGetSplit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 253}
-                sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 253}
-                sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 253}
-                sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 1, 253}
-                sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 1, 0, 253}
-                sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetAFGain, 0, 0, 0, 0, 253}
+                sGetRit(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 253}
+                sGetRitStatus(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 253}
+                sRITOn(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 1, 253}
+                sRITOff(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 1, 0, 253}
+                sClearRIT(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 33, 0, 0, 0, 0, 253}
                 If (IsSO2V = True Or IsSO1V = True) And RadioNR = 2 Then
                     sSSBNarrow(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetRitStatus, 1, 1, 0, 2, 253}
                     sSSBWide(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, kGetRitStatus, 1, 1, 0, 1, 253}
@@ -938,7 +936,7 @@ Partial Module RadioCodes
                 sSwapVfos(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 7, 176, 253}
                 sAEqualB(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 7, 160, 253}
             ' Catch-all for any code from 300 to 499 not matched above. Its RIT clear frame
-            ' further down uses command 13 with three zero bytes, not the kGetAFGain command of
+            ' further down uses command 13 with three zero bytes, not the command 33 of
             ' the other cases.
             Case kMinIcom To kMaxIcom                     ' Other Icom Transceivers
                 sInitRadio(RadioNR) = New Byte() {254, 254, CByte(kIcomCode(RadioNR)), 224, 15, 0, 253}
