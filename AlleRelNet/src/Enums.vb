@@ -40,8 +40,8 @@ End Enum
 
 ''' <summary>
 ''' Radio models by their radio code (RadioCodes.k…, CYRETECPort.RadioType). The kinds without a
-''' radio code in this version (manual, logging programs, TCP, SO2V layouts) have negative values
-''' that no port holds.
+''' radio code (manual, logging programs, TCP, SO2V layouts) have negative values that no port
+''' holds.
 ''' </summary>
 Public Enum RadioType As Short
     None = RadioCodes.kNone
@@ -67,7 +67,7 @@ End Enum
 
 ''' <summary>
 ''' Yaesu models by radio code, as the Yaesu reply parsers name them. FT8X0_900Com2 and RS8 have
-''' no radio code in this version.
+''' no radio code.
 ''' </summary>
 Public Enum RadioTypes As Short
     FT990 = RadioCodes.kFT990
