@@ -150,7 +150,7 @@ Partial Public Class EntryWindow
             If Station.MyCountry.Continent = "NA" And Station.CurrentContest.IsNAbutUsesKm = False Then
                 ' Converts km to miles, e.g. 1000 km shows as "621 mi". Miles are used only for
                 ' North American stations whose contest does not use km.
-                DistanceStr = Format(DistanceFrom(.Country.Latitude, .Country.Longitude, Station.Latitude, Station.Longitude) * 0.621371192237334, "0") & " mi "
+                DistanceStr = Format(DistanceFrom(.Country.Latitude, .Country.Longitude, Station.Latitude, Station.Longitude) * MilePerKM, "0") & " mi "
             Else
                 DistanceStr = Format(DistanceFrom(.Country.Latitude, .Country.Longitude, Station.Latitude, Station.Longitude), "0") & " km "
             End If
