@@ -4,7 +4,7 @@ Namespace AlleRel.Net
 Partial Public Class DigitalInterface
     Inherits System.Windows.Forms.Form
 
-    Dim IAmKicking As Boolean
+    Dim IsRetryingMMTTY As Boolean
     Public MMTTY1hWnd As Int32
     Public MMTTY2hWnd As Int32
     Dim XmitOnTriggered As Boolean
@@ -453,11 +453,11 @@ Partial Public Class DigitalInterface
                 If GiveMMTTYHelp Then
                     ' A hide event that arrives while a kick is in progress (through DoEvents
                     ' below) clears the flag and returns. That also stops the kick loop.
-                    If IAmKicking Then
-                        IAmKicking = False
+                    If IsRetryingMMTTY Then
+                        IsRetryingMMTTY = False
                         Exit Sub
                     End If
-                    IAmKicking = True
+                    IsRetryingMMTTY = True
                     ' At most 10 restart attempts are made. The counter is never reset here, so
                     ' every later hide only shows the failure box.
                     If MMTTYRetryCount < 10 Then
@@ -470,15 +470,15 @@ Partial Public Class DigitalInterface
                         Application.DoEvents()
                         XMMR.bActive = True
                         ' The loop ends when the engine stops invoking, when a nested hide clears
-                        ' IAmKicking, or when the tries run out.
-                        While (IAmKicking And XMMR.bInvoking) AndAlso TryCount >= 0
+                        ' IsRetryingMMTTY, or when the tries run out.
+                        While (IsRetryingMMTTY And XMMR.bInvoking) AndAlso TryCount >= 0
                             Me.Text = " Retrying... Invoking Kick #" &
                             MMTTYRetryCount & " Try #" & TryCount
                             XMMR.PostMmttyMessage(XMMR.kickHello, 0, XMMR.hwnd)
                             TryCount -= 1
                             Application.DoEvents()
                         End While
-                        IAmKicking = False
+                        IsRetryingMMTTY = False
                     Else
                         MsgBox("Unable to Initialize MMTTY.", 0, "Unable to Get MMTTY Started!")
                     End If
@@ -490,7 +490,7 @@ Partial Public Class DigitalInterface
                     ShowMMTTYStatus()
                 End If
         End Select
-        IAmKicking = False
+        IsRetryingMMTTY = False
         Exit Sub
 err_Renamed:
         MsgBox(Err.Description)
