@@ -261,7 +261,7 @@ Partial Public Class AvailableMultsAndQs
         Mults = New Integer(entries.Count - 1) {}
         Qs = New Integer(entries.Count - 1) {}
         TotalQsPerBand = New Integer(entries.Count - 1) {}
-        qk = 0
+        countBandIndex = 0
     End Sub
 #End Region
 

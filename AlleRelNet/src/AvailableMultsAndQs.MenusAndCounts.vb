@@ -8,7 +8,7 @@ Partial Public Class AvailableMultsAndQs
 
     'I Need to know which AvailableMultsAndGs windows is which
 
-    Private qk As Integer, ql As Boolean
+    Private countBandIndex As Integer, zeroCountsShown As Boolean
 
     Private Sub RefreshBandsModes1()
         If IsAMQReadyToProcessInvokeCalls() = True Then
@@ -327,9 +327,9 @@ Partial Public Class AvailableMultsAndQs
     End Function
 
     ''' <summary>
-    ''' Counts one band per call, stepping qk round-robin through LabelBands. It does nothing while
-    ''' DisplayCountsTimer is enabled. The synchronous exits re-enable it according to
-    ''' IsShowSummaryPanel.
+    ''' Counts one band per call, stepping countBandIndex round-robin through LabelBands. It does
+    ''' nothing while DisplayCountsTimer is enabled. The synchronous exits re-enable it according
+    ''' to IsShowSummaryPanel.
     ''' </summary>
     Private Sub UpdateDisplayCounts()
         Dim BandStart As Single
@@ -337,7 +337,7 @@ Partial Public Class AvailableMultsAndQs
         Dim idx As Short = 0
         ' While the band selection is changing, counting restarts from the first band.
         If IsChangingBandSelection Then
-            qk = 0
+            countBandIndex = 0
             Exit Sub
         End If
         Dim ShowText As String
@@ -351,10 +351,10 @@ Partial Public Class AvailableMultsAndQs
                 Exit Sub
             End If
             If AlleRelCommon.PacketManager.count = 0 Then
-                ' ql latches, so the zeroing and caption rewrite run once per stretch with no
-                ' spots. It is cleared below as soon as spots exist again.
-                If Not ql Then
-                    ql = True
+                ' zeroCountsShown latches, so the zeroing and caption rewrite run once per stretch with
+                ' no spots. It is cleared below as soon as spots exist again.
+                If Not zeroCountsShown Then
+                    zeroCountsShown = True
                     For idx = 0 To UBound(LabelBands, 1)
                         If idx <= UBound(Mults, 1) Then Mults(idx) = 0
                         If idx <= UBound(Qs, 1) Then Qs(idx) = 0
@@ -373,7 +373,7 @@ Partial Public Class AvailableMultsAndQs
                 DisplayCountsTimer.Enabled = IsShowSummaryPanel
                 Exit Sub
             End If
-            ql = False
+            zeroCountsShown = False
             ' The count arrays follow LabelBands whenever the band list changes size. Preserve
             ' keeps counts already held for surviving indexes.
             If UBound(LabelBands, 1) <> UBound(Mults, 1) Then
@@ -381,29 +381,29 @@ Partial Public Class AvailableMultsAndQs
                 ReDim Preserve Qs(UBound(LabelBands, 1))
                 ReDim Preserve TotalQsPerBand(UBound(LabelBands, 1))
             End If
-            If qk > UBound(LabelBands, 1) Then qk = 0
-            ' Each band row in SumTbl is taken as four controls, and the band at qk is counted
-            ' only if the table has room for it. For example, 20 controls give 5 rows: qk = 3
-            ' passes (5 > 5 is false), but qk = 4 exits (6 > 5).
-            If qk + 2 > SumTbl.Controls.Count / 4 Then Exit Sub
-            BandStart = LabelTags(qk)
-            Mults(qk) = 0
-            Qs(qk) = 0
-            TotalQsPerBand(qk) = 0
+            If countBandIndex > UBound(LabelBands, 1) Then countBandIndex = 0
+            ' Each band row in SumTbl is taken as four controls, and the band at countBandIndex is
+            ' counted only if the table has room for it. For example, 20 controls give 5 rows:
+            ' countBandIndex = 3 passes (5 > 5 is false), but countBandIndex = 4 exits (6 > 5).
+            If countBandIndex + 2 > SumTbl.Controls.Count / 4 Then Exit Sub
+            BandStart = LabelTags(countBandIndex)
+            Mults(countBandIndex) = 0
+            Qs(countBandIndex) = 0
+            TotalQsPerBand(countBandIndex) = 0
             ' Band starts in LabelTags are scaled by 1000 to match the units of
             ' GetAllSpotsForFrequencyRange and BandTop.
             BandSpots = AlleRelCommon.PacketManager.GetAllSpotsForFrequencyRange(BandStart * 1000.0, AlleRelCommon.BandTop(BandStart * 1000.0, ""), Nothing)
             ' An empty band is shown as zeros directly, with no counting task.
             If BandSpots.Count = 0 Then
                 ShowCounts(BandStart, 0, 0, 0)
-                qk += 1
+                countBandIndex += 1
                 DisplayCountsTimer.Enabled = IsShowSummaryPanel
                 Exit Sub
             End If
             ' Counting runs off the UI thread, and the result comes back through
-            ' UpdateCountsInvoke. qk advances now, without waiting for the task.
+            ' UpdateCountsInvoke. countBandIndex advances now, without waiting for the task.
             Task.Run(Sub() ThreadedCount(BandSpots))
-            qk += 1
+            countBandIndex += 1
         Catch ex As Exception
             HandleError(ex, "", "", "")
         End Try

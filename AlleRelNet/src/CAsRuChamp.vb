@@ -33,10 +33,10 @@ Class CAsRuChamp
     ''' </summary>
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
         Dim rtnVal As Integer = 0
-        Dim LngLat As Short
-        Dim LtdLat As Short
-        Dim ltude As Short
-        Dim LgdLng As Short
+        Dim stationLong As Short
+        Dim receivedLat As Short
+        Dim stationLat As Short
+        Dim receivedLong As Short
         Dim total As Short
 
         ' Calls shorter than three characters score 0.
@@ -46,14 +46,14 @@ Class CAsRuChamp
                 ' A one-character code or a zero received number leaves total at 0, so the contact
                 ' scores nothing.
                 If Len(c.Exchange1) > 1 And c.NR <> 0 Then
-                    LtdLat = Left(c.Exchange1, 1)
-                    LgdLng = Right(c.Exchange1, Len(c.Exchange1) - 1)
+                    receivedLat = Left(c.Exchange1, 1)
+                    receivedLong = Right(c.Exchange1, Len(c.Exchange1) - 1)
 
-                    ' Assigning to Short rounds. Example: station 55.7N 83.1E gives ltude 6 and
-                    ' LngLat 8. Received "58" then scores |6-5| + |8-8| = 1.
-                    ltude = AlleRelCommon.Station.Latitude / 10
-                    LngLat = Math.Abs(AlleRelCommon.Station.Longitude) / 10
-                    total = Math.Abs(ltude - LtdLat) + Math.Abs(LngLat - LgdLng)
+                    ' Assigning to Short rounds. Example: station 55.7N 83.1E gives stationLat 6 and
+                    ' stationLong 8. Received "58" then scores |6-5| + |8-8| = 1.
+                    stationLat = AlleRelCommon.Station.Latitude / 10
+                    stationLong = Math.Abs(AlleRelCommon.Station.Longitude) / 10
+                    total = Math.Abs(stationLat - receivedLat) + Math.Abs(stationLong - receivedLong)
                 End If
                 rtnVal = total
             End If
