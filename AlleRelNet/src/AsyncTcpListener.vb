@@ -102,8 +102,7 @@ Namespace AlleRel.Net
                 End If
                 client = CType(ar.AsyncState, Socket)
 
-                Dim tmphandler As Socket = client.EndAccept(ar)
-                handler = tmphandler
+                handler = client.EndAccept(ar)
                 connectDone.Set()
                 If IsAsyncClientShuttingDown Then
                     If handler IsNot Nothing Then

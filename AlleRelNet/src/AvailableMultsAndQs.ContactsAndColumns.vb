@@ -250,8 +250,7 @@ Partial Public Class AvailableMultsAndQs
     End Sub
 
     Private Function IsRun() As Boolean
-        Dim run = AlleRelCommon.Station.EntryWindowFor(Me.FocusRadio.RadioNr).btnRun.Checked
-        Return run
+        Return AlleRelCommon.Station.EntryWindowFor(Me.FocusRadio.RadioNr).btnRun.Checked
     End Function
 
     Private Sub MultList_Scroll(sender As Object, e As ScrollEventArgs) Handles MultList.Scroll

@@ -79,8 +79,7 @@ Friend Class CAnarts
         If Len(c.CallSign) > 2 Then
 
             If IsBARTG(c) Then
-                Dim Count As String = DBSupport.ValidateInLookup("BARTG", c.WPXPrefix)
-                c.Sect = Count
+                c.Sect = DBSupport.ValidateInLookup("BARTG", c.WPXPrefix)
             Else
                 c.Sect = ""
             End If
@@ -321,8 +320,7 @@ Friend Class CAnarts
         ' not depend on ComputePoints having run first.
         If Len(c.Sect) = 0 Then
             If IsBARTG(c) Then
-                Dim Count As String = DBSupport.ValidateInLookup("BARTG", c.WPXPrefix)
-                c.Sect = Count
+                c.Sect = DBSupport.ValidateInLookup("BARTG", c.WPXPrefix)
             Else
                 c.Sect = ""
             End If

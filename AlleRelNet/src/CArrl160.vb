@@ -320,8 +320,7 @@ Friend Class CArrl160
     ''' </summary>
     Friend Overrides Sub Exchange1Changed(ByRef c As Object, ByRef ExchTextBox As Object)
         If IsARRL(c) Then
-            Dim dummy As String = DBSupport.ValidateInLookup("Section", ExchTextBox.Text, "", False)
-            c.Sect = dummy
+            c.Sect = DBSupport.ValidateInLookup("Section", ExchTextBox.Text, "", False)
         Else
             c.Exchange1 = ExchTextBox.Text
         End If

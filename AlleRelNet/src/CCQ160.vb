@@ -232,8 +232,7 @@ Inherits IContest
             c.Exchange1 = ExchTextBox.Text
             c.Sect = ""
         Else
-            Dim strFld As String = DBSupport.ValidateInLookup("48SDC14P", CStr(ExchTextBox.Text), "", False)
-            c.Sect = strFld
+            c.Sect = DBSupport.ValidateInLookup("48SDC14P", CStr(ExchTextBox.Text), "", False)
         End If
     End Sub
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
