@@ -43,14 +43,11 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
-            Dim NAC As Boolean
             Dim aLookup As String
-            NAC = True
-            ' NAC is always True, so each test asks whether the helper returned True. Same country
-            ' scores 5, same continent 10, and anything else 15.
-            If NAC = api.IsSameCountry(c) Then
+            ' Same country scores 5, same continent 10, and anything else 15.
+            If api.IsSameCountry(c) Then
                 ComputePoints = 5
-            ElseIf NAC = api.IsSameContinent(c) Then
+            ElseIf api.IsSameContinent(c) Then
                 ComputePoints = 10
             Else
                 ComputePoints = 15

@@ -151,10 +151,9 @@ Class CCQMMDX
             Exit Function
         End If
 
-        Dim Expression1 As Boolean = True
         ' Select Case True runs the first Case that holds. The empty cases accept the continent
         ' code and skip the error.
-        Select Case Expression1
+        Select Case True
 
             Case Left(c.Sect, 2) = "SA"
             Case Left(c.Sect, 2) = "NA"
@@ -347,10 +346,9 @@ Class CCQMMDX
         aStr = aStr & api.StrPad(c.RCV, 3)
         aStr = aStr & api.StrPad(c.Sect, 6)
 
-        Dim Expression1 As Boolean = True
         ' Single-op logs append "0". Multi-one and multi-two logs append Run1Run2 less one. Any
         ' other multi-op category appends nothing.
-        Select Case Expression1
+        Select Case True
 
             Case api.IsMultiOp = False
                 aStr = aStr & "0"
@@ -429,11 +427,8 @@ Class CCQMMDX
 
     Private Function IsPrtbl(ByRef c As Object) As Boolean
 
-        Dim Expression1 As Boolean
-
         IsPrtbl = True
-        Expression1 = True
-        Select Case Expression1
+        Select Case True
 
             ' "/MM" needs its own case, because its last two characters are "MM", not "/M".
             Case Right$(c.CallSign, 3) = "/MM"
