@@ -59,7 +59,7 @@ Friend Class DoubleBufferedListView
         If m.Msg = WM_VSCROLL OrElse m.Msg = WM_MOUSEWHEEL Then _
             OnScroll(Nothing)
 
-        If m.Msg = &HA1 Then 'WM_NCLBUTTONDOWN: user is left clicking in the title bar, so right clicking will work.
+        If m.Msg = WM_NCLBUTTONDOWN Then 'user is left clicking in the title bar, so right clicking will work.
             SetFocusMain(True)
         End If
     End Sub
