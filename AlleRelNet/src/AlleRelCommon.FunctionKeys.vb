@@ -300,7 +300,7 @@ Partial Module AlleRelCommon
     End Function
 
     ''' <summary>
-    ''' The file name setting will point to the XXX Default Messages.chunky file if it
+    ''' The file name setting will point to the XXX Default Messages.mc file if it
     ''' has not been modified or has no custom file.   This 'Default Messages' file is
     ''' supposed to be operator independent.    However some users want to modify this or have
     ''' an operator specific file for each function key to use with a contest.
