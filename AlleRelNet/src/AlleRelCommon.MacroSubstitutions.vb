@@ -1579,27 +1579,27 @@ Partial Friend Module AlleRelCommon
                     ' We do not process the UCase version of the string because the
                     ' string we post wants the original capitalization of the many
                     ' available strings.
-                    Dim cbar As String = ExtractQuotedString(InitialString)
+                    Dim quoted As String = ExtractQuotedString(InitialString)
                     ' A quote that yields no segment ends the scan; nothing would remove it
                     ' otherwise, and the While would never finish.
-                    If cbar = "" Then Exit While
-                    Dim Ucbar As String = cbar.ToUpper
+                    If quoted = "" Then Exit While
+                    Dim upperQuoted As String = quoted.ToUpper
 
-                    If cbar.Length > 0 Then
+                    If quoted.Length > 0 Then
                         ' The test is case-insensitive, so "https" links are also opened through
                         ' the shell.
-                        If Microsoft.VisualBasic.Left(Ucbar, 4) = "HTTP" Then
-                            Process.Start(New ProcessStartInfo(cbar) With {.UseShellExecute = True})
-                        ElseIf Ucbar.Contains(".EXE") OrElse Ucbar.Contains(".BAT") Then
-                            RunProgramWithParameters(cbar)
+                        If Microsoft.VisualBasic.Left(upperQuoted, 4) = "HTTP" Then
+                            Process.Start(New ProcessStartInfo(quoted) With {.UseShellExecute = True})
+                        ElseIf upperQuoted.Contains(".EXE") OrElse upperQuoted.Contains(".BAT") Then
+                            RunProgramWithParameters(quoted)
                         Else
                             ' SendKeys treats + ^ % ~ ( ) { } as special, so those characters in
                             ' quoted text are sent as keys and modifiers, not as literal text.
-                            SendKeys.Send(cbar)
+                            SendKeys.Send(quoted)
                         End If
                         ' Every copy of the same quoted segment is removed at once, so a duplicate
                         ' acts only once.
-                        InitialString = Replace(InitialString, Chr(34) & cbar & Chr(34), "", 1, -1, vbTextCompare)
+                        InitialString = Replace(InitialString, Chr(34) & quoted & Chr(34), "", 1, -1, vbTextCompare)
                     End If
 
                 End While
