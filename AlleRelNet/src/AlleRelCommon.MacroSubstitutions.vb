@@ -373,8 +373,8 @@ Partial Friend Module AlleRelCommon
 
                     ' Accepts {CTRLFn} or {CTRLFnn}. The character at +7 being "}" means one
                     ' digit, so {CTRLF3} sets Key_Nr 2 and removes 8 characters. Otherwise
-                    ' {CTRLF12} gives Min(12, DisableButton) - 1 and removes 9 characters. Key_Nr
-                    ' is zero-based.
+                    ' {CTRLF12} gives 11, with numbers above 12 taken as 12, and removes 9
+                    ' characters. Key_Nr is zero-based.
                     StringPos1 = InStr(1, InitialString, "{CTRLF", vbTextCompare)
                     If StringPos1 > 0 Then
                         IsValid = True
@@ -382,7 +382,7 @@ Partial Friend Module AlleRelCommon
                             Key_Nr = (Val(Mid(InitialString, StringPos1 + 6, 1)) - 1)
                             InitialString = Mid(InitialString, 1, StringPos1 - 1) & Mid(InitialString, StringPos1 + 8)
                         ElseIf IsValid = (Mid(InitialString, StringPos1 + 8, 1) = "}") Then
-                            Key_Nr = Min(CInt(Val(Mid(InitialString, StringPos1 + 6, 2))), DisableButton) - 1
+                            Key_Nr = Min(CInt(Val(Mid(InitialString, StringPos1 + 6, 2))), 12) - 1
                             InitialString = Mid(InitialString, 1, StringPos1 - 1) & Mid(InitialString, StringPos1 + 9)
                         End If
                     End If
