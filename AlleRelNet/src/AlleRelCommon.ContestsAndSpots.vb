@@ -12,8 +12,8 @@ Partial Module AlleRelCommon
     End Function
 
     ''' <summary>
-    ''' This version plays and records through its own audio engine (NAudioPlayer, "Logger+ Audio
-    ''' Setup"), so the old wave control of SoundModule is never used.
+    ''' The program plays and records through its own audio engine (NAudioPlayer, "Logger+ Audio
+    ''' Setup"), so the wave control of SoundModule is never used.
     ''' </summary>
     Public ReadOnly Property UseLoggerPlusAudio As Boolean
         Get
