@@ -159,8 +159,7 @@ Partial Module AlleRelCommon
                                     End If
                                 End If
                             End Using
-                            Dim lclm = m
-                            If lclm.ToRow(Nothing, False, True, False, Nothing, True, False) Then
+                            If m.ToRow(Nothing, False, True, False, Nothing, True, False) Then
                                 Imported += 1
                             End If
                         Next
