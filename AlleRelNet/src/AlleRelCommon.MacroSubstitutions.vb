@@ -63,7 +63,7 @@ Partial Friend Module AlleRelCommon
         Dim TempString As String
         Dim ExchangeString As String
         Dim cnt1 As Integer
-        Dim ITjumpStr As Integer
+        Dim backupPos As Integer
         Dim hcnt As Integer = 0
 
         ' The default result is "". Every early Exit Function and any exception caught at the
@@ -346,9 +346,9 @@ Partial Friend Module AlleRelCommon
                             ' "FN31,FN32" becomes "FN31/FN32".
                             InitialString = Replace(InitialString, "{COUNTYLINE}", SharedCode.ReplaceAll(CountyGridLineStr, ",", "/"), 1, -1, vbTextCompare)
                         Else
-                            Dim ttsq As String
-                            ttsq = Replace(InitialString, "{COUNTYLINE}", SharedCode.ReplaceAll(CountyGridLineStr, ",", "/"), 1, -1, vbTextCompare)
-                            If IsFilePathValid(SharedCode.FilePathMgr.FolderPathUserWav & "\" & ttsq) Then
+                            Dim wavFileName As String
+                            wavFileName = Replace(InitialString, "{COUNTYLINE}", SharedCode.ReplaceAll(CountyGridLineStr, ",", "/"), 1, -1, vbTextCompare)
+                            If IsFilePathValid(SharedCode.FilePathMgr.FolderPathUserWav & "\" & wavFileName) Then
                                 InitialString = Replace(InitialString, "{COUNTYLINE}", SharedCode.ReplaceAll(CountyGridLineStr, ",", "/"), 1, -1, vbTextCompare)
                             Else
                                 Dim str2 As String
@@ -980,11 +980,11 @@ Partial Friend Module AlleRelCommon
 
                     'BACKUP macro
                     If InStr(1, InitialString, "{BACKUP", vbTextCompare) > 0 Then
-                        ITjumpStr = InStr(1, InitialString, "{BACKUP", vbTextCompare)
+                        backupPos = InStr(1, InitialString, "{BACKUP", vbTextCompare)
                         If N1MMIF.IsBroadcastContact = True Then
-                            ' ITjumpStr + 8 points past the 7 characters of "{BACKUP" and the one
+                            ' backupPos + 8 points past the 7 characters of "{BACKUP" and the one
                             ' character after them.
-                            SendReplay(InitialString, ITjumpStr + 8)
+                            SendReplay(InitialString, backupPos + 8)
                         End If
                     End If
 
