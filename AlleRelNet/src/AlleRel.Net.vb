@@ -34,7 +34,6 @@ Partial Public Class EntryWindow
         Dim IsCurrentModeESM = ESMbyMode(CurrentMode)
         SetDotColors(True)
 
-        Dim forceFocus As Boolean
         Dim bgc As Color
         Dim myNextButtonToSend As Short?
 
@@ -53,16 +52,14 @@ Partial Public Class EntryWindow
             ' picks one index and value \ 120 (when 1 or more) picks index minus one. For example
             ' 245 lights index 5 (245 Mod 12) and index 1 (245 \ 120 = 2).
             For i As Short = 0 To 11
-                forceFocus = True
-
                 ' Comparing with a Nothing Short? yields Nothing, which If treats as False. So
                 ' when NextButtonToSend returns Nothing, every key falls through to the plain back
                 ' colour.
-                If forceFocus = (myNextButtonToSend = 13) Then
+                If myNextButtonToSend = 13 Then
                     SendBtn(i).BackColor = AlleRelCommon.AppStyles.ButtonBackColor
-                ElseIf forceFocus = ((myNextButtonToSend Mod 12) = i) Then
+                ElseIf (myNextButtonToSend Mod 12) = i Then
                     SendBtn(i).BackColor = bgc
-                ElseIf forceFocus = ((myNextButtonToSend \ 120) = i + 1) Then
+                ElseIf (myNextButtonToSend \ 120) = i + 1 Then
                     SendBtn(i).BackColor = bgc
                 Else
                     SendBtn(i).BackColor =
@@ -101,14 +98,13 @@ Partial Public Class EntryWindow
 
                     End If
                 Case CheckState.Unchecked
-                    forceFocus = True
                     ' In search-and-pounce, a sent exchange is enough to light LogIt. Otherwise it
                     ' is lit only when the exchange key is next on a digital mode.
-                    If forceFocus = IsExchangeAlreadySent Then
+                    If IsExchangeAlreadySent Then
                         LogIt.BackColor = AppStyles.HighlightColor
                         LogIt.Invalidate()
                     Else
-                        If forceFocus = ((myNextButtonToSend = ExchangeButton _
+                        If ((myNextButtonToSend = ExchangeButton _
                                  And IsCurrentModeESM) _
                             And IsDigital()) Then
                             LogIt.BackColor = AppStyles.HighlightColor

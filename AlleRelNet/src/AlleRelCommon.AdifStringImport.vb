@@ -214,17 +214,15 @@ Partial Module AlleRelCommon
     End Sub
 
     Public Function ComputeMode(ByRef Comment As String, freq As Double, ByRef spotter As String, Optional ByRef IsBasedOnNormalMode As Boolean = False) As String
-        Dim IsEmptyString As Boolean = True
-        Dim IsTrue As Boolean = True
         Dim TempMode As String = ""
 
-        Select Case IsTrue
+        Select Case True
             Case Comment.Contains("RTT")
                 TempMode = "RTTY"
             Case Comment.Contains("OTHER")
                 TempMode = "RTTY"
             Case InStr(UCase(Comment), "PSK") > 0
-                Select Case IsTrue
+                Select Case True
                     Case InStr(Comment, "63") > 0
                         TempMode = "PSK63"
                     Case InStr(Comment, "125") > 0
@@ -241,7 +239,7 @@ Partial Module AlleRelCommon
             Case InStr(spotter, "#") > 0
                 TempMode = "CW"
             Case TempMode.Length = 0 And Comment.Contains("SB")
-                Select Case IsTrue
+                Select Case True
                     Case Comment.Contains("USB")
                         TempMode = "USB"
                     Case Comment.Contains("LSB")
@@ -253,7 +251,7 @@ Partial Module AlleRelCommon
                             TempMode = "USB"
                         End If
                 End Select
-            Case Comment.Contains("CW") And IsEmptyString = (" " & Comment).Contains(" CW")
+            Case Comment.Contains("CW") And (" " & Comment).Contains(" CW")
                 TempMode = "CW"
 
         End Select

@@ -287,14 +287,11 @@ Partial Module AlleRelCommon
 
                     ' Fallback for contests not covered by the prefix cases above.
                     If Len(SpotOrContact.Sect) = 0 Then
-                        Dim IsHit As Boolean = True
-                        ' IsHit is True, so each comparison is the same as testing the condition
-                        ' directly.
-                        If IsHit = (InStr(MultType, "IARU") > 0) Then
+                        If InStr(MultType, "IARU") > 0 Then
                             SpotOrContact.Sect = LookupContact.CallHist.Sect
-                        ElseIf IsHit = (UserDefContest.CName <> "" And Len(Station.CurrentContest.contestobj.MultWindowType) > 0) Then
+                        ElseIf UserDefContest.CName <> "" And Len(Station.CurrentContest.contestobj.MultWindowType) > 0 Then
                             SpotOrContact.Sect = LookupContact.CallHist.Sect
-                        ElseIf IsHit = (Station.CurrentContest.Name = "SCCRTTY" Or Station.CurrentContest.Name = "DARC10M" Or Station.CurrentContest.Name = "EUHFC") Then
+                        ElseIf Station.CurrentContest.Name = "SCCRTTY" Or Station.CurrentContest.Name = "DARC10M" Or Station.CurrentContest.Name = "EUHFC" Then
                             SpotOrContact.Sect = LookupContact.CallHist.Sect
                         End If
                     End If

@@ -193,14 +193,12 @@ Friend Class CArci
     End Sub
 
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
-        Dim DupeNode As Boolean = True
-
         ' Only an empty exchange box is filled, so anything the operator has typed is kept.
         If Len(ExchTextBox.Text) <> 0 Then Return
 
         Dim exch As String = DBSupport.GetColumn(c.Callsign, "Exchange1")
         ' For a dupe, the earlier Exchange1 is copied whatever its form.
-        If DupeNode = IsDupe Then
+        If IsDupe Then
             ExchTextBox.Text = exch
             Return
         End If
