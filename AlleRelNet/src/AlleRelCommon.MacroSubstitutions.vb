@@ -52,7 +52,6 @@ Partial Friend Module AlleRelCommon
         Dim BufferStringPart As String
         Dim FinalString As String = ""
         Dim InitialString As String = ""
-        Dim IsValid As Boolean
         Dim MacroArray() As String
         Dim MacroStringPart As String
         Dim MacroWindow As EntryWindow
@@ -377,11 +376,10 @@ Partial Friend Module AlleRelCommon
                     ' characters. Key_Nr is zero-based.
                     StringPos1 = InStr(1, InitialString, "{CTRLF", vbTextCompare)
                     If StringPos1 > 0 Then
-                        IsValid = True
-                        If IsValid = (Mid(InitialString, StringPos1 + 7, 1) = "}") Then
+                        If Mid(InitialString, StringPos1 + 7, 1) = "}" Then
                             Key_Nr = (Val(Mid(InitialString, StringPos1 + 6, 1)) - 1)
                             InitialString = Mid(InitialString, 1, StringPos1 - 1) & Mid(InitialString, StringPos1 + 8)
-                        ElseIf IsValid = (Mid(InitialString, StringPos1 + 8, 1) = "}") Then
+                        ElseIf Mid(InitialString, StringPos1 + 8, 1) = "}" Then
                             Key_Nr = Min(CInt(Val(Mid(InitialString, StringPos1 + 6, 2))), 12) - 1
                             InitialString = Mid(InitialString, 1, StringPos1 - 1) & Mid(InitialString, StringPos1 + 9)
                         End If
@@ -435,36 +433,34 @@ Partial Friend Module AlleRelCommon
                         Station.FocusWindow().Wipe_Click(New Object, New System.EventArgs)
                         'the above restores call to WipedContact - which means F1 isn't blank when wiped, but instead has the wiped call in it.
 
-                        IsValid = True
-
                         ' Plain {SwapContests} is tested first, then the numbered forms. Each
                         ' number selects the menu entry one below it ({SwapContests3} uses
                         ' _mnu_FileContests_2). The form with a space and contest IDs is tried
                         ' last.
-                        If IsValid = (InStr(1, InitialString, "{SwapContests}", vbTextCompare) > 0) Then
+                        If InStr(1, InitialString, "{SwapContests}", vbTextCompare) > 0 Then
                             'The actual switch, here just SO2R style switch,
                             ' would be LoadNewContest() followed by a SO EntryWindow.cmdCQ_Click()
 
                             MacroWindow._mnu_FileContests_Click(MacroWindow._mnu_FileContests_1, New System.EventArgs) ' this does a  Ne2w_Contact with WipedContact added in.
                             InitialString = Replace(InitialString, "{SwapContests}", "", 1, -1, vbTextCompare)
 
-                        ElseIf IsValid = (InStr(1, InitialString, "{SwapContests3}", vbTextCompare) > 0) Then
+                        ElseIf InStr(1, InitialString, "{SwapContests3}", vbTextCompare) > 0 Then
 
                             MacroWindow._mnu_FileContests_Click(MacroWindow._mnu_FileContests_2, New System.EventArgs)
                             InitialString = Replace(InitialString, "{SwapContests3}", "", 1, -1, vbTextCompare)
 
-                        ElseIf IsValid = (InStr(1, InitialString, "{SwapContests4}", vbTextCompare) > 0) Then
+                        ElseIf InStr(1, InitialString, "{SwapContests4}", vbTextCompare) > 0 Then
 
                             MacroWindow._mnu_FileContests_Click(MacroWindow._mnu_FileContests_3, New System.EventArgs)
                             InitialString = Replace(InitialString, "{SwapContests4}", "", 1, -1, vbTextCompare)
 
-                        ElseIf IsValid = (InStr(1, InitialString, "{SwapContests5}", vbTextCompare) > 0) Then
+                        ElseIf InStr(1, InitialString, "{SwapContests5}", vbTextCompare) > 0 Then
                             MacroWindow._mnu_FileContests_Click(MacroWindow._mnu_FileContests_4, New System.EventArgs)
                             InitialString = Replace(InitialString, "{SwapContests5}", "", 1, -1, vbTextCompare)
-                        ElseIf IsValid = (InStr(1, InitialString, "{SwapContests6}", vbTextCompare) > 0) Then
+                        ElseIf InStr(1, InitialString, "{SwapContests6}", vbTextCompare) > 0 Then
                             MacroWindow._mnu_FileContests_Click(MacroWindow._mnu_FileContests_5, New System.EventArgs)
                             InitialString = Replace(InitialString, "{SwapContests6}", "", 1, -1, vbTextCompare)
-                        ElseIf IsValid = (InStr(1, InitialString, "{SwapContests ", vbTextCompare) > 0) Then 'if not valid, could be a string with one or more contest IDs
+                        ElseIf InStr(1, InitialString, "{SwapContests ", vbTextCompare) > 0 Then 'if not valid, could be a string with one or more contest IDs
                             Dim ss = Replace(InitialString, "{SwapContests ", "", 1, -1, vbTextCompare).Replace("}", "").Split(" "c)
                             InitialString = RemoveMacro(InitialString, "SwapContests")
                             LoadSwappedContest(ss)

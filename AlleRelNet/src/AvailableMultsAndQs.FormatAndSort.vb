@@ -69,13 +69,11 @@ Partial Public Class AvailableMultsAndQs
 
     Private Sub ShowEmptyListMessage()
         ' determine if we need to mess with the filter messaging
-        Dim FilterOutSpots As Boolean = True
-        ' FilterOutSpots is always True, so this hides the message whenever OLVSpots has any
-        ' entries.
-        If FilterOutSpots = (OLVSpots.Count > 0) Then
+        ' The message is hidden whenever OLVSpots has any entries.
+        If OLVSpots.Count > 0 Then
             ' spots to display, remove message
             emptyMsgLabel.Visible = False
-        ElseIf FilterOutSpots = (CLng(AlleRelCommon.PacketManager.count) = 0) Then
+        ElseIf CLng(AlleRelCommon.PacketManager.count) = 0 Then
             ' nothing workable in the full dataset and we are filtering - advise user of filtering problem
             emptyMsgLabel.Font = baseFont
             emptyMsgLabel.Text = "No workable local nor Telnet spots available to display. Check contest, cluster filters, Bands & Modes button, and Telnet window filters."
