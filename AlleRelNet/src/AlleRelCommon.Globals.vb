@@ -49,8 +49,8 @@ Partial Module AlleRelCommon
     Public SingleTxLockout As SingleTxLockoutType
 
     ''' <summary>
-    ''' Radio kinds some code compares with; IcomSeries and So2rNeo are interface kinds that are
-    ''' never set, RadioType names Icom models by their radio code.
+    ''' Radio kinds the FT991 responses and the IC7610 spectrum compare with. No interface is set
+    ''' to IcomSeries or So2rNeo; RadioType names Icom models by their radio code.
     ''' </summary>
     Public NotInheritable Class Radios
         Public Const IcomSeries As Short = 11
