@@ -557,9 +557,8 @@ Partial Module AlleRelCommon
             ' "{A}CQ" gives "CQ". An opening brace with no closing one stops the loop.
             Do
                 ctr = InStr(1, ResultStr, "{", CompareMethod.Text)
-                ' LOCALE_USER_DEFAULT (&H400 = 1024) is the limit here, so a "{" at position 1024
-                ' or later ends the loop and the rest is kept.
-                If ctr > 0 And ctr < LOCALE_USER_DEFAULT Then
+                ' A "{" at position 1024 or later ends the loop and the rest is kept.
+                If ctr > 0 And ctr < 1024 Then
                     ctr2 = InStr(CInt(ctr), ResultStr, "}", CompareMethod.Text)
                     If ctr2 = 0 Then
                         Exit Do
