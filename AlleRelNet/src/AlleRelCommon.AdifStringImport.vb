@@ -20,7 +20,7 @@ Partial Module AlleRelCommon
 
         Dim LastUserInfoItem As String = ""
         Dim DupCount As Long = 0
-        Dim Imported As Long
+        Dim Rejected As Long
         Dim Start As Long
         Dim GrpSz As Integer = 20000
         Dim BatchList As New List(Of Contact)
@@ -160,7 +160,7 @@ Partial Module AlleRelCommon
                                 End If
                             End Using
                             If m.ToRow(Nothing, False, True, False, Nothing, True, False) Then
-                                Imported += 1
+                                Rejected += 1
                             End If
                         Next
                         If DupCount > 0 Then
@@ -184,11 +184,11 @@ Partial Module AlleRelCommon
                     Start += grp.Count
                 End While
             End Using
-            ShowStatus(Start & " QSOs written, " & Imported & " rej/dupes", False, False, 1, False)
-            If Imported > 0 And Imported = Start Then
+            ShowStatus(Start & " QSOs written, " & Rejected & " rej/dupes", False, False, 1, False)
+            If Rejected > 0 And Rejected = Start Then
                 MsgBox("Every QSO read contains an error." & vbCr & vbCr & "This is usually caused by the the user attempting to import duplicate contacts into the current database or contest.  " & vbCr & "Create a new database and import again.", MsgBoxStyle.Information, "ADIF Import")
-            ElseIf Imported > 0 Then
-                MsgBox(Start & " QSOs read with " & Imported & " errors detected." & vbCr & vbCr & "The errors can be caused by duplicate contacts already loaded into this database or incorrect input file.  ", MsgBoxStyle.Information, "ADIF Import")
+            ElseIf Rejected > 0 Then
+                MsgBox(Start & " QSOs read with " & Rejected & " errors detected." & vbCr & vbCr & "The errors can be caused by duplicate contacts already loaded into this database or incorrect input file.  ", MsgBoxStyle.Information, "ADIF Import")
 
             End If
             Station.RaiseContestChanged(Station.CurrentContest.Name, Station.CurrentContestInstance.ContestNR)
