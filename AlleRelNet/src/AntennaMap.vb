@@ -247,8 +247,7 @@ Namespace AlleRel.Net
 
             If SectorDeg1(AntNr) = 0 And SectorDeg2(AntNr) = 0 Then Return False
 
-            Dim CaseVar As Boolean = True
-            Select Case CaseVar
+            Select Case True
 
                 Case SectorDeg2(AntNr) > SectorDeg1(AntNr)
                     BearingWithinSector = (Bearing >= SectorDeg1(AntNr) And
@@ -270,8 +269,7 @@ Namespace AlleRel.Net
             SectorDeg2(AntNr) += 180
             If SectorDeg2(AntNr) > 360 Then SectorDeg2(AntNr) -= 360
 
-            CaseVar = True
-            Select Case CaseVar
+            Select Case True
                 Case SectorDeg2(AntNr) > SectorDeg1(AntNr)
                     BearingWithinSector = (Bearing >= SectorDeg1(AntNr) And
                                            Bearing <= SectorDeg2(AntNr))

@@ -43,13 +43,11 @@ Friend Class CArci
 
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
         If TypeName(c) <> "Contact" Then Return 0
-        Dim foreign As Boolean = True
 
-        ' foreign is always True, so each test reads "if true". A numeric Power scores 5 before
-        ' the continent check is reached. Otherwise a same-continent contact scores 2 and any
-        ' other scores 4.
-        If foreign = IsNumeric(c.Power) Then Return 5
-        If foreign = api.IsSameContinent(c) Then Return 2
+        ' A numeric Power scores 5 before the continent check is reached. Otherwise a
+        ' same-continent contact scores 2 and any other scores 4.
+        If IsNumeric(c.Power) Then Return 5
+        If api.IsSameContinent(c) Then Return 2
         Return 4
 
     End Function

@@ -263,12 +263,10 @@ Friend Class CCME
         End If
     End Sub
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
-        Dim DupeValue As Boolean = True
-
         ' The stored Sect is only filled into an empty box, so anything already typed is kept.
         If IsEA(c) And Len(ExchTextBox.Text) = 0 Then
 
-            If DupeValue = IsDupe Then
+            If IsDupe Then
                 ExchTextBox.Text = DBSupport.GetColumn(c.Callsign, "Sect")
 
             Else

@@ -168,12 +168,11 @@ Friend Class CCNCW
 
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
 
-        Dim dupeFlag As Boolean = True
         ' Only EA stations with an empty exchange box get the section filled in from earlier
         ' contacts.
         If IsEA(c) And Len(ExchTextBox.Text) = 0 Then
             GetColumn(c.CallSign, "Sect")
-            If dupeFlag = IsDupe Then
+            If IsDupe Then
                 ExchTextBox.Text = GetColumn(c.CallSign, "Sect")
             Else
                 ExchTextBox.Text = GetColumn(c.CallSign, "Sect")

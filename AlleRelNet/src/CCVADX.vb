@@ -46,17 +46,14 @@ Friend Class CCVADX
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
         ComputePoints = 0
 
-        Dim sameCountry As Boolean = True
-
-        ' sameCountry is always True, so this only tests whether IsSameCountry returns true.
         ' Points are 2 for the own country, 3 for another country on the same continent and 4 for
         ' another continent.
-        If sameCountry = api.IsSameCountry(c) Then
+        If api.IsSameCountry(c) Then
             ComputePoints = 2
             Exit Function
         End If
 
-        If sameCountry = api.IsSameContinent(c) Then
+        If api.IsSameContinent(c) Then
             ComputePoints = 3
         Else
             ComputePoints = 4
@@ -195,13 +192,12 @@ Friend Class CCVADX
 
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, _
                              ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
-        Dim sameCountry As Boolean = True
         Dim section As String
 
         ' The exchange box is filled only while it is empty, so typed text is never overwritten.
         If Len(ExchTextBox.Text) = 0 And c.CountryPrefix = "PY" Then
             section = DBSupport.GetColumn(c.CallSign, "Exchange1")
-            If sameCountry = IsDupe Then
+            If IsDupe Then
                 ExchTextBox.Text = section
             Else
                 ExchTextBox.Text = section

@@ -172,24 +172,21 @@ Namespace AlleRel.Net
                     End Select
                 End If
             Else
-                ' ItsTrue is always True, so each comparison is true only when the api call
-                ' returns True. RTTY scores 1 for own country, 2 for own continent and 3
-                ' otherwise. Other modes score 0 for own country and 1 for own continent (2 when
-                ' the operator is in NA). Other continents score 3, or 5 in GACW for zones 9 to
-                ' 13.
-                Const ItsTrue As Boolean = True
+                ' RTTY scores 1 for own country, 2 for own continent and 3 otherwise. Other modes
+                ' score 0 for own country and 1 for own continent (2 when the operator is in NA).
+                ' Other continents score 3, or 5 in GACW for zones 9 to 13.
                 If IsRTTY() Then
-                    If ItsTrue = api.IsSameCountry(c) Then
+                    If api.IsSameCountry(c) Then
                         Return 1
-                    ElseIf ItsTrue = api.IsSameContinent(c) Then
+                    ElseIf api.IsSameContinent(c) Then
                         Return 2
                     Else
                         Return 3
                     End If
                 Else
-                    If ItsTrue = api.IsSameCountry(c) Then
+                    If api.IsSameCountry(c) Then
                         Return 0
-                    ElseIf ItsTrue = api.IsSameContinent(c) Then
+                    ElseIf api.IsSameContinent(c) Then
                         If api.MyContinent = "NA" Then
                             Return 2
                         Else
@@ -267,8 +264,7 @@ Namespace AlleRel.Net
         Friend Overrides Function MultSqlString2(ByRef c As Object) As String
             Dim s As String
 
-            Const isRTTYMULT As Boolean = True
-            If isRTTYMULT = IsRTTY() Then
+            If IsRTTY() Then
                 If TypeName(c) = "PacketSpot" Then
                     ' Doubling single quotes keeps a prefix containing ' inside the SQL string
                     ' literal.
