@@ -157,12 +157,9 @@ Class CCWJFMM
                 Return "Only American stations allowed"
         End Select
 
-        Const GoodLen As Boolean = True
-
-        ' GoodLen is always True, so each comparison acts as a negation. The message is set only
-        ' when the exchange starts with neither "SA" nor "NA".
-        If GoodLen <> (Left(c.sect, 2) = "SA") Then
-            If GoodLen <> (Left(c.Sect, 2) = "NA") Then
+        ' The message is set only when the exchange starts with neither "SA" nor "NA".
+        If Left(c.sect, 2) <> "SA" Then
+            If Left(c.Sect, 2) <> "NA" Then
                 QsoErrorString = "Start Exchange: SA or NA"
             End If
         End If

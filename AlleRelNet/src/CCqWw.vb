@@ -594,8 +594,7 @@ Namespace AlleRel.Net
                 ' A contact with zero points is printed with a DUPE marker.
                 If c.Points = 0 Then s = s & " DUPE"
                 ' R Station Name / Run2Stop1
-                Const isMultiMulti As Boolean = True
-                Select Case isMultiMulti
+                Select Case True
                     Case api.IsMultiMulti
                         s = s & " " & c.NetBiosName
                     Case api.IsMultiOneOrTwo
