@@ -515,7 +515,7 @@ Friend Class C9ACW
         GenericPrintStringHeader = ""
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
         'Empty

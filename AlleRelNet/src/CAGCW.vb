@@ -415,7 +415,7 @@ Friend Class CAGCW
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

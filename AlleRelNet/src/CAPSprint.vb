@@ -322,7 +322,7 @@ End Function
     End Property
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
 End Class

@@ -377,7 +377,7 @@ Friend Class CARIDx
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Function IamITA() As Boolean

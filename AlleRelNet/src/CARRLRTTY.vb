@@ -412,7 +412,7 @@ Class CArrlRtty
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
 

@@ -557,7 +557,7 @@ Friend Class CARRLVHF
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1003
+        Return kAllVHFBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -261,7 +261,7 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function MultiplierBands() As Short
-            MultiplierBands = 1000
+            MultiplierBands = kAllHFContestBands
         End Function
 
         Friend Overrides Sub CallsignChanged(ByRef c As Object)

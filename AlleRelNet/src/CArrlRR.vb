@@ -567,7 +567,7 @@ Class CArrlRR
 
     Friend Overrides Function MultiplierBands() As Short
 
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
 
     End Function
 

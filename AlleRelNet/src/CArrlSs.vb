@@ -566,7 +566,7 @@ Friend Class CArrlSs
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
     End Sub

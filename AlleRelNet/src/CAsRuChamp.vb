@@ -297,7 +297,7 @@ Class CAsRuChamp
         GenericPrintStringHeader = ""
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return CType(1000, Short)
+        Return CType(kAllHFContestBands, Short)
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
 

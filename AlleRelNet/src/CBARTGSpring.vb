@@ -331,7 +331,7 @@ Namespace AlleRel.Net
         End Function
 
         Friend Overrides Function MultiplierBands() As Short
-            Return 1000
+            Return kAllHFContestBands
         End Function
 
         Friend Overrides Sub CallsignChanged(ByRef c As Object)

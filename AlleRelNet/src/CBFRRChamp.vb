@@ -323,7 +323,7 @@ Class CBFRRChamp
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -262,7 +262,7 @@ Friend Class CBaltic
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

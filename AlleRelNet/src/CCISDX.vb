@@ -317,7 +317,7 @@ Friend Class CCISDX
         Return "Date     Time  Freq    Mode MyCall       RST  Snt   Call            RST  Rcvd   Mult  Pts"
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
     ''' <summary>
     ''' This list must stay identical to the one in IsMeCISDX, or scoring will treat the two sides

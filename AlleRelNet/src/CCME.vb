@@ -367,7 +367,7 @@ Friend Class CCME
         Return ("")
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return (1000)
+        Return (kAllHFContestBands)
     End Function
     Friend Function IsEA(ByRef c As Object) As Boolean
         ' This is used when working both an EA station and other stations... EA's send Sect,

@@ -270,7 +270,7 @@ Friend Class CCQM
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
 

@@ -414,7 +414,7 @@ Class CCQMMDX
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

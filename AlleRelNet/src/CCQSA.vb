@@ -269,7 +269,7 @@ ExitSub:
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Private Function IsMeSA() As Boolean

@@ -378,7 +378,7 @@ Friend Class CCVADX
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Overrides Function SpecialInstructions() As String

@@ -319,7 +319,7 @@ Friend Class CCqWpx
     End Function
 
     Friend Overrides Overloads Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -398,7 +398,7 @@ Class CDIG
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

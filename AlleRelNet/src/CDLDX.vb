@@ -347,7 +347,7 @@ Class CDLDX
 
     Friend Overrides Function MultiplierBands() As Short
 
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

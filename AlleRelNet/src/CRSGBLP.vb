@@ -275,7 +275,7 @@ Friend Class CRSGBLP
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
 

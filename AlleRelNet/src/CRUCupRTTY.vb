@@ -405,7 +405,7 @@ Class CRUCupRTTY
         Return ""
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000 'multi-oblast contest
+        Return kAllHFContestBands 'multi-oblast contest
     End Function
     Friend Function GetZoneFromCall(ByRef GzCall As String) As Short
         ' Get first number in call

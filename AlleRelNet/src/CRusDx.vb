@@ -764,7 +764,7 @@ Friend Class CRusDx
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

@@ -442,7 +442,7 @@ Friend Class CRusYLOM
 
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
     Friend Function IsYL(ByRef c As Object) As Boolean
         ' A contact counts as YL only when Exchange1 is exactly "88".

@@ -465,7 +465,7 @@ Friend Class CSPDx : Inherits IContest
         GenericPrintStringHeader = ""
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
     End Sub

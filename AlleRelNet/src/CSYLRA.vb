@@ -351,7 +351,7 @@ Friend Class CSYLRA
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

@@ -477,7 +477,7 @@ Friend Class CStewPerry
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Dim Result As Short = 1000
+        Dim Result As Short = kAllHFContestBands
         Return (Result)
     End Function
 

@@ -363,7 +363,7 @@ Friend Class CTaraPSKR
     End Function
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

@@ -306,7 +306,7 @@ Friend Class CTRCDX
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     ''' <summary>

@@ -334,7 +334,7 @@ Friend Class CTaraGrid
 
     Friend Overrides Function MultiplierBands() As Short
 
-        Return 1000 + 3
+        Return kAllVHFBands
 
     End Function
 

@@ -483,7 +483,7 @@ Class CUA2QP
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return (1000)
+        Return (kAllHFContestBands)
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

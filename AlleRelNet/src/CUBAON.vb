@@ -537,7 +537,7 @@ Class CUBAON
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1002
+        Return kAllHFContestAnd6And2
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
     End Sub

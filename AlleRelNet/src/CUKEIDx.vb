@@ -374,7 +374,7 @@ Class CUKEIDx
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     ''' <summary>

@@ -403,7 +403,7 @@ Friend Class CUbaDx
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -418,7 +418,7 @@ Class CUkrChamp
         GenericPrintStringHeader = "Date     Time   Freq   Mode  MyCall          Exch     Call               Exch"
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

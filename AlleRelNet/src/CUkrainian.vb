@@ -411,7 +411,7 @@ Friend Class CUkrainian
         Return ""
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
     Friend Function ISUKRAINIAN(ByRef c As Object) As Boolean
         Dim result As Boolean = False

@@ -28,17 +28,17 @@ Partial Friend Class CUserChoice
 
     Friend Overrides Function MultiplierBands() As Int16
 
-        MultiplierBands = 1000
-        ' Values outside "1" to "4" fall back to 1000.
+        MultiplierBands = kAllHFContestBands
+        ' Values outside "1" to "4" fall back to kAllHFContestBands.
         Select Case Trim(UserDefContest.CMultiplierBands)
             Case "1"
-                MultiplierBands = 1000
+                MultiplierBands = kAllHFContestBands
             Case "2"
-                MultiplierBands = 1001
+                MultiplierBands = kAllHFBands
             Case "3"
-                MultiplierBands = 1002
+                MultiplierBands = kAllHFContestAnd6And2
             Case "4"
-                MultiplierBands = 1003
+                MultiplierBands = kAllVHFBands
         End Select
     End Function
 

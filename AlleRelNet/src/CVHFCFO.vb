@@ -452,7 +452,7 @@ Class CVHFCFO
     End Function
     '
     Friend Overrides Function MultiplierBands() As Short
-        Return 1003
+        Return kAllVHFBands
     End Function
     '
     Public Sub New()

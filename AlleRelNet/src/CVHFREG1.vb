@@ -518,7 +518,7 @@ Friend Class CVHFREG1 : Inherits IContest
     Friend Overrides Function MultiplierBands() As Short
 
         'Return a bit mask of valid bands.  BIT 0 = 160, BIT1 = 80 ... Bit 10 = 4 meters
-        Return 1003
+        Return kAllVHFBands
 
     End Function
 

@@ -487,7 +487,7 @@ Friend Class CVoltaRTTY
         Return ""
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

@@ -505,7 +505,7 @@ Namespace AlleRel.Net
 
         Friend Overrides Function MultiplierBands() As Short
             'add the bands you work here to determine the number of multipliers.
-            Return 1000
+            Return kAllHFContestBands
 
         End Function
 

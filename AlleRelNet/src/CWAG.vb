@@ -547,7 +547,7 @@ Friend Class CWAG
 
     Friend Overloads Overrides Function MultiplierBands() As Short
 
-        Return 1000
+        Return kAllHFContestBands
 
     End Function
 

@@ -333,7 +333,7 @@ Friend Class CWRTC2010
     End Function
 
     Friend Overrides Function MultiplierBands() As Int16
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

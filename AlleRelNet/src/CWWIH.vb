@@ -375,7 +375,7 @@ Friend Class CWWIH
     End Function
     Friend Overrides Function MultiplierBands() As Short
 
-        MultiplierBands = 1000
+        MultiplierBands = kAllHFContestBands
 
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)

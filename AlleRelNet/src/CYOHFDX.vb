@@ -476,7 +476,7 @@ Class CYOHFDX
     'REQUIRED: Define which bands are just for multipliers. Set QSO Number to 0 for these bands
     'Returns 0 if nothing defined.
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Function IsYO(ByRef c As Object) As Boolean

@@ -396,7 +396,7 @@ Friend Class CYUDX
     End Function
 
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
 

@@ -272,7 +272,7 @@ Class CYV : Inherits IContest
         Return "Date     Time   Freq  Mode  MyCall       RST  Snt  Call            RST  Rcv  Mult1  Mult2  Pts"
     End Function
     Friend Overrides Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
     Friend Overrides Sub CallsignChanged(ByRef c As Object)
     End Sub

@@ -293,7 +293,7 @@ Friend MustInherit Class IContest
     End Function
 
     Friend Overridable Function MultiplierBands() As Short
-        Return 1000
+        Return kAllHFContestBands
     End Function
 
     Friend Overridable Sub CallsignChanged(ByRef c As Object)
