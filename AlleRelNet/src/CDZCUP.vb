@@ -510,7 +510,6 @@ Class CDZCUP
     Private Function IsMeRus() As Boolean
         'This will check if MyCountry is within one of R0,R1,R2,R3,R4,R5,R6,R7,R8,R9,RA,RC,RN,RU,RV,RW,RX,RZ
 
-        Dim ItsTrue As Boolean = True
 
         Select Case api.MyCountryPrefix()
             Case "RA", "R1N", "R4P", "R4S", "R4U", "R4W", "R4Y", "R6E", "R6I", "R6J", "R6P", "R6Q", "R6W", "R6X",
@@ -518,11 +517,10 @@ Class CDZCUP
                 'Continue
 
             Case Else
-                ' ItsTrue is always True and = binds tighter than Not, so each test reads "if
-                ' not condition". Outside the listed prefixes only RI1AN calls and /ANT calls
+                ' Outside the listed prefixes only RI1AN calls and /ANT calls
                 ' starting with R or UA–UI count as Russian.
-                If Not ItsTrue = (Left(api.MyCall, 5) = "RI1AN") Then
-                    If Not ItsTrue = (Right(api.MyCall, 4) = "/ANT" And (Left(api.MyCall, 1) = "R" Or IsMeRusU())) Then
+                If Not (Left(api.MyCall, 5) = "RI1AN") Then
+                    If Not (Right(api.MyCall, 4) = "/ANT" And (Left(api.MyCall, 1) = "R" Or IsMeRusU())) Then
                         Return False
                     End If
 
@@ -533,7 +531,6 @@ Class CDZCUP
     End Function
     Private Function IsRus(ByRef c As Object) As Boolean
         'This will check if the country of c is within one of R0,R1,R2,R3,R4,R5,R6,R7,R8,R9,RA,RC,RN,RU,RV,RW,RX,RZ
-        Dim ItsTrue As Boolean = True
 
         Select Case c.Country.CountryPrefix
             Case "RA", "R1N", "R4P", "R4S", "R4U", "R4W", "R4Y", "R6E", "R6I", "R6J", "R6P", "R6Q", "R6W", "R6X",
@@ -542,8 +539,8 @@ Class CDZCUP
 
             Case Else
                 ' Same rule as IsMeRus, applied to the worked call.
-                If Not ItsTrue = (Left(c.Callsign, 5) = "RI1AN") Then
-                    If Not ItsTrue = (Right(c.Callsign, 4) = "/ANT" And (Left(c.Callsign, 1) = "R" Or IsRusU(c))) Then
+                If Not (Left(c.Callsign, 5) = "RI1AN") Then
+                    If Not (Right(c.Callsign, 4) = "/ANT" And (Left(c.Callsign, 1) = "R" Or IsRusU(c))) Then
                         Return False
                     End If
 

@@ -301,20 +301,19 @@ Mult:
 
     Function OblastFor(ByRef c As Object) As String
         Dim digitpos As Short
-        Dim ItsTrue As Boolean = True
 
-        ' ItsTrue is always True, so each branch just tests its own condition.
-        If ItsTrue = (c.Country.CountryPrefix = "UA2") Then
+        ' The first condition that holds gives the oblast.
+        If c.Country.CountryPrefix = "UA2" Then
             Return "KA"
-        ElseIf ItsTrue = (c.Country.CountryPrefix = "R1MV") Then
+        ElseIf c.Country.CountryPrefix = "R1MV" Then
             Return "MV"
-        ElseIf ItsTrue = (c.Country.CountryPrefix = "R1FJ") Then
+        ElseIf c.Country.CountryPrefix = "R1FJ" Then
             Return "FJ"
-        ElseIf ItsTrue = (Left(c.Callsign, 4) = "R1AN") Then
+        ElseIf Left(c.Callsign, 4) = "R1AN" Then
             Return "AN"
-        ElseIf ItsTrue = ((Right(c.Callsign, 4) = "/ANT") And (Left(c.Callsign, 1) = "R")) Then
+        ElseIf (Right(c.Callsign, 4) = "/ANT") And (Left(c.Callsign, 1) = "R") Then
             Return "AN"
-        ElseIf ItsTrue = (InStr(c.Callsign, "/") > 0) Then
+        ElseIf InStr(c.Callsign, "/") > 0 Then
             If Not IsPortable1(c) Then Return ""
             ' A slash fourth from the end means a three-character suffix, which gets no oblast.
             If Mid$(c.Callsign, Len(c.Callsign) - 3, 1) = "/" Then Return ""

@@ -247,16 +247,14 @@ Namespace AlleRel.Net
         Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object,
                                           ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object,
                                           ByRef GridSquareTextBox As Object)
-            Dim ItsTrue As Boolean
             Dim sect As String
 
-            ItsTrue = True
             If Len(SectionTextBox.Text) = 0 Then
                 sect = GetColumn(c.Callsign, "Sect")
-                ' ItsTrue is always True, so this branch runs exactly when IsDupe is True. For a new
+                ' A dupe gets the stored section as it is. For a new
                 ' contact a stored numeric year is not prefilled, and only a non-numeric value is
                 ' copied.
-                If ItsTrue = IsDupe Then
+                If IsDupe Then
                     SectionTextBox.Text = sect
                 Else
                     If Not IsNumeric(sect) Then SectionTextBox.Text = sect

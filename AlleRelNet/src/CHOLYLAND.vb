@@ -49,10 +49,9 @@ Class CHOLYLAND
         Dim PointsTotal As Integer = 0
 
         If IsMe4X() Then
-            Const ItsTrue As Boolean = True
             ' Select Case True takes the first case that holds, so /MM wins over a 4X prefix and
             ' scores 4 whatever the country.
-            Select Case ItsTrue
+            Select Case True
                 Case Right(CStr(c.CallSign), 3) = "/MM" : PointsTotal = 4
 
                 ' An Israeli logger scores 1 for 4X, 2 for its own continent and 8 for anything
@@ -62,8 +61,7 @@ Class CHOLYLAND
                 Case Not api.IsSameContinent(c) : PointsTotal = 8
             End Select
         Else
-            Const ItsTrue As Boolean = True
-            Select Case ItsTrue
+            Select Case True
                 Case Right(CStr(c.CallSign), 3) = "/MM" : PointsTotal = 4
 
                 ' Any other logger scores 8 for 4X, then 1 for its own country, 2 for its own
@@ -236,12 +234,11 @@ Class CHOLYLAND
     End Sub
 
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
-        Const itstrue As Boolean = True
 
         ' Only an empty exchange box is filled, so text already typed is never overwritten by the
         ' stored Sect.
         If Is4X(c) And Len(ExchTextBox.Text) = 0 Then
-            Select Case itstrue
+            Select Case True
                 Case IsDupe
                     ExchTextBox.Text = DBSupport.GetColumn(c.Callsign, "Sect")
 

@@ -41,14 +41,12 @@ Friend Class CKINGEA
     End Function
 
     Friend Overrides Function ComputePoints(ByRef c As Object) As Integer
-        Dim ItsTrue As Boolean
-        ItsTrue = True
-        ' ItsTrue is True, so each branch is taken when its condition holds. Spanish to Spanish scores
+        ' Spanish to Spanish scores
         ' 2, foreign to Spanish scores 3, and everything else scores 1, including a Spanish
         ' station working a foreign one.
-        If ItsTrue = (IsMeEA() And IsEA(c)) Then
+        If IsMeEA() And IsEA(c) Then
             ComputePoints = 2
-        ElseIf ItsTrue = (Not IsMeEA() And IsEA(c)) Then
+        ElseIf Not IsMeEA() And IsEA(c) Then
             ComputePoints = 3
         Else
             ComputePoints = 1
@@ -205,12 +203,11 @@ Friend Class CKINGEA
         End If
     End Sub
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
-        Dim ItsTrue As Boolean = True
         ' The province is prefilled only for a Spanish station with an empty exchange box. The
         ' value found for the callsign is used first, and the contact's own section only if that
         ' comes back empty.
         If IsEA(c) And Len(ExchTextBox.Text) = 0 Then
-            If ItsTrue = IsDupe Then
+            If IsDupe Then
                 ExchTextBox.Text = DBSupport.GetColumn(c.Callsign, "Sect")
             Else
                 ExchTextBox.Text = DBSupport.GetColumn(c.Callsign, "Sect")

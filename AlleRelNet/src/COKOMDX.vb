@@ -208,13 +208,12 @@ Friend Class COKOMDX
 
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
         Dim temp As String
-        Const ItsTrue As Boolean = True
         If IsOKOM(c) Then
             temp = DBSupport.GetColumn(c.Callsign, "Exchange1")
             ' Only a non-numeric earlier exchange, which is a section, is copied into the box, so
             ' an old serial number is never reused.
             If Len(temp) > 0 Then
-                If ItsTrue = IsDupe Then
+                If IsDupe Then
                     If Not IsNumeric(temp) Then ExchTextBox.Text = temp
                 Else
                     If Not IsNumeric(temp) Then ExchTextBox.Text = temp

@@ -137,13 +137,12 @@ Class CPABEKER
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, _
 ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, _
 ByRef GridSquareTextBox As Object)
-        Dim ItsTrue As Boolean = True
         If Len(SectionTextBox.Text) = 0 Then
             Dim TmpWork As String = DBSupport.GetColumn(c.Callsign, "Sect")
-            ' ItsTrue is always True, so this tests IsDupe. A repeat call gets its stored section
+            ' A repeat call gets its stored section
             ' copied as it is. Otherwise only a non-numeric stored value is filled in. A section
             ' the user has already typed is never replaced.
-            If (ItsTrue = IsDupe) Then
+            If IsDupe Then
                 SectionTextBox.Text = TmpWork
             Else
                 If Not IsNumeric(TmpWork) Then SectionTextBox.Text = TmpWork

@@ -172,11 +172,10 @@ Partial Friend Class CPortugal
     End Function
 
     Friend Overrides Function DefaultContestExchange(ByRef ci As Object) As String
-        Dim ItsTrue As Boolean = True
 
-        ' ItsTrue is always True, so this returns "District" only when the operator's prefix is CT,
+        ' "District" only when the operator's prefix is CT,
         ' CU or CT3.
-        If ItsTrue = IsMeCT() Then
+        If IsMeCT() Then
             Return "District"
         Else
             Return "#"

@@ -205,15 +205,13 @@ Class CRSGB160
 
     Friend Overrides Sub SpacePressed(ByRef c As Object, ByRef IsDupe As Boolean, ByRef ExchTextBox As Object, ByRef SectionTextBox As Object, ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
         Dim TempString As String
-        Dim ItsTrue As Boolean
-        ItsTrue = True
 
 
         ' The stored district is filled in only when the box is empty, so a typed value is kept.
         ' Both branches copy it in, whether or not the contact is a dupe.
         If (IsRSGB(c)) And (Len(SectionTextBox.Text) = 0) Then
             TempString = DBSupport.GetColumn(c.Callsign, "Sect")
-            If ItsTrue = IsDupe Then
+            If IsDupe Then
                 SectionTextBox.Text = TempString
             Else
                 SectionTextBox.Text = TempString

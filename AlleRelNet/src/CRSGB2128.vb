@@ -228,15 +228,14 @@ Class CRSGB2128
                                       ByRef CQZoneTextBox As Object, ByRef GridSquareTextBox As Object)
 
 
-        Dim ItsTrue As Boolean = True
         If Len(ExchTextBox.Text) = 0 Then
             Dim Tempstring As String
 
             Tempstring = DBSupport.GetColumn(CStr(c.Callsign), "Exchange1")
-            ' ItsTrue is always True here, so this branch runs only for a dupe. A dupe is
+            ' A dupe is
             ' prefilled with whatever was stored, even a number, while a new contact is prefilled
             ' only with a non-numeric stored value.
-            If ItsTrue = IsDupe Then
+            If IsDupe Then
 
                 ExchTextBox.Text = Tempstring
                 Exit Sub

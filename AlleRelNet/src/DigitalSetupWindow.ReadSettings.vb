@@ -8,7 +8,6 @@ Partial Public Class DigitalSetupWindow
     ''' to Boolean, skips all later controls.
     ''' </summary>
     Private Sub Read()
-        Dim isTrue As Boolean = True
         Dim res As Boolean
         Dim t As Integer
         Dim BAUD As Double
@@ -207,8 +206,7 @@ Partial Public Class DigitalSetupWindow
                 Case False
                     chkIfQSYwipesthenClear.Checked = False
                     chkQSYWillAlwaysClear.Enabled = True
-                ' isTrue is always True here and simply serves as the matching case.
-                Case isTrue
+                Case True
                     chkIfQSYwipesthenClear.Checked = True
                     chkQSYWillAlwaysClear.Checked = False
                     chkQSYWillAlwaysClear.Enabled = False
@@ -219,7 +217,7 @@ Partial Public Class DigitalSetupWindow
                 Case False
                     chkIfQSYwipesthenClear.Enabled = True
                     chkIfQSYwipesthenClear.Enabled = True
-                Case isTrue
+                Case True
                     chkQSYWillAlwaysClear.Checked = True
                     chkIfQSYwipesthenClear.Checked = False
                     chkIfQSYwipesthenClear.Enabled = False

@@ -292,15 +292,13 @@ Partial Public Class EntryWindow
                         'SectionText
 
                         If Len(ct.Sect) = 0 Then
-                            Dim IsTrue As Boolean = True
-                            ' IsTrue is always True, so each test just checks its own condition. The
-                            ' first match decides which state or section source is used.
-                            If IsTrue = (InStr(UCase(Station.CurrentContest.contestobj.MultWindowType), "STATE") > 0) Then   'multtype is state
+                            ' The first match decides which state or section source is used.
+                            If InStr(UCase(Station.CurrentContest.contestobj.MultWindowType), "STATE") > 0 Then   'multtype is state
                                 ct.Sect = ct.CallHist.State
-                            ElseIf IsTrue = (InStr(Station.CurrentContest.MultWindowType(), "50") > 0) Then
+                            ElseIf InStr(Station.CurrentContest.MultWindowType(), "50") > 0 Then
                                 'code added for ARRLDX Multtype is /DX where slash represents 50 states. Trigger from string search on "50" - caused sect to return error below
                                 ct.Sect = ct.CallHist.State
-                            ElseIf IsTrue = (Station.CurrentContest.SectionADIFName = "STATE") Then
+                            ElseIf Station.CurrentContest.SectionADIFName = "STATE" Then
                                 If Station.CurrentContest.Name = "CQWWRTTY" Then 'WAS
                                     temprst = ct.CallHist.State
                                     ' For CQWWRTTY the state goes straight into SectionText, but

@@ -99,14 +99,13 @@ Namespace AlleRel.Net
                 ' This radio has no split command, so split is emulated by choosing the transmit
                 ' VFO. Only one branch matches: split on with A transmits on B, split on with B
                 ' transmits on A, and simplex transmits on the VFO already in use.
-                Dim IsTrue As Boolean = True
-                If IsTrue = (aBool And IsVFOA) Then
+                If aBool And IsVFOA Then
                     Output(sVFOBTx(CInt(RadioNr)))
-                ElseIf IsTrue = (aBool And (Not IsVFOA)) Then
+                ElseIf aBool And (Not IsVFOA) Then
                     Output(sVFOATx(CInt(RadioNr)))
-                ElseIf IsTrue = (Not aBool And IsVFOA) Then
+                ElseIf Not aBool And IsVFOA Then
                     Output(sVFOATx(CInt(RadioNr)))
-                ElseIf IsTrue = (Not aBool And (Not IsVFOA)) Then
+                ElseIf Not aBool And (Not IsVFOA) Then
                     Output(sVFOBTx(CInt(RadioNr)))
                 End If
             End If
