@@ -13,7 +13,7 @@ Class CDIG
         api = interface_Renamed
 
         api.AddChgContest("DIGCW", "German Amateur Radio Club, DIG - CW", "DIG-CW", "CW", 2, "Sect", "CountryPrefix", "N/A", 2, 2, "3.0")
-        api.AddChgContest("DIGSSB", "DIG SSB", "German Amateur Radio Club, DIG - Phone", "CW", 2, "Sect", "CountryPrefix", "N/A", 2, 2, "3.0")
+        api.AddChgContest("DIGSSB", "German Amateur Radio Club, DIG - Phone", "DIG-SSB", "SSB", 2, "Sect", "CountryPrefix", "N/A", 2, 2, "3.0")
 
         AlleRelCommon.UsesDigitalTimeRoutine = False
     End Sub

@@ -1,3 +1,4 @@
+Imports System.Data.SQLite
 Imports System.Globalization
 Imports System.Threading
 
@@ -170,5 +171,19 @@ Public Class RulesTests
         Finally
             AdminDb.LookupTable.DeleteByTypeAndAbbreviation("OBLAST", "3A")
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ThePhoneDigContestIsRegisteredAsAPhoneContest()
+        Dim savedDigital As Boolean = AlleRelCommon.UsesDigitalTimeRoutine
+        Try
+            Call New CDIG().Initialize(New ContestPlugInAPI)
+        Finally
+            AlleRelCommon.UsesDigitalTimeRoutine = savedDigital
+        End Try
+        Using rdr As SQLiteDataReader = DXLogDb.ExecuteQuery("Select Mode, CabrilloName from Contest where Name = @Name", New List(Of SQLiteParameter) From {New SQLiteParameter("@Name", "DIGSSB")})
+            Assert.True(rdr.Read())
+            Assert.Equal(("SSB", "DIG-SSB"), (CStr(rdr("Mode")), CStr(rdr("CabrilloName"))))
+        End Using
     End Sub
 End Class
