@@ -63,7 +63,7 @@ Friend Class CFdReg1
     Friend Overrides Function Nummults() As Short
         Nummults = 0
         If IsValidCty() Then Nummults = 1
-        ' The RCC contests always report two multipliers, even when IsValidCty is false.
+        ' The RCC contests always report two multipliers.
         If Left(api.ContestName, 6) = "FD-RCC" Then
             Nummults = 2
         End If
@@ -334,8 +334,8 @@ Friend Class CFdReg1
         [CObj].Add(LogItem.LogItemNameType.NR, 600)
 
         [CObj].Add(LogItem.LogItemNameType.CountryPrefix, 500)
-        ' Multiplier columns appear only for countries IsValidCty accepts. The RCC columns
-        ' additionally need that check to pass.
+        ' Multiplier columns appear only for countries IsValidCty accepts, which takes every
+        ' country in the RCC contests.
         If IsValidCty() = True Then
             [CObj].Add(LogItem.LogItemNameType.IsMultiplier1, 400)
             If Left(api.ContestName, 6) = "FD-RCC" Then
@@ -685,6 +685,8 @@ Friend Class CFdReg1
     End Function
 
     Friend Function IsValidCty() As Boolean
+        ' The RCC rules give every operator both multipliers, whatever the own country.
+        If Left(api.ContestName, 6) = "FD-RCC" Then Return True
         Select Case api.MyCountryPrefix()
             Case "DL", "HB", "F", "LA", "ON", "PA", "UA", "UA9", "UA2", "S5", "I", "IT9", "IS", "IG9"
                 Return True

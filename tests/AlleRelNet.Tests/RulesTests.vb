@@ -186,4 +186,22 @@ Public Class RulesTests
             Assert.Equal(("SSB", "DIG-SSB"), (CStr(rdr("Mode")), CStr(rdr("CabrilloName"))))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AnRccFieldDayOperatorOfAnyCountryScoresCountriesAndDistricts()
+        ' The station (N1TST) is in a country the national field day rules don't list.
+        Dim rules As New CFdReg1 With {.api = New ContestPlugInAPI}
+        Assert.False(rules.IsValidCty())
+        Dim result = logger.OnUi(Function()
+                                     Dim saved As String = Station.CurrentContest.Name
+                                     Station.CurrentContest.Name = "FD-RCC-CW"
+                                     Try
+                                         Return (rules.MultSqlString(New Contact With {.CountryPrefix = "DL"}), rules.ComputeScore(100, 3, 5, 0))
+                                     Finally
+                                         Station.CurrentContest.Name = saved
+                                     End Try
+                                 End Function)
+        ' 100 points times 3 countries plus 5 districts.
+        Assert.Equal(("CountryPrefix = 'DL'", 800D), result)
+    End Sub
 End Class
