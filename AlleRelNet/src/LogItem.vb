@@ -88,9 +88,9 @@ Class LogItem
     End Property
     ''' <summary>
     ''' Slot i holds the database column name for enum value i, so the table and the enum must stay
-    ''' in the same order. Only values 0 through 51 have a name here.
+    ''' in the same order.
     ''' </summary>
-    Dim mvarLCTText(51) As String
+    Dim mvarLCTText(57) As String
 
     Public ReadOnly Property ItemNameText() As String
         Get
@@ -154,6 +154,12 @@ Class LogItem
         mvarLCTText(49) = "MiscText"
         mvarLCTText(50) = "Continent"
         mvarLCTText(51) = "RoverLocation"
+        mvarLCTText(52) = "QSO"
+        mvarLCTText(53) = "MyCall"
+        mvarLCTText(54) = "SentToken1"
+        mvarLCTText(55) = "SentToken2"
+        mvarLCTText(56) = "SentToken3"
+        mvarLCTText(57) = "SentToken4"
 
     End Sub
 

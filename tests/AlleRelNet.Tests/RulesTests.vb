@@ -204,4 +204,13 @@ Public Class RulesTests
         ' 100 points times 3 countries plus 5 districts.
         Assert.Equal(("CountryPrefix = 'DL'", 800D), result)
     End Sub
+
+    <Fact>
+    Public Sub ALogLineWithTheOwnCallIsSearchedByColumnName()
+        Dim line As New LogItems
+        line.Add(LogItem.LogItemNameType.CallSign, 1100)
+        line.Add(LogItem.LogItemNameType.MyCall, 1100)
+        Assert.True(line.Contains("MyCall"))
+        Assert.False(line.Contains("SNTText"))
+    End Sub
 End Class
