@@ -431,7 +431,7 @@ Partial Module RadioCodes
         If IsNothing(sGetInfo(RadioNR)) Then
             ' The warning appears for slots 0 and 1. For slot 2 it appears only when radio 2 has
             ' an interface configured.
-            If RadioNR < 2 Or Station.RadioFor(2).RadioInterfaceType <> RadioInterface.RadioInterfaceTypes.ManualMode Then
+            If RadioNR < 2 OrElse Station.RadioFor(2).RadioInterfaceType <> RadioInterface.RadioInterfaceTypes.ManualMode Then
                 MsgBox("Invalid RadioType number for Radio # " & CStr(RadioNR) & " stored in the *.INI file." & vbCrLf & "Click OK, then reselect this radio in Configurer.", CType(MsgBoxStyle.ApplicationModal + MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, MsgBoxStyle), "Set Up Radio Codes")
             End If
 
