@@ -209,6 +209,11 @@ Class WaterfallBandmapSpectrumProcessing
     End Function
 
     Dim UDPsocket As New UdpClient
+    ''' <summary>
+    ''' Each listed server starts a sender task. One sender at a time sets the server fields,
+    ''' connects and sends, so no command goes out through another sender's connection.
+    ''' </summary>
+    Dim UDPsocketLock As New Object
 
     ''' <summary>
     ''' Failures are reported, not rethrown, so SendData still runs after a failed connect.
@@ -283,6 +288,7 @@ Class WaterfallBandmapSpectrumProcessing
             Try
                 Dim IPList() As String = .ServerIPs.Split(",")
 
+                SyncLock UDPsocketLock
                 For Each ipEntry As String In IPList
                     If ipEntry.Length = 0 Then Exit For
                     .ServerIP = ipEntry.Split(":").First
@@ -310,6 +316,7 @@ Class WaterfallBandmapSpectrumProcessing
                         ShowStatus("Invalid ip addr: " & .ServerIP, False, False, 1, False)
                     End If
                 Next
+                End SyncLock
             Catch ex As Exception
                 ShowMessage("Error in IPList: " & .ServerIPs)
             End Try

@@ -117,4 +117,30 @@ Public Class SpectrumJobsTests
         Assert.Empty(logger.LoggedExceptions.Skip(errors))
         Assert.All(found, Sub(s) Assert.InRange(s.Frequency, 14000.0, 14032.0))
     End Sub
+
+    <Fact>
+    Public Sub EachListedServerGetsEveryTuneSentToIt()
+        Using server1 As New UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0)), server2 As New UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0))
+            Dim ports As Integer() = {CType(server1.Client.LocalEndPoint, Net.IPEndPoint).Port, CType(server2.Client.LocalEndPoint, Net.IPEndPoint).Port}
+            Dim spectrum As New WaterfallBandmapSpectrumProcessing With {.Radio = Station.leftRadio, .SourceName = "ExtIO_Stub.dll", .CurrentFrequency = 14025,
+                                                                         .SDRServerConnectionAddress = "127.0.0.1:" & ports(0) & ",127.0.0.1:" & ports(1)}
+            ' A tune starts a sender for each listed server, and each sender tunes every server.
+            For i As Integer = 1 To 20
+                spectrum.SendSpectrumCmd()
+                Thread.Sleep(50)
+            Next
+            Dim received As Func(Of UdpClient, Integer) = Function(server)
+                                                              server.Client.ReceiveTimeout = 2000
+                                                              Dim n As Integer = 0
+                                                              Try
+                                                                  Do
+                                                                      If Encoding.UTF8.GetString(server.Receive(Nothing)).Contains("<Frequency>14025</Frequency>") Then n += 1
+                                                                  Loop
+                                                              Catch ex As SocketException
+                                                              End Try
+                                                              Return n
+                                                          End Function
+            Assert.Equal((40, 40), (received(server1), received(server2)))
+        End Using
+    End Sub
 End Class
