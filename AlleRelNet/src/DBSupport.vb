@@ -341,12 +341,10 @@ Partial Module DBSupport
 
 
             FileOpen(FileNumber, CtyFile, OpenMode.Input, OpenAccess.Default, OpenShare.Shared)
-            ' These deletes run before BeginTransaction, so they are not part of the transaction
-            ' committed below.
+            AdminDb.BeginTransaction()
             AdminDb.ExecuteNonQuery("Delete from ctydat")
             AdminDb.ExecuteNonQuery("Delete from prefixes")
             AdminDb.ExecuteNonQuery("Delete from CtyPrefix")
-            AdminDb.BeginTransaction()
             Do While Not EOF(FileNumber)
                 TextLine = LineInput(FileNumber)
                 TextLine = Trim(TextLine).ToUpperInvariant
@@ -378,15 +376,15 @@ Partial Module DBSupport
             ' Records both the import time and the file's own timestamp.
             AdminDb.LookupTable.InsertInto("CTYDAT", uTS(GMTNow), uTS(CDate(FileDateTime(CtyFile))))
             CTYDATVersionPrefix(True)
+            AdminDb.CommitTransaction()
 
         Catch Ex As Exception
             HandleError(Ex, "", "", "")
+            ' The tables cleared above get their earlier rows back.
+            AdminDb.RollbackTransaction()
         End Try
 
-        ' The commit runs even when the load above threw, so rows written before the error are
-        ' kept and the tables cleared above are not restored.
         Try
-            AdminDb.CommitTransaction()
             AdminDb.InitializeCachedData()
             Station.InitCountry()
             FileClose(FileNumber)

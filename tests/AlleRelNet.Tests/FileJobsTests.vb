@@ -175,6 +175,24 @@ Public Class FileJobsTests
     End Sub
 
     <Fact>
+    Public Sub ACountryFileThatFailsToLoadLeavesTheCountriesLoadedBefore()
+        Dim f As String = SharedCode.FilePathMgr.Wl_cty_Dat.FilePath
+        Dim good As String = File.ReadAllText(f)
+        logger.OnUi(Sub() LoadCtyData(True))
+        Try
+            ' A call area's zone bracket is left open: the file stops loading there (its error answered).
+            File.WriteAllText(f, good.Replace("K6(3)[6]", "K6(3[6]"))
+            logger.OnUi(Sub() LoadCtyData(True))
+            Dim c As New CountryClass
+            Assert.True(c.FindCountry("EA8XX"))
+            Assert.Equal(("EA8", 33), (c.CountryPrefix, c.CQZone))
+        Finally
+            File.WriteAllText(f, good)
+            logger.OnUi(Sub() LoadCtyData(True))
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AdifImportLogsTheRecordsInTheCurrentContest()
         Dim f As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserAdifCabrilloFiles, "import-test.adi")
         File.WriteAllText(f, "made by hand" & vbCrLf & "<EOH>" & vbCrLf &
