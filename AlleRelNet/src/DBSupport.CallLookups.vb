@@ -359,7 +359,7 @@ Partial Module DBSupport
 
     End Function
 
-    Private Sub SuspectZones_ChkExceptCall(rdr As SQLiteDataReader, ByVal CQZone As Integer, ByVal IARUZone As Integer)
+    Private Sub SuspectZones_ChkExceptCall(rdr As SQLiteDataReader, ByRef CQZone As Integer, ByRef IARUZone As Integer)
 
         Dim cmdstring As String
 
