@@ -35,18 +35,18 @@ namespace XMMTLib
         void OnLMouseMove(short freq);
 
         /// <summary>
-        /// The right-button events mirror the left ones, with up and move using DispIds 5 and 6 in
-        /// the order shown.
+        /// The right-button events mirror the left ones: up uses DispId 5 and move DispId 6, as
+        /// left up and move use 2 and 3.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(4)]
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void OnRMouseDown(short freq);
 
-        [System.Runtime.InteropServices.DispIdAttribute(5)]
+        [System.Runtime.InteropServices.DispIdAttribute(6)]
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void OnRMouseMove(short freq);
 
-        [System.Runtime.InteropServices.DispIdAttribute(6)]
+        [System.Runtime.InteropServices.DispIdAttribute(5)]
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void OnRMouseUp(short freq);
     }
