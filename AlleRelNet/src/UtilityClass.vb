@@ -322,7 +322,7 @@ Friend Class UtilityClass
 
         Try
             Dim Client As New WebClient
-            S = Client.DownloadString("http://downloads.example/tiki-list_file_gallery.php?galleryId=7")
+            S = Client.DownloadString("https://downloads.example/tiki-list_file_gallery.php?galleryId=7")
             If InStr(S, "+ FullInstaller") = 0 Then Return False
             Version = Mid(S, InStr(S, "+ FullInstaller") + 16, 9)
             If Right(Version, 1) = "." Then
