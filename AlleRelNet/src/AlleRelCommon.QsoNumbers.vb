@@ -275,7 +275,7 @@ Partial Module AlleRelCommon
                 If Left(aLine, 1) <> ";" Then
                     aLine = ReplaceAll(aLine, Chr(9), " ")
                     Temp = Split(aLine, ",")
-                    If UCase$(Trim$(Temp(0))) = "GENERAL" And UCase$(Trim$(Temp(1))) = "VERSION" Then
+                    If UBound(Temp) >= 1 AndAlso UCase$(Trim$(Temp(0))) = "GENERAL" AndAlso UCase$(Trim$(Temp(1))) = "VERSION" Then
                         If IsNumeric(Trim$(Temp(2))) Then
                             GetDefaultsVersionNumber = Trim$(Temp(2))
                         End If

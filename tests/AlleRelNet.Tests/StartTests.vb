@@ -81,6 +81,18 @@ Public Class StartTests
         Assert.Equal(0, engine.GetCurrentDBVersion())
     End Sub
 
+    <Fact>
+    Public Sub TheDefaultsVersionIsReadPastABlankLine()
+        Dim defaults As String = SharedCode.FilePathMgr.DefaultSetting.FilePath
+        Dim given As Byte() = File.ReadAllBytes(defaults)
+        Try
+            File.WriteAllText(defaults, "; Default settings" & vbCrLf & vbCrLf & "General,Version,348" & vbCrLf)
+            Assert.Equal(348, AlleRelCommon.GetDefaultsVersionNumber())
+        Finally
+            File.WriteAllBytes(defaults, given)
+        End Try
+    End Sub
+
     ''' <summary>A database file beside the upgrade scripts of its folder.</summary>
     Private NotInheritable Class ScriptedDb
         Inherits DBInterface
