@@ -249,7 +249,7 @@ Module SharedCode
     ''' </summary>
     Friend Function IsAnotherInstanceRunning() As Boolean
 
-        Dim activeMutex As System.Threading.Mutex = New System.Threading.Mutex(False, "PridaVo")
+        Static activeMutex As System.Threading.Mutex = New System.Threading.Mutex(False, "PridaVo")
         If Not activeMutex.WaitOne(0, False) Then
             activeMutex.Close()
             activeMutex = Nothing
