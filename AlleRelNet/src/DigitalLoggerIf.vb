@@ -26,6 +26,7 @@ Public Module DigitalLoggerIf
     Public intInterface As Integer
     Public window As Integer
     Public Precountry As String
+    Private WithEvents stn As StationClass = Station
     ''' <summary>
     ''' A positive NR is stored in intInterface, so it also redirects every later call that uses the
     ''' shared interface number.
@@ -673,7 +674,7 @@ Public Module DigitalLoggerIf
     ''' Dropping the cached entry for a call that was just logged forces its next colour request to
     ''' be worked out again, so it can pick up its new dupe status.
     ''' </summary>
-    Private Sub stn_ContactLogged(ByVal c As Contact)
+    Private Sub stn_ContactLogged(ByVal c As Contact) Handles stn.ContactLogged
 
         For i = 1 To 2
             If c.CallSign = CSCCall(i) Then

@@ -508,4 +508,15 @@ Public Class EntryJobsTests
             logger.OnUi(Sub() Ctl(Of TextBox)("RcvNrText").Text = "")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ACallColouredInADecodeWindowShowsAsADupeOnceLogged()
+        ' A decode window asks for the colour of each call it shows, before and after it is logged.
+        Dim colour As Func(Of Color) = Function() logger.OnUi(Function() DigitalLoggerIf.DIO_GetContactStatusColor("K4DCW", 1))
+        Assert.NotEqual(AppStyles.DupeColor, colour())
+        LogCall("K4DCW")
+        ' The dupe check looks at contacts logged before the second ahead of the one coloured.
+        Thread.Sleep(2100)
+        Assert.Equal(AppStyles.DupeColor, colour())
+    End Sub
 End Class
