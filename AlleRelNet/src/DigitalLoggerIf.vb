@@ -277,9 +277,9 @@ Public Module DigitalLoggerIf
                     ' when enabled, then FindSect. Each later source runs only while Sect is still
                     ' empty.
                     aContact.Sect = GetColumn(aContact.CallSign, "Sect")
-                    ' The zone column is read only when a section was found. CInt throws if that
-                    ' column is not numeric, and nothing in this function catches it.
-                    If Len(aContact.Sect) > 0 Then aContact.ZN = CInt(GetColumn(aContact.CallSign, "ZN"))
+                    ' The zone column is read only when a section was found. An empty or
+                    ' non-numeric zone reads as 0, the zone a contact without one is logged with.
+                    If Len(aContact.Sect) > 0 Then aContact.ZN = CInt(Val(GetColumn(aContact.CallSign, "ZN")))
                 End If
 
                 '--------------Lookup Section-----------
@@ -399,8 +399,7 @@ Public Module DigitalLoggerIf
     End Function
     ''' <summary>
     ''' Returns the multiplier count, or -1 when the call is a dupe. It returns 0 for calls under
-    ''' three characters or when any step throws, including a CShort overflow or a non-numeric zone
-    ''' column.
+    ''' three characters or when any step throws, such as a CShort overflow.
     ''' </summary>
     Public Function DIO_GetMultCount(ByVal aCall As String, ByVal IntRn As Integer) As Short
         Dim LMultCount As Short
@@ -417,7 +416,7 @@ Public Module DigitalLoggerIf
             'Lookup Callsign if needed
             If Len(aContact.Sect) = 0 Then
                 aContact.Sect = GetColumn(aContact.CallSign, "Sect")
-                If Len(aContact.Sect) > 0 Then aContact.ZN = CInt(GetColumn(aContact.CallSign, "ZN"))
+                If Len(aContact.Sect) > 0 Then aContact.ZN = CInt(Val(GetColumn(aContact.CallSign, "ZN")))
             End If
             If Len(aContact.Sect) = 0 Then
                 If IsCallHistoryLookup Then aContact.UpdateFromCallHistory()

@@ -519,4 +519,26 @@ Public Class EntryJobsTests
         Thread.Sleep(2100)
         Assert.Equal(AppStyles.DupeColor, colour())
     End Sub
+
+    <Fact>
+    Public Sub ADecodedCallLoggedWithASectionButNoZoneIsColouredOnAnotherBand()
+        logger.OnUi(Sub()
+                        w.CallSign.Text = "K4ZNE"
+                        Ctl(Of TextBox)("SectionText").Text = "CT"
+                    End Sub)
+        Key(Keys.Return)
+        ' A log carried over from an older program holds no zone for the contact.
+        DXLogDb.ExecuteNonQuery("Update DXLOG set ZN = NULL where Call = 'K4ZNE'")
+        Assert.Equal("CT", logger.OnUi(Function() DBSupport.GetColumn("K4ZNE", "Sect")))
+        Dim freq As Double = logger.OnUi(Function() Station.RadioFor(1).Frequency())
+        Try
+            ' On another band the call is no dupe: its section and zone are looked up in the log.
+            logger.OnUi(Sub() w.CallSign.Text = CStr(If(freq > 10000, 7025, 14025)))
+            Key(Keys.Return)
+            Assert.NotEqual(AppStyles.DupeColor, logger.OnUi(Function() DigitalLoggerIf.DIO_GetContactStatusColor("K4ZNE", 1)))
+        Finally
+            logger.OnUi(Sub() w.CallSign.Text = CStr(freq))
+            Key(Keys.Return)
+        End Try
+    End Sub
 End Class
