@@ -369,13 +369,13 @@ Namespace AlleRel.Net
                 AddExpectedMults()
 
 
-                Dim SQLQuery As String = String.Format("SELECT distinct MiscText, band, mode from dxlog where MiscText <> '' and ")
+                Dim SQLQuery As String = String.Format("SELECT distinct {0}, band, mode from dxlog where {0} <> '' and ", MultType)
 
 
                 SQLQuery &= Station.CurrentContest.ClaimedQSOSQLWhereString()
                 SQLQuery &= " and band = " & uNum(BandFor(Station.FocusRadio.Frequency()))
                 SQLQuery &= ModeSQL()
-                SQLQuery &= " Order by MiscText"
+                SQLQuery &= " Order by " & MultType
 
                 Using Reader As SQLite.SQLiteDataReader = DXLogDb.ExecuteQuery(SQLQuery)
                     While Reader.Read
