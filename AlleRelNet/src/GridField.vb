@@ -380,8 +380,9 @@ Namespace AlleRel.Net
                 Using Reader As SQLite.SQLiteDataReader = DXLogDb.ExecuteQuery(SQLQuery)
                     While Reader.Read
                         If Trim(NullsOk(Reader.Item(0))).Length Then
-                            If Mults.Keys.Contains(CStr(Reader.Item(0))) Then
-                                Mults.Item(CStr(Reader.Item(0)))(0) = 1
+                            ' The field is the locator's first two characters ("FN31" is field "FN").
+                            If Mults.Keys.Contains(Strings.Left(CStr(Reader.Item(0)), 2)) Then
+                                Mults.Item(Strings.Left(CStr(Reader.Item(0)), 2))(0) = 1
                             End If
                             cnt += 1
                             ' Yields to the message loop every 100 rows so a large log does not

@@ -494,4 +494,30 @@ Public Class ViewJobsTests
                                    Assert.Equal("Sectors MiscText", mults.WindowName & " " & mults.MultType)
                                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub GridFieldMarksTheFieldsOfTheLocatorsLoggedOnTheBand()
+        Dim freq As Double = logger.OnUi(Function() Station.RadioFor(1).Frequency())
+        Try
+            logger.OnUi(Sub()
+                            w.CallSign.Text = "50125"
+                            w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                        End Sub)
+            InContest("ARRLVHFJAN", Sub(nr)
+                                        LogCall("W1VWG", "GridSquareText=FN31")
+                                        ' Opened after the contact, the window reads the worked fields from the log.
+                                        Dim field As GridField = Opened(Of GridField)("GridFieldMapMenuItem")
+                                        Try
+                                            Assert.True(logger.WaitFor(Function() field.Mults.ContainsKey("FN") AndAlso CInt(field.Mults("FN").GetValue(0)) = 1), "FN is not marked worked")
+                                        Finally
+                                            logger.OnUi(Sub() field.Close())
+                                        End Try
+                                    End Sub)
+        Finally
+            logger.OnUi(Sub()
+                            w.CallSign.Text = CStr(freq)
+                            w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+                        End Sub)
+        End Try
+    End Sub
 End Class
