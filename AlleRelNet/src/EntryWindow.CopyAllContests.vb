@@ -161,7 +161,7 @@ Partial Public Class EntryWindow
                             sqlstatement = Regex.Replace(sqlstatement, "Operators", "'" & sqlText(reader("Operators")) & "'")
                             ' Soapbox is quoted by hand here rather than with sqlText, with the
                             ' same doubling of single quotes.
-                            msg = reader("Soapbox")
+                            msg = NullsOk(reader("Soapbox"))
                             msg = Regex.Replace(msg, "'", "''")
                             sqlstatement = Regex.Replace(sqlstatement, "Soapbox", "'" & msg & "'")
 

@@ -209,4 +209,54 @@ Public Class EntryWindowTests
                                                        End Function)
         Assert.Equal("K280AA", Assert.Single(calls).CallSign)
     End Sub
+
+    ''' <summary>
+    ''' Answers the copy's question (into the DX contest, each contest on its own, cancel) with its
+    ''' second button, ahead of the start-up answerer, which presses the first.
+    ''' </summary>
+    Private NotInheritable Class EachContestOnItsOwn
+        Implements IMessageFilter
+        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            For Each box As CustomMessageBox In Application.OpenForms.OfType(Of CustomMessageBox)()
+                box.AcceptButton = box.Controls.OfType(Of FlowLayoutPanel).Single.Controls.OfType(Of Button).Single(Function(b) b.DialogResult = DialogResult.No)
+            Next
+            Return False
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub CopyAllContestsCopiesAContestWithoutASoapbox()
+        EnterCall("K1CPA")
+        Dim nr As Integer = Station.CurrentContestInstance.ContestNR
+        Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", nr)}
+        Dim target As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserDatabases, "copyall-target.s3db")
+        ' The target: a database with this one's contests but none of its contacts.
+        Using src As New SQLiteConnection("Data Source=" & SharedCode.FilePathMgr.DxLogDb.FilePath), dst As New SQLiteConnection("Data Source=" & target)
+            src.Open()
+            dst.Open()
+            src.BackupDatabase(dst, "main", "main", -1, Nothing, 0)
+            Using cmd As New SQLiteCommand("Delete from DXLOG", dst)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        ' A log carried over from an older program holds no soapbox for the contest.
+        DXLogDb.ExecuteNonQuery("Update ContestInstance set Soapbox = NULL where ContestNR = @NR", p)
+        Dim answer As New EachContestOnItsOwn
+        Try
+            logger.TypedAnswer = Path.GetFileName(target)
+            logger.OnUi(Sub()
+                            Application.AddMessageFilter(answer)
+                            logger.MenuItem("mnu_CopyAllContestsToAnotherDatabase").PerformClick()
+                        End Sub)
+        Finally
+            logger.OnUi(Sub() Application.RemoveMessageFilter(answer))
+            DXLogDb.ExecuteNonQuery("Update ContestInstance set Soapbox = '' where ContestNR = @NR", p)
+        End Try
+        Using conn As New SQLiteConnection("Data Source=" & target)
+            conn.Open()
+            Using cmd As New SQLiteCommand("Select count(*) from DXLOG where Call = 'K1CPA'", conn)
+                Assert.Equal(1L, CLng(cmd.ExecuteScalar()))
+            End Using
+        End Using
+    End Sub
 End Class
