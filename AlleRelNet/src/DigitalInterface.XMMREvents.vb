@@ -53,12 +53,13 @@ Partial Public Class DigitalInterface
                 If DigitalMMTYIo.AutoTXOffset Then
                     If DigitalMMTYIo.ReverseOn1 Then
                         ' Modes in the first group get a positive offset and those in the second a
-                        ' negative one. Any other mode leaves DigiOffset as it was.
+                        ' negative one. Any other mode leaves DigiOffset as it was. With reverse on,
+                        ' the offset is taken from the upper tone, MarkFreq + ShiftFreq, as Align does.
                         Select Case tempMode
                             Case "USB", "RTTY-R", "PSK", "AFSK-R", "CW-R"
-                                MyRadio().DigiOffset = MarkFreq / 1000
+                                MyRadio().DigiOffset = (MarkFreq + ShiftFreq) / 1000
                             Case "LSB", "RTTY", "PSK-R", "AFSK", "CW"
-                                MyRadio().DigiOffset = -(MarkFreq / 1000)
+                                MyRadio().DigiOffset = -((MarkFreq + ShiftFreq) / 1000)
                         End Select
                     Else
                         Select Case tempMode
@@ -108,9 +109,9 @@ Partial Public Class DigitalInterface
                     If DigitalMMTYIo.ReverseOn2 Then
                         Select Case tempMode
                             Case "USB", "RTTY-R", "PSK", "AFSK-R", "CW-R"
-                                MyRadio().DigiOffset = MarkFreq / 1000
+                                MyRadio().DigiOffset = (MarkFreq + ShiftFreq) / 1000
                             Case "LSB", "RTTY", "PSK-R", "AFSK", "CW"
-                                MyRadio().DigiOffset = -(MarkFreq / 1000)
+                                MyRadio().DigiOffset = -((MarkFreq + ShiftFreq) / 1000)
                         End Select
                     Else
                         Select Case tempMode

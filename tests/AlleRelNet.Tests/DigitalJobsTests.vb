@@ -247,4 +247,37 @@ Public Class DigitalJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub WithReverseOnTheAutomaticTxOffsetIsTakenFromTheUpperTone()
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Dim offset As Double = logger.OnUi(Function() Station.leftRadio.DigiOffset)
+        Dim auto As Boolean = DigitalMMTYIo.AutoTXOffset
+        Dim reverse As Boolean = DigitalMMTYIo.ReverseOn1
+        Try
+            ' RTTY on radio 1, MMTTY's mark at 2125 Hz with a 170 Hz shift, automatic TX offset and reverse on.
+            Dim got As Double = logger.OnUi(Function()
+                                                EnterInCallBox("RTTY")
+                                                Using di As New DigitalInterface
+                                                    di.InitializeHostform(w, 1)
+                                                    di.MarkFreq = 2125
+                                                    di.ShiftFreq = 170
+                                                    DigitalMMTYIo.AutoTXOffset = True
+                                                    DigitalMMTYIo.ReverseOn1 = True
+                                                    Dim fft As Reflection.MethodInfo = GetType(DigitalInterface).GetMethod("XMMR_OnNotifyFFT", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                                    fft.Invoke(di, {di.XMMR, Activator.CreateInstance(fft.GetParameters()(1).ParameterType)})
+                                                End Using
+                                                Return Station.leftRadio.DigiOffset
+                                            End Function)
+            ' RTTY is sent on the lower sideband: the offset is the upper tone, 2295 Hz, below the dial.
+            Assert.Equal(-2.295, got, 6)
+        Finally
+            DigitalMMTYIo.AutoTXOffset = auto
+            DigitalMMTYIo.ReverseOn1 = reverse
+            logger.OnUi(Sub()
+                            Station.leftRadio.DigiOffset = offset
+                            EnterInCallBox(mode)
+                        End Sub)
+        End Try
+    End Sub
+
 End Class
