@@ -18,6 +18,7 @@ Partial Public Class DigitalInterface
         Dim Str As String = ""
         Dim sflowcontroltemp As String = ""
         Dim HookValue As Integer = 0
+        Dim HookWaitCount As Integer = 0
         Dim Polarity As Int16 = 0
         Dim BaudRate As Int16
 
@@ -247,11 +248,11 @@ Partial Public Class DigitalInterface
                         Case 1
                             If InterfaceType = "MMTTY" Then
                                 If ReverseOn1 = True Then
-                                    ' No timeout: this loop runs until a window whose title
-                                    ' contains the searched text exists. HookValue starts at 0, so
-                                    ' it always searches at least once. Application.DoEvents keeps
-                                    ' the form responsive while it waits.
-                                    Do While HookValue = 0
+                                    ' This loop runs until a window whose title contains the
+                                    ' searched text exists, for up to about 30 seconds. HookValue
+                                    ' starts at 0, so it always searches at least once.
+                                    ' Application.DoEvents keeps the form responsive while it waits.
+                                    Do While HookValue = 0 AndAlso HookWaitCount < 300
                                         If TwoTone = True Then
                                             ' 2Tone is searched by this title. MMTTY is searched
                                             ' by the XMMR.Title set above, so changing that title
@@ -261,6 +262,8 @@ Partial Public Class DigitalInterface
                                             HookValue = FindWindowContaining("RTTY Engine 1", False)
                                         End If
                                         Application.DoEvents()
+                                        sSleep(100)
+                                        HookWaitCount += 1
                                     Loop
                                     ' Reverse is turned off, then on again two seconds later. This
                                     ' re-applies the saved reverse state to the engine that just
@@ -273,13 +276,15 @@ Partial Public Class DigitalInterface
                         Case 2
                             If InterfaceType = "MMTTY" Then
                                 If ReverseOn2 = True Then
-                                    Do While HookValue = 0
+                                    Do While HookValue = 0 AndAlso HookWaitCount < 300
                                         If TwoTone = True Then
                                             HookValue = FindWindowContaining("DI2 XX1XX 2Tone", False)
                                         Else
                                             HookValue = FindWindowContaining("RTTY Engine 2", False)
                                         End If
                                         Application.DoEvents()
+                                        sSleep(100)
+                                        HookWaitCount += 1
                                     Loop
                                     TurnMTYRevOff()
                                     sSleep(2000)

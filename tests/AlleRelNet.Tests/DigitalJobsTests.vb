@@ -280,4 +280,36 @@ Public Class DigitalJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub WithReverseOnTheRttyEngineSetupEndsWhenTheEngineWindowNeverShows()
+        ' An MMTTY whose saved settings have reverse on; it never starts here, so its window never shows.
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(logger.UserRoot, "mmtty")).FullName
+        File.WriteAllText(Path.Combine(folder, "mmtty.exe"), "")
+        File.WriteAllText(Path.Combine(folder, "TinyFSK.fsk"), "")
+        File.WriteAllText(Path.Combine(folder, "Mmtty.INI"), "[Define]" & vbCrLf & "Rev=1" & vbCrLf)
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Try
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("MMTTYPath1", Path.Combine(folder, "mmtty.exe"))
+                            SaveCYRETECSetting("DigitalType1", "Soundcard")
+                            SaveCYRETECSetting("DILastUsedInterface1", "MMTTY")
+                            DigitalMMTYIo.MacroSetName1 = ""
+                        End Sub)
+            ' Posted: the setup runs on the window's thread while this one watches.
+            w.BeginInvoke(New Action(Sub() logger.MenuItem("mnu_WindowDigitalInterface1").PerformClick()))
+            ' The setup goes on to load the RTTY macros once it has stopped waiting for the engine.
+            Assert.True(logger.WaitFor(Function() DigitalMMTYIo.MacroSetName1 = "SoundcardRTTY", 60), "the RTTY setup is still waiting for the engine's window")
+            Assert.True(logger.OnUi(Function() DigitalMMTYIo.ReverseOn1), "the saved reverse setting was not read")
+        Finally
+            logger.OnUi(Sub()
+                            DigitalInterface1?.Close()
+                            DigitalMMTYIo.ReverseOn1 = False
+                            EnterInCallBox(mode)
+                            SaveCYRETECSetting("DigitalType1", "None")
+                            SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
+                            SaveCYRETECSetting("MMTTYPath1", "Not Set")
+                        End Sub)
+        End Try
+    End Sub
+
 End Class
