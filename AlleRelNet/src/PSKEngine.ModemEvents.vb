@@ -316,10 +316,14 @@ Partial Public Class PSKEngine
                     Hostform.rtfTx.Text = ""
 
                     ' Waits in a loop until the radio reports receive. DoEvents lets other events,
-                    ' including further control events, run inside this handler. The loop has no
-                    ' timeout.
-                    While Not MyRadio.isRX
+                    ' including further control events, run inside this handler. The wait is capped
+                    ' at 2000 passes of sSleep(5), so a radio that never reports receive cannot hold
+                    ' the handler forever.
+                    Dim RXWaitCount As Integer = 0
+                    While Not MyRadio.isRX AndAlso RXWaitCount < 2000
                         Application.DoEvents()
+                        sSleep(5)
+                        RXWaitCount += 1
                     End While
 
                     ' A pending Ctrl-F1 skips all focus moves. The flag is cleared only when the
