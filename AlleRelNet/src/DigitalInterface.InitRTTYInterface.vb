@@ -894,6 +894,7 @@ Partial Public Class DigitalInterface
                                 End If
                                 CWPort.IsWinkeyTxMonitorEnabled = True
                                 CWPort.IsWinkeyRTTYEnabled = True
+                                CWPort.WinkeyRTTYPort = Winkey2RTTYPort
                             End If
 
                             MMTTYLoaded2 = 1
