@@ -35,7 +35,7 @@ Public Class CWInt
     Public Property WinkeyKeyingMode As Integer
     Public Property WinkeyPin5Func As Integer
     Public Property WinkeyToneFreq As Integer
-    Public Property WinkeyRTTYPort As Integer
+    Public Property WinkeyRTTYPort As String
     Public Property WinkeyRTTYSetBaudRate As Integer
     Public Property IsWinkeyAutospace As Boolean
     Public Property IsWinkeySidetone As Boolean
