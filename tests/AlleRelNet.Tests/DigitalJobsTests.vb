@@ -312,4 +312,37 @@ Public Class DigitalJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub WinkeyRttyOnTheSecondInterfaceKeysThroughThePortChosenForIt()
+        Dim receiver As String = logger.OnUi(Function() GetCYRETECSetting("TinyFSKReciever", "MMTTY"))
+        Try
+            ' Winkey RTTY enabled for the second interface only, keyed on KEY2, received with the PSK modem.
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("DigitalType2", "Winkey")
+                            SaveCYRETECSetting("DILastUsedInterface2", "Winkey")
+                            SaveCYRETECSetting("Winkey1RTTYEnabled", False)
+                            SaveCYRETECSetting("Winkey2RTTYEnabled", True)
+                            SaveCYRETECSetting("Winkey2RTTYPort", "KEY2")
+                            SaveCYRETECSetting("TinyFSKReciever", "MMVARI")
+                            ' Digital Interface 2 made as its menu makes it (the menu offers it in SO2V or SO2R).
+                            DigitalInterface2 = New DigitalInterface
+                            DigitalInterface2.InitializeHostform(w, 2)
+                            DigitalInterface2.Show()
+                        End Sub)
+            Assert.True(logger.WaitFor(Function() DigitalInterface2 IsNot Nothing AndAlso DigitalInterface2.InterfaceType = "Winkey"), "the Digital Interface did not start Winkey RTTY")
+            Assert.Equal("KEY2", logger.OnUi(Function() CStr(CW.CWPort.WinkeyRTTYPort)))
+        Finally
+            logger.OnUi(Sub()
+                            DigitalInterface2?.Close()
+                            DigitalInterface2 = Nothing
+                            CW.CWPort.IsWinkeyRTTYEnabled = False
+                            SaveCYRETECSetting("DigitalType2", "None")
+                            SaveCYRETECSetting("DILastUsedInterface2", "MMVARI")
+                            SaveCYRETECSetting("Winkey2RTTYEnabled", False)
+                            SaveCYRETECSetting("Winkey2RTTYPort", "KEY2 (SO1R/SO2V only)")
+                            SaveCYRETECSetting("TinyFSKReciever", receiver)
+                        End Sub)
+        End Try
+    End Sub
+
 End Class
