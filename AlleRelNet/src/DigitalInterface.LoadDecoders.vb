@@ -32,6 +32,7 @@ Partial Public Class DigitalInterface
 
     Private Sub LoadTinyFSKReciever(mode As Short)
         Dim fhand As Integer
+        Dim fhandWaitCount As Integer = 0
         Select Case mode
             Case 0
                 XMMR.Visible = True
@@ -145,11 +146,11 @@ Partial Public Class DigitalInterface
                     Case 1
                         If TinyFSKReciever = "MMTTY" Then
                             If ReverseOn1 Then
-                                ' fhand starts at 0 and is only set here. The loop repeats until a
-                                ' window with the matching title exists. The "RTTY Engine N" title
-                                ' is the XMMR.Title set above. 2Tone windows are looked up by a
-                                ' different title.
-                                Do While fhand = 0                                      ' Get window handle.
+                                ' fhand starts at 0 and is only set here. The loop repeats, for up to
+                                ' about 30 seconds, until a window with the matching title exists. The
+                                ' "RTTY Engine N" title is the XMMR.Title set above. 2Tone windows are
+                                ' looked up by a different title.
+                                Do While fhand = 0 AndAlso fhandWaitCount < 300          ' Get window handle, for up to about 30 seconds.
                                     If TwoTone Then
                                         fhand = FindWindowContaining("DI1 N0CALL 2Tone", False)
                                     Else
@@ -157,6 +158,8 @@ Partial Public Class DigitalInterface
                                     End If
 
                                     Application.DoEvents()                              ' Release the Thread.
+                                    sSleep(100)
+                                    fhandWaitCount += 1
                                 Loop                                                    ' Until you got it.
                                 ' Reapplies the saved reverse setting by switching reverse off and
                                 ' then on again, two seconds apart, once the window is present.
@@ -168,7 +171,7 @@ Partial Public Class DigitalInterface
                     Case 2
                         If TinyFSKReciever = "MMTTY" Then
                             If ReverseOn2 Then
-                                Do While fhand = 0                                      ' Get window handle.
+                                Do While fhand = 0 AndAlso fhandWaitCount < 300          ' Get window handle, for up to about 30 seconds.
                                     If TwoTone Then
                                         fhand = FindWindowContaining("DI2 N0CALL 2Tone", False)
                                     Else
@@ -176,6 +179,8 @@ Partial Public Class DigitalInterface
                                     End If
 
                                     Application.DoEvents()                              ' Release the Thread.
+                                    sSleep(100)
+                                    fhandWaitCount += 1
                                 Loop                                                    ' Until you got it.
                                 TurnMTYRevOff()
                                 sSleep(2000)        ' wait 2 seconds before turning Rev on.
