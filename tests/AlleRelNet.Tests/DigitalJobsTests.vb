@@ -287,6 +287,8 @@ Public Class DigitalJobsTests
         File.WriteAllText(Path.Combine(folder, "mmtty.exe"), "")
         File.WriteAllText(Path.Combine(folder, "TinyFSK.fsk"), "")
         File.WriteAllText(Path.Combine(folder, "Mmtty.INI"), "[Define]" & vbCrLf & "Rev=1" & vbCrLf)
+        ' The setup adds the saved reverse bit to MMTTY's switch word, which outlives the window.
+        Dim switches As Long = DigitalMMTYIo.MTYSwitch1
         Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
         Try
             logger.OnUi(Sub()
@@ -304,11 +306,62 @@ Public Class DigitalJobsTests
             logger.OnUi(Sub()
                             DigitalInterface1?.Close()
                             DigitalMMTYIo.ReverseOn1 = False
+                            DigitalMMTYIo.MTYSwitch1 = switches
                             EnterInCallBox(mode)
                             SaveCYRETECSetting("DigitalType1", "None")
                             SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
                             SaveCYRETECSetting("MMTTYPath1", "Not Set")
                         End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WithReverseOnTheKeyersMmttyReceiverSetupEndsWhenTheEngineWindowNeverShows()
+        ' An MMTTY whose saved settings have reverse on; it never starts here, so its window never shows.
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(logger.UserRoot, "mmtty-tinyfsk")).FullName
+        File.WriteAllText(Path.Combine(folder, "mmtty.exe"), "")
+        File.WriteAllText(Path.Combine(folder, "Mmtty.INI"), "[Define]" & vbCrLf & "Rev=1" & vbCrLf)
+        Dim tncEnd As String = Nothing
+        Dim keyer As Process = StartTnc("COM50", tncEnd)
+        Dim receiver As String = logger.OnUi(Function() GetCYRETECSetting("TinyFSKReciever", "MMTTY"))
+        ' The setup adds the saved reverse bit to MMTTY's switch word, which outlives the window.
+        Dim switches As Long = DigitalMMTYIo.MTYSwitch1
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Try
+            ' A TinyFSK keyer on COM50, the digital port of Digital Interface 1, received with MMTTY.
+            logger.OnUi(Sub()
+                            SaveCYRETECSetting("ComPortNum2", 50)
+                            SaveCYRETECSetting("IsDigitalPort2", True)
+                            SaveCYRETECSetting("AssociatedDigWndNr2", 1)
+                            CYRETECPorts.GetSettings()
+                            SaveCYRETECSetting("MMTTYPath1", Path.Combine(folder, "mmtty.exe"))
+                            SaveCYRETECSetting("DigitalType1", "TinyFSK")
+                            SaveCYRETECSetting("DILastUsedInterface1", "TinyFSK")
+                            SaveCYRETECSetting("TinyFSKReciever", "MMTTY")
+                            DigitalMMTYIo.MacroSetName1 = ""
+                        End Sub)
+            ' Posted: the setup runs on the window's thread while this one watches.
+            w.BeginInvoke(New Action(Sub() logger.MenuItem("mnu_WindowDigitalInterface1").PerformClick()))
+            ' The setup goes on to load the keyer's macros once the receiver has stopped waiting for the engine.
+            Assert.True(logger.WaitFor(Function() DigitalMMTYIo.MacroSetName1 = "Other", 60), "the keyer's receiver setup is still waiting for the engine's window")
+            Assert.True(logger.OnUi(Function() DigitalMMTYIo.ReverseOn1), "the saved reverse setting was not read")
+        Finally
+            logger.OnUi(Sub()
+                            DigitalInterface1?.Close()
+                            DigitalMMTYIo.ReverseOn1 = False
+                            DigitalMMTYIo.MTYSwitch1 = switches
+                            EnterInCallBox(mode)
+                            CYRETECPorts(2).ClosePort()
+                            SaveCYRETECSetting("ComPortNum2", 0)
+                            SaveCYRETECSetting("IsDigitalPort2", False)
+                            SaveCYRETECSetting("AssociatedDigWndNr2", 0)
+                            SaveCYRETECSetting("DigitalType1", "None")
+                            SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
+                            SaveCYRETECSetting("MMTTYPath1", "Not Set")
+                            SaveCYRETECSetting("TinyFSKReciever", receiver)
+                            CYRETECPorts.GetSettings()
+                        End Sub)
+            keyer.Kill()
         End Try
     End Sub
 
