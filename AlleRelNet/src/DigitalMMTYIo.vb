@@ -635,9 +635,9 @@ L0:
 
                 End If
                 ' The bit values here must match those toggled in MMTTYAFC.
-                If MMTTYAFCOn1 = True Then MTYSwitch1 = MTYSwitch1 + 4
-                If MMTTYNetOn1 = True Then MTYSwitch1 = MTYSwitch1 + 8
-                If ReverseOn1 = True Then MTYSwitch1 = MTYSwitch1 + 256
+                If MMTTYAFCOn1 = True Then MTYSwitch1 = MTYSwitch1 Or 4
+                If MMTTYNetOn1 = True Then MTYSwitch1 = MTYSwitch1 Or 8
+                If ReverseOn1 = True Then MTYSwitch1 = MTYSwitch1 Or 256
 
             Case 2
                 mMMTTYPath = MmttyPath2
@@ -692,9 +692,9 @@ L0:
 
                 If Val(ReverseVal) = 0 Then ReverseOn2 = False
 
-                If MMTTYAFCOn2 = True Then Mtyswitch2 = Mtyswitch2 + 4
-                If MMTTYNetOn2 = True Then Mtyswitch2 = Mtyswitch2 + 8
-                If ReverseOn2 = True Then Mtyswitch2 = Mtyswitch2 + 256
+                If MMTTYAFCOn2 = True Then Mtyswitch2 = Mtyswitch2 Or 4
+                If MMTTYNetOn2 = True Then Mtyswitch2 = Mtyswitch2 Or 8
+                If ReverseOn2 = True Then Mtyswitch2 = Mtyswitch2 Or 256
 
         End Select
     End Sub

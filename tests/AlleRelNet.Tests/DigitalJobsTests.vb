@@ -287,8 +287,6 @@ Public Class DigitalJobsTests
         File.WriteAllText(Path.Combine(folder, "mmtty.exe"), "")
         File.WriteAllText(Path.Combine(folder, "TinyFSK.fsk"), "")
         File.WriteAllText(Path.Combine(folder, "Mmtty.INI"), "[Define]" & vbCrLf & "Rev=1" & vbCrLf)
-        ' The setup adds the saved reverse bit to MMTTY's switch word, which outlives the window.
-        Dim switches As Long = DigitalMMTYIo.MTYSwitch1
         Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
         Try
             logger.OnUi(Sub()
@@ -306,7 +304,6 @@ Public Class DigitalJobsTests
             logger.OnUi(Sub()
                             DigitalInterface1?.Close()
                             DigitalMMTYIo.ReverseOn1 = False
-                            DigitalMMTYIo.MTYSwitch1 = switches
                             EnterInCallBox(mode)
                             SaveCYRETECSetting("DigitalType1", "None")
                             SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
@@ -324,8 +321,6 @@ Public Class DigitalJobsTests
         Dim tncEnd As String = Nothing
         Dim keyer As Process = StartTnc("COM50", tncEnd)
         Dim receiver As String = logger.OnUi(Function() GetCYRETECSetting("TinyFSKReciever", "MMTTY"))
-        ' The setup adds the saved reverse bit to MMTTY's switch word, which outlives the window.
-        Dim switches As Long = DigitalMMTYIo.MTYSwitch1
         Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
         Try
             ' A TinyFSK keyer on COM50, the digital port of Digital Interface 1, received with MMTTY.
@@ -349,7 +344,6 @@ Public Class DigitalJobsTests
             logger.OnUi(Sub()
                             DigitalInterface1?.Close()
                             DigitalMMTYIo.ReverseOn1 = False
-                            DigitalMMTYIo.MTYSwitch1 = switches
                             EnterInCallBox(mode)
                             CYRETECPorts(2).ClosePort()
                             SaveCYRETECSetting("ComPortNum2", 0)
