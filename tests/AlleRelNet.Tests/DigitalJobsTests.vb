@@ -344,6 +344,8 @@ Public Class DigitalJobsTests
             logger.OnUi(Sub()
                             DigitalInterface1?.Close()
                             DigitalMMTYIo.ReverseOn1 = False
+                            ' The polarity command marks RTTY as sending until the keyer answers; this one never does.
+                            RTTYIsSending = False
                             EnterInCallBox(mode)
                             CYRETECPorts(2).ClosePort()
                             SaveCYRETECSetting("ComPortNum2", 0)
