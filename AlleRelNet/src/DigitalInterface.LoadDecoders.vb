@@ -150,7 +150,7 @@ Partial Public Class DigitalInterface
                                 ' about 30 seconds, until a window with the matching title exists. The
                                 ' "RTTY Engine N" title is the XMMR.Title set above. 2Tone windows are
                                 ' looked up by a different title.
-                                Do While fhand = 0 AndAlso fhandWaitCount < 300          ' Get window handle, for up to about 30 seconds.
+                                Do While fhand = 0 AndAlso fhandWaitCount < 300         ' Get window handle.
                                     If TwoTone Then
                                         fhand = FindWindowContaining("DI1 N0CALL 2Tone", False)
                                     Else
@@ -171,7 +171,7 @@ Partial Public Class DigitalInterface
                     Case 2
                         If TinyFSKReciever = "MMTTY" Then
                             If ReverseOn2 Then
-                                Do While fhand = 0 AndAlso fhandWaitCount < 300          ' Get window handle, for up to about 30 seconds.
+                                Do While fhand = 0 AndAlso fhandWaitCount < 300         ' Get window handle.
                                     If TwoTone Then
                                         fhand = FindWindowContaining("DI2 N0CALL 2Tone", False)
                                     Else
