@@ -577,7 +577,7 @@ Partial Public Class EntryWindow
                         WSJTBandDetails2.Show()
                         If WSJTCode2 Is Nothing Then
                             WSJTCode2 = New WSJTCode
-                            WSJTCode2.Initialize(1)
+                            WSJTCode2.Initialize(2)
                             WSJTCode2.Show()
                             WSJTCode2.Visible = False
                         End If
