@@ -245,6 +245,45 @@ Public Class RadioJobsTests
     End Sub
 
     <Fact>
+    Public Sub InSO2RADecodeOfRadio2sWeakSignalProgramShowsInTheBandListOpenedInEntryWindow2()
+        Dim wasSO2R As Boolean = IsSO2R, wasTwoWindow As Boolean = IsTwoWindow
+        Dim hadWindow2 As Boolean = SO2RWindow IsNot Nothing
+        Dim focusNr As Integer = logger.OnUi(Function() Station.FocusWindowNr)
+        Dim port2 As String = logger.OnUi(Function() GetCYRETECSetting("WSJTJTDXUDPPort2", "2239"))
+        Try
+            Dim window2 As EntryWindow = logger.OnUi(Function()
+                                                         IsSO2R = True
+                                                         ' as the \ key opens the second radio's entry window
+                                                         Dim ew As EntryWindow = ForcedSO2RWindow()
+                                                         SaveCYRETECSetting("EnableWSJTJTDXUDPReader2", True)
+                                                         SaveCYRETECSetting("WSJTJTDXUDPPort2", 52239)
+                                                         Return ew
+                                                     End Function)
+            logger.OnUi(Sub() window2.mnu_OpenWSJTBandList.PerformClick())
+            Dim decode As Byte() = QtFields(&HADBCCBDAUI, 2UI, 2UI, "WSJT-X").Concat({CByte(1)}).Concat(QtFields(43200000UI, 5UI)) _
+                                   .Concat(BitConverter.GetBytes(0.2).Reverse()).Concat(QtFields(1500UI, "~", "CQ K1ABC FN42")).ToArray
+            Using program As New Net.Sockets.UdpClient()
+                program.Send(decode, decode.Length, "127.0.0.1", 52239)
+            End Using
+            Assert.True(logger.WaitFor(Function() DigitalMMTYIo.WSJTBandDetails2.Controls.OfType(Of ListView).Single.Items.Cast(Of ListViewItem) _
+                                                   .Any(Function(row) row.SubItems(3).Text = "CQ K1ABC FN42")), "radio 2's band list shows no decode")
+        Finally
+            logger.OnUi(Sub()
+                            DigitalMMTYIo.WSJTCode2?.Close()
+                            DigitalMMTYIo.WSJTCode2 = Nothing
+                            DigitalMMTYIo.WSJTBandDetails2?.Close()
+                            DigitalMMTYIo.WSJTBandDetails2 = Nothing
+                            SaveCYRETECSetting("EnableWSJTJTDXUDPReader2", False)
+                            SaveCYRETECSetting("WSJTJTDXUDPPort2", port2)
+                            If Not hadWindow2 Then SO2RWindow?.Close()
+                            IsTwoWindow = wasTwoWindow
+                            IsSO2R = wasSO2R
+                            Station.FocusWindowNr = focusNr
+                        End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub APortSavedAsTwoRadioPortByAnOldVersionIsReadBackAsAnMK2RPort()
         ' An old version's settings: the port flagged as the two-radio port, no protocol chosen.
         Dim port As New CYRETECPort With {.PortNumber = 7, .CYRETECCommPort = New CYRETECComm}
