@@ -432,7 +432,7 @@ Partial Public Class EntryWindow
                     ElseIf IsTwoWindow And IsSO2V Or IsSO2R Then
                         If CYRETECPorts.DigitalCount > 0 Then
                             digiport2 = CYRETECPorts.DigitalPortForDigitalInterface(2)
-                            If TypeName(digiport2) <> "Nothing" Then DigitalPort = digiport2
+                            If TypeName(digiport2) <> "Nothing" Then DigitalPort2 = digiport2
                         End If
 
                         Select Case Mode

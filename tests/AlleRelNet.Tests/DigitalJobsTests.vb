@@ -394,4 +394,100 @@ Public Class DigitalJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub InSO2RRadio2TurnedToRttyLeavesDigitalInterface1SendingToItsOwnTnc()
+        Dim tnc1End As String = Nothing, tnc2End As String = Nothing
+        Dim tnc1 As Process = StartTnc("COM51", tnc1End)
+        Dim tnc2 As Process = StartTnc("COM52", tnc2End)
+        Dim wasSO2R As Boolean = IsSO2R, wasTwoWindow As Boolean = IsTwoWindow
+        Dim hadWindow2 As Boolean = SO2RWindow IsNot Nothing
+        Dim focusNr As Integer = logger.OnUi(Function() Station.FocusWindowNr)
+        Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
+        Dim mode2 As String = logger.OnUi(Function() ModeClass.ContactMode(2))
+        Dim lastUsed2 As String = logger.OnUi(Function() GetCYRETECSetting("DILastUsedInterface2", "MMVARI"))
+        Dim digitalMode2 As String = logger.OnUi(Function() GetCYRETECSetting("DigitalMode2", "0"))
+        Dim window2 As EntryWindow = Nothing
+        ' What the TNC of Digital Interface 1 is sent, read from its end of the pair.
+        Dim heard As New Text.StringBuilder
+        Dim listener As New Threading.Thread(Sub()
+                                                 Try
+                                                     Using tncIn As New FileStream(tnc1End, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
+                                                         Dim buf(255) As Byte
+                                                         Dim n As Integer = tncIn.Read(buf, 0, buf.Length)
+                                                         Do While n > 0
+                                                             SyncLock heard
+                                                                 heard.Append(Text.Encoding.GetEncoding(28591).GetString(buf, 0, n))
+                                                             End SyncLock
+                                                             n = tncIn.Read(buf, 0, buf.Length)
+                                                         Loop
+                                                     End Using
+                                                 Catch ex As IOException
+                                                 End Try
+                                             End Sub) With {.IsBackground = True}
+        listener.Start()
+        Try
+            ' SO2R with a TNC for each radio: port 2 (COM51) is Digital Interface 1's, port 3 (COM52)
+            ' Digital Interface 2's. Interface 1 runs a Dxp38; interface 2 has no digital type, so
+            ' radio 2 turned to RTTY opens no window of its own.
+            window2 = logger.OnUi(Function()
+                                      SaveCYRETECSetting("ComPortNum2", 51)
+                                      SaveCYRETECSetting("IsDigitalPort2", True)
+                                      SaveCYRETECSetting("AssociatedDigWndNr2", 1)
+                                      SaveCYRETECSetting("ComPortNum3", 52)
+                                      SaveCYRETECSetting("IsDigitalPort3", True)
+                                      SaveCYRETECSetting("AssociatedDigWndNr3", 2)
+                                      SaveCYRETECSetting("DigitalType1", "Dxp38")
+                                      SaveCYRETECSetting("DILastUsedInterface1", "Dxp38")
+                                      SaveCYRETECSetting("DigitalType2", "None")
+                                      ' as the port dialog's OK reads the ports and sets them up
+                                      CYRETECPorts.GetSettings()
+                                      CYRETECPorts.SetRTSDTR()
+                                      IsSO2R = True
+                                      ' as the \ key opens the second radio's entry window
+                                      Return ForcedSO2RWindow()
+                                  End Function)
+            logger.OnUi(Sub() logger.MenuItem("mnu_WindowDigitalInterface1").PerformClick())
+            Assert.True(logger.WaitFor(Function() DigitalInterface1 IsNot Nothing AndAlso DigitalInterface1.InterfaceType = "Dxp38"), "the Digital Interface did not start its TNC")
+            ' The operator types RTTY in radio 2's call box, then sends from Digital Interface 1.
+            logger.OnUi(Sub()
+                            window2.CallSign.Text = "RTTY"
+                            window2.EntryWindow_KeyDown(window2, New KeyEventArgs(Keys.Return))
+                            DigitalInterface1.XmitMsg("CQ SO2R DE N1TST", "", 24)
+                        End Sub)
+            Assert.True(Threading.SpinWait.SpinUntil(Function()
+                                                         SyncLock heard
+                                                             Return heard.ToString.Contains("CQ SO2R DE N1TST")
+                                                         End SyncLock
+                                                     End Function, 10000), "Digital Interface 1 sends to the port on COM" & logger.OnUi(Function() DigitalPort.ComPortNum))
+        Finally
+            logger.OnUi(Sub()
+                            DigitalInterface1?.Close()
+                            EnterInCallBox(mode)
+                            If window2 IsNot Nothing Then
+                                window2.CallSign.Text = mode2
+                                window2.EntryWindow_KeyDown(window2, New KeyEventArgs(Keys.Return))
+                            End If
+                            If Not hadWindow2 Then SO2RWindow?.Close()
+                            IsTwoWindow = wasTwoWindow
+                            IsSO2R = wasSO2R
+                            Station.FocusWindowNr = focusNr
+                            CYRETECPorts(2).ClosePort()
+                            CYRETECPorts(3).ClosePort()
+                            For Each n As Integer In {2, 3}
+                                SaveCYRETECSetting("ComPortNum" & n, 0)
+                                SaveCYRETECSetting("IsDigitalPort" & n, False)
+                                SaveCYRETECSetting("AssociatedDigWndNr" & n, 0)
+                            Next
+                            SaveCYRETECSetting("DigitalType1", "None")
+                            SaveCYRETECSetting("DILastUsedInterface1", "MMVARI")
+                            SaveCYRETECSetting("DILastUsedInterface2", lastUsed2)
+                            SaveCYRETECSetting("DigitalMode2", digitalMode2)
+                            CYRETECPorts.GetSettings()
+                            CYRETECPorts.SetRTSDTR()
+                        End Sub)
+            tnc1.Kill()
+            tnc2.Kill()
+        End Try
+    End Sub
+
 End Class
