@@ -442,9 +442,9 @@ Partial Public Class EntryWindow
                                         SaveCYRETECSetting("DILastUsedInterface2", "MMTTY")
                                         SaveCYRETECSetting("DigitalMode2", 1)
                                         DigitalMode2 = 1
-                                        ' Here DigitalType is reread from DigitalType2 before
-                                        ' deciding whether to open the window. Otherwise the
-                                        ' DigitalType1 value read at the top is used.
+                                        ' In this branch DigitalType is reread from DigitalType2
+                                        ' before deciding whether to open the window for radio 2,
+                                        ' in the RTTY, PSK and JTTY cases alike.
                                         DigitalType = GetCYRETECSetting("DigitalType2", "None")
                                         If DigitalType <> "None" Then mnu_WindowDigitalInterface1_Click(mnu_WindowDigitalInterface1, New System.EventArgs)
                                         LoadButtons(False, True, False)
@@ -516,6 +516,7 @@ Partial Public Class EntryWindow
                                         SaveCYRETECSetting("PSKMODE21", 4)
                                         SaveCYRETECSetting("PSKSpeed21", PSKSpeed)
                                         DigitalMode2 = CShort(PSKSpeed + 2)
+                                        DigitalType = GetCYRETECSetting("DigitalType2", "None")
                                         If DigitalType <> "None" Then mnu_WindowDigitalInterface1_Click(mnu_WindowDigitalInterface1, New System.EventArgs)
                                         LoadButtons(False, True, False)
                                     Case "FLDIGI"
@@ -523,6 +524,7 @@ Partial Public Class EntryWindow
                                         SaveCYRETECSetting("DigitalMode2", CShort(PSKSpeed + 2))
                                         SaveCYRETECSetting("FldigiLastUsedMode2", "B" & Mode)
                                         DigitalMode2 = CShort(PSKSpeed + 2)
+                                        DigitalType = GetCYRETECSetting("DigitalType2", "None")
                                         If DigitalType <> "None" Then mnu_WindowDigitalInterface1_Click(mnu_WindowDigitalInterface1, New System.EventArgs)
                                         LoadButtons(False, True, False)
                                 End Select

@@ -490,4 +490,51 @@ Public Class DigitalJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub InSO2RRadio2TurnedToPskOpensDigitalInterface2WhenOnlyInterface2HasADigitalType()
+        Dim wasSO2R As Boolean = IsSO2R, wasTwoWindow As Boolean = IsTwoWindow
+        Dim hadWindow2 As Boolean = SO2RWindow IsNot Nothing
+        Dim focusNr As Integer = logger.OnUi(Function() Station.FocusWindowNr)
+        Dim mode2 As String = logger.OnUi(Function() ModeClass.ContactMode(2))
+        Dim saved As New Dictionary(Of String, String)
+        Dim window2 As EntryWindow = Nothing
+        Try
+            ' SO2R; a sound card on Digital Interface 2 only, none on interface 1, no interface open.
+            window2 = logger.OnUi(Function()
+                                      ' each setting the job writes, with the default its readers take
+                                      For Each kv As String() In {({"DigitalType1", "None"}), ({"DigitalType2", "None"}), ({"DILastUsedInterface2", "MMVARI"}), ({"DigitalMode2", "0"}), ({"PSKMODE21", "4"}), ({"PSKSpeed21", "0"})}
+                                          saved(kv(0)) = GetCYRETECSetting(kv(0), kv(1))
+                                      Next
+                                      SaveCYRETECSetting("DigitalType1", "None")
+                                      SaveCYRETECSetting("DigitalType2", "Soundcard")
+                                      IsSO2R = True
+                                      ' as the \ key opens the second radio's entry window
+                                      Return ForcedSO2RWindow()
+                                  End Function)
+            Assert.Null(logger.OnUi(Function() DigitalInterface2))
+            ' The operator types PSK31 in radio 2's call box.
+            logger.OnUi(Sub()
+                            window2.CallSign.Text = "PSK31"
+                            window2.EntryWindow_KeyDown(window2, New KeyEventArgs(Keys.Return))
+                        End Sub)
+            Assert.True(logger.WaitFor(Function() DigitalInterface2 IsNot Nothing AndAlso DigitalInterface2.Visible), "radio 2 turned to PSK31 did not open Digital Interface 2")
+        Finally
+            logger.OnUi(Sub()
+                            DigitalInterface2?.Close()
+                            DigitalInterface2 = Nothing
+                            For Each kv As KeyValuePair(Of String, String) In saved
+                                SaveCYRETECSetting(kv.Key, kv.Value)
+                            Next
+                            If window2 IsNot Nothing Then
+                                window2.CallSign.Text = mode2
+                                window2.EntryWindow_KeyDown(window2, New KeyEventArgs(Keys.Return))
+                            End If
+                            If Not hadWindow2 Then SO2RWindow?.Close()
+                            IsTwoWindow = wasTwoWindow
+                            IsSO2R = wasSO2R
+                            Station.FocusWindowNr = focusNr
+                        End Sub)
+        End Try
+    End Sub
+
 End Class
