@@ -24,11 +24,20 @@ Public Class DigitalJobsTests
         Return socat
     End Function
 
-    ''' <summary>Text typed in the call box and Enter, as the user types a mode or a frequency.</summary>
-    Private Sub EnterInCallBox(ByVal text As String)
-        w.CallSign.Text = text
-        w.EntryWindow_KeyDown(w, New KeyEventArgs(Keys.Return))
+    ''' <summary>Text typed in the call box (of radio 1's window unless told) and Enter, as the user types a mode or a frequency.</summary>
+    Private Sub EnterInCallBox(ByVal text As String, Optional ByVal window As EntryWindow = Nothing)
+        window = If(window, w)
+        window.CallSign.Text = text
+        window.EntryWindow_KeyDown(window, New KeyEventArgs(Keys.Return))
     End Sub
+
+    ''' <summary>An MMTTY in its own folder whose saved settings have reverse on; it never starts here, so its window never shows.</summary>
+    Private Function MmttyWithReverseOn(ByVal folderName As String) As String
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(logger.UserRoot, folderName)).FullName
+        File.WriteAllText(Path.Combine(folder, "mmtty.exe"), "")
+        File.WriteAllText(Path.Combine(folder, "Mmtty.INI"), "[Define]" & vbCrLf & "Rev=1" & vbCrLf)
+        Return folder
+    End Function
 
     <Fact>
     Public Sub ALineTheTncSendsOnTheDigitalPortShowsInItsDigitalInterface()
@@ -282,11 +291,8 @@ Public Class DigitalJobsTests
 
     <Fact>
     Public Sub WithReverseOnTheRttyEngineSetupEndsWhenTheEngineWindowNeverShows()
-        ' An MMTTY whose saved settings have reverse on; it never starts here, so its window never shows.
-        Dim folder As String = Directory.CreateDirectory(Path.Combine(logger.UserRoot, "mmtty")).FullName
-        File.WriteAllText(Path.Combine(folder, "mmtty.exe"), "")
+        Dim folder As String = MmttyWithReverseOn("mmtty")
         File.WriteAllText(Path.Combine(folder, "TinyFSK.fsk"), "")
-        File.WriteAllText(Path.Combine(folder, "Mmtty.INI"), "[Define]" & vbCrLf & "Rev=1" & vbCrLf)
         Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
         Try
             logger.OnUi(Sub()
@@ -314,10 +320,7 @@ Public Class DigitalJobsTests
 
     <Fact>
     Public Sub WithReverseOnTheKeyersMmttyReceiverSetupEndsWhenTheEngineWindowNeverShows()
-        ' An MMTTY whose saved settings have reverse on; it never starts here, so its window never shows.
-        Dim folder As String = Directory.CreateDirectory(Path.Combine(logger.UserRoot, "mmtty-tinyfsk")).FullName
-        File.WriteAllText(Path.Combine(folder, "mmtty.exe"), "")
-        File.WriteAllText(Path.Combine(folder, "Mmtty.INI"), "[Define]" & vbCrLf & "Rev=1" & vbCrLf)
+        Dim folder As String = MmttyWithReverseOn("mmtty-tinyfsk")
         Dim tncEnd As String = Nothing
         Dim keyer As Process = StartTnc("COM50", tncEnd)
         Dim receiver As String = logger.OnUi(Function() GetCYRETECSetting("TinyFSKReciever", "MMTTY"))
@@ -399,9 +402,7 @@ Public Class DigitalJobsTests
         Dim tnc1End As String = Nothing, tnc2End As String = Nothing
         Dim tnc1 As Process = StartTnc("COM51", tnc1End)
         Dim tnc2 As Process = StartTnc("COM52", tnc2End)
-        Dim wasSO2R As Boolean = IsSO2R, wasTwoWindow As Boolean = IsTwoWindow
-        Dim hadWindow2 As Boolean = SO2RWindow IsNot Nothing
-        Dim focusNr As Integer = logger.OnUi(Function() Station.FocusWindowNr)
+        Dim so2r As SO2RSetup = logger.OnUi(Function() New SO2RSetup)
         Dim mode As String = logger.OnUi(Function() ModeClass.ContactMode(1))
         Dim mode2 As String = logger.OnUi(Function() ModeClass.ContactMode(2))
         Dim lastUsed2 As String = logger.OnUi(Function() GetCYRETECSetting("DILastUsedInterface2", "MMVARI"))
@@ -442,16 +443,13 @@ Public Class DigitalJobsTests
                                       ' as the port dialog's OK reads the ports and sets them up
                                       CYRETECPorts.GetSettings()
                                       CYRETECPorts.SetRTSDTR()
-                                      IsSO2R = True
-                                      ' as the \ key opens the second radio's entry window
-                                      Return ForcedSO2RWindow()
+                                      Return so2r.Open()
                                   End Function)
             logger.OnUi(Sub() logger.MenuItem("mnu_WindowDigitalInterface1").PerformClick())
             Assert.True(logger.WaitFor(Function() DigitalInterface1 IsNot Nothing AndAlso DigitalInterface1.InterfaceType = "Dxp38"), "the Digital Interface did not start its TNC")
             ' The operator types RTTY in radio 2's call box, then sends from Digital Interface 1.
             logger.OnUi(Sub()
-                            window2.CallSign.Text = "RTTY"
-                            window2.EntryWindow_KeyDown(window2, New KeyEventArgs(Keys.Return))
+                            EnterInCallBox("RTTY", window2)
                             DigitalInterface1.XmitMsg("CQ SO2R DE N1TST", "", 24)
                         End Sub)
             Assert.True(Threading.SpinWait.SpinUntil(Function()
@@ -463,14 +461,8 @@ Public Class DigitalJobsTests
             logger.OnUi(Sub()
                             DigitalInterface1?.Close()
                             EnterInCallBox(mode)
-                            If window2 IsNot Nothing Then
-                                window2.CallSign.Text = mode2
-                                window2.EntryWindow_KeyDown(window2, New KeyEventArgs(Keys.Return))
-                            End If
-                            If Not hadWindow2 Then SO2RWindow?.Close()
-                            IsTwoWindow = wasTwoWindow
-                            IsSO2R = wasSO2R
-                            Station.FocusWindowNr = focusNr
+                            If window2 IsNot Nothing Then EnterInCallBox(mode2, window2)
+                            so2r.Restore()
                             CYRETECPorts(2).ClosePort()
                             CYRETECPorts(3).ClosePort()
                             For Each n As Integer In {2, 3}
@@ -492,9 +484,7 @@ Public Class DigitalJobsTests
 
     <Fact>
     Public Sub InSO2RRadio2TurnedToPskOpensDigitalInterface2WhenOnlyInterface2HasADigitalType()
-        Dim wasSO2R As Boolean = IsSO2R, wasTwoWindow As Boolean = IsTwoWindow
-        Dim hadWindow2 As Boolean = SO2RWindow IsNot Nothing
-        Dim focusNr As Integer = logger.OnUi(Function() Station.FocusWindowNr)
+        Dim so2r As SO2RSetup = logger.OnUi(Function() New SO2RSetup)
         Dim mode2 As String = logger.OnUi(Function() ModeClass.ContactMode(2))
         Dim saved As New Dictionary(Of String, String)
         Dim window2 As EntryWindow = Nothing
@@ -507,16 +497,11 @@ Public Class DigitalJobsTests
                                       Next
                                       SaveCYRETECSetting("DigitalType1", "None")
                                       SaveCYRETECSetting("DigitalType2", "Soundcard")
-                                      IsSO2R = True
-                                      ' as the \ key opens the second radio's entry window
-                                      Return ForcedSO2RWindow()
+                                      Return so2r.Open()
                                   End Function)
             Assert.Null(logger.OnUi(Function() DigitalInterface2))
             ' The operator types PSK31 in radio 2's call box.
-            logger.OnUi(Sub()
-                            window2.CallSign.Text = "PSK31"
-                            window2.EntryWindow_KeyDown(window2, New KeyEventArgs(Keys.Return))
-                        End Sub)
+            logger.OnUi(Sub() EnterInCallBox("PSK31", window2))
             Assert.True(logger.WaitFor(Function() DigitalInterface2 IsNot Nothing AndAlso DigitalInterface2.Visible), "radio 2 turned to PSK31 did not open Digital Interface 2")
         Finally
             logger.OnUi(Sub()
@@ -525,14 +510,8 @@ Public Class DigitalJobsTests
                             For Each kv As KeyValuePair(Of String, String) In saved
                                 SaveCYRETECSetting(kv.Key, kv.Value)
                             Next
-                            If window2 IsNot Nothing Then
-                                window2.CallSign.Text = mode2
-                                window2.EntryWindow_KeyDown(window2, New KeyEventArgs(Keys.Return))
-                            End If
-                            If Not hadWindow2 Then SO2RWindow?.Close()
-                            IsTwoWindow = wasTwoWindow
-                            IsSO2R = wasSO2R
-                            Station.FocusWindowNr = focusNr
+                            If window2 IsNot Nothing Then EnterInCallBox(mode2, window2)
+                            so2r.Restore()
                         End Sub)
         End Try
     End Sub

@@ -230,15 +230,7 @@ Public Class EntryWindowTests
         Dim nr As Integer = Station.CurrentContestInstance.ContestNR
         Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", nr)}
         Dim target As String = Path.Combine(SharedCode.FilePathMgr.FolderPathUserDatabases, "copyall-target.s3db")
-        ' The target: a database with this one's contests but none of its contacts.
-        Using src As New SQLiteConnection("Data Source=" & SharedCode.FilePathMgr.DxLogDb.FilePath), dst As New SQLiteConnection("Data Source=" & target)
-            src.Open()
-            dst.Open()
-            src.BackupDatabase(dst, "main", "main", -1, Nothing, 0)
-            Using cmd As New SQLiteCommand("Delete from DXLOG", dst)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        StartedLogger.CopyOfLogWithoutContacts(target)
         ' A log carried over from an older program holds no soapbox for the contest.
         DXLogDb.ExecuteNonQuery("Update ContestInstance set Soapbox = NULL where ContestNR = @NR", p)
         Dim answer As New EachContestOnItsOwn

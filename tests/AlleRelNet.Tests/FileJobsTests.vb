@@ -288,16 +288,7 @@ Public Class FileJobsTests
         Dim nr As Integer = Station.CurrentContestInstance.ContestNR
         Dim p As New List(Of SQLiteParameter) From {New SQLiteParameter("@NR", nr)}
         Dim count As Integer = CInt(DXLogDb.ExecuteScalar("Select count(*) from DXLOG where ContestNr = @NR", p))
-        ' The target: a database with this one's contests but none of its contacts (a contact is
-        ' stored once a database).
-        Using src As New SQLiteConnection("Data Source=" & SharedCode.FilePathMgr.DxLogDb.FilePath), dst As New SQLiteConnection("Data Source=" & target)
-            src.Open()
-            dst.Open()
-            src.BackupDatabase(dst, "main", "main", -1, Nothing, 0)
-            Using cmd As New SQLiteCommand("Delete from DXLOG", dst)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        StartedLogger.CopyOfLogWithoutContacts(target)
         Assert.Equal(count, logger.OnUi(Function() w.CopyContestToDatabase(nr, target)))
         ' The contacts are in the target's new contest, which is of this contest's kind.
         Using conn As New SQLiteConnection("Data Source=" & target)

@@ -246,15 +246,11 @@ Public Class RadioJobsTests
 
     <Fact>
     Public Sub InSO2RADecodeOfRadio2sWeakSignalProgramShowsInTheBandListOpenedInEntryWindow2()
-        Dim wasSO2R As Boolean = IsSO2R, wasTwoWindow As Boolean = IsTwoWindow
-        Dim hadWindow2 As Boolean = SO2RWindow IsNot Nothing
-        Dim focusNr As Integer = logger.OnUi(Function() Station.FocusWindowNr)
+        Dim so2r As SO2RSetup = logger.OnUi(Function() New SO2RSetup)
         Dim port2 As String = logger.OnUi(Function() GetCYRETECSetting("WSJTJTDXUDPPort2", "2239"))
         Try
             Dim window2 As EntryWindow = logger.OnUi(Function()
-                                                         IsSO2R = True
-                                                         ' as the \ key opens the second radio's entry window
-                                                         Dim ew As EntryWindow = ForcedSO2RWindow()
+                                                         Dim ew As EntryWindow = so2r.Open()
                                                          SaveCYRETECSetting("EnableWSJTJTDXUDPReader2", True)
                                                          SaveCYRETECSetting("WSJTJTDXUDPPort2", 52239)
                                                          Return ew
@@ -275,10 +271,7 @@ Public Class RadioJobsTests
                             DigitalMMTYIo.WSJTBandDetails2 = Nothing
                             SaveCYRETECSetting("EnableWSJTJTDXUDPReader2", False)
                             SaveCYRETECSetting("WSJTJTDXUDPPort2", port2)
-                            If Not hadWindow2 Then SO2RWindow?.Close()
-                            IsTwoWindow = wasTwoWindow
-                            IsSO2R = wasSO2R
-                            Station.FocusWindowNr = focusNr
+                            so2r.Restore()
                         End Sub)
         End Try
     End Sub

@@ -1,3 +1,4 @@
+Imports System.Data.SQLite
 Imports System.Threading
 Imports System.Windows.Forms
 
@@ -109,6 +110,18 @@ Public NotInheritable Class StartedLogger
         Return File.ReadAllLines(f).Where(Function(l) l.StartsWith("System.") AndAlso l.Contains("Exception")).ToArray
     End Function
 
+    ''' <summary>The target: a database with this log's contests but none of its contacts (a contact is stored once a database).</summary>
+    Public Shared Sub CopyOfLogWithoutContacts(ByVal target As String)
+        Using src As New SQLiteConnection("Data Source=" & SharedCode.FilePathMgr.DxLogDb.FilePath), dst As New SQLiteConnection("Data Source=" & target)
+            src.Open()
+            dst.Open()
+            src.BackupDatabase(dst, "main", "main", -1, Nothing, 0)
+            Using cmd As New SQLiteCommand("Delete from DXLOG", dst)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The program ends as File > Exit ends it (its exit question answered), so that no window is
     ''' left running when the process ends; the user folder goes with the run.
@@ -120,6 +133,30 @@ Public NotInheritable Class StartedLogger
             Directory.Delete(UserRoot, True)
         Catch ex As IOException
         End Try
+    End Sub
+End Class
+
+''' <summary>
+''' SO2R with radio 2's entry window open, made and put back on the window's thread: made, it holds
+''' the SO2R state as it was; Open opens the window; Restore puts the state back.
+''' </summary>
+Public Class SO2RSetup
+    Private ReadOnly wasSO2R As Boolean = IsSO2R
+    Private ReadOnly wasTwoWindow As Boolean = IsTwoWindow
+    Private ReadOnly hadWindow2 As Boolean = SO2RWindow IsNot Nothing
+    Private ReadOnly focusNr As Integer = Station.FocusWindowNr
+
+    Public Function Open() As EntryWindow
+        IsSO2R = True
+        ' as the \ key opens the second radio's entry window
+        Return ForcedSO2RWindow()
+    End Function
+
+    Public Sub Restore()
+        If Not hadWindow2 Then SO2RWindow?.Close()
+        IsTwoWindow = wasTwoWindow
+        IsSO2R = wasSO2R
+        Station.FocusWindowNr = focusNr
     End Sub
 End Class
 
